@@ -1,0 +1,7 @@
+Public Class APXPayNowHistoryResponse
+    Inherits APXResponseBase
+    ''' <summary>
+    ''' A single object, not a list; Nothing until assigned.
+    ''' </summary>
+    Public Property Item As APXPayNowHistoryItem
+End Class

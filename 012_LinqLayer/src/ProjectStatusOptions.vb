@@ -1,0 +1,75 @@
+''' <summary>
+''' Field initializers read the company-wide defaults on every construction, before the
+''' constructor body runs. Each one calls the company cache separately.
+''' </summary>
+Public Class ProjectStatusOptions
+    Public OptionSource As Integer
+    Public UseStatusGroups As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectUseStatusGroups
+    Public EnforceStatusOrder As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectEnforceStatusOrder
+    Public AllowMultipleStatuses As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectAllowMultipleStatuses
+    Public CreateStatusGroups As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectCreateStatusGroups
+    Public DefaultStatusID As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectDefaultStatusID
+
+    Public AutoFillStatusBegin As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.AutoFillStatusBegin
+    Public AutoFillStatusEnd As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.AutoFillStatusEnd
+
+    Public AssignToPreviousStaff As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.AssignToPreviousStaff
+    Public UseDeadlineReminder As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.UseProjectDeadlineReminder
+    Public CompleteProjectOnLastAssignment As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.CompleteProjectOnLastAssignment
+    Public ReminderOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjectDueDateTaskListOn
+    Public ReminderValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjectDueDateTaskListValue
+    Public Popup As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectPopup
+    Public PopupValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectPopupValue
+    Public UnprocessedTaskListOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjecStatustUnprocessedTaskListOn
+    Public UnprocessedTaskListValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjecStatustUnprocessedTaskListValue
+    Public UnprocessedOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectStatusUnprocessedPopupOn
+    Public UnprocessedValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectStatusUnprocessedPopupValue
+    Public NotUnprocessedTaskListOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjecStatustNotUnprocessedTaskListOn
+    Public NotUnprocessedActivityListDays As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.NotUnprocessedActivityListDays
+    Public NotUnprocessedOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectStatusNotUnprocessedPopupOn
+    Public NotUnprocessedPopupDays As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.NotUnprocessedPopupDays
+    ''' <summary>
+    ''' When the project type has a row, every field below is overwritten, whatever OptionSource
+    ''' holds. Company defaults survive only when no row is found.
+    ''' </summary>
+    Public Sub New(ProjectDescID As Integer)
+        ' The manager is disposed on leaving the block, so every value is copied out inside
+        ' it.
+        Using pdMan As New ProjectDescriptionManager(ProjectDescID)
+            ' Only the first row is used. With no row, OptionSource stays 0.
+            If pdMan.Count > 0 Then
+                OptionSource = pdMan(0).AssignmentOptionsSource
+                UseStatusGroups = pdMan(0).UseAssignmentGroups
+                EnforceStatusOrder = pdMan(0).EnforceAssignmentOrder
+                AllowMultipleStatuses = pdMan(0).AllowMultipleAssignments
+                CreateStatusGroups = pdMan(0).CreateAssignmentGroups
+                DefaultStatusID = pdMan(0).DefaultAssignmentID
+
+                AutoFillStatusBegin = pdMan(0).AutoFillStatusBegin
+                AutoFillStatusEnd = pdMan(0).AutoFillStatusEnd
+
+                AssignToPreviousStaff = pdMan(0).AssignToPreviousStaff
+                UseDeadlineReminder = pdMan(0).UseProjectDeadlineReminder
+                CompleteProjectOnLastAssignment = pdMan(0).CompleteProjectOnLastAssignment
+                ' Column names differ from field names here and below, so pair them as
+                ' assigned, not by name.
+                Popup = pdMan(0).ProjectPopupReminder
+                PopupValue = pdMan(0).ProjectPopupReminderValue
+
+                ReminderOn = pdMan(0).AddProjectToActivityList
+                ReminderValue = pdMan(0).ProjectActivityListValue
+
+                UnprocessedOn = pdMan(0).UnprocessedPopupOn
+                UnprocessedValue = pdMan(0).UnprocessedPopupValue
+                UnprocessedTaskListOn = pdMan(0).UnprocessedTaskListOn
+                UnprocessedTaskListValue = pdMan(0).UnprocessedTaskListValue
+                ' The NotUnprocessed fields take their values from the DefaultStatus and
+                ' activity-list columns.
+                NotUnprocessedOn = pdMan(0).DefaultStatusPopupOn
+                NotUnprocessedPopupDays = pdMan(0).DefaultStatusPopupValue
+                NotUnprocessedTaskListOn = pdMan(0).AddToActivityList
+                NotUnprocessedActivityListDays = pdMan(0).ActivityListInterval
+            End If
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,153 @@
+using System;
+using System.Collections.Generic;
+using System.ServiceModel;
+using System.Threading.Tasks;
+
+namespace cytelor.ManagementContract
+{
+    /// <summary>
+    /// Bits can be combined. No member is zero, so a zero value matches no named status, and
+    /// NoStatus is 1 rather than an empty set.
+    /// </summary>
+    [Flags]
+    public enum ConfigStatus
+    {
+        /// <summary>
+        /// it may or may not have a service
+        /// </summary>
+        NoStatus = 1,
+        /// <summary>
+        /// process starting
+        /// </summary>
+        ProcessStarting = 1 << 1,
+        /// <summary>
+        /// process is started
+        /// may indicate exit if no service
+        /// </summary>
+        ProcessStarted = 1 << 2,
+        /// <summary>
+        /// service starting
+        /// </summary>
+        ServiceStarting = 1 << 3,
+        /// <summary>
+        /// service is running
+        /// </summary>
+        ServiceRunning = 1 << 4,
+        /// <summary>
+        /// service is stopping
+        /// </summary>
+        ServiceStopping = 1 << 5,
+        /// <summary>
+        /// Process Stopping
+        /// </summary>
+        ProcessStopping = 1 << 6,
+        /// <summary>
+        /// Process Stopped
+        /// </summary>
+        ProcessStopped = 1 << 7,
+        /// <summary>
+        /// process is faulted
+        /// </summary>
+        Faulted = 1 << 8,
+    }
+
+    /// <summary>
+    /// callback contract for management service
+    /// </summary>
+    public interface IManagementCallback
+    {
+        /// <summary>
+        /// Called to to log a message from the server
+        /// </summary>
+        /// <param name="message">message</param>
+        /// <param name="error">error</param>
+        [OperationContract]
+        void Log(string message, string error);
+
+        /// <summary>
+        /// Called when configuration status changes
+        /// </summary>
+        /// <param name="ConfigName">the configuration name that changed</param>
+        /// <param name="status">the new status</param>
+        [OperationContract]
+        void StatusChanged(string ConfigName, ConfigStatus status);
+    }
+
+    /// <summary>
+    /// Contract for management service
+    /// </summary>
+    [ServiceContract(CallbackContract = typeof(IManagementCallback))]
+    public interface IManagementService
+    {
+        /// <summary>
+        /// Subscribe to callbacks
+        /// </summary>
+        [OperationContract]
+        bool Subscribe();
+
+        /// <summary>
+        /// Unsubscribe from callbacks
+        /// </summary>
+        [OperationContract]
+        bool Unsubscribe();
+
+        /// <summary>
+        /// Task-returning operations let the client await the reply instead of blocking on it.
+        /// </summary>
+        [OperationContract]
+        Task<List<SQLConfig>> GetSqlConfigurations();
+        [OperationContract]
+        void SetSqlConfigurations(List<SQLConfig> configs);
+
+        /// <summary>
+        /// A config is matched by an identity decided on the service side, either replaced or
+        /// appended.
+        /// </summary>
+        [OperationContract]
+        Task UpdateOrAddSqlConfig(SQLConfig sql);
+        [OperationContract]
+        Task DeleteConfig(string FolderName);
+
+        /// <summary>
+        /// Spawns the process and starts the service
+        /// </summary>
+        [OperationContract]
+        void StartService();
+
+        /// <summary>
+        /// Stop the service
+        /// </summary>
+        [OperationContract]
+        void StopService();
+
+        /// <summary>
+        /// Restart the processses and start service
+        /// </summary>
+        [OperationContract]
+        void RestartService();
+
+        /// <summary>
+        /// Gets the process/service status of a given config
+        /// </summary>
+        /// <param name="Name">the name of the config to check</param>
+        /// <returns>the status if found</returns>
+        [OperationContract]
+        ConfigStatus GetConfigStatus(string Name);
+
+        /// <summary>
+        /// Builds the config name from the connection triple, so clients can look up status without
+        /// knowing the naming scheme.
+        /// </summary>
+        [OperationContract]
+        string GetConfigName(string server, string instance, string database);
+
+        /// <summary>
+        /// Unlike StartService, this acts on one named config rather than all of them.
+        /// </summary>
+        [OperationContract]
+        Task StartSpecificServiceName(string configName);
+
+        [OperationContract]
+        Task StopSpecificServiceName(string configName);
+    }
+}

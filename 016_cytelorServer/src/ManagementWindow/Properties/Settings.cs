@@ -1,0 +1,9 @@
+namespace cytelor.Server.ManagementWindow.Properties {
+    
+    
+    internal sealed partial class Settings {
+        
+        public Settings() {
+        }
+    }
+}
