@@ -4,6 +4,7 @@ using System.Linq;
 using System.Security;
 using Microsoft.Win32;
 using System.Data.SqlClient;
+using cytelor.ManagementContract;
 
 namespace AlneBex.DAL.Static
 {
@@ -289,15 +290,5 @@ namespace AlneBex.DAL.Static
                 UpdateOrAddConfig(config);
             }
         }
-    }
-    public class SQLConfig
-    {
-        public string Display { get; set; }
-        public string Server { get; set; }
-        public string Instance { get; set; }
-        public string Database { get; set; }
-        public string User { get; set; }
-        public string Password { get; set; }
-        public string Endpoint { get; set; }
     }
 }
