@@ -397,22 +397,22 @@ Partial Public Class APXRecurringPaymentScheduleManager : Inherits IRefreshableL
     ''' context.
     ''' </summary>
     Public Sub New(ByVal loadType As Load_Type)
-        ' Any other load type leaves the list empty, with no Populate set.
-        If loadType = Load_Type.All_Records Then
-            Populate = Function()
+        ' Any other load type leaves the list empty, with no client set.
+        If loadType = Load_Type.LoadAll Then
+            client = Function()
                            Dim lst As New List(Of APXRecurringPaymentSchedule)
                            For Each itm As tblAPXRecurringPaymentSchedule In db.tblAPXRecurringPaymentSchedules
                                lst.Add(New APXRecurringPaymentSchedule(itm))
                            Next
                            Return lst
                        End Function
-            AddRange(Populate())
+            AddRange(client())
         End If
     End Sub
 
     Public Sub New(query As Func(Of PelriNorDataContext, IQueryable(Of tblAPXRecurringPaymentSchedule)))
         ' The query is built against the shared context and handed to the private LoadQuery, which
-        ' sets Populate and fills the list.
+        ' sets client and fills the list.
         LoadQuery(query.Invoke(db))
     End Sub
 
@@ -473,18 +473,18 @@ Partial Public Class APXRecurringPaymentScheduleManager : Inherits IRefreshableL
         ' The query is compiled on every call, so this method pays the compile cost each time it
         ' runs.
         Dim compiledFunc As Func(Of PelriNorDataContext, IQueryable(Of tblAPXRecurringPaymentSchedule)) = CompiledQuery.Compile(query)
-        For Each item In applyAfterCompile.Invoke(compiledFunc.Invoke(db))
+        For Each entry In applyAfterCompile.Invoke(compiledFunc.Invoke(db))
             ' A row whose ID is already in this list is not wrapped again. The existing wrapper is
             ' returned in its place, so unsaved edits on it are kept and the row's fresh values
             ' are not applied.
-            If Not ContainsKey(item.ID) Then
-                Dim itm As New APXRecurringPaymentSchedule(item)
+            If Not ContainsKey(entry.ID) Then
+                Dim itm As New APXRecurringPaymentSchedule(entry)
                 Add(itm)
                 lst.Add(itm)
             Else
                 ' The existing wrapper is returned so callers get the same instance the list
                 ' already holds.
-                lst.Add(FirstOrDefault(item.ID))
+                lst.Add(FirstOrDefault(entry.ID))
             End If
         Next
         Return lst
@@ -493,16 +493,16 @@ Partial Public Class APXRecurringPaymentScheduleManager : Inherits IRefreshableL
     Private Sub LoadQuery(query As IEnumerable(Of tblAPXRecurringPaymentSchedule))
         ' Removing an item from a list built from a caller's query does not dispose it.
         DisposeOnRemove = False
-        Populate = Function()
+        client = Function()
                        Dim lst As New List(Of APXRecurringPaymentSchedule)
                        ' The query runs when the list is filled, not when it is passed in, and
-                       ' again each time Populate is invoked.
+                       ' again each time client is invoked.
                        For Each itm In query
                            lst.Add(New APXRecurringPaymentSchedule(itm))
                        Next
                        Return lst
                    End Function
-        AddRange(Populate())
+        AddRange(client())
     End Sub
 
 End Class

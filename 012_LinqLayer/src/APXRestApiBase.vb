@@ -22,7 +22,7 @@ Public Class APXRestApiBase
     ''' triggers one token renewal and one retry; every other outcome throws an exception with a
     ''' readable message.
     ''' </summary>
-    Public Function ProcessAPIRequest(Of T)(url As String, httpMethod As RestSharp.Method, postData As Object, Optional secondAttempt As Boolean = False, <CallerMemberName> Optional memberName As String = "", <CallerLineNumber> Optional sourceLineNumber As Integer = 0) As T
+    Public Function ProcessAPIRequest(Of T)(url As String, Optional httpMethod As RestSharp.Method = RestSharp.Method.GET, Optional postData As Object = Nothing, Optional secondAttempt As Boolean = False, <CallerMemberName> Optional memberName As String = "", <CallerLineNumber> Optional sourceLineNumber As Integer = 0) As T
         LogTrace(Me, $"ProcessAPIRequest called from {memberName}:Line {sourceLineNumber}", 19)
         LogObjectTrace(Me, $"Request URL is: {url} ; {If(postData IsNot Nothing, $"postData is: {JsonConvert.SerializeObject(postData)}", "No postData")} ; secondAttempt?: {secondAttempt}", 20)
         Dim request = New RestSharp.RestRequest(url, httpMethod)

@@ -609,6 +609,7 @@ Partial Public Class Activity
         _Deleted = False
         _receivedDate = Utility.NullDate
         ActivityTable = New tblCurrentEvent()
+        ActivityTable.fldCreatedDate = Date.Now
         ActivityTable.fldDismissed = False
         ActivityTable.fldBudgetHours = 0.0
         ActivityTable.fldUnread = True

@@ -9,7 +9,7 @@ Partial Public Class ActivityManager
 
     Friend Sub FillSchedule(ByVal args As RebuildEventArgs)
         If args.Schedule Then ' load only if set in args
-            Dim SubList As Dictionary(Of Integer, String())
+            Dim SubList As List(Of Integer)
             SubList = Utility.GetPrivateEventTypeList()
             ' The inner join drops schedules that have no multiple-staff row. A schedule is
             ' kept when the employee owns it or is listed as staff on it. A null completed or

@@ -264,8 +264,8 @@ Partial Public Class ActivityManager
         resetWh.WaitOne()
         ' The flag means the entries are disposed only once. MyBase.Dispose still runs on every
         ' call.
-        If Not _disposed Then
-            _disposed = True
+        If Not _IsDisposed Then
+            _IsDisposed = True
             ' ToList iterates over a copy, so the loop does not walk the live list while each
             ' entry is disposed.
             For Each a In Me.ToList()

@@ -9,7 +9,7 @@ Partial Public Class ActivityManager
     ''' EventTime are sorted a second time in memory by each item's key for upToDate. orderByField
     ''' must be one of the cases below, or query is never assigned.
     ''' </summary>
-    Public Function List(showDone As Boolean, orderByField As OrderBy, ascending As Boolean, upToDate As DateTime) As List(Of Activity)
+    Public Function List(showDone As Boolean, orderByField As OrderBy, ascending As Boolean, upToDate As WPFActivityList.Views) As List(Of Activity)
         ' Only the call made while InitialLoad is set refreshes the context. Later calls reuse db
         ' until InitialLoad is set again.
         If InitialLoad Then

@@ -7,6 +7,12 @@ Partial Public Class ActivityManager
     Implements IDisposable
 
     Partial Friend NotInheritable Class ActivityListBuilder
+        Friend manager As ActivityManager
+        Friend employeeID As Integer
+        Friend sortOrder As OrderBy
+        Friend orderDescending As Boolean
+        Friend internalOrder As Boolean
+        Friend viewOrderBy As WPFActivityList.Views
 
         Friend Function BuildList() As System.Collections.Generic.List(Of Activity)
 

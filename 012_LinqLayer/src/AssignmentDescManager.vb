@@ -32,10 +32,10 @@ Partial Public Class AssignmentDescManager
     End Sub
 
     Public Overloads Sub Load()
-        ' The query is stored in ayr so the list can be rebuilt later with the same filter. Only
+        ' The query is stored in client so the list can be rebuilt later with the same filter. Only
         ' the most recent Load's filter is kept.
-        ayr = Function()
-                  ' The first run uses the context as created. Every later run of ayr calls
+        client = Function()
+                  ' The first run uses the context as created. Every later run of client calls
                   ' RefreshDataContext first, so a reload sees rows changed since the last query.
                   If Not InitialLoad Then
                       RefreshDataContext()
@@ -49,12 +49,12 @@ Partial Public Class AssignmentDescManager
               End Function
         ' Clear comes before AddRange, so a reload replaces the list instead of appending to it.
         Clear()
-        AddRange(ayr.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Overloads Sub Load(unprocessed As String)
 
-        ayr = Function()
+        client = Function()
                   If Not InitialLoad Then
                       RefreshDataContext()
                   End If
@@ -74,11 +74,11 @@ Partial Public Class AssignmentDescManager
                   Return returnValue
               End Function
         Clear()
-        AddRange(ayr.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Overloads Sub Load(Current As Boolean)
-        ayr = Function()
+        client = Function()
                   If Not InitialLoad Then
                       RefreshDataContext()
                   End If
@@ -96,11 +96,11 @@ Partial Public Class AssignmentDescManager
                   End If
               End Function
         Clear()
-        AddRange(ayr.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Overloads Sub Load(ProjectDescID As Integer)
-        ayr = Function()
+        client = Function()
                   If Not InitialLoad Then
                       RefreshDataContext()
                   End If
@@ -114,11 +114,11 @@ Partial Public Class AssignmentDescManager
                           Select New AssignmentDesc(z)).ToList
               End Function
         Clear()
-        AddRange(ayr.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Overloads Sub Load(ProjectDescID As Integer, AssignmentGroup As Boolean)
-        ayr = Function()
+        client = Function()
                   If Not InitialLoad Then
                       RefreshDataContext()
                   End If
@@ -130,11 +130,11 @@ Partial Public Class AssignmentDescManager
                           Select New AssignmentDesc(z)).ToList
               End Function
         Clear()
-        AddRange(ayr.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Overloads Sub Load(ProjectID As Integer, ProjectDescID As Integer)
-        ayr = Function()
+        client = Function()
                   If Not InitialLoad Then
                       RefreshDataContext()
                   End If
@@ -148,7 +148,7 @@ Partial Public Class AssignmentDescManager
                           Select New AssignmentDesc(z)).ToList
               End Function
         Clear()
-        AddRange(ayr.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Overloads Overrides Sub Save(s As AssignmentDesc)

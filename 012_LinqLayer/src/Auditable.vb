@@ -67,7 +67,7 @@ Public MustInherit Class Auditable
             ' Checked again under the lock so that two threads arriving together fill the
             ' cache only once.
             If IdentityCache.Count = 0 Then
-                Dim dt As DataTable = Library.Utility.ScalarConnection.DTable(sql)
+                Dim dt As DataTable = ScalarConnection.DTable(sql)
                 For Each row As DataRow In dt.Rows
                     Dim entry = New Tuple(Of String, String)(CType(row("TABLE_NAME"), String), CType(row("COLUMN_NAME"), String))
 

@@ -7,9 +7,9 @@ Partial Public Class AutoReminderIntervalManager
     ''' </summary>
     Public Sub New(ByVal CompanyID As String, ByVal eventType As Integer)
         Dim LateAdd As Boolean = False
-        LoadFunction = Function()
+        client = Function()
                            ' The first load uses the context as it is. Every later call through
-                           ' LoadFunction refreshes it first, so reloads see current database
+                           ' client refreshes it first, so reloads see current database
                            ' values.
                            If Not InitialLoad Then RefreshDataContext()
                            InitialLoad = False
@@ -47,7 +47,7 @@ Partial Public Class AutoReminderIntervalManager
                                Return {CustomDef}.ToList
                            End If
                        End Function
-        AddRange(LoadFunction.Invoke())
+        AddRange(client.Invoke())
         If LateAdd Then Save()
     End Sub
 

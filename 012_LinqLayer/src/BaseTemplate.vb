@@ -8,10 +8,10 @@ Public Class BaseTemplate
     Public Property EmailFromDisplay As String Implements ITemplate.EmailFromDisplay
     Public Property HTMLBody As String Implements ITemplate.HTMLBody
     Public Sub New()
-        ' Sender address and display name are read from Cache.MyCompany2 whenever an instance is
+        ' Sender address and display name are read from MyCompany.Cache.MyCompany2 whenever an instance is
         ' built.
-        EmailFrom = Cache.MyCompany2.PortalEmailsFrom
-        EmailFromDisplay = Cache.MyCompany2.PortalEmailFromDisplayAs
+        EmailFrom = MyCompany.Cache.MyCompany2.PortalEmailsFrom
+        EmailFromDisplay = MyCompany.Cache.MyCompany2.PortalEmailFromDisplayAs
     End Sub
 
     Public Sub FillBaseTemplateInfo(ByVal CompanyID As Integer, ByVal TemplateType As TemplateTypes) Implements ITemplate.FillBaseTemplateInfo

@@ -480,7 +480,7 @@ Public MustInherit Class BaseTemplateGenerator
                 Throw New System.Collections.Generic.KeyNotFoundException($"There is no contact with the ContactID: {ContactID} found in the current database")
             End If
             Using cont = Mgr(0)
-                Dim generalMergeFields As List(Of MergeField) = FormLetterManager.GetFormLetterFields(FormLetterType.Client)
+                Dim generalMergeFields As List(Of MergeField) = FormLetterManager.GetFormLetterFields(FormLetter.Form_Letter_Type.Client)
 
                 For Each mergeField In generalMergeFields
                     If s.Contains(mergeField.Key) Then
@@ -535,7 +535,7 @@ Public MustInherit Class BaseTemplateGenerator
                             Case "<<FYEnding>>"
                                 ' Month and day only, so a year ending on 31 December shows as
                                 ' "12/31". NullDate gives empty text.
-                                s = s.Replace(mergeField.Key, If(cont.FYEnding <> NullDate, cont.FYEnding.Value.ToString("M/d"), ""))
+                                s = s.Replace(mergeField.Key, If(cont.FYEnding <> NullDate, cont.FYEnding.ToString("M/d"), ""))
                             Case "<<EntityTypeDesc>>"
                                 s = s.Replace(mergeField.Key, nz(DLookup("fldEntityTypeDesc", "valTblEntityTypes", $"fldEntityTypeID = {cont.EntityTypeID}"), ""))
                             Case "<<Profession>>"

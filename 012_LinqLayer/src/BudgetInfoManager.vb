@@ -14,8 +14,8 @@ Public Class BudgetInfoManager
 
     Sub New()
 
-        For Each item In From x In db.ProjectBudgets
-            Add(New BudgetInfo(item))
+        For Each row In From x In db.ProjectBudgets
+            Add(New BudgetInfo(row))
         Next
 
     End Sub
@@ -27,8 +27,8 @@ Public Class BudgetInfoManager
     Sub New(ProjectID As Integer)
 
         _ProjectID = ProjectID
-        For Each item In From x In db.ProjectBudgets Where x.ProjectID = ProjectID
-            Add(New BudgetInfo(item))
+        For Each row In From x In db.ProjectBudgets Where x.ProjectID = ProjectID
+            Add(New BudgetInfo(row))
         Next
 
     End Sub
@@ -37,18 +37,18 @@ Public Class BudgetInfoManager
 
         Select Case itemType
             Case IDType.AssignmentID
-                For Each item In From x In db.ProjectBudgets Where x.AssignmentID = ID
-                    Add(New BudgetInfo(item))
+                For Each row In From x In db.ProjectBudgets Where x.AssignmentID = ID
+                    Add(New BudgetInfo(row))
                 Next
             Case IDType.EmployeeID
 
-                For Each item In From x In db.ProjectBudgets Where x.EmployeeID = ID
-                    Add(New BudgetInfo(item))
+                For Each row In From x In db.ProjectBudgets Where x.EmployeeID = ID
+                    Add(New BudgetInfo(row))
                 Next
             Case IDType.ProjectID
 
-                For Each item In From x In db.ProjectBudgets Where x.ProjectID = ID
-                    Add(New BudgetInfo(item))
+                For Each row In From x In db.ProjectBudgets Where x.ProjectID = ID
+                    Add(New BudgetInfo(row))
                 Next
             Case Else
         End Select
@@ -57,15 +57,15 @@ Public Class BudgetInfoManager
 
     Sub New(ProjectID As Integer, AssignmentID As Integer, EmployeeID As Integer)
         _ProjectID = ProjectID
-        For Each item In From x In db.ProjectBudgets Where x.ProjectID = ProjectID And x.AssignmentID = AssignmentID And x.EmployeeID = EmployeeID
-            Add(New BudgetInfo(item))
+        For Each row In From x In db.ProjectBudgets Where x.ProjectID = ProjectID And x.AssignmentID = AssignmentID And x.EmployeeID = EmployeeID
+            Add(New BudgetInfo(row))
         Next
     End Sub
 
     Sub New(ProjectID As Integer, AssignmentID As Integer, EmployeeID As Integer, WorkCodeID As Integer)
         _ProjectID = ProjectID
-        For Each item In From x In db.ProjectBudgets Where x.ProjectID = ProjectID And x.AssignmentID = AssignmentID And x.EmployeeID = EmployeeID And x.WorkCodeID = WorkCodeID
-            Add(New BudgetInfo(item))
+        For Each row In From x In db.ProjectBudgets Where x.ProjectID = ProjectID And x.AssignmentID = AssignmentID And x.EmployeeID = EmployeeID And x.WorkCodeID = WorkCodeID
+            Add(New BudgetInfo(row))
         Next
     End Sub
 
@@ -108,8 +108,8 @@ Public Class BudgetInfoManager
 
     Public Sub Save()
 
-        For Each item In Me
-            Save(item)
+        For Each row In Me
+            Save(row)
         Next
 
     End Sub

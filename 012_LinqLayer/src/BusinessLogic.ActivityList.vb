@@ -200,12 +200,12 @@ Partial Public Class ActivityManager
         Load(eventType, EmployeeIds)
     End Sub
     ''' <summary>
-    ''' Every Load overload stores its query in loadActivities and then waits until no rebuild
+    ''' Every Load overload stores its query in client and then waits until no rebuild
     ''' is running. Results are appended in ascending event ID order, and the list is not
     ''' cleared first.
     ''' </summary>
     Public Sub Load(Optional ByVal loadType As Load_Type = Load_Type.LoadAll)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Select Case loadType
                                  Case Load_Type.LoadAll
@@ -224,10 +224,10 @@ Partial Public Class ActivityManager
         ' Blocks while RebuildList holds the handle, so a load never reads a half-rebuilt
         ' table.
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ByVal EmployeeID As Integer)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In db.QuickFillEmployee(EmployeeID) Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
                              For Each ev In eventList
@@ -236,10 +236,10 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ByVal Completed As Boolean)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              ' Passing False loads nothing.
                              If Completed Then
@@ -251,22 +251,22 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ByVal Contact As Contact)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
-                             Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In db.QuickFill(Contact.ID, Contact.ContactType) Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
+                             Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In db.QuickFill(Contact.ContactID, nz(Contact.ContactTypeID, 0)) Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
                              For Each ev In eventList
                                  activities.Add(New Activity(ev))
                              Next
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ActivityIds As List(Of Integer))
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In ActivityIds Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
                              For Each ev In eventList
@@ -275,11 +275,11 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Sub Load(ByVal Order As OrderBy, ByVal View As WPFActivityList.Views, ByVal descending As Boolean, ByVal ShowCompleted As Boolean)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Dim EventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In db.QuickFill(Order, View, descending, ShowCompleted) Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
                              For Each ev In EventList
@@ -288,10 +288,10 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ByVal EmployeeID As Integer, ByVal Order As OrderBy, ByVal View As WPFActivityList.Views, ByVal descending As Boolean, ByVal ShowCompleted As Boolean)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Dim EventList As IQueryable(Of tblCurrentEvent) = (From eventId As Integer In db.QuickFillFiltered(EmployeeID, Order, View, descending, ShowCompleted) Order By eventId Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventId))
                              For Each ev In EventList
@@ -300,10 +300,10 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ByVal EmployeeId As Integer, ByVal Current As Boolean)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In db.QuickFillEmployee(EmployeeId) Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
 
@@ -313,10 +313,10 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ByVal EmployeeIds As List(Of Integer), ByVal Done As Boolean)
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In db.QuickFillEmployee(EmployeeIds, Done) Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
 
@@ -326,10 +326,10 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Sub Load(ByVal EventType As Integer, ByVal EmployeeIds As List(Of Integer))
-        loadActivities = Function()
+        client = Function()
                              Dim activities As New List(Of Activity)
                              Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In db.QuickFillEventType(EventType, EmployeeIds) Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
                              For Each ev In eventList
@@ -338,7 +338,7 @@ Partial Public Class ActivityManager
                              Return activities
                          End Function
         resetWh.WaitOne()
-        AddRange(loadActivities.Invoke())
+        AddRange(client.Invoke())
 
     End Sub
 
@@ -472,7 +472,7 @@ Partial Public Class ActivityManager
         If args.Calls Then EType.AddRange({1}) 'calls
         If args.ToDos Then EType.AddRange({2}) 'todos
         If args.Notes Then EType.AddRange({7, 10}) 'notes
-        RunSQL("DELETE FROM tblCurrentEvents WHERE fldEventTypeID IN ({0}) AND fldEmployeeID = {1}", EType.ToDelimitedString(","), CStr(args.EmployeeID))
+        RunSQL(String.Format("DELETE FROM tblCurrentEvents WHERE fldEventTypeID IN ({0}) AND fldEmployeeID = {1}", EType.ToDelimitedString(","), CStr(args.EmployeeID)))
     End Sub
 
 #Region "Calls"

@@ -2,6 +2,7 @@ Partial Public Class Calls
     Inherits ManagedDTO
     Implements ICalendarEvent
 #Region " Fields "
+    Public Delegate Sub CallEventHandler(ByRef sender As Calls)
     Public Event CallCompleted As CallEventHandler
     Public Event CallUnCompleted As CallEventHandler
     ''' <summary>
@@ -10,8 +11,11 @@ Partial Public Class Calls
     ''' </summary>
     Public Event DataChanged As ICalendarEventEventHandler Implements ICalendarEvent.DataChanged
     Private _CallsTable As tblCall
+    Private _identity As Integer
 
     Public Property IsOTApiRequest As Boolean = False
+    Public _otApiCreatedDate As Date = NullDate
+    Public _otApiModifedDate As Date = NullDate
 
     Private _isnew As Boolean = False
 
@@ -147,7 +151,7 @@ Partial Public Class Calls
     ''' <summary>
     ''' Gets the string to display in the calendar control
     ''' </summary>
-    Public ReadOnly Property Display As String Implements ICalendarEvent.Display
+    Public ReadOnly Property Display As String
         Get
             Dim s As String = Nothing
             If ShowInitialsOnDisplay Then s = String.Format("{0} ", DataStoreRepository.GetEmployeeInitials(CallFor))
@@ -162,7 +166,7 @@ Partial Public Class Calls
             Return s
         End Get
     End Property
-    Public Property BeginTime As Date Implements ICalendarEvent.BeginTime
+    Public Property BeginTime As Date
         Get
             ' The calendar start is built from the date-only CallDate and the time-only CallTime.
             Return StealTime(Me.CallDate, Me.CallTime)
@@ -175,7 +179,7 @@ Partial Public Class Calls
             RaiseEvent DataChanged(Me)
         End Set
     End Property
-    Public Property EndTime As Date Implements ICalendarEvent.EndTime
+    Public Property EndTime As Date
         Get
             ' The end is derived, not stored. For example, a begin time of 09:00 with BudgetHours
             ' 1.5 gives an end of 10:30.
@@ -221,7 +225,7 @@ Partial Public Class Calls
             End If
         End Set
     End Property
-    Public Property EditString As String Implements ICalendarEvent.EditString
+    Public Property EditString As String
         Get
             Return nz(CallsTable.fldSubject, "")
         End Get
@@ -244,7 +248,7 @@ Partial Public Class Calls
     ''' <summary>
     ''' Additional notes about the call
     ''' </summary>
-    Public Property Notes As String Implements ICalendarEvent.Notes
+    Public Property Notes As String
         Get
             Return nz(CallsTable.fldNotes, "")
         End Get
@@ -626,7 +630,7 @@ Partial Public Class Calls
             End If
         End Set
     End Property
-    Public Property ScheduleSource As Integer Implements ICalendarEvent.ScheduleSource
+    Public Property ScheduleSource As Integer
         Get
             Return nz(CallsTable.fldScheduleSource, 0)
         End Get
@@ -637,7 +641,7 @@ Partial Public Class Calls
             End If
         End Set
     End Property
-    Public Property ScheduleSourceID As Integer Implements ICalendarEvent.ScheduleSourceID
+    Public Property ScheduleSourceID As Integer
         Get
             Return nz(CallsTable.fldScheduleSourceID, 0)
         End Get
@@ -648,7 +652,7 @@ Partial Public Class Calls
             End If
         End Set
     End Property
-    Public Property EventID As Integer Implements ICalendarEvent.EventID
+    Public Property EventID As Integer
         Get
             Return nz(CallsTable.fldEventID, 0)
         End Get
@@ -755,7 +759,7 @@ Partial Public Class Calls
             End If
         End Set
     End Property
-    Public ReadOnly Property EventTypeDescription As String Implements ICalendarEvent.EventTypeDescription
+    Public ReadOnly Property EventTypeDescription As String
         Get
             ' This returns an empty string when no colour row matches the type, including type 0.
             Return nz(DLookup("fldScheduleColorDescription", "valTblScheduleColor", "fldScheduleColorID = " & Me.TypeID), "")
@@ -1076,7 +1080,7 @@ Partial Public Class Calls
         End Get
     End Property
 
-    Public ReadOnly Property Tag As Object Implements ICalendarEvent.Tag
+    Public ReadOnly Property Tag As Object
         Get
             Return Me
         End Get
@@ -1086,7 +1090,7 @@ Partial Public Class Calls
     ''' <summary>
     ''' ResourceID lives only in memory and is never written to the call row.
     ''' </summary>
-    Public Property ResourceID As Integer Implements ICalendarEvent.ResourceID
+    Public Property ResourceID As Integer
         Get
             Return _recid
         End Get
@@ -1095,24 +1099,24 @@ Partial Public Class Calls
         End Set
     End Property
 
-    Public ReadOnly Property BackColor As Color Implements ICalendarEvent.BackColor
+    Public ReadOnly Property BackColor As Color
         Get
             Return EventType.getColorValue(ColorID)
         End Get
     End Property
 
-    Public ReadOnly Property BackImage As Image Implements ICalendarEvent.BackImage
+    Public ReadOnly Property BackImage As Image
         Get
             ' Every call shows the same icon, whatever its type.
             Return _ico          'Here is where we would retrieve the appropriate stock icon, based on eventtypeid
         End Get
     End Property
-    Public ReadOnly Property DocImage As Image Implements ICalendarEvent.DocImage
+    Public ReadOnly Property DocImage As Image
         Get
             Return _doc          'Here is where we would retrieve the appropriate stock icon, based on eventtypeid
         End Get
     End Property
-    Public ReadOnly Property ForeColor As Color Implements ICalendarEvent.ForeColor
+    Public ReadOnly Property ForeColor As Color
         Get
             Dim tc As Color = BackColor 'Will be used in an en-up
             ' The text colour is always the same dark grey, RGB 71, 71, 71, whatever the

@@ -110,11 +110,11 @@ Partial Public Class CallsManager
     ''' <param name="loadType"></param>
     ''' <remarks></remarks>
     Public Sub Load(Optional ByVal loadType As Load_Type = Load_Type.LoadAll)
-        ' Any other load type leaves the list empty and Loader unchanged.
+        ' Any other load type leaves the list empty and client unchanged.
         If loadType = Load_Type.LoadAll Then
-            Loader = AddressOf CallsManagerLoadAll
+            client = AddressOf CallsManagerLoadAll
             Clear()
-            AddRange(Loader())
+            AddRange(client())
         Else
             Clear()
             'nothing to load
@@ -127,10 +127,10 @@ Partial Public Class CallsManager
     ''' <param name="ContactID"></param>
     ''' <remarks></remarks>
     Public Sub Load(ByVal ContactID As Integer)
-        ' Loader keeps the criteria so a later reload repeats the same query.
-        Loader = Function() CallsManagerLoadForContact(ContactID)
+        ' client keeps the criteria so a later reload repeats the same query.
+        client = Function() CallsManagerLoadForContact(ContactID)
         Clear()
-        AddRange(Loader())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Loads a calls Manager with a single item based on the passed criteria
@@ -141,23 +141,23 @@ Partial Public Class CallsManager
     Public Sub Load(ByVal ID As Integer, ByVal idType As ID_Type)
         Select Case idType
             Case ID_Type.ContactID
-                Loader = Function() CallsManagerLoadForContact(ID)
+                client = Function() CallsManagerLoadForContact(ID)
             Case ID_Type.EmployeeID
-                Loader = Function() CallsManagerLoadForEmployee(ID)
+                client = Function() CallsManagerLoadForEmployee(ID)
             Case ID_Type.ConfirmationID
-                Loader = Function() CallsManagerLoadForConfirmation(ID)
+                client = Function() CallsManagerLoadForConfirmation(ID)
             Case ID_Type.CallID
-                Loader = Function() CallsManagerLoadForCall(ID)
+                client = Function() CallsManagerLoadForCall(ID)
             Case ID_Type.ProjectID
-                Loader = Function() CallsManagerLoadForCallProject(ID)
+                client = Function() CallsManagerLoadForCallProject(ID)
             ' Unknown ID types are treated as contact IDs.
             Case Else
-                Loader = Function() CallsManagerLoadForContact(ID)
+                client = Function() CallsManagerLoadForContact(ID)
 
         End Select
 
         Clear()
-        AddRange(Loader())
+        AddRange(client())
     End Sub
     ''' <summary>
     '''  loads all completed or uncompleted calls
@@ -165,9 +165,9 @@ Partial Public Class CallsManager
     ''' <param name="Completed"></param>
     ''' <remarks></remarks>
     Public Sub Load(ByVal Completed As Boolean)
-        Loader = Function() CallsManagerLoadForCompleted(Completed)
+        client = Function() CallsManagerLoadForCompleted(Completed)
         Clear()
-        AddRange(Loader())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' loads all for one contact and one completed.
@@ -176,9 +176,9 @@ Partial Public Class CallsManager
     ''' <param name="Completed"></param>
     ''' <remarks></remarks>
     Public Sub Load(ByVal ContactID As Integer, ByVal Completed As Boolean)
-        Loader = Function() CallsManagerLoadForContactCompleted(ContactID, Completed)
+        client = Function() CallsManagerLoadForContactCompleted(ContactID, Completed)
         Clear()
-        AddRange(Loader())
+        AddRange(client())
     End Sub
 
     ''' <summary>
@@ -189,19 +189,19 @@ Partial Public Class CallsManager
     ''' <param name="endDate"></param>
     ''' <remarks></remarks>
     Public Sub Load(ByVal EmployeeID As Integer, ByVal startDate As Date, ByVal endDate As Date)
-        Loader = Function() CallsManagerLoadForEmployeeWithDateRange(EmployeeID, startDate, endDate)
+        client = Function() CallsManagerLoadForEmployeeWithDateRange(EmployeeID, startDate, endDate)
         Clear()
-        AddRange(Loader())
+        AddRange(client())
     End Sub
     Public Sub Load(ByVal EmployeeIDs As List(Of Integer), ByVal startDate As Date, ByVal endDate As Date)
-        Loader = Function() CallsManagerLoadForEmployeeWithDateRange(EmployeeIDs, startDate, endDate)
+        client = Function() CallsManagerLoadForEmployeeWithDateRange(EmployeeIDs, startDate, endDate)
         Clear()
-        AddRange(Loader())
+        AddRange(client())
     End Sub
     Public Sub Load(ByVal EmployeeIDs As List(Of Integer), ByVal startDate As Date, ByVal endDate As Date, ByVal completed As Boolean)
-        Loader = Function() CallsManagerLoadForCompletedEmployeeWithDateRange(EmployeeIDs, startDate, endDate, completed)
+        client = Function() CallsManagerLoadForCompletedEmployeeWithDateRange(EmployeeIDs, startDate, endDate, completed)
         Clear()
-        AddRange(Loader())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Returns any calls that pass the filter passed in the filter parameter.
@@ -213,10 +213,10 @@ Partial Public Class CallsManager
         ' The refresh happens here because CallsManagerLoadWithFilter does not do it itself.
         If Not initialLoad Then RefreshDataContext()
         initialLoad = False
-        Loader = Function() CallsManagerLoadWithFilter(filter)
+        client = Function() CallsManagerLoadWithFilter(filter)
         ' Results are ordered by BeginTime, unlike the other loaders, which order by call date and
         ' time.
-        AddRange((From x In Loader().ToList Order By x.BeginTime).ToList)
+        AddRange((From x In client().ToList Order By x.BeginTime).ToList)
     End Sub
 
     Private Function CallsManagerLoadAll() As List(Of Calls)
@@ -389,8 +389,8 @@ Partial Public Class CallsManager
                Select New Calls(x)).ToList
     End Function
 
-    Public Event CallCompleted As CallCompletedEventHandler
-    Public Event CallUnCompleted As CallUnCompletedEventHandler
+    Public Event CallCompleted(ByRef c As Calls)
+    Public Event CallUnCompleted(ByRef c As Calls)
 
     ''' <summary>
     ''' Returns the unique identifier for this item. This is not the primary key of the table.

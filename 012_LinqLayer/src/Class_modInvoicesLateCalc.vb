@@ -222,8 +222,8 @@ Public Class InvoiceLateChargeManager
 
         ' This keeps only statuses from Invoiced to PartiallyPaid inclusive. It also drops the
         ' charging invoice itself so it never accrues on its own balance.
-        im.RemoveAll(Function(i) i.InvoiceStatus < enumInvoiceStatus.Invoiced OrElse ' remove any invoice that is not posted
-                        i.InvoiceStatus > enumInvoiceStatus.PartiallyPaid OrElse
+        im.RemoveAll(Function(i) i.InvoiceStatus < InvoiceManager.InvoiceStatus.Final OrElse ' remove any invoice that is not posted
+                        i.InvoiceStatus > InvoiceManager.InvoiceStatus.Partial_Paid OrElse
                         i.InvoiceDate > _assessDate OrElse      ' remove any invoice in the future
                         i.InvoiceID = InvoiceID OrElse          ' remove self from list
                         i.IsCreditMemo)                         ' don't accrue credit memos

@@ -739,7 +739,7 @@ Partial Public Class Contact
         Dim Result = New List(Of APXPaymentInfo)
         ' With no APXPayerID the result is an empty list, not Nothing.
         If APXPayerID IsNot Nothing Then
-            Result = New APXPaymentInfoManager(APXPayerID, Nothing).ToList
+            Result = New APXPaymentInfoManager(APXPayerID).ToList
         End If
         Return Result
     End Function
@@ -760,7 +760,7 @@ Partial Public Class Contact
     Public Function GetDependent(DepID As Integer) As ContactDependant
         Dim Result As ContactDependant
         If Dependants IsNot Nothing Then
-            Result = Dependants.FirstOrDefault(Function(f) f.fldDependantID = DepID)
+            Result = Dependants.FirstOrDefault(Function(f) f.FamilyInfoID = DepID)
         End If
         Return Result
     End Function
@@ -800,7 +800,7 @@ Partial Public Class Contact
 
     Private Sub FormatPrintAs(Optional sp As ContactDependant = Nothing)
         '2023.11.08 Ticket #25007 
-        If nz(DLookup("DisablePrintAsOnLacerteSync", "tblMyCompanyInfo2", "fldCompanyID = @p0", New SqlClient.SqlParameter("@p0", CompanyID)), False) = True Then Return
+        If nz(DLookup("DisablePrintAsOnLacerteSync", "tblMyCompanyInfo2", "fldCompanyID = @p0", New System.Data.SqlClient.SqlParameter("@p0", CompanyID)), False) = True Then Return
         If ContactID <> 0 Then
             ContactTable.fldPrintAs = GetFormattedPrintAs(sp)
         End If

@@ -8,7 +8,7 @@ Partial Public Class ContactManager
         Dim lstEntities As New List(Of Integer)
         ' Rows with no entity type, or one outside this tax type's file paths, are excluded. With
         ' no matching paths the list is empty and nothing loads.
-        For Each filePath In New LacerteFilePathManager(company).Where(Function(x) x.TaxType = lacerteTaxType)
+        For Each filePath In New LacerteFilePathManager(company).Where(Function(x) x.LacerteTaxType = lacerteTaxType)
             lstEntities.AddRange(filePath.lstEntityIDs)
         Next
 
@@ -80,21 +80,21 @@ Partial Public Class ContactManager
 
         Dim queryCompiled As Func(Of PelriNorDataContext, IQueryable(Of tblContact)) = CompiledQuery.Compile(query)
 
-        For Each item In applyAfterCompilation(queryCompiled(db))
+        For Each itm In applyAfterCompilation(queryCompiled(db))
             ' An ID already in the cache returns the cached Contact, so callers share one instance
             ' per ID and changes to it are kept. A duplicate row in one result also gets the first
             ' instance.
-            If Not ContainsKey(item.fldContactID) Then
-                Dim contact As New Contact(item)
+            If Not ContainsKey(itm.fldContactID) Then
+                Dim contact As New Contact(itm)
 
-                If item.tblAltContacts.Count > 0 Then
-                    For Each Alt In item.tblAltContacts
+                If itm.tblAltContacts.Count > 0 Then
+                    For Each Alt In itm.tblAltContacts
                         contact.AltContacts.Add(New AltContact(Alt))
                     Next
                 End If
 
-                If item.tblFamilyInfos.Count > 0 Then
-                    For Each Dependant In item.tblFamilyInfos
+                If itm.tblFamilyInfos.Count > 0 Then
+                    For Each Dependant In itm.tblFamilyInfos
                         contact.Dependants.Add(New ContactDependant(Dependant))
                     Next
                 End If
@@ -102,7 +102,7 @@ Partial Public Class ContactManager
                 MyBase.Add(contact)
                 listOfEntities.Add(contact)
             Else
-                listOfEntities.Add(FirstOrDefault(item.fldContactID))
+                listOfEntities.Add(FirstOrDefault(itm.fldContactID))
             End If
         Next
 
@@ -131,13 +131,13 @@ Partial Public Class ContactManager
 
         Dim queryCompiled As Func(Of PelriNorDataContext, IQueryable(Of tblAltContact)) = CompiledQuery.Compile(query)
 
-        For Each item In applyAfterCompilation(queryCompiled(db))
+        For Each itm In applyAfterCompilation(queryCompiled(db))
             ' Only alternates already attached to cached contacts are reused. New ones are not
             ' attached to any contact, so loading them again creates new instances.
-            Dim existing = Me.SelectMany(Function(x) x.AltContacts).FirstOrDefault(Function(x) x.altContactID = item.fldAltContactID)
+            Dim existing = Me.SelectMany(Function(x) x.AltContacts).FirstOrDefault(Function(x) x.altContactID = itm.fldAltContactID)
 
             If existing Is Nothing Then
-                Dim TmpAltContact As AltContact = New AltContact(item)
+                Dim TmpAltContact As AltContact = New AltContact(itm)
                 listOfEntities.Add(TmpAltContact)
             Else
                 listOfEntities.Add(existing)
@@ -169,13 +169,13 @@ Partial Public Class ContactManager
 
         Dim queryCompiled As Func(Of PelriNorDataContext, IQueryable(Of tblFamilyInfo)) = CompiledQuery.Compile(query)
 
-        For Each item In applyAfterCompilation(queryCompiled(db))
+        For Each itm In applyAfterCompilation(queryCompiled(db))
             ' Only dependants already attached to cached contacts are reused. New ones are not
             ' attached, so repeat loads give new instances.
-            Dim Dependent = Me.SelectMany(Function(x) x.Dependants).FirstOrDefault(Function(x) x.fiFamilyInfoID = item.fldFamilyInfoID)
+            Dim Dependent = Me.SelectMany(Function(x) x.Dependants).FirstOrDefault(Function(x) x.FamilyInfoID = itm.fldFamilyInfoID)
 
             If Dependent Is Nothing Then
-                Dim TmpAltContact As ContactDependant = New ContactDependant(item)
+                Dim TmpAltContact As ContactDependant = New ContactDependant(itm)
                 listOfEntities.Add(TmpAltContact)
             Else
                 listOfEntities.Add(Dependent)
@@ -188,16 +188,16 @@ Partial Public Class ContactManager
     Private Sub LoadQuery(query As System.Collections.Generic.IEnumerable(Of tblContact))
         DisposeOnRemove = False
         ' The cast to List works because the public LoadQuery always builds a List.
-        ayr = Function() DirectCast(LoadQuery(Function(x) DirectCast(query, IQueryable(Of tblContact))), List(Of Contact))
-        AddRange(ayr())
+        client = Function() DirectCast(LoadQuery(Function(x) DirectCast(query, IQueryable(Of tblContact))), List(Of Contact))
+        AddRange(client())
     End Sub
 
     ''' <summary>
     ''' Each item goes through Add one at a time instead of the base AddRange.
     ''' </summary>
     Public Shadows Sub AddRange(items As IEnumerable(Of Contact))
-        For Each item In items
-            Add(item)
+        For Each itm In items
+            Add(itm)
         Next
     End Sub
 

@@ -182,9 +182,9 @@ Partial Public Class ContactNameManager
 
 
     Public Sub Load()
-        ' The query is stored in _load as a delegate and then invoked. Every Load overload
-        ' replaces it, so the most recent Load decides what _load re-runs.
-        _load = Function()
+        ' The query is stored in client as a delegate and then invoked. Every Load overload
+        ' replaces it, so the most recent Load decides what client re-runs.
+        client = Function()
 
                     Dim rv As New List(Of ContactName)
                     ' Unlike Load(ClientState), this query adds no company filter for users who
@@ -199,12 +199,12 @@ Partial Public Class ContactNameManager
         ' The list is cleared before the new rows are added, so repeated loads never stack
         ' results. OnLoad runs only after the rows are in place.
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal state As ClientState)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     Dim Query As String
                     Select Case state
@@ -257,12 +257,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal ContactID As Integer)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     Using dt = ScalarConnection.DTable(String.Format("SELECT {0} FROM tblContacts WHERE fldContactID = @p0", ContactName.fields), New SqlClient.SqlParameter("@p0", ContactID))
                         For Each dr As DataRow In dt.Rows
@@ -272,12 +272,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal ContactIDs As List(Of Integer))
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     ' IDs are queried in chunks of at most 2000 because each ID becomes its own
                     ' SQL parameter, and SQL Server accepts about 2100 per command. For example,
@@ -300,12 +300,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal Current As Boolean)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     If Current Then
                         Dim Query = String.Format("SELECT {0} FROM tblContacts WHERE fldCurrent <> 0 AND fldCurrent Is Not Null  AND (fldContactTypeID <> 2 OR fldOwnerID = @p0)", ContactName.fields)
@@ -336,12 +336,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal Current As Boolean, ByVal fields As List(Of String))
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     Dim cols As String = ""
                     ' A null or empty field list makes cols stay empty, and the query then selects
@@ -386,12 +386,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal Current As Boolean, ByVal CompanyID As Integer)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     ' CompanyID -1 loads every company. Scope comes only from the caller's
                     ' CompanyID, with no super-user check.
@@ -428,12 +428,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal Current As Boolean, ByVal CompanyID As Integer, ByVal PopulateAlts As Boolean)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     If CompanyID = -1 Then
                         If Current Then
@@ -486,20 +486,20 @@ Partial Public Class ContactNameManager
                             m.Save(app)
                         End Using
                         ' The seeded rows are picked up by re-running the stored query through
-                        ' _load, so the returned list comes from the database, not from the
+                        ' client, so the returned list comes from the database, not from the
                         ' objects built here.
-                        Return _load.Invoke
+                        Return client.Invoke
 
                     End If
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal CompanyID As Integer, ByVal HasLateFee As Boolean)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
                     ' A contact is kept when its invoice total exceeds its payment total. Each
                     ' invoice adds its amount plus any finance charge and discount. For example,
@@ -522,12 +522,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal cg As ContactGroup, ByVal Assigned As Boolean, ByVal contactTypeID As Integer)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
 
                     ' Only rows with fldCurrent exactly 1 are returned. Assigned toggles between
@@ -541,12 +541,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal mgrID As Integer, ByVal MgrTypeID As MgrType, ByVal Assigned As Boolean)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
 
                     ' Here a NULL fldCurrent counts as current, unlike the other overloads. The
@@ -567,12 +567,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal Name As String)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
 
                     ' The company name must match exactly. Only current contacts are returned, and
@@ -585,12 +585,12 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 
     Public Sub Load(ByVal Current As ClientState, ByVal CompanyID As Integer, ByVal Assigned As Boolean)
-        _load = Function()
+        client = Function()
                     Dim rv As New List(Of ContactName)
 
                     If Assigned Then
@@ -613,7 +613,7 @@ Partial Public Class ContactNameManager
                     Return rv
                 End Function
         Clear()
-        AddRange(_load.Invoke)
+        AddRange(client.Invoke)
         OnLoad()
     End Sub
 

@@ -49,7 +49,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertIncomingCall(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertIncomingCall(Extension) = value
+            RegistrySettings.CrexendoAlertIncomingCall(Extension, value)
         End Set
     End Property
 
@@ -58,7 +58,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertOutgoingCall(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertOutgoingCall(Extension) = value
+            RegistrySettings.CrexendoAlertOutgoingCall(Extension, value)
         End Set
     End Property
 
@@ -67,7 +67,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertCallStarted(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertCallStarted(Extension) = value
+            RegistrySettings.CrexendoAlertCallStarted(Extension, value)
         End Set
     End Property
 
@@ -76,7 +76,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertCallEnded(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertCallEnded(Extension) = value
+            RegistrySettings.CrexendoAlertCallEnded(Extension, value)
         End Set
     End Property
 
@@ -85,7 +85,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertOnHold(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertOnHold(Extension) = value
+            RegistrySettings.CrexendoAlertOnHold(Extension, value)
         End Set
     End Property
 
@@ -94,7 +94,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertOffHold(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertOffHold(Extension) = value
+            RegistrySettings.CrexendoAlertOffHold(Extension, value)
         End Set
     End Property
 
@@ -103,7 +103,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertVoicemail(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertVoicemail(Extension) = value
+            RegistrySettings.CrexendoAlertVoicemail(Extension, value)
         End Set
     End Property
 
@@ -112,7 +112,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoAlertCallRecording(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoAlertCallRecording(Extension) = value
+            RegistrySettings.CrexendoAlertCallRecording(Extension, value)
         End Set
     End Property
 
@@ -121,7 +121,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoDownloadVoicemails(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoDownloadVoicemails(Extension) = value
+            RegistrySettings.CrexendoDownloadVoicemails(Extension, value)
         End Set
     End Property
 
@@ -131,7 +131,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoUnknownVoicemailsToUnspecified(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoUnknownVoicemailsToUnspecified(Extension) = value
+            RegistrySettings.CrexendoUnknownVoicemailsToUnspecified(Extension, value)
         End Set
     End Property
 
@@ -141,7 +141,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoVoicemailTranscriptionAsNotes(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoVoicemailTranscriptionAsNotes(Extension) = value
+            RegistrySettings.CrexendoVoicemailTranscriptionAsNotes(Extension, value)
         End Set
     End Property
 
@@ -150,7 +150,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoDownloadCallRecordings(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoDownloadCallRecordings(Extension) = value
+            RegistrySettings.CrexendoDownloadCallRecordings(Extension, value)
         End Set
     End Property
 
@@ -159,7 +159,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoUnknownCallRecordingsToUnspecified(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoUnknownCallRecordingsToUnspecified(Extension) = value
+            RegistrySettings.CrexendoUnknownCallRecordingsToUnspecified(Extension, value)
         End Set
     End Property
 
@@ -168,7 +168,7 @@ Public Class CrexendoRegistryExtensionSettings
             Return RegistrySettings.CrexendoCallRecordingTranscriptionAsNotes(Extension)
         End Get
         Set(value As Boolean)
-            RegistrySettings.CrexendoCallRecordingTranscriptionAsNotes(Extension) = value
+            RegistrySettings.CrexendoCallRecordingTranscriptionAsNotes(Extension, value)
         End Set
     End Property
 
@@ -188,12 +188,12 @@ Public Class CrexendoRegistryExtensionSettings
             If value Then
                 ' Storing this extension replaces the previous one, which turns the flag off for
                 ' every other extension.
-                RegistrySettings.CrexendoAlwaysMakeCallsOnExtension = Extension
+                RegistrySettings.CrexendoAlwaysMakeCallsOnExtension(Extension)
             Else
                 ' The value is blanked only when it belongs to this extension, so turning the flag
                 ' off here never clears another extension's choice.
                 If RegistrySettings.CrexendoAlwaysMakeCallsOnExtension() = Extension Then
-                    RegistrySettings.CrexendoAlwaysMakeCallsOnExtension = ""
+                    RegistrySettings.CrexendoAlwaysMakeCallsOnExtension("")
                 End If
             End If
         End Set

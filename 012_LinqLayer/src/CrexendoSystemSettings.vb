@@ -112,7 +112,7 @@ Public Class CrexendoSystemSettings
     End Property
 
     Public Function ToXML() As String Implements IVOIPSystemSettings.ToXML
-        Return OtpXMLSerializer.ToXMLString(Of CrexendoSystemSettings)(Me)
+        Return OtpXMLSerializer.ToXMLString(Me)
     End Function
 
     Public Shared Function FromXML(ByVal xml As String) As CrexendoSystemSettings

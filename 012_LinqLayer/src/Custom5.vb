@@ -185,7 +185,7 @@ Public Class Custom5Manager
         Next
         If save Then
             ' Save writes every item in the list, so existing items raise Modified as well.
-            Save()
+            Me.Save()
         End If
         SuspendNotifications = False
         RaiseListRefreshed(Me.GetType)

@@ -32,4 +32,6 @@ End Enum
 Public Enum Load_Type
     LoadAll = 0
     LoadNone = 1
+    Quick = 2
+    LoadSavedSearchEvents = 3
 End Enum

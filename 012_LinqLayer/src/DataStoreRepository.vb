@@ -1721,7 +1721,9 @@ Public Class DataStoreRepository
 
     '---------------------------------------------------------------------------------------------------------------------------------
     '---------------------------------------------------------------------------------------------------------------------------------
-    Private NotInheritable Class cEventHelper
+End Class
+
+Friend NotInheritable Class cEventHelper
         ''' <summary>
         ''' Removes event handlers by reflection. The event fields found for each type are kept in
         ''' this dictionary and reused.
@@ -1785,9 +1787,9 @@ Public Class DataStoreRepository
         ''' Calls the non-public get_Events accessor on obj and returns its handler list. If the
         ''' type has no get_Events method, GetMethod returns Nothing and the call throws.
         ''' </summary>
-        Private Shared Function GetStaticEventHandlerList(ByVal t As Type, ByVal obj As Object) As ComponentModel.EventHandlerList
+        Private Shared Function GetStaticEventHandlerList(ByVal t As Type, ByVal obj As Object) As System.ComponentModel.EventHandlerList
             'brute force
-            Return CType(t.GetMethod("get_Events", AllBindings).Invoke(obj, New Object() {}), ComponentModel.EventHandlerList)
+            Return CType(t.GetMethod("get_Events", AllBindings).Invoke(obj, New Object() {}), System.ComponentModel.EventHandlerList)
         End Function
         Public Shared Sub RemoveAllEventHandlers(ByVal obj As Object)
             'remove all events
@@ -1816,7 +1818,7 @@ Public Class DataStoreRepository
                 'the event handler list associated with the passed
                 'in object obj.
 
-                Dim eventHandlers As ComponentModel.EventHandlerList = Nothing
+                Dim eventHandlers As System.ComponentModel.EventHandlerList = Nothing
 
                 'spin through the events fields removing the
                 'delegates if necessary
@@ -1889,5 +1891,3 @@ Public Class DataStoreRepository
             End If
         End Sub
     End Class
-
-End Class

@@ -58,7 +58,7 @@ Partial Public Class DatabaseUpdate
         ' attempted.
         If contacts Is Nothing OrElse Not contacts.Any() Then Exit Sub
 
-        Dim updatePortal2 As New PortalService.Portal2Update
+        Dim updatePortal2 As New Portal2Update
         ' Credentials are checked once, before the loop, and the same client is reused for every
         ' contact.
         updatePortal2.AuthenticateCredentials()
@@ -128,7 +128,7 @@ Partial Public Class DatabaseUpdate
         ' Duplicate portal IDs are removed, and all flags are updated in a single call.
         batchUpdateDto.IDs = docs.Select(Function(x) x.LimitedDocumentPortal2ID).Distinct().ToList()
 
-        Dim updatePortal2 As New PortalService.Portal2Update
+        Dim updatePortal2 As New Portal2Update
         updatePortal2.AuthenticateCredentials()
         updatePortal2.UpdateAutodownloadFlags(batchUpdateDto)
 
@@ -265,7 +265,7 @@ Partial Public Class DatabaseUpdate
                 .FirmAccountNumber = DLookup("prodCode", "tblMyCompanyInfo2", "fldCompanyID = 0")
             }
 
-            Dim updatePortal2 As New PortalService.Portal2Update
+            Dim updatePortal2 As New Portal2Update
             updatePortal2.AuthenticateCredentials()
             updatePortal2.BatchUpdateDocumentDetails(batchUpdateDto)
 
@@ -315,10 +315,10 @@ Partial Public Class DatabaseUpdate
             Using sqlCommand As New SqlCommand()
                 sqlCommand.Connection = sqlConn
                 Dim ResponseLog As String = scriptTitle & vbCrLf
-                For Each command In sql
-                    If String.IsNullOrEmpty(command) Then Continue For
-                    sqlCommand.CommandText = command
-                    ResponseLog &= $"Running command '{command}'"
+                For Each cmd In sql
+                    If String.IsNullOrEmpty(cmd) Then Continue For
+                    sqlCommand.CommandText = cmd
+                    ResponseLog &= $"Running cmd '{cmd}'"
                     Try
                         sqlCommand.ExecuteNonQuery()
                         ResponseLog &= "Successful!" & vbCrLf

@@ -236,27 +236,27 @@ Partial Public Class DatabaseUpdate
         Using mgr As New TimeCardManager(upgradeDate, Date.Now.AddDays(5), False)
             DisplayProgress("Evaluating Time...", 100, 0)
             Dim total As Integer = mgr.Count, intCount As Integer = 0
-            For Each time In mgr
-                DisplayProgress("Evaluating Time...", total, intCount, True, True)
+            For Each tm In mgr
+                DisplayProgress("Evaluating tm...", total, intCount, True, True)
                 Try
                     ' The .Value calls throw when a card has no work code, contact or project. The
                     ' empty Catch then skips the rest of the checks for that card only, and the
                     ' card keeps whatever was already set.
-                    Dim rate As Double = FindBillingRate(time.WorkCodeID.Value, time.EmployeeID, time.ContactID.Value, time.ProjectID.Value)
+                    Dim rate As Double = FindBillingRate(tm.WorkCodeID.Value, tm.EmployeeID, tm.ContactID.Value, tm.ProjectID.Value)
                     ' Cards that are already billable keep their existing rate. Only non-billable
                     ' cards with a positive looked-up rate are changed.
-                    If rate > 0 AndAlso Not time.Billable Then
-                        time.BillableRate = rate
+                    If rate > 0 AndAlso Not tm.Billable Then
+                        tm.BillableRate = rate
                         ' This always sets True, because the test above already required rate > 0.
-                        time.Billable = rate > 0
+                        tm.Billable = rate > 0
                     End If
                     ' A billable mileage or expense item marks the card billable even when no rate
                     ' was found. BillableRate is left as it was in that case.
-                    If time.MileageItems.Where(Function(mi) mi.Billable).Count > 0 Then
-                        time.Billable = True
+                    If tm.MileageItems.Where(Function(mi) mi.Billable).Count > 0 Then
+                        tm.Billable = True
                     End If
-                    If time.ExpenseItems.Where(Function(mi) mi.Billable).Count > 0 Then
-                        time.Billable = True
+                    If tm.ExpenseItems.Where(Function(mi) mi.Billable).Count > 0 Then
+                        tm.Billable = True
                     End If
                 Catch ex As Exception
 

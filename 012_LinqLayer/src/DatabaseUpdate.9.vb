@@ -70,9 +70,9 @@ left join valtblTaxRegions on fldPrimarySalesTax = isnull( fldSalesTaxPercentage
             Dim CommandText7 As String = "DROP TABLE #LacerteTemp;"
             ' Commits or rolls back depending on the error state of the statement just before it.
             Dim CommandText8 As String = "IF @@ERROR = 0 COMMIT TRANSACTION recreateindex; ELSE ROLLBACK TRANSACTION recreateindex; "
-            Using cn As New SqlClient.SqlConnection(GetNonMarsSqlConnectionString(120))
+            Using cn As New System.Data.SqlClient.SqlConnection(GetNonMarsSqlConnectionString(120))
                 cn.Open()
-                Dim cm As SqlClient.SqlCommand = cn.CreateCommand
+                Dim cm As System.Data.SqlClient.SqlCommand = cn.CreateCommand
                 cm.CommandText = CommandText
                 cm.CommandType = CommandType.Text
                 cm.ExecuteNonQuery()
@@ -329,8 +329,8 @@ left join valtblTaxRegions on fldPrimarySalesTax = isnull( fldSalesTaxPercentage
 
     <CustomFunction(IsCustomFunction:=True, IsVisible:=True)>
     Private Sub CreateEstateGiftEntities()
-        Dim cn As New SqlClient.SqlConnection(GetSQLConnectionString(120))
-        Dim cm As New SqlClient.SqlCommand
+        Dim cn As New System.Data.SqlClient.SqlConnection(GetSQLConnectionString(120))
+        Dim cm As New System.Data.SqlClient.SqlCommand
         cn.Open()
         cm.Connection = cn
         cm.CommandType = CommandType.Text

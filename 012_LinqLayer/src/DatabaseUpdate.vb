@@ -381,7 +381,7 @@ Partial Public Class DatabaseUpdate
                 database_tuning_006()
 
             Case "{InstallTallano}"
-                InstallTallano()
+                InstallHollingren()
 
             Case "{SetDocumentCategoryDefaults}"
                 SetDocumentCategoryDefaults()

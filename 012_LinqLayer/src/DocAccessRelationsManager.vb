@@ -2,6 +2,10 @@ Partial Public Class DocAccessRelationsManager
     Inherits IRefreshableList(Of DocAccessRelations)
     Implements ILockableManager(Of DocAccessRelations)
 
+    Private Sub ILockableManager_Add(item As DocAccessRelations) Implements ILockableManager(Of DocAccessRelations).Add
+        Add(item)
+    End Sub
+
     
      Private _iseditable As Boolean = False
 #Region " Public Overrides "

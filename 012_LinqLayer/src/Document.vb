@@ -524,6 +524,14 @@ Partial Public Class Document
             End If
         End Get
     End Property
+    ''' <summary>
+    ''' The document date as short date text (DocumentManager.AddFilter compares a search text with it).
+    ''' </summary>
+    Public ReadOnly Property ApproximateDocumentDate() As String
+        Get
+            Return DocumentDate.ToShortDateString
+        End Get
+    End Property
     Public ReadOnly Property ModifiedString() As String
         Get
             ' This starts the background refresh before formatting, so the first call may still

@@ -46,9 +46,9 @@ Partial Public Class DocumentManager
     ''' Loads the Document Manager with all documents in tblDocument.
     ''' </summary>
     Public Sub Load(Optional ByVal HideHidden As Boolean = False)
-        ' The query is kept in loader rather than run inline, so the same selection can be invoked
+        ' The query is kept in client rather than run inline, so the same selection can be invoked
         ' again. When HideHidden is False, hidden documents are included.
-        loader = Function() (From d In db.tblDocuments
+        client = Function() (From d In db.tblDocuments
                              Where Not d.fldIsDeleted AndAlso
                              (Not d.fldHidden OrElse Not HideHidden)
                              Take MAX_DOC_COUNT
@@ -57,7 +57,7 @@ Partial Public Class DocumentManager
         ' AddRange return normally.
         loading = True
         Clear()
-        AddRange(loader.Invoke())
+        AddRange(client.Invoke())
         loading = False
     End Sub
 
@@ -67,12 +67,12 @@ Partial Public Class DocumentManager
     ''' <param name="ContactID">The ContactID of the Contact we want Documents for.</param>
     Public Sub Load(ByVal ContactID As Integer)
 
-        loader = Function() (From d In db.tblDocuments
-                             Where d.fldContactID = ContactID AndAlso Not d.fldIsDeleted
+        client = Function() (From d In db.tblDocuments
+                             Where d.fldDocumentCompanyID = ContactID AndAlso Not d.fldIsDeleted
                              Select New Document(d)).ToList
         loading = True
         Clear()
-        AddRange(loader.Invoke())
+        AddRange(client.Invoke())
         loading = False
     End Sub
 
@@ -81,12 +81,12 @@ Partial Public Class DocumentManager
     ''' </summary>
     ''' <param name="DocumentIDs">The IDs of the Documents to load.</param>
     Public Sub Load(ByVal DocumentIDs As List(Of Integer))
-        loader = Function() (From d In db.tblDocuments
+        client = Function() (From d In db.tblDocuments
                              Where DocumentIDs.Contains(d.fldDocumentID) AndAlso Not d.fldIsDeleted
                              Select New Document(d)).ToList
         loading = True
         Clear()
-        AddRange(loader.Invoke())
+        AddRange(client.Invoke())
         loading = False
     End Sub
 
@@ -96,25 +96,30 @@ Partial Public Class DocumentManager
     ''' <param name="id">The integer Id of the associated item you wish to load documents for.</param>
     ''' <param name="type">An enum indicating the type of record passed by id.</param>
     Public Sub Load(ByVal id As Integer, ByVal type As IDType)
-        loader = Function()
+        client = Function()
                      Select Case type
                          Case IDType.ContactID
                              Return (From d In db.tblDocuments
-                                     Where d.fldContactID = id AndAlso Not d.fldIsDeleted
+                                     Where d.fldDocumentCompanyID = id AndAlso Not d.fldIsDeleted
                                      Select New Document(d)).ToList
                          Case IDType.DocumentID
                              Return (From d In db.tblDocuments
                                      Where d.fldDocumentID = id AndAlso Not d.fldIsDeleted
                                      Select New Document(d)).ToList()
 
-                         Case IDType.CaseID
+                         Case IDType.ProjectID
                              Return (From d In db.tblDocuments
-                                     Where d.fldCaseID = id AndAlso Not d.fldIsDeleted
+                                     Where d.fldDocumentProjectID = id AndAlso Not d.fldIsDeleted
+                                     Select New Document(d)).ToList()
+
+                         Case IDType.CategoryID
+                             Return (From d In db.tblDocuments
+                                     Where d.fldDocumentFileTypeID = id AndAlso Not d.fldIsDeleted
                                      Select New Document(d)).ToList()
 
                          Case IDType.EventID
                              Return (From d In db.tblDocuments
-                                     Where d.fldEventID = id AndAlso d.tblEventDocumentRelationships.Count > 0 AndAlso Not d.fldIsDeleted
+                                     Where d.tblDocumentEventRelationships.Any(Function(r) r.fldEventID = id) AndAlso Not d.fldIsDeleted
                                      Select New Document(d)).ToList()
 
                          Case Else
@@ -129,7 +134,7 @@ Partial Public Class DocumentManager
                  End Function
         loading = True
         Clear()
-        AddRange(loader.Invoke())
+        AddRange(client.Invoke())
         loading = False
     End Sub
     ''' <summary>
@@ -137,14 +142,14 @@ Partial Public Class DocumentManager
     ''' </summary>
     ''' <param name="filter">The Linq query to search the tblDocument table with.</param>
     Public Sub Load(ByVal filter As Func(Of tblDocument, Boolean))
-        loader = Function() (From d In db.tblDocuments
+        client = Function() (From d In db.tblDocuments
                              Where Not d.fldIsDeleted AndAlso
                              filter.Invoke(d)
                              Take MAX_DOC_COUNT
                              Select New Document(d)).ToList()
         loading = True
         Clear()
-        AddRange(loader.Invoke())
+        AddRange(client.Invoke())
         loading = False
     End Sub
 
@@ -154,23 +159,37 @@ Partial Public Class DocumentManager
     ''' </summary>
     ''' <param name="DestructionDate">The destruction date to check against.</param>
     Public Sub Load(ByVal DestructionDate As Date)
-        loader = Function() (From d In db.tblDocuments
+        client = Function() (From d In db.tblDocuments
                              Where d.fldDestructionDate >= DestructionDate AndAlso
                              Not d.fldIsDeleted
                              Select New Document(d)).ToList()
         loading = True
         Clear()
-        AddRange(loader.Invoke())
+        AddRange(client.Invoke())
         loading = False
     End Sub
 
     Public Sub Load(ByVal loadType As DocLoadType)
-        loader = Function() GetEmailAttachments(loadType)
+        client = Function() GetEmailAttachments(loadType)
         loading = True
         Clear()
-        AddRange(loader.Invoke())
+        AddRange(client.Invoke())
         loading = False
     End Sub
+
+    ''' <summary>
+    ''' The documents already sent to a portal: the firm portal (Portal2ID) or the old portal (PortalID).
+    ''' </summary>
+    Private Function GetEmailAttachments(ByVal loadType As DocLoadType) As List(Of Document)
+        If loadType = DocLoadType.LoadDocSyncedToFirmPortal Then
+            Return (From d In db.tblDocuments
+                    Where d.Portal2ID.GetValueOrDefault <> 0 AndAlso Not d.fldIsDeleted
+                    Select New Document(d)).ToList()
+        End If
+        Return (From d In db.tblDocuments
+                Where d.PortalID.GetValueOrDefault <> 0 AndAlso Not d.fldIsDeleted
+                Select New Document(d)).ToList()
+    End Function
 
 
 #End Region
@@ -555,11 +574,11 @@ Partial Public Class DocumentManager
     Public Sub AddFilter(ByVal Proj As Project)
         ' Filters remove non-matching items in place and build on each other. Only a reload brings
         ' removed items back. Documents with no Project are always removed.
-        RemoveAll(Function(d) d.Project Is Nothing OrElse Not d.Project.Equals(Proj))
+        RemoveAll(Function(d) nz(d.ProjectID, 0) = 0 OrElse d.ProjectID <> Proj.ProjectID)
     End Sub
 
     Public Sub AddFilter(ByVal Category As DocCategory)
-        RemoveAll(Function(d) d.Category Is Nothing OrElse Not d.Category.Equals(Category))
+        RemoveAll(Function(d) nz(d.FileTypeID, 0) = 0 OrElse d.FileTypeID <> Category.FileTypeID)
     End Sub
 
     Public Sub AddFilter(ByVal Year As Integer)
@@ -567,7 +586,7 @@ Partial Public Class DocumentManager
     End Sub
 
     Public Sub AddFilter(ByVal Staff As Employee)
-        RemoveAll(Function(d) d.Employee Is Nothing OrElse Not d.Employee.Equals(Staff))
+        RemoveAll(Function(d) d.EmployeeID = 0 OrElse d.EmployeeID <> Staff.EmployeeID)
     End Sub
 
     Public Sub AddFilter(ByVal Search As String, ByVal Extension As Boolean)

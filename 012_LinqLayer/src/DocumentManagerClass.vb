@@ -9,6 +9,7 @@ Partial Public Class DocumentManager
         CategoryID
         ProjectID
         DocumentID
+        EventID
     End Enum
 
 End Class

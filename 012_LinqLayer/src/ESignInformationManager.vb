@@ -17,7 +17,7 @@ Public Class ESignInformationManager
     Public Sub New(Optional ByVal opt As ESignInformationManagerOption = ESignInformationManagerOption.LoadAll)
         Select Case opt
             Case ESignInformationManagerOption.LoadAll
-                LoadFunction = Function()
+                client = Function()
                                    ' The first call after construction runs with InitialLoad still
                                    ' set, so it uses the current context as is. Every later call
                                    ' refreshes the context before querying, so reloads see changes
@@ -29,7 +29,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerOption.LoadNone
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -37,7 +37,7 @@ Public Class ESignInformationManager
                                    Return New List(Of ESignInformation)
                                End Function
             Case ESignInformationManagerOption.MustHaveFormLetterID
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -49,7 +49,7 @@ Public Class ESignInformationManager
                                End Function
 
             Case ESignInformationManagerOption.MustHaveTemplateID
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -57,7 +57,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.ESignTemplateID > 0 And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerOption.Viewed
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -65,7 +65,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.ViewedBy IsNot Nothing Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerOption.Declined
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -75,7 +75,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.Declined.HasValue AndAlso x.Declined = True And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerOption.EmailSent
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -83,7 +83,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.EmailSent.HasValue AndAlso x.EmailSent = True And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerOption.Inactive
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -91,7 +91,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.Inactive.HasValue AndAlso x.Inactive = True And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerOption.Expired
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -99,13 +99,13 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.Expired.HasValue AndAlso x.Expired = True And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
         End Select
-        ' This is the first run of LoadFunction, so it skips RefreshDataContext.
-        Me.AddRange(LoadFunction())
+        ' This is the first run of client, so it skips RefreshDataContext.
+        Me.AddRange(client())
     End Sub
     Public Sub New(ByVal id As Integer, ByVal filterBy As ESignInformationManagerFilterOption)
         Select Case filterBy
             Case ESignInformationManagerFilterOption.FilterByContactID
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -117,7 +117,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.ContactID = id And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerFilterOption.FilterByDocumentID
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -125,7 +125,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.DocumentID = id And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerFilterOption.FilterByDocumentYear
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -133,7 +133,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.DocumentYear = id And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerFilterOption.FilterByDocumentCategory
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -141,7 +141,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.DocumentCategoryID = id And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerFilterOption.FilterByDocumentProjectID
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -149,7 +149,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.DocumentProjectID = id And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerFilterOption.FilterByFormLetterID
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If
@@ -157,7 +157,7 @@ Public Class ESignInformationManager
                                    Return (From x In db.ESignatureInfos Where x.FormLetterID = id And x.Hidden = False Select New ESignInformation(x)).ToList
                                End Function
             Case ESignInformationManagerFilterOption.FilterByTemplateID
-                LoadFunction = Function()
+                client = Function()
                                    If Not InitialLoad Then
                                        RefreshDataContext()
                                    End If

@@ -10,8 +10,8 @@ Partial Public Class ESignSettingsManager
     ''' at least one entry.
     ''' </summary>
     Public Sub New(_companyID As Integer)
-        ayr = Function() (From x In db.ESignatureSettings Where x.CompanyID = _companyID Select New ESignSettings(x)).ToList()
-        AddRange(ayr.Invoke())
+        client = Function() (From x In db.ESignatureSettings Where x.CompanyID = _companyID Select New ESignSettings(x)).ToList()
+        AddRange(client.Invoke())
         If Count = 0 Then
             Add(New ESignSettings(_companyID))
         End If

@@ -177,6 +177,10 @@ Partial Public Class FileAccessTypeManager
     Inherits IRefreshableList(Of FileAccessType)
     Implements ILockableManager(Of FileAccessType)
 
+    Private Sub ILockableManager_Add(item As FileAccessType) Implements ILockableManager(Of FileAccessType).Add
+        Add(item)
+    End Sub
+
     Public Sub New()
         ' Rows are listed highest ID first.
         Dim accessTypeRecords = (From x In db.FileAccessTypes Order By x.FileAccessTypeID Descending)

@@ -96,8 +96,8 @@ Public Class EmailTemplateManager
         Dim q = From x In db.tblEmailTemplates
                 Where x.fldOfficeID = fldOfficeID AndAlso x.fldTemplateType = type
 
-        For Each item In q
-            Me.Add(New EmailTemplate(item))
+        For Each itm In q
+            Me.Add(New EmailTemplate(itm))
         Next
 
         ' Custom templates are never created automatically.
@@ -132,8 +132,8 @@ Public Class EmailTemplateManager
     ''' never inserted again.
     ''' </summary>
     Sub Save()
-        For Each item In Me
-            If item.TemplateID = 0 Then db.tblEmailTemplates.InsertOnSubmit(item._tblEmailTemplates)
+        For Each row In Me
+            If row.TemplateID = 0 Then db.tblEmailTemplates.InsertOnSubmit(row._tblEmailTemplates)
         Next
 
         SubmitChanges(db)
@@ -631,8 +631,8 @@ Public Class EmailTemplateManager
         ' manager cannot Save any more.
         If Not Me.disposedValue Then
             If disposing Then
-                For Each item In Me
-                    item.Dispose()
+                For Each entry In Me
+                    entry.Dispose()
                 Next
 
                 db.Dispose()

@@ -65,7 +65,7 @@ Partial Public Class Employee
 
     Public Property EmployeeID As Integer
         Get
-            Dim EmployeeID As Integer = nz(_EmployeeTable.fldEmployeeID, 0)
+            EmployeeID = nz(_EmployeeTable.fldEmployeeID, 0)
             Return EmployeeID
         End Get
         Set(ByVal Value As Integer)
@@ -89,7 +89,7 @@ Partial Public Class Employee
 
     Public Property Admin() As Boolean
         Get
-            Dim Admin As Boolean = nz(_EmployeeTable.fldAdmin, False)
+            Admin = nz(_EmployeeTable.fldAdmin, False)
             Return Admin
         End Get
         Set(ByVal Value As Boolean)
@@ -112,7 +112,7 @@ Partial Public Class Employee
     End Property
     Public Property FirstName() As String
         Get
-            Dim FirstName As String = nz(_EmployeeTable.fldFirstName, "")
+            FirstName = nz(_EmployeeTable.fldFirstName, "")
             Return FirstName
         End Get
         Set(ByVal Value As String)
@@ -130,7 +130,7 @@ Partial Public Class Employee
     End Property
     Public Property LastName() As String
         Get
-            Dim LastName As String = nz(_EmployeeTable.fldLastName, "")
+            LastName = nz(_EmployeeTable.fldLastName, "")
             Return LastName
         End Get
         Set(ByVal Value As String)
@@ -149,7 +149,7 @@ Partial Public Class Employee
     End Property
     Public Property Title() As String
         Get
-            Dim Title As String = nz(_EmployeeTable.fldTitle, "")
+            Title = nz(_EmployeeTable.fldTitle, "")
             Return Title
         End Get
         Set(ByVal Value As String)
@@ -168,7 +168,7 @@ Partial Public Class Employee
     End Property
     Public Property EmailAddress() As String
         Get
-            Dim EmailAddress As String = nz(_EmployeeTable.fldEmailAddress, "")
+            EmailAddress = nz(_EmployeeTable.fldEmailAddress, "")
             Return EmailAddress
         End Get
         Set(ByVal Value As String)
@@ -189,7 +189,7 @@ Partial Public Class Employee
 
     Public Property HomePhone() As String
         Get
-            Dim HomePhone As String = nz(_EmployeeTable.fldHomePhone, "")
+            HomePhone = nz(_EmployeeTable.fldHomePhone, "")
             Return HomePhone
         End Get
         Set(ByVal Value As String)
@@ -210,7 +210,7 @@ Partial Public Class Employee
     End Property
     Public Property WorkPhone() As String
         Get
-            Dim WorkPhone As String = nz(_EmployeeTable.fldWorkPhone, "")
+            WorkPhone = nz(_EmployeeTable.fldWorkPhone, "")
             Return WorkPhone
         End Get
         Set(ByVal Value As String)
@@ -232,7 +232,7 @@ Partial Public Class Employee
     Public Property MobilePhone() As String
 
         Get
-            Dim MobilePhone As String = nz(_EmployeeTable.fldMobilePhone, "")
+            MobilePhone = nz(_EmployeeTable.fldMobilePhone, "")
             Return MobilePhone
         End Get
         Set(ByVal Value As String)
@@ -271,7 +271,7 @@ Partial Public Class Employee
     Public Property Fax() As String
 
         Get
-            Dim Fax As String = nz(_EmployeeTable.fldFax, "")
+            Fax = nz(_EmployeeTable.fldFax, "")
             Return Fax
         End Get
         Set(ByVal Value As String)
@@ -293,7 +293,7 @@ Partial Public Class Employee
     Public Property Pager() As String
 
         Get
-            Dim Pager As String = nz(_EmployeeTable.fldPager, "")
+            Pager = nz(_EmployeeTable.fldPager, "")
             Return Pager
         End Get
         Set(ByVal Value As String)
@@ -314,7 +314,7 @@ Partial Public Class Employee
     Public Property AddressLine1() As String
 
         Get
-            Dim AddressLine1 As String = nz(_EmployeeTable.fldAddressLine1, "")
+            AddressLine1 = nz(_EmployeeTable.fldAddressLine1, "")
             Return AddressLine1
         End Get
         Set(ByVal Value As String)
@@ -335,7 +335,7 @@ Partial Public Class Employee
     Public Property AddressLine2() As String
 
         Get
-            Dim AddressLine2 As String = nz(_EmployeeTable.fldAddressLine2, "")
+            AddressLine2 = nz(_EmployeeTable.fldAddressLine2, "")
             Return AddressLine2
         End Get
         Set(ByVal Value As String)
@@ -356,7 +356,7 @@ Partial Public Class Employee
     Public Property City() As String
 
         Get
-            Dim City As String = nz(_EmployeeTable.fldCity, "")
+            City = nz(_EmployeeTable.fldCity, "")
             Return City
         End Get
         Set(ByVal Value As String)
@@ -377,7 +377,7 @@ Partial Public Class Employee
     Public Property State() As String
 
         Get
-            Dim State As String = nz(_EmployeeTable.fldState, "")
+            State = nz(_EmployeeTable.fldState, "")
             Return State
         End Get
         Set(ByVal Value As String)
@@ -398,7 +398,7 @@ Partial Public Class Employee
     Public Property Zip() As String
 
         Get
-            Dim Zip As String = nz(_EmployeeTable.fldZip, "")
+            Zip = nz(_EmployeeTable.fldZip, "")
             Return Zip
         End Get
         Set(ByVal Value As String)
@@ -419,7 +419,7 @@ Partial Public Class Employee
     Public Property LoginName() As String
 
         Get
-            Dim LoginName As String = nz(_EmployeeTable.fldLoginName, "")
+            LoginName = nz(_EmployeeTable.fldLoginName, "")
             Return LoginName
         End Get
         Set(ByVal Value As String)
@@ -434,7 +434,7 @@ Partial Public Class Employee
     End Property
     Public Property SocialSecurityNum() As String
         Get
-            Dim SocialSecurityNum As String = nz(_EmployeeTable.fldSocialSecurityNum, "")
+            SocialSecurityNum = nz(_EmployeeTable.fldSocialSecurityNum, "")
             If SocialSecurityNum.Length = 9 Then
                 SocialSecurityNum = SocialSecurityNum.Insert(3, "-")
                 SocialSecurityNum = SocialSecurityNum.Insert(6, "-")
@@ -460,7 +460,7 @@ Partial Public Class Employee
     Public Property Birthdate() As DateTime
 
         Get
-            Dim Birthdate As DateTime = nz(_EmployeeTable.fldBirthdate, Utility.NullDate)
+            Birthdate = nz(_EmployeeTable.fldBirthdate, Utility.NullDate)
             Return Birthdate
         End Get
         Set(ByVal Value As DateTime)
@@ -479,7 +479,7 @@ Partial Public Class Employee
     Public Property EmployeeNotes() As String
 
         Get
-            Dim EmployeeNotes As String = nz(_EmployeeTable.fldEmployeeNotes, "")
+            EmployeeNotes = nz(_EmployeeTable.fldEmployeeNotes, "")
             Return EmployeeNotes
         End Get
         Set(ByVal Value As String)
@@ -492,7 +492,7 @@ Partial Public Class Employee
     End Property
     Public Property EmployeeHireDate() As DateTime
         Get
-            Dim EmployeeHireDate As DateTime = nz(_EmployeeTable.fldEmployeeHireDate, Utility.NullDate)
+            EmployeeHireDate = nz(_EmployeeTable.fldEmployeeHireDate, Utility.NullDate)
             Return EmployeeHireDate
         End Get
         Set(ByVal Value As DateTime)
@@ -509,7 +509,7 @@ Partial Public Class Employee
     Public Property Password() As String
 
         Get
-            Dim Password As String = nz(_EmployeeTable.fldPassword, "")
+            Password = nz(_EmployeeTable.fldPassword, "")
             Return Password
         End Get
         Set(ByVal Value As String)
@@ -541,7 +541,7 @@ Partial Public Class Employee
     Public Property TimeKeeper() As Boolean
 
         Get
-            Dim TimeKeeper As Boolean = nz(_EmployeeTable.fldTimeKeeper, False)
+            TimeKeeper = nz(_EmployeeTable.fldTimeKeeper, False)
             Return TimeKeeper
         End Get
         Set(ByVal Value As Boolean)
@@ -555,7 +555,7 @@ Partial Public Class Employee
     End Property
     Public Property BillingManager() As Boolean
         Get
-            Dim BillingManager As Boolean = nz(_EmployeeTable.fldBillingManager, False)
+            BillingManager = nz(_EmployeeTable.fldBillingManager, False)
             Return BillingManager
         End Get
         Set(ByVal Value As Boolean)
@@ -577,7 +577,7 @@ Partial Public Class Employee
     End Property
     Public Property EmployeeLastReview() As DateTime
         Get
-            Dim EmployeeLastReview As DateTime = nz(_EmployeeTable.fldEmployeeLastReview, Utility.NullDate)
+            EmployeeLastReview = nz(_EmployeeTable.fldEmployeeLastReview, Utility.NullDate)
             Return EmployeeLastReview
         End Get
         Set(ByVal Value As DateTime)
@@ -590,7 +590,7 @@ Partial Public Class Employee
     End Property
     Public Property EmployeeSpouseName() As String
         Get
-            Dim EmployeeSpouseName As String = nz(_EmployeeTable.fldEmployeeSpouseName, "")
+            EmployeeSpouseName = nz(_EmployeeTable.fldEmployeeSpouseName, "")
             Return EmployeeSpouseName
         End Get
         Set(ByVal Value As String)
@@ -604,7 +604,7 @@ Partial Public Class Employee
     End Property
     Public Property EmployeeSpouseWorkPhone() As String
         Get
-            Dim EmployeeSpouseWorkPhone As String = nz(_EmployeeTable.fldEmployeeSpouseWorkPhone, "")
+            EmployeeSpouseWorkPhone = nz(_EmployeeTable.fldEmployeeSpouseWorkPhone, "")
             Return EmployeeSpouseWorkPhone
         End Get
         Set(ByVal Value As String)
@@ -619,7 +619,7 @@ Partial Public Class Employee
     End Property
     Public Property AppointmentManager() As Boolean
         Get
-            Dim AppointmentManager As Boolean = nz(_EmployeeTable.fldAppointmentManager, False)
+            AppointmentManager = nz(_EmployeeTable.fldAppointmentManager, False)
             Return AppointmentManager
         End Get
         Set(ByVal Value As Boolean)
@@ -644,7 +644,7 @@ Partial Public Class Employee
     End Property
     Public Property AllowPrivateContacts() As Boolean
         Get
-            Dim AllowPrivateContacts As Boolean = nz(_EmployeeTable.fldAllowPrivateContacts, False)
+            AllowPrivateContacts = nz(_EmployeeTable.fldAllowPrivateContacts, False)
             Return AllowPrivateContacts
         End Get
         Set(ByVal Value As Boolean)
@@ -683,7 +683,7 @@ Partial Public Class Employee
     Public Property DateLastEmployed() As DateTime
 
         Get
-            Dim DateLastEmployed As DateTime = nz(_EmployeeTable.fldDateLastEmployed, Utility.NullDate)
+            DateLastEmployed = nz(_EmployeeTable.fldDateLastEmployed, Utility.NullDate)
             Return DateLastEmployed
         End Get
         Set(ByVal Value As DateTime)
@@ -698,7 +698,7 @@ Partial Public Class Employee
     Public Property EmpPopupTodo() As Boolean
 
         Get
-            Dim EmpPopupTodo As Boolean = nz(_EmployeeTable.fldEmpPopupTodo, False)
+            EmpPopupTodo = nz(_EmployeeTable.fldEmpPopupTodo, False)
             Return EmpPopupTodo
         End Get
         Set(ByVal Value As Boolean)
@@ -712,7 +712,7 @@ Partial Public Class Employee
     End Property
     Public Property ShowProjectCost() As Boolean
         Get
-            Dim ShowProjectCost As Boolean = nz(EmployeeTable.fldShowProjectCost, False)
+            ShowProjectCost = nz(EmployeeTable.fldShowProjectCost, False)
             Return ShowProjectCost
         End Get
         Set(ByVal Value As Boolean)
@@ -727,7 +727,7 @@ Partial Public Class Employee
     Public Property EmpPopupCall() As Boolean
 
         Get
-            Dim EmpPopupCall As Boolean = nz(_EmployeeTable.fldEmpPopupCall, False)
+            EmpPopupCall = nz(_EmployeeTable.fldEmpPopupCall, False)
             Return EmpPopupCall
         End Get
         Set(ByVal Value As Boolean)
@@ -741,7 +741,7 @@ Partial Public Class Employee
     End Property
     Public Property EmpPopupSched() As Boolean
         Get
-            Dim EmpPopupSched As Boolean = nz(_EmployeeTable.fldEmpPopupSched, False)
+            EmpPopupSched = nz(_EmployeeTable.fldEmpPopupSched, False)
             Return EmpPopupSched
         End Get
         Set(ByVal Value As Boolean)
@@ -755,7 +755,7 @@ Partial Public Class Employee
     End Property
     Public Property EmpPopupProject() As Boolean
         Get
-            Dim EmpPopupProject As Boolean = nz(_EmployeeTable.fldEmpPopupProject, False)
+            EmpPopupProject = nz(_EmployeeTable.fldEmpPopupProject, False)
             Return EmpPopupProject
         End Get
         Set(ByVal Value As Boolean)
@@ -770,7 +770,7 @@ Partial Public Class Employee
     Public Property EmpPopupStatus() As Boolean
 
         Get
-            Dim EmpPopupStatus As Boolean = nz(_EmployeeTable.fldEmpPopupStatus, False)
+            EmpPopupStatus = nz(_EmployeeTable.fldEmpPopupStatus, False)
             Return EmpPopupStatus
         End Get
         Set(ByVal Value As Boolean)
@@ -785,7 +785,7 @@ Partial Public Class Employee
     Public Property EmpPopupEmail() As Boolean
 
         Get
-            Dim EmpPopupEmail As Boolean = nz(_EmployeeTable.fldEmpPopupEmail, False)
+            EmpPopupEmail = nz(_EmployeeTable.fldEmpPopupEmail, False)
             Return EmpPopupEmail
         End Get
         Set(ByVal Value As Boolean)
@@ -800,7 +800,7 @@ Partial Public Class Employee
     Public Property Current() As Boolean
 
         Get
-            Dim Current As Boolean = nz(_EmployeeTable.fldCurrent, False)
+            Current = nz(_EmployeeTable.fldCurrent, False)
             Return Current
         End Get
         Set(ByVal Value As Boolean)
@@ -817,7 +817,7 @@ Partial Public Class Employee
     Public Property PhoneExt() As Integer
 
         Get
-            Dim PhoneExt As Integer = nz(_EmployeeTable.fldPhoneExt, 0)
+            PhoneExt = nz(_EmployeeTable.fldPhoneExt, 0)
             Return PhoneExt
         End Get
         Set(ByVal Value As Integer)
@@ -832,7 +832,7 @@ Partial Public Class Employee
 
     Public Property ProjectManager() As Boolean
         Get
-            Dim ProjectManager As Boolean = nz(_EmployeeTable.fldProjectManager, False)
+            ProjectManager = nz(_EmployeeTable.fldProjectManager, False)
             Return ProjectManager
         End Get
         Set(ByVal Value As Boolean)
@@ -866,7 +866,7 @@ Partial Public Class Employee
     Public Property RecordsManager() As Boolean
 
         Get
-            Dim RecordsManager As Boolean = nz(_EmployeeTable.fldRecordsManager, False)
+            RecordsManager = nz(_EmployeeTable.fldRecordsManager, False)
             Return RecordsManager
         End Get
         Set(ByVal Value As Boolean)
@@ -889,7 +889,7 @@ Partial Public Class Employee
 
     Public Property TimeCardSummaryListShowProject() As Boolean
         Get
-            Dim TimeCardSummaryListShowProject As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowProject, False)
+            TimeCardSummaryListShowProject = nz(_EmployeeTable.fldTimeCardSummaryListShowProject, False)
             Return TimeCardSummaryListShowProject
         End Get
         Set(ByVal Value As Boolean)
@@ -903,7 +903,7 @@ Partial Public Class Employee
     Public Property TimeCardSummaryListShowWorkCode() As Boolean
 
         Get
-            Dim TimeCardSummaryListShowWorkCode As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowWorkCode, False)
+            TimeCardSummaryListShowWorkCode = nz(_EmployeeTable.fldTimeCardSummaryListShowWorkCode, False)
             Return TimeCardSummaryListShowWorkCode
         End Get
         Set(ByVal Value As Boolean)
@@ -916,7 +916,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardSummaryListShowWorkCodeDescription() As Boolean
         Get
-            Dim TimeCardSummaryListShowWorkCodeDescription As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowWorkCodeDescription, False)
+            TimeCardSummaryListShowWorkCodeDescription = nz(_EmployeeTable.fldTimeCardSummaryListShowWorkCodeDescription, False)
             Return TimeCardSummaryListShowWorkCodeDescription
         End Get
         Set(ByVal Value As Boolean)
@@ -929,7 +929,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardSummaryListShowStartEndTimes() As Boolean
         Get
-            Dim TimeCardSummaryListShowStartEndTimes As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowStartEndTimes, False)
+            TimeCardSummaryListShowStartEndTimes = nz(_EmployeeTable.fldTimeCardSummaryListShowStartEndTimes, False)
             Return TimeCardSummaryListShowStartEndTimes
         End Get
         Set(ByVal Value As Boolean)
@@ -942,7 +942,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardSummaryListShowBillableTime() As Boolean
         Get
-            Dim TimeCardSummaryListShowBillableTime As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowBillableTime, False)
+            TimeCardSummaryListShowBillableTime = nz(_EmployeeTable.fldTimeCardSummaryListShowBillableTime, False)
             Return TimeCardSummaryListShowBillableTime
         End Get
         Set(ByVal Value As Boolean)
@@ -955,7 +955,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardSummaryListShowNotes() As Boolean
         Get
-            Dim TimeCardSummaryListShowNotes As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowNotes, False)
+            TimeCardSummaryListShowNotes = nz(_EmployeeTable.fldTimeCardSummaryListShowNotes, False)
             Return TimeCardSummaryListShowNotes
         End Get
         Set(ByVal Value As Boolean)
@@ -968,7 +968,7 @@ Partial Public Class Employee
     End Property
     Public Property Attorney() As Boolean
         Get
-            Dim Attorney As Boolean = nz(_EmployeeTable.fldAttorney, False)
+            Attorney = nz(_EmployeeTable.fldAttorney, False)
             Return Attorney
         End Get
         Set(ByVal Value As Boolean)
@@ -981,7 +981,7 @@ Partial Public Class Employee
     End Property
     Public Property Initials() As String
         Get
-            Dim Initials As String = nz(_EmployeeTable.fldInitials, "")
+            Initials = nz(_EmployeeTable.fldInitials, "")
             Return Initials
         End Get
         Set(ByVal Value As String)
@@ -1023,7 +1023,7 @@ Partial Public Class Employee
 
     Public Property TimeCardSummaryListShowAcctNumber() As Boolean
         Get
-            Dim TimeCardSummaryListShowAcctNumber As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowAcctNumber, False)
+            TimeCardSummaryListShowAcctNumber = nz(_EmployeeTable.fldTimeCardSummaryListShowAcctNumber, False)
             Return TimeCardSummaryListShowAcctNumber
         End Get
         Set(ByVal Value As Boolean)
@@ -1036,7 +1036,7 @@ Partial Public Class Employee
     End Property
     Public Property AllowToDoToTC() As Boolean
         Get
-            Dim AllowToDoToTC As Boolean = nz(_EmployeeTable.fldAllowToDoToTC, False)
+            AllowToDoToTC = nz(_EmployeeTable.fldAllowToDoToTC, False)
             Return AllowToDoToTC
         End Get
         Set(ByVal Value As Boolean)
@@ -1050,7 +1050,7 @@ Partial Public Class Employee
     End Property
     Public Property AllowCallToTC() As Boolean
         Get
-            Dim AllowCallToTC As Boolean = nz(_EmployeeTable.fldAllowCallToTC, False)
+            AllowCallToTC = nz(_EmployeeTable.fldAllowCallToTC, False)
             Return AllowCallToTC
         End Get
         Set(ByVal Value As Boolean)
@@ -1064,7 +1064,7 @@ Partial Public Class Employee
     End Property
     Public Property AllowScheduleToTC() As Boolean
         Get
-            Dim AllowScheduleToTC As Boolean = nz(_EmployeeTable.fldAllowScheduleToTC, False)
+            AllowScheduleToTC = nz(_EmployeeTable.fldAllowScheduleToTC, False)
             Return AllowScheduleToTC
         End Get
         Set(ByVal Value As Boolean)
@@ -1078,7 +1078,7 @@ Partial Public Class Employee
     End Property
     Public Property AllowNoteToTC() As Boolean
         Get
-            Dim AllowNoteToTC As Boolean = nz(_EmployeeTable.AllowNoteToTC, False)
+            AllowNoteToTC = nz(_EmployeeTable.AllowNoteToTC, False)
             Return AllowNoteToTC
         End Get
         Set(ByVal Value As Boolean)
@@ -1139,7 +1139,7 @@ Partial Public Class Employee
     End Property
     Public Property Signature() As String
         Get
-            Dim Signature As String = nz(_EmployeeTable.Signature, "")
+            Signature = nz(_EmployeeTable.Signature, "")
             Return Signature
         End Get
         Set(ByVal Value As String)
@@ -1152,7 +1152,7 @@ Partial Public Class Employee
     End Property
     Public Property SignatureText() As String
         Get
-            Dim SignatureText As String = nz(_EmployeeTable.fldSignatureText, "")
+            SignatureText = nz(_EmployeeTable.fldSignatureText, "")
             Return SignatureText
         End Get
         Set(ByVal Value As String)
@@ -1167,7 +1167,7 @@ Partial Public Class Employee
     Public Property DefaultTab() As Integer
 
         Get
-            Dim DefaultTab As Integer = nz(_EmployeeTable.fldDefaultTab, 0)
+            DefaultTab = nz(_EmployeeTable.fldDefaultTab, 0)
             Return DefaultTab
         End Get
         Set(ByVal Value As Integer)
@@ -1180,7 +1180,7 @@ Partial Public Class Employee
     End Property
     Public Property StorageInitialLocation() As Integer
         Get
-            Dim StorageInitialLocation As Integer = nz(_EmployeeTable.fldStorageInitialLocation, 0)
+            StorageInitialLocation = nz(_EmployeeTable.fldStorageInitialLocation, 0)
             Return StorageInitialLocation
         End Get
         Set(ByVal Value As Integer)
@@ -1193,7 +1193,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardSummaryListExpandNotes() As Boolean
         Get
-            Dim TimeCardSummaryListExpandNotes As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListExpandNotes, False)
+            TimeCardSummaryListExpandNotes = nz(_EmployeeTable.fldTimeCardSummaryListExpandNotes, False)
             Return TimeCardSummaryListExpandNotes
         End Get
         Set(ByVal Value As Boolean)
@@ -1206,7 +1206,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardSummaryListExpandCombos() As Boolean
         Get
-            Dim TimeCardSummaryListExpandCombos As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListExpandCombos, False)
+            TimeCardSummaryListExpandCombos = nz(_EmployeeTable.fldTimeCardSummaryListExpandCombos, False)
             Return TimeCardSummaryListExpandCombos
         End Get
         Set(ByVal Value As Boolean)
@@ -1219,7 +1219,7 @@ Partial Public Class Employee
     End Property
     Public Property EmployeeWCDefaultID() As Integer
         Get
-            Dim EmployeeWCDefaultID As Integer = nz(_EmployeeTable.fldEmployeeWCDefaultID, 0)
+            EmployeeWCDefaultID = nz(_EmployeeTable.fldEmployeeWCDefaultID, 0)
             Return EmployeeWCDefaultID
         End Get
         Set(ByVal Value As Integer)
@@ -1233,7 +1233,7 @@ Partial Public Class Employee
 
     Public Property TimeCardSummaryListPopulateTime() As Boolean
         Get
-            Dim TimeCardSummaryListPopulateTime As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListPopulateTime, False)
+            TimeCardSummaryListPopulateTime = nz(_EmployeeTable.fldTimeCardSummaryListPopulateTime, False)
             Return TimeCardSummaryListPopulateTime
         End Get
         Set(ByVal Value As Boolean)
@@ -1247,7 +1247,7 @@ Partial Public Class Employee
 
     Public Property TimeCardSummaryListShowDate() As Boolean
         Get
-            Dim TimeCardSummaryListShowDate As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowDate, False)
+            TimeCardSummaryListShowDate = nz(_EmployeeTable.fldTimeCardSummaryListShowDate, False)
             Return TimeCardSummaryListShowDate
         End Get
         Set(ByVal Value As Boolean)
@@ -1261,7 +1261,7 @@ Partial Public Class Employee
 
     Public Property TimeCardSummaryListShowRate() As Boolean
         Get
-            Dim TimeCardSummaryListShowRate As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowRate, False)
+            TimeCardSummaryListShowRate = nz(_EmployeeTable.fldTimeCardSummaryListShowRate, False)
             Return TimeCardSummaryListShowRate
         End Get
         Set(ByVal Value As Boolean)
@@ -1274,7 +1274,7 @@ Partial Public Class Employee
     End Property
     Public Property PalmPilotAccountManagerFlag() As Boolean
         Get
-            Dim PalmPilotAccountManagerFlag As Boolean = nz(_EmployeeTable.fldPalmPilotAccountManagerFlag, False)
+            PalmPilotAccountManagerFlag = nz(_EmployeeTable.fldPalmPilotAccountManagerFlag, False)
             Return PalmPilotAccountManagerFlag
         End Get
         Set(ByVal Value As Boolean)
@@ -1287,7 +1287,7 @@ Partial Public Class Employee
     End Property
     Public Property LoginAutomatically() As Boolean
         Get
-            Dim LoginAutomatically As Boolean = nz(_EmployeeTable.fldLoginAutomatically, False)
+            LoginAutomatically = nz(_EmployeeTable.fldLoginAutomatically, False)
             Return LoginAutomatically
         End Get
         Set(ByVal Value As Boolean)
@@ -1300,7 +1300,7 @@ Partial Public Class Employee
     End Property
     Public Property MiddleInitial() As String
         Get
-            Dim MiddleInitial As String = nz(_EmployeeTable.fldMiddleInitial, "")
+            MiddleInitial = nz(_EmployeeTable.fldMiddleInitial, "")
             Return MiddleInitial
         End Get
         Set(ByVal Value As String)
@@ -1316,7 +1316,7 @@ Partial Public Class Employee
     End Property
     Public Property ContactAdd() As Boolean
         Get
-            Dim ContactAdd As Boolean = nz(_EmployeeTable.fldContactAdd, False)
+            ContactAdd = nz(_EmployeeTable.fldContactAdd, False)
             Return ContactAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1331,7 +1331,7 @@ Partial Public Class Employee
     Public Property ContactEdit() As Boolean
 
         Get
-            Dim ContactEdit As Boolean = nz(_EmployeeTable.fldContactEdit, False)
+            ContactEdit = nz(_EmployeeTable.fldContactEdit, False)
             Return ContactEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1346,7 +1346,7 @@ Partial Public Class Employee
     Public Property ContactDel() As Boolean
 
         Get
-            Dim ContactDel As Boolean = nz(_EmployeeTable.fldContactDel, False)
+            ContactDel = nz(_EmployeeTable.fldContactDel, False)
             Return ContactDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1360,7 +1360,7 @@ Partial Public Class Employee
     End Property
     Public Property AltAdd() As Boolean
         Get
-            Dim AltAdd As Boolean = nz(_EmployeeTable.fldAltAdd, False)
+            AltAdd = nz(_EmployeeTable.fldAltAdd, False)
             Return AltAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1374,7 +1374,7 @@ Partial Public Class Employee
     End Property
     Public Property AltEdit() As Boolean
         Get
-            Dim AltEdit As Boolean = nz(_EmployeeTable.fldAltEdit, False)
+            AltEdit = nz(_EmployeeTable.fldAltEdit, False)
             Return AltEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1389,7 +1389,7 @@ Partial Public Class Employee
     Public Property AltDel() As Boolean
 
         Get
-            Dim AltDel As Boolean = nz(_EmployeeTable.fldAltDel, False)
+            AltDel = nz(_EmployeeTable.fldAltDel, False)
             Return AltDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1404,7 +1404,7 @@ Partial Public Class Employee
     Public Property PersonalAdd() As Boolean
 
         Get
-            Dim PersonalAdd As Boolean = nz(_EmployeeTable.fldPersonalAdd, False)
+            PersonalAdd = nz(_EmployeeTable.fldPersonalAdd, False)
             Return PersonalAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1418,7 +1418,7 @@ Partial Public Class Employee
     End Property
     Public Property PersonalEdit() As Boolean
         Get
-            Dim PersonalEdit As Boolean = nz(_EmployeeTable.fldPersonalEdit, False)
+            PersonalEdit = nz(_EmployeeTable.fldPersonalEdit, False)
             Return PersonalEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1434,7 +1434,7 @@ Partial Public Class Employee
     Public Property PersonalDel() As Boolean
 
         Get
-            Dim PersonalDel As Boolean = nz(_EmployeeTable.fldPersonalDel, False)
+            PersonalDel = nz(_EmployeeTable.fldPersonalDel, False)
             Return PersonalDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1449,7 +1449,7 @@ Partial Public Class Employee
     Public Property LinkAdd() As Boolean
 
         Get
-            Dim LinkAdd As Boolean = nz(_EmployeeTable.fldLinkAdd, False)
+            LinkAdd = nz(_EmployeeTable.fldLinkAdd, False)
             Return LinkAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1464,7 +1464,7 @@ Partial Public Class Employee
     Public Property LinkDel() As Boolean
 
         Get
-            Dim LinkDel As Boolean = nz(_EmployeeTable.fldLinkDel, False)
+            LinkDel = nz(_EmployeeTable.fldLinkDel, False)
             Return LinkDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1479,7 +1479,7 @@ Partial Public Class Employee
     Public Property NotesAdd() As Boolean
 
         Get
-            Dim NotesAdd As Boolean = nz(_EmployeeTable.fldNotesAdd, False)
+            NotesAdd = nz(_EmployeeTable.fldNotesAdd, False)
             Return NotesAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1493,7 +1493,7 @@ Partial Public Class Employee
     End Property
     Public Property NotesEdit() As Boolean
         Get
-            Dim NotesEdit As Boolean = nz(_EmployeeTable.fldNotesEdit, False)
+            NotesEdit = nz(_EmployeeTable.fldNotesEdit, False)
             Return NotesEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1507,7 +1507,7 @@ Partial Public Class Employee
     End Property
     Public Property NotesDel() As Boolean
         Get
-            Dim NotesDel As Boolean = nz(_EmployeeTable.fldNotesDel, False)
+            NotesDel = nz(_EmployeeTable.fldNotesDel, False)
             Return NotesDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1521,7 +1521,7 @@ Partial Public Class Employee
     End Property
     Public Property ToDosAdd() As Boolean
         Get
-            Dim ToDosAdd As Boolean = nz(_EmployeeTable.fldToDosAdd, False)
+            ToDosAdd = nz(_EmployeeTable.fldToDosAdd, False)
             Return ToDosAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1535,7 +1535,7 @@ Partial Public Class Employee
     End Property
     Public Property ToDosEdit() As Boolean
         Get
-            Dim ToDosEdit As Boolean = nz(_EmployeeTable.fldToDosEdit, False)
+            ToDosEdit = nz(_EmployeeTable.fldToDosEdit, False)
             Return ToDosEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1549,7 +1549,7 @@ Partial Public Class Employee
     End Property
     Public Property ToDosDel() As Boolean
         Get
-            Dim ToDosDel As Boolean = nz(_EmployeeTable.fldToDosDel, False)
+            ToDosDel = nz(_EmployeeTable.fldToDosDel, False)
             Return ToDosDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1563,7 +1563,7 @@ Partial Public Class Employee
     End Property
     Public Property CallsAdd() As Boolean
         Get
-            Dim CallsAdd As Boolean = nz(_EmployeeTable.fldCallsAdd, False)
+            CallsAdd = nz(_EmployeeTable.fldCallsAdd, False)
             Return CallsAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1577,7 +1577,7 @@ Partial Public Class Employee
     End Property
     Public Property CallsEdit() As Boolean
         Get
-            Dim CallsEdit As Boolean = nz(_EmployeeTable.fldCallsEdit, False)
+            CallsEdit = nz(_EmployeeTable.fldCallsEdit, False)
             Return CallsEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1591,7 +1591,7 @@ Partial Public Class Employee
     End Property
     Public Property CallsDel() As Boolean
         Get
-            Dim CallsDel As Boolean = nz(_EmployeeTable.fldCallsDel, False)
+            CallsDel = nz(_EmployeeTable.fldCallsDel, False)
             Return CallsDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1606,7 +1606,7 @@ Partial Public Class Employee
     Public Property ScheduleAdd() As Boolean
 
         Get
-            Dim ScheduleAdd As Boolean = nz(_EmployeeTable.fldScheduleAdd, False)
+            ScheduleAdd = nz(_EmployeeTable.fldScheduleAdd, False)
             Return ScheduleAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1621,7 +1621,7 @@ Partial Public Class Employee
     Public Property ScheduleEdit() As Boolean
 
         Get
-            Dim ScheduleEdit As Boolean = nz(_EmployeeTable.fldScheduleEdit, False)
+            ScheduleEdit = nz(_EmployeeTable.fldScheduleEdit, False)
             Return ScheduleEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1636,7 +1636,7 @@ Partial Public Class Employee
     Public Property ScheduleDel() As Boolean
 
         Get
-            Dim ScheduleDel As Boolean = nz(_EmployeeTable.fldScheduleDel, False)
+            ScheduleDel = nz(_EmployeeTable.fldScheduleDel, False)
             Return ScheduleDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1651,7 +1651,7 @@ Partial Public Class Employee
 
     Public Property ProjectAdd() As Boolean
         Get
-            Dim ProjectAdd As Boolean = nz(_EmployeeTable.fldProjectAdd, False)
+            ProjectAdd = nz(_EmployeeTable.fldProjectAdd, False)
             Return ProjectAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1666,7 +1666,7 @@ Partial Public Class Employee
 
     Public Property ProjectEdit() As Boolean
         Get
-            Dim ProjectEdit As Boolean = nz(_EmployeeTable.fldProjectEdit, False)
+            ProjectEdit = nz(_EmployeeTable.fldProjectEdit, False)
             Return ProjectEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1681,7 +1681,7 @@ Partial Public Class Employee
 
     Public Property ProjectDel() As Boolean
         Get
-            Dim ProjectDel As Boolean = nz(_EmployeeTable.fldProjectDel, False)
+            ProjectDel = nz(_EmployeeTable.fldProjectDel, False)
             Return ProjectDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1696,7 +1696,7 @@ Partial Public Class Employee
 
     Public Property RecordsAdd() As Boolean
         Get
-            Dim RecordsAdd As Boolean = nz(_EmployeeTable.fldRecordsAdd, False)
+            RecordsAdd = nz(_EmployeeTable.fldRecordsAdd, False)
             Return RecordsAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1711,7 +1711,7 @@ Partial Public Class Employee
 
     Public Property RecordsEdit() As Boolean
         Get
-            Dim RecordsEdit As Boolean = nz(_EmployeeTable.fldRecordsEdit, False)
+            RecordsEdit = nz(_EmployeeTable.fldRecordsEdit, False)
             Return RecordsEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1726,7 +1726,7 @@ Partial Public Class Employee
 
     Public Property RecordsDel() As Boolean
         Get
-            Dim RecordsDel As Boolean = nz(_EmployeeTable.fldRecordsDel, False)
+            RecordsDel = nz(_EmployeeTable.fldRecordsDel, False)
             Return RecordsDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1741,7 +1741,7 @@ Partial Public Class Employee
     <Obsolete("This field is never used as right, only as a way to turn other rights on and off.")>
     Public Property AllowAdd() As Boolean
         Get
-            Dim AllowAdd As Boolean = nz(_EmployeeTable.fldAllowAdd, False)
+            AllowAdd = nz(_EmployeeTable.fldAllowAdd, False)
             Return AllowAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -1752,7 +1752,7 @@ Partial Public Class Employee
     <Obsolete("This field is never used as right, only as a way to turn other rights on and off.")>
     Public Property AllowEdit() As Boolean
         Get
-            Dim AllowEdit As Boolean = nz(_EmployeeTable.fldAllowEdit, False)
+            AllowEdit = nz(_EmployeeTable.fldAllowEdit, False)
             Return AllowEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -1763,7 +1763,7 @@ Partial Public Class Employee
     <Obsolete("This field is never used as right, only as a way to turn other rights on and off.")>
     Public Property AllowDel() As Boolean
         Get
-            Dim AllowDel As Boolean = nz(_EmployeeTable.fldAllowDel, False)
+            AllowDel = nz(_EmployeeTable.fldAllowDel, False)
             Return AllowDel
         End Get
         Set(ByVal Value As Boolean)
@@ -1775,7 +1775,7 @@ Partial Public Class Employee
 
     Public Property ContactClientServices() As Boolean
         Get
-            Dim ContactClientServices As Boolean = nz(_EmployeeTable.fldContactClientServices, False)
+            ContactClientServices = nz(_EmployeeTable.fldContactClientServices, False)
             Return ContactClientServices
         End Get
         Set(ByVal Value As Boolean)
@@ -1789,7 +1789,7 @@ Partial Public Class Employee
     Public Property NotesHistory() As Boolean
 
         Get
-            Dim NotesHistory As Boolean = nz(_EmployeeTable.fldNotesHistory, False)
+            NotesHistory = nz(_EmployeeTable.fldNotesHistory, False)
             Return NotesHistory
         End Get
         Set(ByVal Value As Boolean)
@@ -1802,7 +1802,7 @@ Partial Public Class Employee
     End Property
     Public Property ToDosTransfer() As Boolean
         Get
-            Dim ToDosTransfer As Boolean = nz(_EmployeeTable.fldToDosTransfer, False)
+            ToDosTransfer = nz(_EmployeeTable.fldToDosTransfer, False)
             Return ToDosTransfer
         End Get
         Set(ByVal Value As Boolean)
@@ -1815,7 +1815,7 @@ Partial Public Class Employee
     End Property
     Public Property ToDosTimeCard() As Boolean
         Get
-            Dim ToDosTimeCard As Boolean = nz(_EmployeeTable.fldToDosTimeCard, False)
+            ToDosTimeCard = nz(_EmployeeTable.fldToDosTimeCard, False)
             Return ToDosTimeCard
         End Get
         Set(ByVal Value As Boolean)
@@ -1829,7 +1829,7 @@ Partial Public Class Employee
     End Property
     Public Property ToDosHistory() As Boolean
         Get
-            Dim ToDosHistory As Boolean = nz(_EmployeeTable.fldToDosHistory, False)
+            ToDosHistory = nz(_EmployeeTable.fldToDosHistory, False)
             Return ToDosHistory
         End Get
         Set(ByVal Value As Boolean)
@@ -1842,7 +1842,7 @@ Partial Public Class Employee
     End Property
     Public Property CallsTransfer() As Boolean
         Get
-            Dim CallsTransfer As Boolean = nz(_EmployeeTable.fldCallsTransfer, False)
+            CallsTransfer = nz(_EmployeeTable.fldCallsTransfer, False)
             Return CallsTransfer
         End Get
         Set(ByVal Value As Boolean)
@@ -1855,7 +1855,7 @@ Partial Public Class Employee
     End Property
     Public Property CallsTimeCard() As Boolean
         Get
-            Dim CallsTimeCard As Boolean = nz(_EmployeeTable.fldCallsTimeCard, False)
+            CallsTimeCard = nz(_EmployeeTable.fldCallsTimeCard, False)
             Return CallsTimeCard
         End Get
         Set(ByVal Value As Boolean)
@@ -1869,7 +1869,7 @@ Partial Public Class Employee
     End Property
     Public Property CallsHistory() As Boolean
         Get
-            Dim CallsHistory As Boolean = nz(_EmployeeTable.fldCallsHistory, False)
+            CallsHistory = nz(_EmployeeTable.fldCallsHistory, False)
             Return CallsHistory
         End Get
         Set(ByVal Value As Boolean)
@@ -1882,7 +1882,7 @@ Partial Public Class Employee
     End Property
     Public Property ScheduleTransfer() As Boolean
         Get
-            Dim ScheduleTransfer As Boolean = nz(_EmployeeTable.fldScheduleTransfer, False)
+            ScheduleTransfer = nz(_EmployeeTable.fldScheduleTransfer, False)
             Return ScheduleTransfer
         End Get
         Set(ByVal Value As Boolean)
@@ -1896,7 +1896,7 @@ Partial Public Class Employee
     Public Property ScheduleTimeCard() As Boolean
 
         Get
-            Dim ScheduleTimeCard As Boolean = nz(_EmployeeTable.fldScheduleTimeCard, False)
+            ScheduleTimeCard = nz(_EmployeeTable.fldScheduleTimeCard, False)
             Return ScheduleTimeCard
         End Get
         Set(ByVal Value As Boolean)
@@ -1910,7 +1910,7 @@ Partial Public Class Employee
     End Property
     Public Property ScheduleHistory() As Boolean
         Get
-            Dim ScheduleHistory As Boolean = nz(_EmployeeTable.fldScheduleHistory, False)
+            ScheduleHistory = nz(_EmployeeTable.fldScheduleHistory, False)
             Return ScheduleHistory
         End Get
         Set(ByVal Value As Boolean)
@@ -1923,7 +1923,7 @@ Partial Public Class Employee
     End Property
     Public Property ProjectPostStatus() As Boolean
         Get
-            Dim ProjectPostStatus As Boolean = nz(_EmployeeTable.fldProjectPostStatus, False)
+            ProjectPostStatus = nz(_EmployeeTable.fldProjectPostStatus, False)
             Return ProjectPostStatus
         End Get
         Set(ByVal Value As Boolean)
@@ -1936,7 +1936,7 @@ Partial Public Class Employee
     End Property
     Public Property ProjectTimeCard() As Boolean
         Get
-            Dim ProjectTimeCard As Boolean = nz(_EmployeeTable.fldProjectTimeCard, False)
+            ProjectTimeCard = nz(_EmployeeTable.fldProjectTimeCard, False)
             Return ProjectTimeCard
         End Get
         Set(ByVal Value As Boolean)
@@ -1951,7 +1951,7 @@ Partial Public Class Employee
     Public Property ProjectStatusHistory() As Boolean
 
         Get
-            Dim ProjectStatusHistory As Boolean = nz(_EmployeeTable.fldProjectStatusHistory, False)
+            ProjectStatusHistory = nz(_EmployeeTable.fldProjectStatusHistory, False)
             Return ProjectStatusHistory
         End Get
         Set(ByVal Value As Boolean)
@@ -1967,7 +1967,7 @@ Partial Public Class Employee
     Public Property ProjectManage() As Boolean
 
         Get
-            Dim ProjectManage As Boolean = nz(_EmployeeTable.fldProjectManage, False)
+            ProjectManage = nz(_EmployeeTable.fldProjectManage, False)
             Return ProjectManage
         End Get
         Set(ByVal Value As Boolean)
@@ -1981,7 +1981,7 @@ Partial Public Class Employee
     End Property
     Public Property ProjectReports() As Boolean
         Get
-            Dim ProjectReports As Boolean = nz(_EmployeeTable.fldProjectReports, False)
+            ProjectReports = nz(_EmployeeTable.fldProjectReports, False)
             Return ProjectReports
         End Get
         Set(ByVal Value As Boolean)
@@ -1997,7 +1997,7 @@ Partial Public Class Employee
 
     Public Property ProjectDelivery() As Boolean
         Get
-            Dim ProjectDelivery As Boolean = nz(_EmployeeTable.fldProjectDelivery, False)
+            ProjectDelivery = nz(_EmployeeTable.fldProjectDelivery, False)
             Return ProjectDelivery
         End Get
         Set(ByVal Value As Boolean)
@@ -2012,7 +2012,7 @@ Partial Public Class Employee
 
     Public Property ProjectList() As Boolean
         Get
-            Dim ProjectList As Boolean = nz(_EmployeeTable.fldProjectList, False)
+            ProjectList = nz(_EmployeeTable.fldProjectList, False)
             Return ProjectList
         End Get
         Set(ByVal Value As Boolean)
@@ -2026,7 +2026,7 @@ Partial Public Class Employee
     End Property
     Public Property BudgetSystem() As Boolean
         Get
-            Dim BudgetSystem As Boolean = nz(_EmployeeTable.BudgetSystem, False)
+            BudgetSystem = nz(_EmployeeTable.BudgetSystem, False)
             Return BudgetSystem
         End Get
         Set(ByVal Value As Boolean)
@@ -2040,7 +2040,7 @@ Partial Public Class Employee
     End Property
     Public Property BudgetUpdate() As Boolean
         Get
-            Dim BudgetUpdate As Boolean = nz(_EmployeeTable.BudgetUpdate, False)
+            BudgetUpdate = nz(_EmployeeTable.BudgetUpdate, False)
             Return BudgetUpdate
         End Get
         Set(ByVal Value As Boolean)
@@ -2054,7 +2054,7 @@ Partial Public Class Employee
     End Property
     Public Property ProjectEstimateProcessing() As Boolean
         Get
-            Dim ProjectEstimateProcessing As Boolean = nz(_EmployeeTable.fldProjectEstimateProcessing, False)
+            ProjectEstimateProcessing = nz(_EmployeeTable.fldProjectEstimateProcessing, False)
             Return ProjectEstimateProcessing
         End Get
         Set(ByVal Value As Boolean)
@@ -2068,7 +2068,7 @@ Partial Public Class Employee
     End Property
     Public Property BillingWIP() As Boolean
         Get
-            Dim BillingWIP As Boolean = nz(_EmployeeTable.fldBillingWIP, False)
+            BillingWIP = nz(_EmployeeTable.fldBillingWIP, False)
             Return BillingWIP
         End Get
         Set(ByVal Value As Boolean)
@@ -2082,7 +2082,7 @@ Partial Public Class Employee
     End Property
     Public Property BillingInvoicing() As Boolean
         Get
-            Dim BillingInvoicing As Boolean = nz(_EmployeeTable.fldBillingInvoicing, False)
+            BillingInvoicing = nz(_EmployeeTable.fldBillingInvoicing, False)
             Return BillingInvoicing
         End Get
         Set(ByVal Value As Boolean)
@@ -2099,7 +2099,7 @@ Partial Public Class Employee
     End Property
     Public Property BillingInvoicingReadOnly() As Boolean
         Get
-            Dim BillingInvoicingReadOnly As Boolean = nz(_EmployeeTable.fldBillingInvoicingReadOnly, False)
+            BillingInvoicingReadOnly = nz(_EmployeeTable.fldBillingInvoicingReadOnly, False)
             Return BillingInvoicingReadOnly
         End Get
         Set(ByVal Value As Boolean)
@@ -2113,7 +2113,7 @@ Partial Public Class Employee
     End Property
     Public Property BillingReceivables() As Boolean
         Get
-            Dim BillingReceivables As Boolean = nz(_EmployeeTable.fldBillingReceivables, False)
+            BillingReceivables = nz(_EmployeeTable.fldBillingReceivables, False)
             Return BillingReceivables
         End Get
         Set(ByVal Value As Boolean)
@@ -2127,7 +2127,7 @@ Partial Public Class Employee
     End Property
     Public Property RecordsBox() As Boolean
         Get
-            Dim RecordsBox As Boolean = nz(_EmployeeTable.fldRecordsBox, False)
+            RecordsBox = nz(_EmployeeTable.fldRecordsBox, False)
             Return RecordsBox
         End Get
         Set(ByVal Value As Boolean)
@@ -2141,7 +2141,7 @@ Partial Public Class Employee
     End Property
     Public Property RecordsManage() As Boolean
         Get
-            Dim RecordsManage As Boolean = nz(_EmployeeTable.fldRecordsManage, False)
+            RecordsManage = nz(_EmployeeTable.fldRecordsManage, False)
             Return RecordsManage
         End Get
         Set(ByVal Value As Boolean)
@@ -2155,7 +2155,7 @@ Partial Public Class Employee
     End Property
     Public Property RecordsReports() As Boolean
         Get
-            Dim RecordsReports As Boolean = nz(_EmployeeTable.fldRecordsReports, False)
+            RecordsReports = nz(_EmployeeTable.fldRecordsReports, False)
             Return RecordsReports
         End Get
         Set(ByVal Value As Boolean)
@@ -2169,7 +2169,7 @@ Partial Public Class Employee
     End Property
     Public Property CompanyID() As Integer
         Get
-            Dim CompanyID As Integer = nz(_EmployeeTable.fldCompanyID, 0)
+            CompanyID = nz(_EmployeeTable.fldCompanyID, 0)
             Return CompanyID
         End Get
         Set(ByVal Value As Integer)
@@ -2183,7 +2183,7 @@ Partial Public Class Employee
     End Property
     Public Property SuperAdmin() As Boolean
         Get
-            Dim SuperAdmin As Boolean = nz(_EmployeeTable.fldSuperAdmin, False)
+            SuperAdmin = nz(_EmployeeTable.fldSuperAdmin, False)
             Return SuperAdmin
         End Get
         Set(ByVal Value As Boolean)
@@ -2197,7 +2197,7 @@ Partial Public Class Employee
     End Property
     Public Property SuperUser() As Boolean
         Get
-            Dim SuperUser As Boolean = nz(_EmployeeTable.fldSuperUser, False)
+            SuperUser = nz(_EmployeeTable.fldSuperUser, False)
             Return SuperUser
         End Get
         Set(ByVal Value As Boolean)
@@ -2211,7 +2211,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentCreate() As Boolean
         Get
-            Dim DocumentCreate As Boolean = nz(_EmployeeTable.fldDocumentCreate, False)
+            DocumentCreate = nz(_EmployeeTable.fldDocumentCreate, False)
             Return DocumentCreate
         End Get
         Set(ByVal Value As Boolean)
@@ -2225,7 +2225,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentDelete() As Boolean
         Get
-            Dim DocumentDelete As Boolean = nz(_EmployeeTable.fldDocumentDelete, False)
+            DocumentDelete = nz(_EmployeeTable.fldDocumentDelete, False)
             Return DocumentDelete
         End Get
         Set(ByVal Value As Boolean)
@@ -2240,7 +2240,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentRemove() As Boolean
         Get
-            Dim DocumentRemove As Boolean = nz(EmployeeTable.DocumentRemove, False)
+            DocumentRemove = nz(EmployeeTable.DocumentRemove, False)
             Return DocumentRemove
         End Get
         Set(ByVal Value As Boolean)
@@ -2253,7 +2253,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentDetails() As Boolean
         Get
-            Dim DocumentDetails As Boolean = nz(_EmployeeTable.fldDocumentDetails, False)
+            DocumentDetails = nz(_EmployeeTable.fldDocumentDetails, False)
             Return DocumentDetails
         End Get
         Set(ByVal Value As Boolean)
@@ -2267,7 +2267,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentAdd() As Boolean
         Get
-            Dim DocumentAdd As Boolean = nz(_EmployeeTable.fldDocumentAdd, False)
+            DocumentAdd = nz(_EmployeeTable.fldDocumentAdd, False)
             Return DocumentAdd
         End Get
         Set(ByVal Value As Boolean)
@@ -2281,7 +2281,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentCopyFile() As Boolean
         Get
-            Dim DocumentCopyFile As Boolean = nz(_EmployeeTable.fldDocumentCopyFile, False)
+            DocumentCopyFile = nz(_EmployeeTable.fldDocumentCopyFile, False)
             Return DocumentCopyFile
         End Get
         Set(ByVal Value As Boolean)
@@ -2295,7 +2295,7 @@ Partial Public Class Employee
     Public Property DocumentReports() As Boolean
 
         Get
-            Dim DocumentReports As Boolean = nz(_EmployeeTable.fldDocumentReports, False)
+            DocumentReports = nz(_EmployeeTable.fldDocumentReports, False)
             Return DocumentReports
         End Get
         Set(ByVal Value As Boolean)
@@ -2309,7 +2309,7 @@ Partial Public Class Employee
     End Property
     Public Property FullName() As String
         Get
-            Dim FullName As String = nz(_EmployeeTable.FullName, "")
+            FullName = nz(_EmployeeTable.FullName, "")
             Return FullName
         End Get
         Set(ByVal Value As String)
@@ -2328,7 +2328,7 @@ Partial Public Class Employee
     End Property
     Public Property LastFirstName() As String
         Get
-            Dim LastFirstName As String = nz(_EmployeeTable.LastFirstName, "")
+            LastFirstName = nz(_EmployeeTable.LastFirstName, "")
             Return LastFirstName
         End Get
         Set(ByVal Value As String)
@@ -2344,7 +2344,7 @@ Partial Public Class Employee
     End Property
     Public Property FirstInitialLastName() As String
         Get
-            Dim FirstInitialLastName As String = nz(_EmployeeTable.FirstInitialLastName, "")
+            FirstInitialLastName = nz(_EmployeeTable.FirstInitialLastName, "")
             Return FirstInitialLastName
         End Get
         Set(ByVal Value As String)
@@ -2360,7 +2360,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeSheetPrintInterval() As Integer
         Get
-            Dim TimeSheetPrintInterval As Integer = nz(_EmployeeTable.fldTimeSheetPrintInterval, 0)
+            TimeSheetPrintInterval = nz(_EmployeeTable.fldTimeSheetPrintInterval, 0)
             Return TimeSheetPrintInterval
         End Get
         Set(ByVal Value As Integer)
@@ -2373,7 +2373,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeSheetPrintGroupByProjects() As Boolean
         Get
-            Dim TimeSheetPrintGroupByProjects As Boolean = nz(_EmployeeTable.fldTimeSheetPrintGroupByProjects, False)
+            TimeSheetPrintGroupByProjects = nz(_EmployeeTable.fldTimeSheetPrintGroupByProjects, False)
             Return TimeSheetPrintGroupByProjects
         End Get
         Set(ByVal Value As Boolean)
@@ -2387,7 +2387,7 @@ Partial Public Class Employee
 
     Public Property TimeSheetPrintSubTotalsByDate() As Boolean
         Get
-            Dim TimeSheetPrintSubTotalsByDate As Boolean = nz(_EmployeeTable.fldTimeSheetPrintSubTotalsByDate, False)
+            TimeSheetPrintSubTotalsByDate = nz(_EmployeeTable.fldTimeSheetPrintSubTotalsByDate, False)
             Return TimeSheetPrintSubTotalsByDate
         End Get
         Set(ByVal Value As Boolean)
@@ -2401,7 +2401,7 @@ Partial Public Class Employee
 
     Public Property DocumentEmail() As Boolean
         Get
-            Dim DocumentEmail As Boolean = nz(_EmployeeTable.fldDocumentEmail, False)
+            DocumentEmail = nz(_EmployeeTable.fldDocumentEmail, False)
             Return DocumentEmail
         End Get
         Set(ByVal Value As Boolean)
@@ -2415,7 +2415,7 @@ Partial Public Class Employee
 
     Public Property DocumentTimeCard() As Boolean
         Get
-            Dim DocumentTimeCard As Boolean = nz(_EmployeeTable.fldDocumentTimeCard, False)
+            DocumentTimeCard = nz(_EmployeeTable.fldDocumentTimeCard, False)
             Return DocumentTimeCard
         End Get
         Set(ByVal Value As Boolean)
@@ -2428,7 +2428,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentPostStatus() As Boolean
         Get
-            Dim DocumentPostStatus As Boolean = nz(_EmployeeTable.fldDocumentPostStatus, False)
+            DocumentPostStatus = nz(_EmployeeTable.fldDocumentPostStatus, False)
             Return DocumentPostStatus
         End Get
         Set(ByVal Value As Boolean)
@@ -2442,7 +2442,7 @@ Partial Public Class Employee
 
     Public Property DocumentManager() As Boolean
         Get
-            Dim DocumentManager As Boolean = nz(_EmployeeTable.fldDocumentManager, False)
+            DocumentManager = nz(_EmployeeTable.fldDocumentManager, False)
             Return DocumentManager
         End Get
         Set(ByVal Value As Boolean)
@@ -2485,7 +2485,7 @@ Partial Public Class Employee
     End Property
     Public Property ShowTips() As Boolean
         Get
-            Dim ShowTips As Boolean = nz(_EmployeeTable.fldShowTips, False)
+            ShowTips = nz(_EmployeeTable.fldShowTips, False)
             Return ShowTips
         End Get
         Set(ByVal Value As Boolean)
@@ -2498,7 +2498,7 @@ Partial Public Class Employee
     End Property
     Public Property ScheduleTypeID() As Integer
         Get
-            Dim ScheduleTypeID As Integer = nz(_EmployeeTable.fldScheduleTypeID, 0)
+            ScheduleTypeID = nz(_EmployeeTable.fldScheduleTypeID, 0)
             Return ScheduleTypeID
         End Get
         Set(ByVal Value As Integer)
@@ -2511,7 +2511,7 @@ Partial Public Class Employee
     End Property
     Public Property ImagerWidth() As Integer
         Get
-            Dim ImagerWidth As Integer = nz(_EmployeeTable.fldImagerWidth, 0)
+            ImagerWidth = nz(_EmployeeTable.fldImagerWidth, 0)
 
             Return ImagerWidth
         End Get
@@ -2525,7 +2525,7 @@ Partial Public Class Employee
     End Property
     Public Property ImagerHeight() As Integer
         Get
-            Dim ImagerHeight As Integer = nz(_EmployeeTable.fldImagerHeight, 0)
+            ImagerHeight = nz(_EmployeeTable.fldImagerHeight, 0)
 
             Return ImagerHeight
         End Get
@@ -2540,7 +2540,7 @@ Partial Public Class Employee
     Public Property ImagerShowToolbar() As Boolean
 
         Get
-            Dim ImagerShowToolbar As Boolean = nz(_EmployeeTable.fldImagerShowToolbar, False)
+            ImagerShowToolbar = nz(_EmployeeTable.fldImagerShowToolbar, False)
             Return ImagerShowToolbar
         End Get
         Set(ByVal Value As Boolean)
@@ -2553,7 +2553,7 @@ Partial Public Class Employee
     End Property
     Public Property ImagerAutoSize() As Integer
         Get
-            Dim ImagerAutoSize As Integer = nz(_EmployeeTable.fldImagerAutoSize, 0)
+            ImagerAutoSize = nz(_EmployeeTable.fldImagerAutoSize, 0)
 
             Return ImagerAutoSize
         End Get
@@ -2567,7 +2567,7 @@ Partial Public Class Employee
     End Property
     Public Property ScheduleDurationHr() As Integer
         Get
-            Dim ScheduleDurationHr As Integer = nz(_EmployeeTable.fldScheduleDurationHr, 0)
+            ScheduleDurationHr = nz(_EmployeeTable.fldScheduleDurationHr, 0)
             Return ScheduleDurationHr
         End Get
         Set(ByVal Value As Integer)
@@ -2580,7 +2580,7 @@ Partial Public Class Employee
     End Property
     Public Property ScheduleDurationMin() As Integer
         Get
-            Dim ScheduleDurationMin As Integer = nz(_EmployeeTable.fldScheduleDurationMin, 0)
+            ScheduleDurationMin = nz(_EmployeeTable.fldScheduleDurationMin, 0)
 
             Return ScheduleDurationMin
         End Get
@@ -2609,7 +2609,7 @@ Partial Public Class Employee
     Public Property EmpPopupEstimate() As Boolean
 
         Get
-            Dim EmpPopupEstimate As Boolean = nz(_EmployeeTable.fldEmpPopupEstimate, False)
+            EmpPopupEstimate = nz(_EmployeeTable.fldEmpPopupEstimate, False)
             Return EmpPopupEstimate
         End Get
         Set(ByVal Value As Boolean)
@@ -2623,7 +2623,7 @@ Partial Public Class Employee
     Public Property ScheduleMultiple() As Boolean
 
         Get
-            Dim ScheduleMultiple As Boolean = nz(_EmployeeTable.fldScheduleMultiple, False)
+            ScheduleMultiple = nz(_EmployeeTable.fldScheduleMultiple, False)
             Return ScheduleMultiple
         End Get
         Set(ByVal Value As Boolean)
@@ -2637,7 +2637,7 @@ Partial Public Class Employee
     End Property
     Public Property NotesTimeCard() As Boolean
         Get
-            Dim NotesTimeCard As Boolean = nz(_EmployeeTable.fldNotesTimeCard, False)
+            NotesTimeCard = nz(_EmployeeTable.fldNotesTimeCard, False)
             Return NotesTimeCard
         End Get
         Set(ByVal Value As Boolean)
@@ -2650,7 +2650,7 @@ Partial Public Class Employee
     End Property
     Public Property BillingReports() As Boolean
         Get
-            Dim BillingReports As Boolean = nz(_EmployeeTable.fldBillingReports, False)
+            BillingReports = nz(_EmployeeTable.fldBillingReports, False)
             Return BillingReports
         End Get
         Set(ByVal Value As Boolean)
@@ -2664,7 +2664,7 @@ Partial Public Class Employee
     End Property
     Public Property StaffNumber() As String
         Get
-            Dim StaffNumber As String = nz(_EmployeeTable.fldStaffNumber, "")
+            StaffNumber = nz(_EmployeeTable.fldStaffNumber, "")
             Return StaffNumber
         End Get
         Set(ByVal Value As String)
@@ -2679,7 +2679,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardInsertLongWorkCodeDescription() As Boolean
         Get
-            Dim TimeCardInsertLongWorkCodeDescription As Boolean = nz(_EmployeeTable.fldTimeCardInsertLongWorkCodeDescription, False)
+            TimeCardInsertLongWorkCodeDescription = nz(_EmployeeTable.fldTimeCardInsertLongWorkCodeDescription, False)
             Return TimeCardInsertLongWorkCodeDescription
         End Get
         Set(ByVal Value As Boolean)
@@ -2693,7 +2693,7 @@ Partial Public Class Employee
     Public Property ContactReports() As Boolean
 
         Get
-            Dim ContactReports As Boolean = nz(_EmployeeTable.fldContactReports, False)
+            ContactReports = nz(_EmployeeTable.fldContactReports, False)
             Return ContactReports
         End Get
         Set(ByVal Value As Boolean)
@@ -2720,7 +2720,7 @@ Partial Public Class Employee
 
     Public Property ActivityListManager() As Boolean
         Get
-            Dim ActivityListManager As Boolean = nz(_EmployeeTable.fldActivityListManager, False)
+            ActivityListManager = nz(_EmployeeTable.fldActivityListManager, False)
             Return ActivityListManager
         End Get
         Set(ByVal Value As Boolean)
@@ -2793,7 +2793,7 @@ Partial Public Class Employee
     Public Property SubContractor() As Boolean
 
         Get
-            Dim SubContractor As Boolean = nz(_EmployeeTable.fldSubContractor, False)
+            SubContractor = nz(_EmployeeTable.fldSubContractor, False)
             Return SubContractor
         End Get
         Set(ByVal Value As Boolean)
@@ -2807,7 +2807,7 @@ Partial Public Class Employee
     Public Property QBErrorDescription() As String
 
         Get
-            Dim QBErrorDescription As String = nz(_EmployeeTable.fldQBErrorDescription, "")
+            QBErrorDescription = nz(_EmployeeTable.fldQBErrorDescription, "")
             Return QBErrorDescription
 
         End Get
@@ -2821,7 +2821,7 @@ Partial Public Class Employee
 
     Public Property PreferredLocation() As Integer
         Get
-            Dim PreferredLocation As Integer = nz(_EmployeeTable.fldPreferredLocation, 0)
+            PreferredLocation = nz(_EmployeeTable.fldPreferredLocation, 0)
             Return PreferredLocation
         End Get
         Set(ByVal Value As Integer)
@@ -2845,7 +2845,7 @@ Partial Public Class Employee
 
     Public Property ScheduleReports() As Boolean
         Get
-            Dim ScheduleReports As Boolean = nz(_EmployeeTable.fldScheduleReports, False)
+            ScheduleReports = nz(_EmployeeTable.fldScheduleReports, False)
             Return ScheduleReports
         End Get
         Set(ByVal Value As Boolean)
@@ -2894,7 +2894,7 @@ Partial Public Class Employee
 
     Public Property Audit() As String
         Get
-            Dim Audit As String = nz(_EmployeeTable.fldAudit, "")
+            Audit = nz(_EmployeeTable.fldAudit, "")
             Return Audit
         End Get
         Set(ByVal Value As String)
@@ -2908,7 +2908,7 @@ Partial Public Class Employee
 
     Public Property CellCarrier() As Integer
         Get
-            Dim CellCarrier = nz(_EmployeeTable.fldPortalUserID, -1)
+            CellCarrier = nz(_EmployeeTable.fldPortalUserID, -1)
             Return CellCarrier
         End Get
         Set(ByVal Value As Integer)
@@ -2921,7 +2921,7 @@ Partial Public Class Employee
 
     Public Property DefaultToDoWorkCodeID() As Integer
         Get
-            Dim DefaultToDoWorkCodeID As Integer = nz(_EmployeeTable.fldDefaultToDoWorkCodeID, 0)
+            DefaultToDoWorkCodeID = nz(_EmployeeTable.fldDefaultToDoWorkCodeID, 0)
 
             Return DefaultToDoWorkCodeID
         End Get
@@ -2935,7 +2935,7 @@ Partial Public Class Employee
     End Property
     Public Property DefaultCallWorkCodeID() As Integer
         Get
-            Dim DefaultCallWorkCodeID As Integer = nz(_EmployeeTable.fldDefaultCallWorkCodeID, 0)
+            DefaultCallWorkCodeID = nz(_EmployeeTable.fldDefaultCallWorkCodeID, 0)
 
             Return DefaultCallWorkCodeID
         End Get
@@ -2949,7 +2949,7 @@ Partial Public Class Employee
     End Property
     Public Property DefaultApptWorkCodeID() As Integer
         Get
-            Dim DefaultApptWorkCodeID As Integer = nz(_EmployeeTable.fldDefaultApptWorkCodeID, 0)
+            DefaultApptWorkCodeID = nz(_EmployeeTable.fldDefaultApptWorkCodeID, 0)
 
             Return DefaultApptWorkCodeID
         End Get
@@ -2963,7 +2963,7 @@ Partial Public Class Employee
     End Property
     Public Property TimeCardSummaryListShowStatus() As Boolean
         Get
-            Dim TimeCardSummaryListShowStatus As Boolean = nz(_EmployeeTable.fldTimeCardSummaryListShowStatus, False)
+            TimeCardSummaryListShowStatus = nz(_EmployeeTable.fldTimeCardSummaryListShowStatus, False)
             Return TimeCardSummaryListShowStatus
         End Get
         Set(ByVal Value As Boolean)
@@ -2991,7 +2991,7 @@ Partial Public Class Employee
     End Property
     Public Property DocumentReviewManager() As Boolean
         Get
-            Dim DocumentReviewManager As Boolean = nz(_EmployeeTable.fldDocumentReviewManager, False)
+            DocumentReviewManager = nz(_EmployeeTable.fldDocumentReviewManager, False)
             Return DocumentReviewManager
         End Get
         Set(ByVal Value As Boolean)
@@ -3005,7 +3005,7 @@ Partial Public Class Employee
     End Property
     Public Property AllowReviewToTC() As Boolean
         Get
-            Dim AllowReviewToTC As Boolean = nz(_EmployeeTable.fldAllowReviewToTC, False)
+            AllowReviewToTC = nz(_EmployeeTable.fldAllowReviewToTC, False)
             Return AllowReviewToTC
         End Get
         Set(ByVal Value As Boolean)
@@ -3020,7 +3020,7 @@ Partial Public Class Employee
     Public Property EmpPopupReview() As Boolean
 
         Get
-            Dim EmpPopupReview As Boolean = nz(_EmployeeTable.fldEmpPopupReview, False)
+            EmpPopupReview = nz(_EmployeeTable.fldEmpPopupReview, False)
             Return EmpPopupReview
         End Get
         Set(ByVal Value As Boolean)
@@ -3035,7 +3035,7 @@ Partial Public Class Employee
 
     Public Property DisplayBalloonsForNewEvents() As Boolean
         Get
-            Dim DisplayBalloonsForNewEvents As Boolean = nz(_EmployeeTable.fldDisplayBalloonsForNewEvents, False)
+            DisplayBalloonsForNewEvents = nz(_EmployeeTable.fldDisplayBalloonsForNewEvents, False)
             Return DisplayBalloonsForNewEvents
         End Get
         Set(ByVal Value As Boolean)
@@ -3389,7 +3389,7 @@ Partial Public Class Employee
 
     Public Property ContactManager() As Boolean
         Get
-            Dim ContactManager As Boolean = nz(_EmployeeTable.fldContactManager, False)
+            ContactManager = nz(_EmployeeTable.fldContactManager, False)
             Return ContactManager
         End Get
         Set(ByVal Value As Boolean)
@@ -3422,7 +3422,7 @@ Partial Public Class Employee
 
     Public Property PortalManager() As Boolean
         Get
-            Dim PortalManager As Boolean = nz(_EmployeeTable.fldPortalManager, False)
+            PortalManager = nz(_EmployeeTable.fldPortalManager, False)
             Return PortalManager
         End Get
         Set(ByVal Value As Boolean)
@@ -3443,7 +3443,7 @@ Partial Public Class Employee
 
     Public Property PortalUpdateContacts() As Boolean
         Get
-            Dim PortalUpdateContacts As Boolean = nz(_EmployeeTable.fldPortalUpdateContacts, False)
+            PortalUpdateContacts = nz(_EmployeeTable.fldPortalUpdateContacts, False)
             Return PortalUpdateContacts
         End Get
         Set(ByVal Value As Boolean)
@@ -3457,7 +3457,7 @@ Partial Public Class Employee
     End Property
     Public Property PortalUpdateProjects() As Boolean
         Get
-            Dim PortalUpdateProjects As Boolean = nz(_EmployeeTable.fldPortalUpdateProjects, False)
+            PortalUpdateProjects = nz(_EmployeeTable.fldPortalUpdateProjects, False)
             Return PortalUpdateProjects
         End Get
         Set(ByVal Value As Boolean)
@@ -3472,7 +3472,7 @@ Partial Public Class Employee
 
     Public Property PortalUpdateInvoices() As Boolean
         Get
-            Dim PortalUpdateInvoices As Boolean = nz(_EmployeeTable.fldPortalUpdateInvoices, False)
+            PortalUpdateInvoices = nz(_EmployeeTable.fldPortalUpdateInvoices, False)
             Return PortalUpdateInvoices
         End Get
         Set(ByVal Value As Boolean)
@@ -3487,7 +3487,7 @@ Partial Public Class Employee
     Public Property PortalUpdateDocuments() As Boolean
 
         Get
-            Dim PortalUpdateDocuments As Boolean = nz(_EmployeeTable.fldPortalUpdateDocuments, False)
+            PortalUpdateDocuments = nz(_EmployeeTable.fldPortalUpdateDocuments, False)
             Return PortalUpdateDocuments
         End Get
         Set(ByVal Value As Boolean)
@@ -3501,7 +3501,7 @@ Partial Public Class Employee
     End Property
     Public Property ProjectCompletion() As Boolean
         Get
-            Dim ProjectCompletion As Boolean = nz(_EmployeeTable.ProjectCompletion, False)
+            ProjectCompletion = nz(_EmployeeTable.ProjectCompletion, False)
             Return ProjectCompletion
         End Get
         Set(ByVal Value As Boolean)
@@ -3514,7 +3514,7 @@ Partial Public Class Employee
 
     Public Property ProjectDateEdit() As Boolean
         Get
-            Dim ProjectDateEdit As Boolean = nz(_EmployeeTable.ProjectDateEdit, False)
+            ProjectDateEdit = nz(_EmployeeTable.ProjectDateEdit, False)
             Return ProjectDateEdit
         End Get
         Set(ByVal Value As Boolean)
@@ -3662,7 +3662,7 @@ Partial Public Class Employee
 
     Public Property SystemManager() As Boolean
         Get
-            Dim SystemManager As Boolean = nz(EmployeeTable.SystemManager, False)
+            SystemManager = nz(EmployeeTable.SystemManager, False)
 
             Return SystemManager
         End Get
@@ -3712,7 +3712,7 @@ Partial Public Class Employee
 
     Public Property HRManager() As Boolean
         Get
-            Dim HRManager As Boolean = nz(EmployeeTable.HRManager, False)
+            HRManager = nz(EmployeeTable.HRManager, False)
 
             Return HRManager
         End Get
@@ -3727,7 +3727,7 @@ Partial Public Class Employee
 
     Public Property StaffBudget() As Boolean
         Get
-            Dim StaffBudget As Boolean = nz(EmployeeTable.StaffBudget, False)
+            StaffBudget = nz(EmployeeTable.StaffBudget, False)
             Return StaffBudget
         End Get
         Set(ByVal Value As Boolean)
@@ -3741,7 +3741,7 @@ Partial Public Class Employee
 
     Public Property SystemSetup() As Boolean
         Get
-            Dim SystemSetup As Boolean = nz(EmployeeTable.SystemSetup, False)
+            SystemSetup = nz(EmployeeTable.SystemSetup, False)
 
             Return SystemSetup
         End Get
@@ -3766,7 +3766,7 @@ Partial Public Class Employee
 
     Public Property SetupBilling() As Boolean
         Get
-            Dim SetupBilling As Boolean = nz(EmployeeTable.SetupBilling, False)
+            SetupBilling = nz(EmployeeTable.SetupBilling, False)
 
             Return SetupBilling
         End Get
@@ -3781,7 +3781,7 @@ Partial Public Class Employee
 
     Public Property SetupContacts() As Boolean
         Get
-            Dim SetupContacts As Boolean = nz(EmployeeTable.SetupContacts, False)
+            SetupContacts = nz(EmployeeTable.SetupContacts, False)
 
             Return SetupContacts
         End Get
@@ -3796,7 +3796,7 @@ Partial Public Class Employee
 
     Public Property SetupDocuments() As Boolean
         Get
-            Dim SetupDocuments As Boolean = nz(EmployeeTable.SetupDocuments, False)
+            SetupDocuments = nz(EmployeeTable.SetupDocuments, False)
 
             Return SetupDocuments
         End Get
@@ -3811,7 +3811,7 @@ Partial Public Class Employee
 
     Public Property SetupMyCompanyInfo() As Boolean
         Get
-            Dim SetupMyCompanyInfo As Boolean = nz(EmployeeTable.SetupMyCompanyInfo, False)
+            SetupMyCompanyInfo = nz(EmployeeTable.SetupMyCompanyInfo, False)
 
             Return SetupMyCompanyInfo
         End Get
@@ -3826,7 +3826,7 @@ Partial Public Class Employee
 
     Public Property SetupProjects() As Boolean
         Get
-            Dim SetupProjects As Boolean = nz(EmployeeTable.SetupProjects, False)
+            SetupProjects = nz(EmployeeTable.SetupProjects, False)
 
             Return SetupProjects
         End Get
@@ -3841,7 +3841,7 @@ Partial Public Class Employee
 
     Public Property SetupSchedule() As Boolean
         Get
-            Dim SetupSchedule As Boolean = nz(EmployeeTable.SetupSchedule, False)
+            SetupSchedule = nz(EmployeeTable.SetupSchedule, False)
 
             Return SetupSchedule
         End Get
@@ -3856,7 +3856,7 @@ Partial Public Class Employee
 
     Public Property SetupStaff() As Boolean
         Get
-            Dim SetupStaff As Boolean = nz(EmployeeTable.SetupStaff, False)
+            SetupStaff = nz(EmployeeTable.SetupStaff, False)
 
             Return SetupStaff
         End Get
@@ -3871,7 +3871,7 @@ Partial Public Class Employee
 
     Public Property SetupOutlookSync() As Boolean
         Get
-            Dim SetupOutlookSync As Boolean = nz(EmployeeTable.SetupOutlookSync, False)
+            SetupOutlookSync = nz(EmployeeTable.SetupOutlookSync, False)
 
             Return SetupOutlookSync
         End Get
@@ -4000,7 +4000,7 @@ Partial Public Class Employee
 
     Public Property ScheduleManage() As Boolean
         Get
-            Dim ScheduleManage As Boolean = nz(_EmployeeTable.ScheduleManage, False)
+            ScheduleManage = nz(_EmployeeTable.ScheduleManage, False)
 
             Return ScheduleManage
         End Get
@@ -4015,7 +4015,7 @@ Partial Public Class Employee
 
     Public Property ESignatureRequests() As Boolean
         Get
-            Dim ESignatureRequests As Boolean = nz(_EmployeeTable.fldESignatureRequests, False)
+            ESignatureRequests = nz(_EmployeeTable.fldESignatureRequests, False)
             Return ESignatureRequests
         End Get
         Set(ByVal Value As Boolean)
@@ -4029,7 +4029,7 @@ Partial Public Class Employee
 
     Public Property ESignatureFormLetterRequests() As Boolean
         Get
-            Dim ESignatureFormLetterRequests As Boolean = nz(_EmployeeTable.fldESignatureFormLetterRequests, False)
+            ESignatureFormLetterRequests = nz(_EmployeeTable.fldESignatureFormLetterRequests, False)
             Return ESignatureFormLetterRequests
         End Get
         Set(ByVal Value As Boolean)

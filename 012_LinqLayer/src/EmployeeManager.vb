@@ -5,7 +5,7 @@ Imports System.Linq.Expressions
 Imports System.Collections.Generic
 
 Partial Public Class EmployeeManager
-    Inherits IRefreshableList(Of DataLayer.Employee)
+    Inherits IRefreshableList(Of Employee)
 
 #Region "Constructors"
     ''' <summary>
@@ -31,9 +31,9 @@ Partial Public Class EmployeeManager
         Refresh(LoginName)
     End Sub
     Public Function LoadQuery(ByVal query As System.Linq.Expressions.Expression(Of Func(Of PelriNorDataContext, IQueryable(Of tblEmployee))),
-                              Optional ByVal applyAfterCompile As Func(Of IQueryable(Of DataLayer.tblEmployee), IQueryable(Of DataLayer.tblEmployee)) = Nothing,
-                              Optional ByVal options As DataLoadOptions = Nothing) As IList(Of DataLayer.Employee)
-        Dim list As New List(Of DataLayer.Employee)
+                              Optional ByVal applyAfterCompile As Func(Of IQueryable(Of tblEmployee), IQueryable(Of tblEmployee)) = Nothing,
+                              Optional ByVal options As DataLoadOptions = Nothing) As IList(Of Employee)
+        Dim list As New List(Of Employee)
         If applyAfterCompile Is Nothing Then
             applyAfterCompile = Function(x) x
         End If
@@ -49,15 +49,15 @@ Partial Public Class EmployeeManager
         ' The query is compiled on every call. applyAfterCompile is composed onto the compiled
         ' result before enumeration, and defaults to returning it unchanged.
         Dim callerResult = System.Data.Linq.CompiledQuery.Compile(query).Invoke(db)
-        For Each item In applyAfterCompile(callerResult)
+        For Each element In applyAfterCompile(callerResult)
             ' Rows already held by this list are returned as the existing instance, so callers
             ' and the list share one object per employee ID.
-            If Not Me.ContainsKey(item.fldEmployeeID) Then
-                Dim retVal As New DataLayer.Employee(item, True)
+            If Not Me.ContainsKey(element.fldEmployeeID) Then
+                Dim retVal As New Employee(element, True)
                 Me.Add(retVal)
                 list.Add(retVal)
             Else
-                list.Add(Me.FirstOrDefault(item.fldEmployeeID))
+                list.Add(Me.FirstOrDefault(element.fldEmployeeID))
             End If
         Next
 
@@ -77,8 +77,8 @@ Partial Public Class EmployeeManager
     ''' The new employee gets one EmployeeInformation row up front, so Save inserts it together
     ''' with the employee.
     ''' </summary>
-    Public Overrides Function AddNew() As DataLayer.Employee
-        Dim newEmp As New DataLayer.Employee
+    Public Overrides Function AddNew() As Employee
+        Dim newEmp As New Employee
         Dim emp_info As New EmployeeInformation
         emp_info.EmployeeID = newEmp.EmployeeID
         emp_info.AltWorkScheduleType = 0
@@ -149,7 +149,7 @@ Partial Public Class EmployeeManager
             Utility.ClearEmployeeInitialsCache()
         End If
     End Sub
-    Public Overrides Sub Save(ByVal Emp As DataLayer.Employee)
+    Public Overrides Sub Save(ByVal Emp As Employee)
         ' Unchanged existing records are skipped. New records (ID 0) are always saved.
         If Not Emp.HasChanged AndAlso Emp.EmployeeID <> 0 Then Return
         If Emp.EmployeeID = 0 Then
@@ -184,7 +184,7 @@ Partial Public Class EmployeeManager
     ''' With UpdateEmpInQB False, no modified event is raised for an existing record. New
     ''' records still raise the added event.
     ''' </summary>
-    Public Sub Save(ByVal Emp As DataLayer.Employee, ByVal UpdateEmpInQB As Boolean)
+    Public Overloads Sub Save(ByVal Emp As Employee, ByVal UpdateEmpInQB As Boolean)
         If Not Emp.HasChanged AndAlso Emp.EmployeeID <> 0 Then Return
         If Emp.EmployeeID = 0 Then
             db.tblEmployees.InsertOnSubmit(Emp.EmployeeTable)
@@ -220,18 +220,18 @@ Partial Public Class EmployeeManager
     ''' The deleted event is raised before the delete is submitted. A record that was never
     ''' saved (ID 0) is only removed from the list.
     ''' </summary>
-    Public Overrides Sub Delete(ByVal emp As DataLayer.Employee)
+    Public Overrides Sub Delete(ByVal emp As Employee)
         If emp.EmployeeID <> 0 Then
             RaiseDeleted(emp)
             db.tblEmployees.DeleteOnSubmit(emp.EmployeeTable)
             SubmitChanges(db)
         End If
-        DirectCast(Me, IRefreshableList(Of DataLayer.Employee)).Remove(emp)
+        DirectCast(Me, IRefreshableList(Of Employee)).Remove(emp)
     End Sub
     ''' <summary>
     ''' Grants every listed right. Nothing is saved here.
     ''' </summary>
-    Public Shared Sub SetDefaultRights(ByVal emp As DataLayer.Employee)
+    Public Shared Sub SetDefaultRights(ByVal emp As Employee)
         emp.ContactAdd = True
         emp.ContactEdit = True
         emp.ContactDel = True
@@ -318,7 +318,7 @@ Partial Public Class EmployeeManager
     ''' <summary>
     ''' OverwriteCurrentValues discards unsaved edits on this employee.
     ''' </summary>
-    Public Sub Refresh(ByVal emp As DataLayer.Employee)
+    Public Sub Refresh(ByVal emp As Employee)
         db.Refresh(System.Data.Linq.RefreshMode.OverwriteCurrentValues, emp.EmployeeTable)
     End Sub
 
@@ -351,7 +351,7 @@ Partial Public Class EmployeeManager
             For Each emp As tblEmployee In qry
                 ' With Current True, only employees whose fldCurrent is set are kept.
                 If Current = False Or emp.fldCurrent Then
-                    Dim retVal As New DataLayer.Employee(emp)
+                    Dim retVal As New Employee(emp)
                     Me.Add(retVal)
                 End If
             Next
@@ -360,7 +360,7 @@ Partial Public Class EmployeeManager
 
             For Each emp As tblEmployee In qry
                 If Current = False Or emp.fldCurrent Then
-                    Dim retVal As New DataLayer.Employee(emp)
+                    Dim retVal As New Employee(emp)
                     Me.Add(retVal)
                 End If
             Next
@@ -373,7 +373,7 @@ Partial Public Class EmployeeManager
         Me.Clear()
         For Each emp As tblEmployee In From e In db.tblEmployees Where e.fldEmployeeID = EmployeeID
 
-            Dim retVal As New DataLayer.Employee(emp)
+            Dim retVal As New Employee(emp)
             Me.Add(retVal)
         Next
         RaiseListRefreshed(Me.GetType)
@@ -383,7 +383,7 @@ Partial Public Class EmployeeManager
         Me.Clear()
         ' An empty ID list returns no rows and leaves the list empty.
         For Each emp As tblEmployee In db.tblEmployees.Where(Function(e) EmployeeIDs.Contains(e.fldEmployeeID))
-            Dim retVal As New DataLayer.Employee(emp)
+            Dim retVal As New Employee(emp)
             Me.Add(retVal)
         Next
         RaiseListRefreshed(Me.GetType)
@@ -393,7 +393,7 @@ Partial Public Class EmployeeManager
         Me.Clear()
         ' Login names match without regard to case because both sides are lowered.
         For Each emp As tblEmployee In From e In db.tblEmployees Where e.fldLoginName.ToLower = LoginName.ToLower
-            Dim retVal As New DataLayer.Employee(emp)
+            Dim retVal As New Employee(emp)
             Me.Add(retVal)
         Next
         RaiseListRefreshed(Me.GetType)
@@ -443,7 +443,7 @@ Partial Public Class EmployeeManager
     ''' Employees without an EmployeeTable are dropped silently. Every internal load goes
     ''' through this check.
     ''' </summary>
-    Protected Sub Add(ByVal item As DataLayer.Employee)
+    Protected Sub Add(ByVal item As Employee)
         'Code added to eliminate scheduling event list exceptions.
         If item.EmployeeTable IsNot Nothing Then
             MyBase.Add(item)
@@ -556,12 +556,12 @@ Partial Public Class EmployeeManager
     ''' <summary>
     ''' Falls back to the database on a cache miss and keeps the result in this list.
     ''' </summary>
-    Public Function [Get](ByVal employeeID As Integer) As DataLayer.Employee
-        Dim empItem As DataLayer.Employee = Me.FirstOrDefault(employeeID)
+    Public Function [Get](ByVal employeeID As Integer) As Employee
+        Dim empItem As Employee = Me.FirstOrDefault(employeeID)
         If empItem Is Nothing Then
             Dim dbEmp As tblEmployee = db.tblEmployees.FirstOrDefault(Function(x) x.fldEmployeeID = employeeID)
 
-            empItem = New DataLayer.Employee(dbEmp)
+            empItem = New Employee(dbEmp)
             Me.Add(empItem)
         End If
         Return empItem
@@ -572,7 +572,7 @@ Partial Public Class EmployeeManager
     ''' ID are removed.
     ''' </summary>
     Public Overrides Sub RefreshItem(itemID As Integer)
-        Dim empItem As DataLayer.Employee = Me.FirstOrDefault(itemID)
+        Dim empItem As Employee = Me.FirstOrDefault(itemID)
         If empItem Is Nothing Then
             Dim dbEmp As tblEmployee = db.tblEmployees.FirstOrDefault(Function(x) x.fldEmployeeID = itemID)
             If dbEmp IsNot Nothing Then

@@ -46,7 +46,7 @@ Public Class ErrorDataItem
         If ExceptionFile.Exists Then
 
             Try
-                Dim xml = Xml.Linq.XElement.Load(ExceptionFile.FullName)
+                Dim xml = Global.System.Xml.Linq.XElement.Load(ExceptionFile.FullName)
                 ' A bad entry is skipped on its own; the rest of the file is still read.
                 For Each node In xml.Elements
                     Try
@@ -194,8 +194,12 @@ Public Class ErrorDataItem
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The service address comes from the MessageProxyEndpoint registry value, or the default if
+    ''' that is unset.
+    ''' </summary>
     Private Shared Function GetEndpoint() As System.ServiceModel.EndpointAddress
-        Return New System.ServiceModel.EndpointAddress("https://license.example/UpdateService/MessageProxy.asmx")
+        Return New System.ServiceModel.EndpointAddress(RegistrySettings.GetRegistryValue(Of String)("MessageProxyEndpoint", "https://license.example/UpdateService/MessageProxy.asmx"))
     End Function
 
     ''' <summary>
@@ -226,7 +230,8 @@ Public Class ErrorDataItem
         result.ReaderQuotas.MaxArrayLength = 16384
         result.ReaderQuotas.MaxBytesPerRead = 4096
         result.ReaderQuotas.MaxNameTableCharCount = 16384
-        result.Security.Mode = ServiceModel.BasicHttpSecurityMode.Transport
+        ' An http endpoint (a local service) is called without transport security.
+        result.Security.Mode = If(GetEndpoint().Uri.Scheme = Uri.UriSchemeHttps, ServiceModel.BasicHttpSecurityMode.Transport, ServiceModel.BasicHttpSecurityMode.None)
         result.Security.Transport.ClientCredentialType = System.ServiceModel.HttpClientCredentialType.None
         result.Security.Transport.ProxyCredentialType = System.ServiceModel.HttpProxyCredentialType.None
         result.Security.Transport.Realm = ""

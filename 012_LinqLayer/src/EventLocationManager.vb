@@ -25,9 +25,9 @@ Partial Public Class EventLocationManager
     ''' raises its own Added or Modified.
     ''' </summary>
     Public Overrides Sub Save()
-        For Each loc In Me
-            If loc.HasChanged Then
-                Call Save(loc)
+        For Each locItem In Me
+            If locItem.HasChanged Then
+                Call Save(locItem)
             End If
         Next
     End Sub
@@ -63,11 +63,11 @@ Partial Public Class EventLocationManager
         If Reload = True Then
             db.Refresh(System.Data.Linq.RefreshMode.KeepChanges, db.valTblLocations)
         End If
-        For Each loc In (From x In db.valTblLocations
+        For Each locItem In (From x In db.valTblLocations
                          Order By x.fldSortOrder, x.fldLocationDesc)
             ' An unset current flag counts as not current.
-            If current = True AndAlso Not loc.fldCurrent.GetValueOrDefault Then Continue For
-            Call Add(New EventLocation(loc))
+            If current = True AndAlso Not locItem.fldCurrent.GetValueOrDefault Then Continue For
+            Call Add(New EventLocation(locItem))
         Next
         ' The parameters are named (b, a), so this is LocationComparer reversed. Locations without
         ' a sort order come first, then sort order descends, and ties go by descending
@@ -128,9 +128,9 @@ Partial Public Class EventLocationManager
                 Exit Sub
         End Select
 
-        For Each loc In locs
-            If current = True AndAlso Not loc.fldCurrent.GetValueOrDefault Then Continue For
-            Call Add(New EventLocation(loc))
+        For Each locItem In locs
+            If current = True AndAlso Not locItem.fldCurrent.GetValueOrDefault Then Continue For
+            Call Add(New EventLocation(locItem))
         Next
         Call Sort(Function(b, a)
                       If a.SortOrder.HasValue AndAlso b.SortOrder.HasValue Then

@@ -104,7 +104,13 @@ Partial Public Class EventType
         End Set
     End Property
 
+    ''' <summary>
+    ''' Scheduler background ids. 1-11 are the scheduler's own backgrounds; Unspecified (0, no
+    ''' colour: notes of a type without one) and Orange (the calls' fallback) were not in the
+    ''' source: their numbers are chosen here, after the last of the others.
+    ''' </summary>
     Public Enum TelerikColors
+        Unspecified = 0
         Light_Blue = 1
         Light_Red = 2
         Blue = 3
@@ -116,6 +122,7 @@ Partial Public Class EventType
         Purple = 9
         Red = 10
         Yellow = 11
+        Orange = 12
     End Enum
     Public Property TelerikColorID As TelerikColors
         Get

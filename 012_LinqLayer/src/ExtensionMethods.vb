@@ -513,6 +513,7 @@ Public Module ExtensionMethods
         Return cache.Item(id)
     End Function
 
+    <Extension>
     Public Iterator Function SplitList(Of T)(list As List(Of T), Optional stackSize As Integer = 30) As IEnumerable(Of List(Of T))
         ' Yields chunks of stackSize items with a shorter last chunk: 65 items at 30 give 30, 30
         ' and 5. An empty list yields nothing.

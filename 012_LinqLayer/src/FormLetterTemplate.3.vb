@@ -62,7 +62,7 @@ Partial Public Class FormLetterTemplate
                                 ' depID must match one of the contact's Dependants.
                                 ' FirstOrDefault yields Nothing when none matches, and the
                                 ' next line reads SensitiveData from the result.
-                                contactDep = contactMngr(0).Dependants.Where(Function(d) d.DependantID = depID).FirstOrDefault
+                                contactDep = contactMngr(0).Dependants.Where(Function(d) d.FamilyInfoID = depID).FirstOrDefault
                                 ' The dependant's number is stored under "SSN" and the
                                 ' contact's under "SocialSecurityNum". When the element is
                                 ' missing, the value stays empty.
@@ -659,8 +659,8 @@ Partial Public Class FormLetterTemplate
                                     ' Balance property leave more than 0.009.
                                     Dim pymt As New PaymentInvoiceManager(invoice.InvoiceID, PaymentInvoiceManager.IDType.InvoiceID, False)
                                     If Not pymt Is Nothing AndAlso pymt.Count > 0 Then
-                                        For Each pmt In pymt
-                                            theAmountPaid += Convert.ToDouble(pmt.PIAmount)
+                                        For Each pay In pymt
+                                            theAmountPaid += Convert.ToDouble(pay.PIAmount)
                                         Next
                                     End If
                                     ' This age test is inclusive: with billingInterval 30, an
@@ -697,8 +697,8 @@ Partial Public Class FormLetterTemplate
                                 Dim theAmountPaid As Double = 0.0
                                 Dim pymt As New PaymentInvoiceManager(invoice.InvoiceID, PaymentInvoiceManager.IDType.InvoiceID, False)
                                 If Not pymt Is Nothing AndAlso pymt.Count > 0 Then
-                                    For Each pmt In pymt
-                                        theAmountPaid += Convert.ToDouble(pmt.PIAmount)
+                                    For Each pay In pymt
+                                        theAmountPaid += Convert.ToDouble(pay.PIAmount)
                                     Next
                                 End If
                                 ' The invoice date is cut to midnight, so the age is a whole

@@ -346,7 +346,7 @@ Public Class GoogleSync
         End Get
     End Property
 
-    Public Property ObjectID As Int32
+    Public Property ObjectID As Int32 Implements IAuditable.ObjectID
         Get
             ' While the row's ID is still 0, for example before its insert is submitted, this
             ' is re-read on every call. Once nonzero, it is kept even if DataSource later
@@ -359,7 +359,7 @@ Public Class GoogleSync
         End Set
     End Property
 
-    Public Property ReferenceID As Integer
+    Public Property ReferenceID As Integer Implements IAuditable.ReferenceID
         Get
             ReferenceID = ObjectID
         End Get
@@ -413,8 +413,8 @@ Public Class GoogleSyncManager
 
     Public Sub Load(employeeID As Integer)
 
-        loader = Function()
-                     ' The first load uses the context as it is. Later calls to loader refresh
+        client = Function()
+                     ' The first load uses the context as it is. Later calls to client refresh
                      ' it first, so rows edited elsewhere are re-read.
                      If Not InitialLoad Then Me.RefreshDataContext()
                      InitialLoad = False
@@ -424,7 +424,7 @@ Public Class GoogleSyncManager
 
         ' Clearing first means a reload replaces the list instead of appending to it.
         Me.Clear()
-        Me.AddRange(loader.Invoke())
+        Me.AddRange(client.Invoke())
 
     End Sub
 

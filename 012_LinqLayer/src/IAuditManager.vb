@@ -76,7 +76,7 @@ Public MustInherit Class IAuditManager(Of T As Auditable)
         au.Object = item.Table
         au.ObjectID = item.ObjectID
         au.AuditType = auditcore.enAuditType.Delete
-        au.AuditedBy = EmployeeID
+        au.AuditedBy = GetEmployeeID
         au.AuditDate = Date.Now()
         au.CreateXML("ReferenceID", item.ReferenceID, 0)
         au.CreateXML("DeletedBy", GetEmployeeID, GetEmployeeID)
@@ -101,10 +101,10 @@ Public MustInherit Class IAuditManager(Of T As Auditable)
         End If
         au.Object = item.Table
         au.ObjectID = item.ObjectID
-        au.AuditedBy = EmployeeID
+        au.AuditedBy = GetEmployeeID
         au.AuditDate = Date.Now
         Dim changedField As XElement = Nothing
-        For Each e In au.esj.Elements
+        For Each e In au.AuditData.Elements
             If e.Name = XName.Get("f") AndAlso e.Attribute(XName.Get("n")).Value = fieldName Then
                 changedField = e
                 Exit For
@@ -118,7 +118,7 @@ Public MustInherit Class IAuditManager(Of T As Auditable)
             changedField.Add(New XAttribute(XName.Get("n"), fieldName))
             changedField.Add(New XElement(XName.Get("o"), nz(oldValue, "NULL")))
             changedField.Add(New XElement(XName.Get("n"), nz(newValue, "NULL")))
-            au.esj.Add(changedField)
+            au.AuditData.Add(changedField)
         Else
             changedField.Element(XName.Get("n")).SetValue(nz(newValue, "NULL"))
 
@@ -130,7 +130,7 @@ Public MustInherit Class IAuditManager(Of T As Auditable)
         au.ObjectID = ObjectID
         au.Object = Table
         au.AuditType = auditcore.enAuditType.Delete
-        au.AuditedBy = EmployeeID
+        au.AuditedBy = GetEmployeeID
         au.AuditDate = Date.Now
 
         Select Case Table

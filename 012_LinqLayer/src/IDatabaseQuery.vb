@@ -18,7 +18,7 @@ Public Interface IDatabaseQuery
     Function GetTableSchema(tableName As String) As DataColumnCollection
     Function GetTextFieldLength(table As String, field As String) As Integer
     Function RunScalar(sql As String, ParamArray params() As SqlParameter) As Object
-    Function ServerAvailable(server As String, instance As String, Optional database As String = "Main", Optional user As String = "sa", Optional pass As String = "YOUR_PASSWORD_HERE") As Boolean
+    Function ServerAvailable(server As String, instance As String, Optional database As String = "Main", Optional user As String = "sa", Optional pass As String = "<password>") As Boolean
     ''' <summary>
     ''' Failure comes back as False, with the exception in sqlError.
     ''' </summary>

@@ -16,7 +16,7 @@ Public Class IndividualContactNameManager
     <Obsolete("Please use AddNew(ContactID, Type) instead", True)> Overrides Function AddNew() As IndividualContactName
     End Function
 
-    Function AddNew(ContactID As Integer, Type As IndividualContactName.ContactType) As IndividualContactName
+    Overloads Function AddNew(ContactID As Integer, Type As IndividualContactName.ContactType) As IndividualContactName
         'Create a new record and add it to this collection.
         Dim tmp As New IndividualContactName
         tmp.ContactID = ContactID

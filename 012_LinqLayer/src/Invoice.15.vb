@@ -7,21 +7,12 @@ Imports System.Web
 Partial Public Class Invoice
     Inherits ManagedDTO
     Implements IComparable(Of Invoice)
-    Implements QbRef.IQbRefItem
+    Implements IQbRefItem
 
-    Public Property InvoiceID As Integer
-
-
-    Public Property Amount As Double
-
-
-    Public Property DefaultLongWorkCodes As Boolean
-    Public Property PrintWorkCodes As Boolean
-    Public Property ProjectID As Integer
     Private Sub CreateLegalLineItems()
         Dim lineItems As New InvLineItemManager(Me.InvoiceID)
-        Dim timecards As IQueryable(Of DataLayer.tblTimeCard)
-        Using db As New DataLayer.PelriNorDataContext(Utility.GetSQLConnectionString(120))
+        Dim timecards As IQueryable(Of tblTimeCard)
+        Using db As New PelriNorDataContext(Utility.GetSQLConnectionString(120))
 
             ' The query is deferred and runs when the loop enumerates it, so the loop must stay
             ' inside the Using while the data context is open.
@@ -97,7 +88,7 @@ Partial Public Class Invoice
         End Using
     End Sub
 
-    Public Overrides Function ToString() As String Implements QbRef.IQbRefItem.ToString
+    Public Overrides Function ToString() As String Implements IQbRefItem.ToString
         Return MyBase.ToString
     End Function
     ''' <summary>

@@ -270,7 +270,7 @@ Partial Public Class Invoice
     ''' </summary>
     Private ReadOnly Property TaxBeforeDiscount() As Boolean
         Get
-            Return Global.MyCompanyManager.Cache.Item(GetContactCompanyID(ContactID)).MyCompany2.ApplySalesTaxBeforeDiscount 'bug 18771
+            Return MyCompany.Cache(GetContactCompanyID(ContactID)).MyCompany2.ApplySalesTaxBeforeDiscount 'bug 18771
         End Get
     End Property
 

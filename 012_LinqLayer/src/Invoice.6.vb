@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports LinqDB.ConnectionProvider
 
 Partial Public Class Invoice
-    Inherits LinqDB.TABLES.ManagedDTO
+    Inherits ManagedDTO
 
 #Region " Properties "
 

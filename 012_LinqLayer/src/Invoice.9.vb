@@ -50,10 +50,10 @@ Partial Public Class Invoice
     ''' </summary>
     Private Sub SendErrors()
         Dim buildString As String = ""
-        For Each err In Me.errorStack
-            If err <> "" Then
+        For Each er In Me.errorStack
+            If er <> "" Then
                 If buildString <> "" Then buildString &= " "
-                buildString &= err
+                buildString &= er
             End If
         Next
         Me.errorStack.Clear()

@@ -17,8 +17,6 @@ Partial Public Class Invoice
 	Private _mileageItems As MileageLineItemManager
 	Private _contactObject As Contact
 	Private manager As InvoiceManager
-	Private _SelectedForRefund As Boolean = False
-	Private _AmountToRefund As Double = 0
 	Private _PrimarySalesTaxAmount As Double? = Nothing
 	Private _CurrentPayments As Double? = Nothing
 	Private _PreviousBalance As Double? = Nothing

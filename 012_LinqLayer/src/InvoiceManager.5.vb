@@ -207,9 +207,9 @@ Partial Public Class InvoiceManager
         Dim returnValue As String = String.Empty
 
         Dim splits = json.Split(","c)
-        For Each item In splits
-            If (item.ToUpper.Contains(fieldName.ToUpper)) Then
-                returnValue = item.Split(":"c)(1).Replace("\", "").Replace(Chr(34), "").ToString.Trim
+        For Each itm In splits
+            If (itm.ToUpper.Contains(fieldName.ToUpper)) Then
+                returnValue = itm.Split(":"c)(1).Replace("\", "").Replace(Chr(34), "").ToString.Trim
                 Exit For
             End If
         Next

@@ -94,9 +94,9 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(Optional optimizations As Optimization_Type = Optimization_Type.None)
 
-        ' The loader is kept in ldrInvoiceList, so the field always holds the criteria of the most
+        ' The loader is kept in client, so the field always holds the criteria of the most
         ' recent Load. Clear comes first so a reload replaces the contents instead of appending.
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With1:=optimizations)
                          End Function
 
@@ -104,7 +104,7 @@ Partial Public Class InvoiceManager
         ' Runs before the loader is invoked, so the invoices loaded here already carry the updated
         ' discount and finance charge values.
         FixNullDiscounts()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Fully load up Invoice by principal contact ID
@@ -112,13 +112,13 @@ Partial Public Class InvoiceManager
     ''' <param name="ContactID">Contact ID of the contact the Invoice is attached to</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With3:=ContactID)
                          End Function
 
         Clear()
         FixNullDiscounts()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Portal2 Only: Fully load up Invoice based on given Portal ID
@@ -127,13 +127,13 @@ Partial Public Class InvoiceManager
     ''' <param name="PortalID">Portal ID of the portal the Invoice is attached to</param>
     ''' <remarks></remarks>
     Public Sub Load(IsPortal2ID As Boolean, PortalID As Integer)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With5:=New Portal2Home.PortalID2(IsPortal2ID, PortalID))
                          End Function
 
         Clear()
         FixNullDiscounts()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 #End Region
 
@@ -144,12 +144,12 @@ Partial Public Class InvoiceManager
     ''' <param name="invoiceIDs">List of invoices IDs we want to grab</param>
     ''' <remarks></remarks>
     Public Sub Load(invoiceIDs As IEnumerable(Of Integer), Optional optimizations As Optimization_Type = Optimization_Type.None)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With9:=invoiceIDs)
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Special ordered Load based on given contact ID
@@ -159,12 +159,12 @@ Partial Public Class InvoiceManager
     ''' effort is made to sanitize it here</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, OrderBy As String)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With10:={ContactID, OrderBy})
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Lighter Load based on a specified list of Invoice IDs, ProgressBillIDs, or Invoice Numbers.
@@ -176,12 +176,12 @@ Partial Public Class InvoiceManager
     ''' <param name="IDType">The type of ID you are passing in.</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, ID As Object, IDType As ID_Type, Optional Remove As Boolean = False)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With11:={ContactID, ID, IDType, Remove})
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 
 #Region "Specialized Load Routines"
@@ -192,12 +192,12 @@ Partial Public Class InvoiceManager
     ''' <param name="InvoiceID">Invoice ID</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, InvoiceID As Integer)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With6:=InvoiceID)
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load Invoices based on contact ID and Invoice IDs
@@ -209,12 +209,12 @@ Partial Public Class InvoiceManager
     ''' <remarks>This is only really used by the Master Accounting invoice sync
     ''' process. Don' use it otherwise</remarks>
     Public Sub Load(ContactID As Integer, InvoiceIDs As List(Of Integer), Optional Remove As Boolean = False)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With8:=ContactID, setID:=InvoiceIDs, Remove:=Remove)
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 
     ''' <summary>
@@ -223,12 +223,12 @@ Partial Public Class InvoiceManager
     ''' <param name="ProgressBillID">Progress Bill ID the invoice is attached to</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, ProgressBillID As Integer, UseProgressBill As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With7:=ProgressBillID)
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load Invoice based on contact ID and invoice number
@@ -237,12 +237,12 @@ Partial Public Class InvoiceManager
     ''' <param name="InvoiceNumber">Invoice number of the invoice</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, InvoiceNumber As String, useInvoiceNum As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With2:={ContactID, InvoiceNumber})
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load Invoices based on contact ID and invoice numbers
@@ -251,21 +251,21 @@ Partial Public Class InvoiceManager
     ''' <param name="InvoiceNumbers">Invoice numbers of the invoices</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, InvoiceNumbers As List(Of String), useInvoiceNum As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With8:=ContactID, setString:=InvoiceNumbers, byInvoiceNumber:=True)
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 
     Public Sub Load(InvoiceNumbers As List(Of String))
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With8:=0, setString:=InvoiceNumbers, byInvoiceNumber:=True)
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 
     ''' <summary>
@@ -275,12 +275,12 @@ Partial Public Class InvoiceManager
     ''' <param name="Paid">Whether Paid or Unpaid Invoices are desired</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, Paid As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With2:={ContactID, Paid})
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load Paid or UnPaid Invoices, excluding Credit Memos in either case.
@@ -290,12 +290,12 @@ Partial Public Class InvoiceManager
     ''' <param name="NonCreditMemo">Whether or not we want to exclude Credit Memos</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, Paid As Boolean, NonCreditMemo As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(With12:={ContactID, Paid, NonCreditMemo})
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 
     ''' <summary>
@@ -306,14 +306,14 @@ Partial Public Class InvoiceManager
     ''' <param name="StatusFilter">Filter Invoices to this specific Status</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, ShowAll As Boolean, StatusFilter As Integer)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              ' CInt on a Boolean gives -1 for True and 0 for False. The array is
                              ' therefore {ContactID, -1 or 0, StatusFilter}.
                              Return lz_InvoiceLoad(With1:=OptimizeLoadInvs, setID:={ContactID, CInt(ShowAll), StatusFilter})
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load invoices that are attached to the given contact ID and that occurred during
@@ -324,7 +324,7 @@ Partial Public Class InvoiceManager
     ''' <param name="EndDate">Last date of invoices that should be loaded</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, StartDate As DateTime, EndDate As DateTime)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              ' The culture's short date format must use "/" as its only separator.
                              ' The digits that remain are joined into one number. If another
                              ' separator such as "." or "-" is left in, CInt throws.
@@ -334,7 +334,7 @@ Partial Public Class InvoiceManager
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load invoices that are attached to the given contact ID and that occurred during
@@ -346,7 +346,7 @@ Partial Public Class InvoiceManager
     ''' <param name="Paid">Whether Paid or Unpaid Invoices are desired</param>
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, StartDate As DateTime, EndDate As DateTime, Paid As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              ' Same date-to-integer conversion and culture requirement as the
                              ' plain date-range Load.
                              Return lz_InvoiceLoad(setID:={ContactID,
@@ -356,7 +356,7 @@ Partial Public Class InvoiceManager
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load invoices based on their status updated date and IDs of a specific status
@@ -365,12 +365,12 @@ Partial Public Class InvoiceManager
     ''' <param name="dt">Date that we minimally want invoice status's updated on</param>
     ''' <remarks></remarks>
     Public Sub Load(statusIDs As List(Of Integer), dt As DateTime)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(setID:=statusIDs, setDate:=dt)
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
     ''' <summary>
     ''' Load invoices based on multiple conditions, Used by "Special Execs" Report.
@@ -386,7 +386,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(contactID As Integer, beginDate As Date, endDate As Date, toBePrinted As Boolean,
                     statusID As InvoiceStatus, accountManagerID As Integer, billingManagerID As Integer, hasLateCharge As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              ' CInt gives -1 or 0 for toBePrinted and hasLateCharge, as in the
                              ' ShowAll overload. The array order must match what lz_InvoiceLoad
                              ' reads from setID.
@@ -394,16 +394,16 @@ Partial Public Class InvoiceManager
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 
     Public Sub Load(allWithPayNow As Boolean, startDate As Date, endDate As Date, includeCanceled As Boolean)
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(allWithPayNow:={startDate, endDate, includeCanceled})
                          End Function
 
         Clear()
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 #End Region
 
@@ -415,11 +415,11 @@ Partial Public Class InvoiceManager
         ' Set before AddRange so it already applies to every invoice that comes from the caller's
         ' query.
         DisposeOnRemove = False
-        ldrInvoiceList = Function() As List(Of Invoice)
+        client = Function() As List(Of Invoice)
                              Return lz_InvoiceLoad(query:=query)
                          End Function
 
-        AddRange(ldrInvoiceList())
+        AddRange(client())
     End Sub
 #End Region
 #End Region

@@ -90,6 +90,14 @@ Public MustInherit Class ManagedDTO
         End Get
     End Property
 
+    Public Sub AddHandler_Disposed(ByVal handler As DisposedHandler)
+        AddHandler Disposed, handler
+    End Sub
+
+    Public Sub RemoveHandler_Disposed(ByVal handler As DisposedHandler)
+        RemoveHandler Disposed, handler
+    End Sub
+
     Public Overloads Sub Dispose() Implements IDisposable.Dispose
 
         cEventHelper.RemoveAllEventHandlers(Me)

@@ -11,7 +11,7 @@ Partial Public Class MyCompany
         ''' Row from tblMyCompanyInfo2 that backs every property here; the getters read it directly,
         ''' so it must be set before any of them is used.
         ''' </summary>
-        Friend WithEvents MyCompanyInfo2Table As tblMyCompanyInfo2
+        Private _MyCompanyInfo2Table As tblMyCompanyInfo2
 
         ''' <summary>
         ''' A null column reads as True here, not False.

@@ -26,6 +26,22 @@ Partial Public Class MyCompany
 #End Region
     Private Shared lockObject As String = "lockObject"
 
+    Private ReadOnly _cachedValues As New Dictionary(Of String, String)
+    ''' <summary>
+    ''' Values kept on the cached company object rather than in a table row (the QuickBooks accounts
+    ''' and descriptions of MyCompanyInfo1/2), by name; Nothing until one is set.
+    ''' </summary>
+    Default Public Property Item(ByVal key As String) As String
+        Get
+            Dim value As String = Nothing
+            _cachedValues.TryGetValue(key, value)
+            Return value
+        End Get
+        Set(value As String)
+            _cachedValues(key) = value
+        End Set
+    End Property
+
 #Region "Cache Functions"
     ''' <summary>
     ''' A CompanyID of -1 means the current user's company (OTMy.CompanyID). The first request for

@@ -53,6 +53,9 @@ Partial Public Class Note
 
     'This flag tells that the edited property is for OT API update
     Private _IsOTApiRequest As Boolean = False
+    Private _HasChanged As Boolean = False
+    Public _otApiCreatedDate As Date = NullDate
+    Public _otApiModifedDate As Date = NullDate
     Public Property IsOTApiRequest As Boolean
         Get
             Return _IsOTApiRequest
@@ -62,7 +65,7 @@ Partial Public Class Note
         End Set
     End Property
 
-    Public ReadOnly Property IsEditable As Boolean Implements ILockableObject(Of Note).IsEditable
+    Public ReadOnly Property IsEditable As Boolean
         Get
             ' With no binding the note is always editable.
             If _editableBinding IsNot Nothing Then
@@ -72,7 +75,7 @@ Partial Public Class Note
         End Get
     End Property
 
-    Public Property editableBinding As Func(Of Boolean) Implements ILockableObject(Of Note).editableBinding
+    Public Property editableBinding As Func(Of Boolean)
 
     Private WithEvents manager As NoteManager
     Private Property managerLockable As ILockableManager(Of Note) Implements ILockableObject(Of Note).manager
@@ -150,7 +153,7 @@ Partial Public Class Note
 
     Private _recid As Integer
 
-    Public Overloads Property ResourceID As Integer Implements ICalendarEvent.ResourceID
+    Public Overloads Property ResourceID As Integer
         Get
             Return _recid
         End Get
@@ -190,7 +193,7 @@ Partial Public Class Note
         End Set
     End Property
 
-    Public Property EditString As String Implements ICalendarEvent.EditString
+    Public Property EditString As String
         Get
             Return nz(NotesTable.fldNoteSubject, "")
         End Get
@@ -205,7 +208,7 @@ Partial Public Class Note
         End Set
     End Property
 
-    Public ReadOnly Property Display As String Implements ICalendarEvent.title
+    Public ReadOnly Property Display As String
         Get
             Dim s As String = ""
             If ShowInitialsOnDisplay Then
@@ -266,7 +269,7 @@ Partial Public Class Note
         End Set
     End Property
 
-    Public Property NoteBegin As Date Implements ICalendarEvent.DateBegin
+    Public Property NoteBegin As Date
         Get
             Return StealTime(NoteDate, NoteTime)
         End Get
@@ -421,7 +424,7 @@ Partial Public Class Note
     End Property
 
 
-    Public ReadOnly Property EventTypeDescription As String Implements ICalendarEvent.EventTypeDescription
+    Public ReadOnly Property EventTypeDescription As String
         Get
             ' A type with no matching row yields an empty string.
             Return nz(DLookup("fldScheduleColorDescription", "valTblScheduleColor", "fldScheduleColorID = " & TypeID), "")
@@ -659,7 +662,7 @@ Partial Public Class Note
         End Get
     End Property
 
-    Public Property ShowOnCalendar As Boolean Implements ICalendarEvent.ShowOnCalendar
+    Public Property ShowOnCalendar As Boolean
         Get
             Return nz(NotesTable.ShowOnCalendar, False)
         End Get
@@ -682,7 +685,7 @@ Partial Public Class Note
         End Set
     End Property
 
-    Public Property IsAllDay As Boolean Implements ICalendarEvent.IsAllDay
+    Public Property IsAllDay As Boolean
         Get
             Return nz(NotesTable.IsCalendarReminder, False)
         End Get
@@ -747,13 +750,13 @@ Partial Public Class Note
         End Get
     End Property
 
-    Public ReadOnly Property Tag As Object Implements ICalendarEvent.Tag
+    Public ReadOnly Property Tag As Object
         Get
             Return Me
         End Get
     End Property
 
-    Public ReadOnly Property BackColor As System.Drawing.Color Implements ICalendarEvent.BackColor
+    Public ReadOnly Property BackColor As System.Drawing.Color
         Get
             Return EventType.getColorValue(Me.ColorID)
         End Get
@@ -764,14 +767,14 @@ Partial Public Class Note
     ''' Every note returns the same shared Image, loaded once by the shared constructor, so
     ''' disposing it affects all notes.
     ''' </summary>
-    Public ReadOnly Property BackImage As System.Drawing.Image Implements ICalendarEvent.BackImage
+    Public ReadOnly Property BackImage As System.Drawing.Image
         Get
             Return _ico
         End Get
     End Property
 
     Private Shared _doc As System.Drawing.Image
-    Public ReadOnly Property DocImage As System.Drawing.Image Implements ICalendarEvent.DocImage
+    Public ReadOnly Property DocImage As System.Drawing.Image
         Get
             Return _doc
         End Get
@@ -780,7 +783,7 @@ Partial Public Class Note
     ''' <summary>
     ''' Text colour is the same fixed gray for every entry, whatever the background.
     ''' </summary>
-    Public ReadOnly Property ForeColor As System.Drawing.Color Implements ICalendarEvent.ForeColor
+    Public ReadOnly Property ForeColor As System.Drawing.Color
         Get
             Dim backColorValue As System.Drawing.Color = BackColor
             Return System.Drawing.Color.FromArgb(71, 71, 71)

@@ -260,7 +260,7 @@ Partial Public Class NoteManager
    Public Function [Get](ByVal NoteID As Integer) As Note
       ' The list is checked first. A note found only in the database is added to the list before
       ' being returned.
-      Dim NoteN As Note = Me.FirstOrDefault(Function(x) x.NoteID = NoteID)
+      Dim NoteN As Note = Me.FirstOrDefault(Function(x) x.AppointmentID = NoteID)
       If NoteN Is Nothing Then
          ' Note is not in list, try retrieving it from database
          Dim dbNote As tblNote = db.tblNotes.FirstOrDefault(Function(x) x.fldNoteID = NoteID)
@@ -377,7 +377,7 @@ Partial Public Class NoteManager
          RaiseDeleted(n)
       ' This SQL runs at once, outside SubmitChanges. The document links are gone before the note
       ' itself is submitted for deletion.
-      Utility.RunSQL("DELETE FROM tblDocumentEventRelationship WHERE fldEventTypeID = " & CType(EventType.Note, Long) & " AND fldEventID = " & n.AppointmentID)
+      Utility.RunSQL("DELETE FROM tblDocumentEventRelationship WHERE fldEventTypeID = " & CType(Activity.EventTypes.Note, Long) & " AND fldEventID = " & n.AppointmentID)
       db.tblNotes.DeleteOnSubmit(n.NotesTable)
         Utility.SubmitChanges(db)
     End If

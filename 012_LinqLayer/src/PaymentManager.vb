@@ -13,12 +13,12 @@ Public Class PaymentManager
     End Sub
 
     ''' <summary>
-    ''' Only Load_Type.All loads rows; any other value leaves the list empty.
+    ''' Only Load_Type.LoadAll loads rows; any other value leaves the list empty.
     ''' </summary>
     Public Sub New(loadType As Load_Type)
         MyBase.New()
         Select Case loadType
-            Case Load_Type.All
+            Case Load_Type.LoadAll
                 LoadAll()
             Case Else
 
@@ -58,8 +58,8 @@ Public Class PaymentManager
         MyBase.New()
 
         Dim pmts = From x In db.tblPayments Join y In db.tblDepositPayments On x.fldPaymentID Equals y.fldDPPaymentID Where y.fldDPDepositID = DepositID
-        For Each pmt In pmts
-            Dim payment As New Payment(pmt.x)
+        For Each pay In pmts
+            Dim payment As New Payment(pay.x)
             Me.Add(payment)
             AddHandler payment.SaveRequested, AddressOf Save
         Next
@@ -145,8 +145,8 @@ Public Class PaymentManager
             Next
         Else
             Dim pmts = From x In db.tblPayments Join c In db.tblContacts On x.fldPaymentContactID Equals c.fldContactID Where c.fldCompanyID = CompanyID Order By (x.fldPaymentDate)
-            For Each pmt In pmts
-                Dim payment As New Payment(pmt.x)
+            For Each pay In pmts
+                Dim payment As New Payment(pay.x)
                 Me.Add(payment)
                 AddHandler payment.SaveRequested, AddressOf Save
             Next
@@ -238,8 +238,8 @@ Public Class PaymentManager
         ' removes repeated link/payment pairs only, so two separate links with equal amounts both
         ' count.
         Dim pi = From x In db.tblPaymentInvoices Join y In db.tblPayments On x.fldPIPaymentID Equals y.fldPaymentID Where y.fldPaymentContactID = ContactID And If(x.fldDebitMemoID, 0) = 0 Distinct
-        For Each item In pi
-            payments += Nz(item.x.fldPIAmount, 0)
+        For Each entry In pi
+            payments += Nz(entry.x.fldPIAmount, 0)
         Next
 
         Return payments
@@ -249,8 +249,8 @@ Public Class PaymentManager
         Dim dbMemo As Double = 0
 
         Dim appliedMemos = From x In db.tblPaymentInvoices Join y In db.tblPayments On x.fldDebitMemoID Equals y.fldPaymentID Where y.fldPaymentContactID = ContactID Distinct
-        For Each item In appliedMemos
-            dbMemo += Nz(item.x.fldPIAmount, 0)
+        For Each entry In appliedMemos
+            dbMemo += Nz(entry.x.fldPIAmount, 0)
         Next
 
         Dim amtDelta As Double = 0
@@ -265,8 +265,8 @@ Public Class PaymentManager
     Public Function GetUnappledAmount() As Double
         Dim amt As Double = 0
         ' Sums only the payments loaded in this list, not the database.
-        For Each pmt In Me
-            amt += pmt.UnappliedAmount
+        For Each pay In Me
+            amt += pay.UnappliedAmount
         Next
         Return amt
     End Function
@@ -275,8 +275,8 @@ Public Class PaymentManager
         Dim payments As Double = 0
         ' Only positive amounts count here; negative amounts are summed by GetDebitMemos.
         Dim pi = From x In db.tblPayments Where x.fldPaymentContactID = ContactID And x.fldPaymentAmount > 0
-        For Each item In pi
-            payments += Nz(item.fldPaymentAmount, 0)
+        For Each entry In pi
+            payments += Nz(entry.fldPaymentAmount, 0)
         Next
         Return payments
     End Function
@@ -291,8 +291,8 @@ Public Class PaymentManager
         Dim dMemos As Double = 0
         ' Only negative amounts are summed, so the result is 0 or below.
         Dim pi = From x In db.tblPayments Where x.fldPaymentContactID = ContactID And x.fldPaymentAmount < 0
-        For Each item In pi
-            dMemos += Nz(item.fldPaymentAmount, 0)
+        For Each entry In pi
+            dMemos += Nz(entry.fldPaymentAmount, 0)
         Next
         Return dMemos
     End Function
@@ -352,15 +352,15 @@ Public Class PaymentManager
         ' The expression is compiled again on every call.
         Dim compiledQuery = Data.Linq.CompiledQuery.Compile(query)
 
-        For Each pmt In applyAfterCompile(compiledQuery(db))
+        For Each pay In applyAfterCompile(compiledQuery(db))
             ' A payment already in the list is returned as the existing instance, so the caller
             ' and the list share one object per id.
-            If Not ContainsKey(pmt.fldPaymentID) Then
-                Dim lpmt As New Payment(pmt)
+            If Not ContainsKey(pay.fldPaymentID) Then
+                Dim lpmt As New Payment(pay)
                 Me.Add(lpmt)
                 retVal.Add(lpmt)
             Else
-                retVal.Add(Me.FirstOrDefault(pmt.fldPaymentID))
+                retVal.Add(Me.FirstOrDefault(pay.fldPaymentID))
             End If
         Next
 

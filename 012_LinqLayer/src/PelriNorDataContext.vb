@@ -8,7 +8,7 @@ Imports System.Data.Linq.Mapping
 ''' Queries always go to whatever database the connection points at.
 ''' </summary>
 <Global.System.Data.Linq.Mapping.DatabaseAttribute(Name:="PelriNorPro")>
-Public Class PelriNorDataContext
+Partial Public Class PelriNorDataContext
         Inherits System.Data.Linq.DataContext
 
         ''' <summary>

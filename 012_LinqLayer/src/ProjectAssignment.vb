@@ -1125,7 +1125,7 @@ Partial Public Class ProjectAssignment
         Dim oldCalc As Boolean = CBool(Nz(AssignmentTable.CanAssign, False))
         AssignmentTable.CanAssign = EmployeeID.GetValueOrDefault <> 0 AndAlso DescriptionID.GetValueOrDefault <> 0 AndAlso BeginDate.HasValue
         If CanAssign AndAlso Not oldCalc Then
-            Using tm As ProjectManager = New ProjectManager(ProjectID, ManagerFetchMethod.ProjectId)
+            Using tm As ProjectManager = New ProjectManager(ProjectID, Project.IDType.ProjectID)
                 If ReminderOn = False Then
                     ' Expects the project manager to hold at least one item.
                     ReminderOn = tm.Item(0).NotUnprocessedTaskListOn

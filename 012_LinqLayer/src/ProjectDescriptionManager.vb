@@ -24,8 +24,8 @@ Public Class ProjectDescriptionManager
         Clear()
         ' Rows with no SortOrder get 999999, so they come after numbered rows; ties sort by name.
         Dim i = From d In db.valTblProjectDescriptions Order By If(d.SortOrder, 999999) Ascending, d.fldProjectDescription
-        For Each item In i
-            Dim manager As New ProjectDescription(item)
+        For Each entry In i
+            Dim manager As New ProjectDescription(entry)
             Add(manager)
         Next
         RaiseListRefreshed(Me.GetType)
@@ -34,8 +34,8 @@ Public Class ProjectDescriptionManager
     Public Overloads Sub Refresh(ByVal ProjectDescID As Int32)
         If Me.Count > 0 Then db.Refresh(Linq.RefreshMode.OverwriteCurrentValues, db.valTblProjectDescriptions)
         Clear()
-        For Each item In From d In db.valTblProjectDescriptions Where d.fldProjectDescID = ProjectDescID
-            Dim manager As New ProjectDescription(item)
+        For Each entry In From d In db.valTblProjectDescriptions Where d.fldProjectDescID = ProjectDescID
+            Dim manager As New ProjectDescription(entry)
             Add(manager)
         Next
         RaiseListRefreshed(Me.GetType)
@@ -46,13 +46,13 @@ Public Class ProjectDescriptionManager
         Clear()
         If Current Then
             ' A null fldCurrent counts as current; only an explicit False counts as retired.
-            For Each item In From d In db.valTblProjectDescriptions Where (d.fldCurrent = True Or (d.fldCurrent.HasValue = False)) Order By If(d.SortOrder, 999999) Ascending, d.fldProjectDescription
-                Dim manager As New ProjectDescription(item)
+            For Each entry In From d In db.valTblProjectDescriptions Where (d.fldCurrent = True Or (d.fldCurrent.HasValue = False)) Order By If(d.SortOrder, 999999) Ascending, d.fldProjectDescription
+                Dim manager As New ProjectDescription(entry)
                 Add(manager)
             Next
         Else
-            For Each item In From d In db.valTblProjectDescriptions Where (d.fldCurrent = False) Order By If(d.SortOrder, 999999) Ascending, d.fldProjectDescription
-                Dim manager As New ProjectDescription(item)
+            For Each entry In From d In db.valTblProjectDescriptions Where (d.fldCurrent = False) Order By If(d.SortOrder, 999999) Ascending, d.fldProjectDescription
+                Dim manager As New ProjectDescription(entry)
                 Add(manager)
             Next
         End If
@@ -64,8 +64,8 @@ Public Class ProjectDescriptionManager
         Clear()
         ' The join yields one item per matching relationship row, so duplicate rows give duplicate
         ' entries.
-        For Each item In From d In db.valTblProjectDescriptions Join y In db.tblProjectGroupRelationships On d.fldProjectDescID Equals y.fldProjectDescriptionID Where y.fldProjectGroupID = GroupID Order By If(d.SortOrder, 999999) Ascending, d.fldProjectDescription
-            Dim manager As New ProjectDescription(item.d)
+        For Each entry In From d In db.valTblProjectDescriptions Join y In db.tblProjectGroupRelationships On d.fldProjectDescID Equals y.fldProjectDescriptionID Where y.fldProjectGroupID = GroupID Order By If(d.SortOrder, 999999) Ascending, d.fldProjectDescription
+            Dim manager As New ProjectDescription(entry.d)
             Add(manager)
         Next
         RaiseListRefreshed(Me.GetType)

@@ -60,8 +60,8 @@ public class ProjectInfo
         pdm = New ProjectDescriptionManager(p.DescriptionID)
         pd = pdm(0)
         typeOptions = New ProjectStatusOptions(p.DescriptionID)
-        copyBudgetInfo = Cache.MyCompany2.CopyBudgetInfo
-        BudgetRollOverOption = Cache.MyCompany2.BudgetRollOverOption
+        copyBudgetInfo = MyCompany.Cache.MyCompany2.CopyBudgetInfo
+        BudgetRollOverOption = MyCompany.Cache.MyCompany2.BudgetRollOverOption
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

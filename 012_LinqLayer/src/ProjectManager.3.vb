@@ -230,11 +230,11 @@ Partial Public Class ProjectManager
     ''' Each Get runs the matching constructor on a thread-pool task, so the database load happens
     ''' off the calling thread. The overloads differ only by argument types and order.
     ''' </summary>
-    Public Shared Function [Get]() As Task(Of ProjectManager)
+    Public Shared Overloads Function [Get]() As Task(Of ProjectManager)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(Load_Type.LoadAll))
     End Function
-    Public Shared Function [Get](noNullDateTimes As Boolean)
+    Public Shared Overloads Function [Get](noNullDateTimes As Boolean)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(Load_Type.LoadAll))
     End Function
@@ -242,31 +242,31 @@ Partial Public Class ProjectManager
     ''' Get(id, 1) with an Integer literal picks the (ContactID, Year) overload. Pass a Byte to
     ''' reach this one.
     ''' </summary>
-    Public Shared Function [Get](ByVal ProjectID As Integer, Optional ByVal runUpdate As Byte = 1)
+    Public Shared Overloads Function [Get](ByVal ProjectID As Integer, Optional ByVal runUpdate As Byte = 1)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ProjectID, runUpdate))
     End Function
-    Public Shared Function [Get](ByVal ProjectIDs As List(Of Integer))
+    Public Shared Overloads Function [Get](ByVal ProjectIDs As List(Of Integer))
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ProjectIDs))
     End Function
-    Public Shared Function [Get](ByVal Completed As Boolean, Optional ByVal runUpdate As Byte = 1)
+    Public Shared Overloads Function [Get](ByVal Completed As Boolean, Optional ByVal runUpdate As Byte = 1)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(Completed, runUpdate))
     End Function
-    Public Shared Function [Get](ByVal ContactID As Integer, ByVal IncludeCompleted As Boolean)
+    Public Shared Overloads Function [Get](ByVal ContactID As Integer, ByVal IncludeCompleted As Boolean)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ContactID, IncludeCompleted))
     End Function
-    Public Shared Function [Get](ByVal ContactID As Integer, ByVal IncludeCompleted As Boolean, ByVal UseBillToContact As Boolean)
+    Public Shared Overloads Function [Get](ByVal ContactID As Integer, ByVal IncludeCompleted As Boolean, ByVal UseBillToContact As Boolean)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ContactID, IncludeCompleted, UseBillToContact))
     End Function
-    Public Shared Function [Get](ByVal ContactID As Integer, ByVal Year As Integer)
+    Public Shared Overloads Function [Get](ByVal ContactID As Integer, ByVal Year As Integer)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ContactID, Year))
     End Function
-    Public Shared Function [Get](ByVal ContactID As Integer, ByVal Year As Integer, ByVal CategoryID As Integer)
+    Public Shared Overloads Function [Get](ByVal ContactID As Integer, ByVal Year As Integer, ByVal CategoryID As Integer)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ContactID, Year, CategoryID))
     End Function
@@ -274,20 +274,20 @@ Partial Public Class ProjectManager
     ''' Boolean first selects the portal loader, while Integer first with a Boolean second selects
     ''' the contact loader.
     ''' </summary>
-    Public Shared Function [Get](ByVal ForPortal As Boolean, ByVal ContactID As Integer)
+    Public Shared Overloads Function [Get](ByVal ForPortal As Boolean, ByVal ContactID As Integer)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ForPortal, ContactID))
     End Function
-    Public Shared Function [Get](ProjDesc As String, ProjAlias As String, Optional Year As Integer? = 0, Optional ContactID As Integer = 0, Optional usePartials As Boolean = False)
+    Public Shared Overloads Function [Get](ProjDesc As String, ProjAlias As String, Optional Year As Integer? = 0, Optional ContactID As Integer = 0, Optional usePartials As Boolean = False)
         'Async/Await Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(ProjDesc, ProjAlias, Year, ContactID, usePartials))
     End Function
 
-    Public Shared Function [Get](ByVal callback As Action(Of String))
+    Public Shared Overloads Function [Get](ByVal callback As Action(Of String))
         'Callback Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(callback))
     End Function
-    Public Shared Function [Get](ByVal callback As Action(Of String), ByVal Completed As Boolean)
+    Public Shared Overloads Function [Get](ByVal callback As Action(Of String), ByVal Completed As Boolean)
         'Callback Version
         Return Task.Factory().StartNew(Of ProjectManager)(Function() New ProjectManager(callback, Completed))
     End Function

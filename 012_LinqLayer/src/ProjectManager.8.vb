@@ -103,10 +103,10 @@ Partial Public Class ProjectManager
         ' Updates the projects containued within the Project Assignment table reference to this project
         ' *************************************************************************************************
         Using x As New ProjectAssignmentManager(projectNumber)
-            For Each item In x
+            For Each itm In x
                 ' Only incomplete assignments with a popup or reminder get an activity event.
-                If (item.Popup Or item.ReminderOn) And Not item.Completed Then
-                    Utility.CreateActivityListEvent(item, SuperPropagate, Nothing, True)
+                If (itm.Popup Or itm.ReminderOn) And Not itm.Completed Then
+                    Utility.CreateActivityListEvent(itm, SuperPropagate, Nothing, True)
                 End If
             Next
         End Using

@@ -143,14 +143,14 @@ Partial Public Class ProjectManager
                                                             Return result
                                                         End Function
 
-            LoadList = loadFunc
+            client = loadFunc
 
             Me.Clear()
-            Me.AddRange(LoadList())
+            Me.AddRange(client())
         Else
-            ' For any type other than LoadAll, the list is left empty and LoadList also yields
+            ' For any type other than LoadAll, the list is left empty and client also yields
             ' an empty list.
-            LoadList = Function() New List(Of Project)
+            client = Function() New List(Of Project)
             Me.Clear()
         End If
 
@@ -166,9 +166,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -189,9 +189,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         ' Only a runUpdate of 1 runs FixCanAssign. Any other value skips it.
         If runUpdate = 1 Then
             FixCanAssign()
@@ -213,9 +213,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -231,9 +231,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         If runUpdate = 1 Then
             FixCanAssign()
         End If
@@ -249,9 +249,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -264,9 +264,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -279,9 +279,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -294,9 +294,9 @@ Partial Public Class ProjectManager
                                                         Return result
                                                     End Function
 
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -316,9 +316,9 @@ Partial Public Class ProjectManager
                                                         End If
                                                         Return result
                                                     End Function
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -333,9 +333,9 @@ Partial Public Class ProjectManager
                                                         Next
                                                         Return result
                                                     End Function
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 
@@ -350,9 +350,9 @@ Partial Public Class ProjectManager
                                                         Next
                                                         Return result
                                                     End Function
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
     End Sub
     Public Sub Load(ByVal callback As Action(Of String))
         Dim loadFunc As Func(Of List(Of Project)) = Function()
@@ -368,9 +368,9 @@ Partial Public Class ProjectManager
                                                         Next
                                                         Return result
                                                     End Function
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
     Public Sub Load(ByVal callback As Action(Of String), ByVal Completed As Boolean)
@@ -384,9 +384,9 @@ Partial Public Class ProjectManager
                                                         Next
                                                         Return result
                                                     End Function
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
     Public Sub Load(ByVal completedStartDateRange As DateTime, ByVal completedEndDateRange As DateTime, ByVal completed As Boolean)
@@ -408,9 +408,9 @@ Partial Public Class ProjectManager
                                                         Next
                                                         Return result
                                                     End Function
-        LoadList = loadFunc
+        client = loadFunc
         Me.Clear()
-        Me.AddRange(LoadList())
+        Me.AddRange(client())
         FixCanAssign()
     End Sub
 

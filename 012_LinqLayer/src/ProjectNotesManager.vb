@@ -4,7 +4,7 @@ Imports Declarations
 Public Class ProjectNotesManager
     Inherits List(Of ProjectNotes)
     Implements IDisposable
-    Implements Declarations.IManagerObject(Of ProjectNotes)
+    Implements IManagerObject(Of ProjectNotes)
 
     Private db As New PelriNorDataContext(Utility.GetSQLConnectionString(120))
     Private disposedValue As Boolean = False        ' To detect redundant calls

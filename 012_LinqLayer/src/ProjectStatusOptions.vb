@@ -4,30 +4,30 @@
 ''' </summary>
 Public Class ProjectStatusOptions
     Public OptionSource As Integer
-    Public UseStatusGroups As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectUseStatusGroups
-    Public EnforceStatusOrder As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectEnforceStatusOrder
-    Public AllowMultipleStatuses As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectAllowMultipleStatuses
-    Public CreateStatusGroups As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectCreateStatusGroups
-    Public DefaultStatusID As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectDefaultStatusID
+    Public UseStatusGroups As Boolean = MyCompany.ProjectUseStatusGroups
+    Public EnforceStatusOrder As Boolean = MyCompany.ProjectEnforceStatusOrder
+    Public AllowMultipleStatuses As Boolean = MyCompany.ProjectAllowMultipleStatuses
+    Public CreateStatusGroups As Boolean = MyCompany.ProjectCreateStatusGroups
+    Public DefaultStatusID As Integer = MyCompany.ProjectDefaultStatusID
 
-    Public AutoFillStatusBegin As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.AutoFillStatusBegin
-    Public AutoFillStatusEnd As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.AutoFillStatusEnd
+    Public AutoFillStatusBegin As Boolean = MyCompany.AutoFillStatusBegin
+    Public AutoFillStatusEnd As Boolean = MyCompany.AutoFillStatusEnd
 
-    Public AssignToPreviousStaff As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.AssignToPreviousStaff
-    Public UseDeadlineReminder As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.UseProjectDeadlineReminder
-    Public CompleteProjectOnLastAssignment As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.CompleteProjectOnLastAssignment
-    Public ReminderOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjectDueDateTaskListOn
-    Public ReminderValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjectDueDateTaskListValue
-    Public Popup As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectPopup
-    Public PopupValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectPopupValue
-    Public UnprocessedTaskListOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjecStatustUnprocessedTaskListOn
-    Public UnprocessedTaskListValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjecStatustUnprocessedTaskListValue
-    Public UnprocessedOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectStatusUnprocessedPopupOn
-    Public UnprocessedValue As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectStatusUnprocessedPopupValue
-    Public NotUnprocessedTaskListOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.DefaultProjecStatustNotUnprocessedTaskListOn
-    Public NotUnprocessedActivityListDays As Integer = MyCompany.Cache.GetInstance(-1).GetMyCompany.NotUnprocessedActivityListDays
-    Public NotUnprocessedOn As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.ProjectStatusNotUnprocessedPopupOn
-    Public NotUnprocessedPopupDays As Boolean = MyCompany.Cache.GetInstance(-1).GetMyCompany.NotUnprocessedPopupDays
+    Public AssignToPreviousStaff As Boolean = MyCompany.AssignToPreviousStaff
+    Public UseDeadlineReminder As Boolean = MyCompany.UseProjectDeadlineReminder
+    Public CompleteProjectOnLastAssignment As Boolean = MyCompany.CompleteProjectOnLastAssignment
+    Public ReminderOn As Boolean = MyCompany.DefaultProjectDueDateTaskListOn
+    Public ReminderValue As Integer = MyCompany.DefaultProjectDueDateTaskListValue
+    Public Popup As Boolean = MyCompany.ProjectPopup
+    Public PopupValue As Integer = MyCompany.ProjectPopupValue
+    Public UnprocessedTaskListOn As Boolean = MyCompany.DefaultProjecStatustUnprocessedTaskListOn
+    Public UnprocessedTaskListValue As Integer = MyCompany.DefaultProjecStatustUnprocessedTaskListValue
+    Public UnprocessedOn As Boolean = MyCompany.ProjectStatusUnprocessedPopupOn
+    Public UnprocessedValue As Integer = MyCompany.ProjectStatusUnprocessedPopupValue
+    Public NotUnprocessedTaskListOn As Boolean = MyCompany.DefaultProjecStatustNotUnprocessedTaskListOn
+    Public NotUnprocessedActivityListDays As Integer = MyCompany.NotUnprocessedActivityListDays
+    Public NotUnprocessedOn As Boolean = MyCompany.ProjectStatusNotUnprocessedPopupOn
+    Public NotUnprocessedPopupDays As Boolean = MyCompany.NotUnprocessedPopupDays
     ''' <summary>
     ''' When the project type has a row, every field below is overwritten, whatever OptionSource
     ''' holds. Company defaults survive only when no row is found.

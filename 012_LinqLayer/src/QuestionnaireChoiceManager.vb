@@ -32,9 +32,9 @@ Public Class QuestionnaireChoiceManager
     End Sub
 
     Public Overloads Sub Load()
-        ' The query is kept in _load so it can be run again. Every run after the first refreshes
+        ' The query is kept in client so it can be run again. Every run after the first refreshes
         ' the data context before reading.
-        _load =
+        client =
             Function()
                 If Not InitialLoad Then
                     RefreshDataContext()
@@ -44,11 +44,11 @@ Public Class QuestionnaireChoiceManager
                         Select New QuestionnaireChoice(_choice)).ToList
             End Function
         Clear()
-        addRange(_load.Invoke)
+        addRange(client.Invoke)
     End Sub
 
     Public Overloads Sub Load(ChoiceID As Integer)
-        _load =
+        client =
             Function()
                 If Not InitialLoad Then
                     RefreshDataContext()
@@ -59,11 +59,11 @@ Public Class QuestionnaireChoiceManager
                         Select New QuestionnaireChoice(_choice)).ToList
             End Function
         Clear()
-        addRange(_load.Invoke)
+        addRange(client.Invoke)
     End Sub
 
     Public Overloads Sub Load(filter As Func(Of PortalQuestionnaireChoice, Boolean))
-        _load =
+        client =
             Function()
                 If Not InitialLoad Then
                     RefreshDataContext()
@@ -80,11 +80,11 @@ Public Class QuestionnaireChoiceManager
                 Return _choices
             End Function
         Clear()
-        addRange(_load.Invoke)
+        addRange(client.Invoke)
     End Sub
 
     Public Overloads Sub Load(choices As List(Of ChoiceDetails))
-        _load =
+        client =
             Function()
                 If Not InitialLoad Then
                     RefreshDataContext()
@@ -102,7 +102,7 @@ Public Class QuestionnaireChoiceManager
                 Return _choices
             End Function
         Clear()
-        addRange(_load.Invoke)
+        addRange(client.Invoke)
     End Sub
 
     Public Overrides Function AddNew() As QuestionnaireChoice

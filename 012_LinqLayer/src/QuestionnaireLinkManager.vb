@@ -166,12 +166,12 @@ Partial Public Class QuestionnaireLinkManager
 
 
     ''' <summary>
-    ''' The query is kept in qryMethod so the list can run it again later. Only runs after the
+    ''' The query is kept in client so the list can run it again later. Only runs after the
     ''' first call RefreshDataContext.
     ''' </summary>
     Public Overloads Sub Load()
         'Plug in the load code here
-        qryMethod = Function()
+        client = Function()
                         If Not InitialLoad Then
                             RefreshDataContext()
                         End If
@@ -182,14 +182,14 @@ Partial Public Class QuestionnaireLinkManager
 
         'Call in base class to do the work
         Clear()
-        AddRange(qryMethod.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Overloads Sub Load(identity As Integer, idType As IDTypes)
         'Plug in the load code here
         Select Case idType
             Case IDTypes.QuestionnaireLinkID
-                qryMethod = Function()
+                client = Function()
                                 If Not InitialLoad Then
                                     RefreshDataContext()
                                 End If
@@ -200,7 +200,7 @@ Partial Public Class QuestionnaireLinkManager
                                         Select New QuestionnaireLink(x)).ToList
                             End Function
             Case IDTypes.LinkedQuestionnaireID
-                qryMethod = Function()
+                client = Function()
                                 If Not InitialLoad Then
                                     RefreshDataContext()
                                 End If
@@ -209,7 +209,7 @@ Partial Public Class QuestionnaireLinkManager
                                         Select New QuestionnaireLink(x)).ToList
                             End Function
             Case IDTypes.QuestionnaireID
-                qryMethod = Function()
+                client = Function()
                                 If Not InitialLoad Then
                                     RefreshDataContext()
                                 End If
@@ -220,6 +220,6 @@ Partial Public Class QuestionnaireLinkManager
         End Select
 
         Clear()
-        AddRange(qryMethod.Invoke())
+        AddRange(client.Invoke())
     End Sub
 End Class

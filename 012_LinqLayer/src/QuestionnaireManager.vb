@@ -18,9 +18,9 @@ Partial Public Class QuestionnaireManager
     End Sub
 
     Public Sub [Load]()
-        Method =
+        client =
             Function()
-                ' Method is stored so the list can be reloaded by running it again. Only the first
+                ' client is stored so the list can be reloaded by running it again. Only the first
                 ' run uses the context as it is; every later run calls RefreshDataContext first.
                 If (Not InitialLoad) Then
                     Call RefreshDataContext()
@@ -33,11 +33,11 @@ Partial Public Class QuestionnaireManager
 
         Call Clear()
 
-        Call AddRange(Method())
+        Call AddRange(client())
     End Sub
 
     Public Sub [Load](QuestionnaireID As Integer)
-        Method =
+        client =
             Function()
                 If (Not InitialLoad) Then
                     Call RefreshDataContext()
@@ -51,7 +51,7 @@ Partial Public Class QuestionnaireManager
 
         Call Clear()
 
-        Call AddRange(Method())
+        Call AddRange(client())
     End Sub
 
     Public Overrides Function AddNew() As Questionnaire

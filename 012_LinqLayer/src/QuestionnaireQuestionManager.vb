@@ -31,7 +31,7 @@ Public Class QuestionnaireQuestionManager
         InitObjectWatchers()
     End Sub
     Overloads Sub Load()
-        LoadFunc = Function()
+        client = Function()
 
                        ' The first run uses the context as it is; later runs refresh it first so
                        ' rows changed elsewhere are reread.
@@ -45,10 +45,10 @@ Public Class QuestionnaireQuestionManager
                                Select New QuestionnaireQuestion(x)).ToList
                    End Function
         Clear()
-        AddRange(LoadFunc())
+        AddRange(client())
     End Sub
     Overloads Sub Load(ByVal QuestionID As Integer)
-        LoadFunc = Function()
+        client = Function()
 
                        If Not InitialLoad Then
                            RefreshDataContext()
@@ -61,10 +61,10 @@ Public Class QuestionnaireQuestionManager
                                Select New QuestionnaireQuestion(x)).ToList
                    End Function
         Clear()
-        AddRange(LoadFunc())
+        AddRange(client())
     End Sub
     Overloads Sub Load(ByVal filter As Func(Of PortalQuestionnaireQuestion, Boolean))
-        LoadFunc = Function()
+        client = Function()
 
                        If Not InitialLoad Then
                            RefreshDataContext()
@@ -83,19 +83,19 @@ Public Class QuestionnaireQuestionManager
                        Return l
                    End Function
         Clear()
-        AddRange(LoadFunc())
+        AddRange(client())
     End Sub
     Overloads Sub Load(ByVal cflags As QuestionManagerCreationFlags)
-        LoadFunc = Function()
+        client = Function()
 
                        If Not InitialLoad Then
                            RefreshDataContext()
                            InitialLoad = False
                        Else
-                           ' NoAutoLoad gives an empty list only while InitialLoad is still set;
+                           ' EmptyManager gives an empty list only while InitialLoad is still set;
                            ' once it is cleared, every row is loaded.
                            Select Case cflags
-                               Case QuestionManagerCreationFlags.NoAutoLoad
+                               Case QuestionManagerCreationFlags.EmptyManager
                                    Return New List(Of QuestionnaireQuestion)
                            End Select
                        End If
@@ -105,11 +105,11 @@ Public Class QuestionnaireQuestionManager
                                Select New QuestionnaireQuestion(x)).ToList
                    End Function
         Clear()
-        AddRange(LoadFunc())
+        AddRange(client())
     End Sub
     Overloads Sub Load(ByVal questions As List(Of QuestionDetails))
         Me.Questions = questions
-        LoadFunc = Function()
+        client = Function()
                        If Not InitialLoad Then
 
                            RefreshDataContext()
@@ -127,7 +127,7 @@ Public Class QuestionnaireQuestionManager
                                Select New QuestionnaireQuestion(x)).ToList
                    End Function
         Clear()
-        AddRange(LoadFunc())
+        AddRange(client())
     End Sub
 
     Public Overrides Function AddNew() As QuestionnaireQuestion

@@ -31,7 +31,7 @@ Public Class ScalarConnection
     ''' <summary>
     ''' Callers may pass no parameters. The array goes through to the implementation unchanged.
     ''' </summary>
-    Public Shared Sub RunSql(sql As String, ParamArray params() As SqlClient.SqlParameter)
+    Public Shared Sub RunSQL(sql As String, ParamArray params() As SqlClient.SqlParameter)
         Instance.RunSql(sql, params)
     End Sub
     Public Shared Function DLookup(field As String, table As String, where As String, ParamArray params() As SqlClient.SqlParameter) As Object

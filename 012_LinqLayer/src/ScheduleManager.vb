@@ -160,7 +160,11 @@ Partial Public Class ScheduleManager
     End Function
 
     Friend Shared Property SchdColors As New Dictionary(Of Integer, Integer)
-    Private Shared schdColorLock As Object = New Object
+    Friend Shared schdColorLock As Object = New Object
+    Delegate Sub CreateRepeatingAppointmentHandler(ByRef data As RepeatingApptData, ByRef dates As List(Of Date))
+    Delegate Sub ProcessMultiApptRequestHandler(ByRef appt As Schedule, ByRef data As MultipleApptData)
+    Delegate Sub AppointmentRefEventHandler(ByRef appt As Schedule)
+    Delegate Sub AppointmentValEventHandler(ByVal appt As Schedule)
     Public Event AppointmentUpdated As AppointmentValEventHandler
 
     Private _mApptComp As AppointmentRefEventHandler
@@ -348,7 +352,10 @@ Partial Public Class ScheduleManager
 
                         items = From i In db.tblSchedules
                                 Where (If(idType = ID_Type.EmployeeID, i.fldScheduleEmployeeID = Id,
-                                          i.fldScheduleContactID = Id)) _
+                                       If(idType = ID_Type.ProjectID, i.fldScheduleProjectID = Id,
+                                       If(idType = ID_Type.MultipleID, i.fldScheduleMultipleID = Id,
+                                       If(idType = ID_Type.ScheduleID, i.fldScheduleID = Id,
+                                          i.fldScheduleContactID = Id))))) _
                                 Order By i.fldScheduleBegin Descending
                                 Select New Schedule(i)
 
@@ -1041,7 +1048,7 @@ Partial Public Class ScheduleManager
         Dim itm As Schedule = FirstOrDefault(itemID)
 
         If itm Is Nothing Then
-            Dim temp As Schedule = db.tblSchedules.FirstOrDefault(Function(x) x.fldScheduleID = itemID)
+            Dim temp As tblSchedule = db.tblSchedules.FirstOrDefault(Function(x) x.fldScheduleID = itemID)
 
             If Not temp Is Nothing Then
                 Add(New Schedule(temp))

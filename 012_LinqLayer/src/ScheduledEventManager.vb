@@ -4,6 +4,9 @@ Partial Public Class ScheduledEventManager
     Implements IDisposable
 
     Private callWH, todoWH, noteWH As New Object
+    Private callsController As CallsManager
+    Private todosController As ToDoManager
+    Private notesController As NoteManager
     Public Delegate Sub CalendarEventEventHandler(ByVal item As ICalendarEvent)
     Public Event ListRefreshed(ByVal sender As ScheduledEventManager, ByVal e As CalendarEventRefreshArgs)
     ''' <summary>

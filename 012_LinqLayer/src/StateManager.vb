@@ -1,7 +1,7 @@
 Imports OTSharedModel
 ''' <summary>
 ''' Keeps State items in a list backed by valTblStates. Each Load overload stores its query in
-''' _load, so a later reload repeats the same filter or order.
+''' client, so a later reload repeats the same filter or order.
 ''' </summary>
 Public Class StateManager
    Inherits IRefreshableList(Of State)
@@ -19,7 +19,7 @@ Public Class StateManager
    End Sub
 
    Public Overloads Sub Load()
-       _load = Function()
+       client = Function()
                    ' Only the first run after construction skips RefreshDataContext. Every later
                    ' call of the stored delegate refreshes first.
                    If Not InitialLoad Then
@@ -31,10 +31,10 @@ Public Class StateManager
                    Return _result.ToList
                End Function
        Clear()
-       AddRange(_load.Invoke)
+       AddRange(client.Invoke)
    End Sub
    Public Overloads Sub Load(query As Func(Of PelriNorDataContext, IQueryable(Of valTblState)))
-       _load = Function()
+       client = Function()
                    If Not InitialLoad Then
                        RefreshDataContext()
                    End If
@@ -44,11 +44,11 @@ Public Class StateManager
                    Return _result.ToList
                End Function
        Clear()
-       AddRange(_load.Invoke)
+       AddRange(client.Invoke)
    End Sub
 
    Public Overloads Sub Load(orderBy As OrderStatesBy)
-       _load = Function()
+       client = Function()
                    If Not InitialLoad Then
                        RefreshDataContext()
                    End If
@@ -78,7 +78,7 @@ Public Class StateManager
                    Return _result
                End Function
        Clear()
-       AddRange(_load.Invoke)
+       AddRange(client.Invoke)
    End Sub
 
    Public Overloads Overrides Function AddNew() As State

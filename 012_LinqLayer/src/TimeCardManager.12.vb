@@ -4,28 +4,6 @@ Partial Public Class TimeCardManager
 
 #Region "Read Operations"
 
-    Overloads Function Load(employeeID As Integer, weekDate As DateTime, includePaidTimeOff As Boolean) As List(Of TimeCard)
-        ' Every load except the first refreshes the data context, so changes made elsewhere are
-        ' read fresh.
-        If Not InitialLoad Then RefreshDataContext()
-        InitialLoad = False
-
-
-        ' Only the date part is compared, so the time of day in weekDate is ignored. The join
-        ' supplies each work code's paid-time-off flag.
-        Dim qString = From value In db.tblTimeCards
-                      Join st In db.valTblWorkCodes
-                      On value.fldTimeCardWorkCodeID Equals st.fldWorkCodeID
-                      Where value.fldTimeCardEmployeeID = employeeID And
-                            value.fldTimeCardDate.Value.Date = weekDate.Date
-        Dim lst = qString.ToList()
-
-        If Not includePaidTimeOff Then lst.RemoveAll(Function(itm) itm.st.fldPaidTimeOff)
-
-        Return (From lstItm In lst Select New TimeCard(lstItm.value)).ToList()
-
-    End Function
-
     Overloads Function Load(cID As Integer, pID As Integer, stDate As DateTime, endDate As DateTime, wcList As List(Of Integer)) As List(Of TimeCard)
 
         If Not InitialLoad Then RefreshDataContext()

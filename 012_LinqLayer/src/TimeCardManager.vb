@@ -1,8 +1,8 @@
 Partial Public Class TimeCardManager
     Inherits IRefreshableList(Of TimeCard)
-    Public Shadows Event TimeCardAdded(ByRef TimeCard As TimeCard)
-    Public Event ConflictDetected(ByRef Conflict As Boolean)
-    Public Event ZeroTimeDetected(ByRef Zero As Boolean)
+    Public Shadows Event TimeCardAdded As TimeCardAddedEventHandler
+    Public Event ConflictDetected As ConflictDetectedEventHandler
+    Public Event ZeroTimeDetected As ZeroTimeDetectedEventHandler
     Private Property ProjectDataNeedsUpdated As Boolean = False
 
     Public Function LoadQuery(query As System.Linq.Expressions.Expression(Of System.Func(Of PelriNorDataContext, IQueryable(Of tblTimeCard))),
@@ -119,45 +119,45 @@ Partial Public Class TimeCardManager
     Overloads Sub Load(ByVal loadType As Load_Type)
         Select Case loadType
             Case Load_Type.LoadAll
-                ' LoadData keeps the query so a refresh reruns it with the same captured
-                ' arguments. Every Load overload sets LoadData first, then clears the list and
+                ' client keeps the query so a refresh reruns it with the same captured
+                ' arguments. Every Load overload sets client first, then clears the list and
                 ' fills it from that query.
                 Dim tcFunc = Function() As List(Of TimeCard)
                                  Return (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)).ToList
                              End Function
-                LoadData = tcFunc
+                client = tcFunc
                 Me.Clear()
-                Me.AddRange(LoadData.Invoke())
+                Me.AddRange(client.Invoke())
             Case Else
                 ' Any type other than LoadAll leaves the list empty, and a refresh also yields
                 ' an empty list.
-                LoadData = Function() New List(Of TimeCard)
+                client = Function() New List(Of TimeCard)
                 Me.Clear()
         End Select
     End Sub
     Overloads Sub Load(ByVal idList As List(Of Integer))
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where idList.Contains(tc.fldTimeCardID)).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal ProjectID As Integer, ByVal Invoiced As Boolean)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldProjectID = ProjectID AndAlso tc.fldInvoiced = Invoiced).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal EmployeeID As Integer)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldContactID = EmployeeID).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal dtDate As DateTime)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldContactID = EmployeeID AndAlso tc.fldTCDateTime.Value.ToShortDateString = dtDate.ToShortDateString).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
 
         ' Entries for the day are sorted by date and time after loading.
         Me.Sort(New SortByDateTime)
@@ -165,138 +165,138 @@ Partial Public Class TimeCardManager
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal StartDate As DateTime, ByVal EndDate As DateTime)
         ' Both ends are inclusive and compare full date and time. An EndDate of midnight
         ' leaves out a 9:00 AM entry on that same day.
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldContactID = EmployeeID AndAlso
                                    tc.fldTCDateTime >= StartDate AndAlso
                                    tc.fldTCDateTime <= EndDate).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal BillingContactID As Integer, ByVal Invoiced As InvoicedType)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.tblProject.fldBillingContactID = BillingContactID AndAlso
                                    (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False)).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
 
     'BillingContactID refers to dropshippers;
     'Maybe the original billing contact is inactive or hasn't had a reason to create an invoice for the project, but the dropshipper needed one;
     Overloads Sub Load(ByVal BillingContactID As Integer, ByVal employeeID As Integer, ByVal Invoiced As InvoicedType)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.tblProject.fldBillingContactID = BillingContactID AndAlso tc.tblProject.fldPrimContactID = employeeID AndAlso
                                    (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False)).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
 
     Overloads Sub Load(ByVal BillingContactIDs As List(Of Integer), ByVal Invoiced As InvoicedType)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where BillingContactIDs.Contains(tc.tblProject.fldBillingContactID) AndAlso
                                      (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False)).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
 
     Overloads Sub Load(ByVal BillingContactID As Integer, ByVal Invoiced As InvoicedType, ByVal startDate As DateTime, ByVal endDate As DateTime)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.tblProject.fldBillingContactID = BillingContactID AndAlso
                                    (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False) AndAlso
                                    tc.fldTCDateTime >= startDate AndAlso
                                    tc.fldTCDateTime <= endDate).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
         Call AddEventHandlers()
     End Sub
     Overloads Sub Load(ByVal Invoiced As InvoicedType)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced
                                ).ToList
 
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal Invoiced As InvoicedType, current As Boolean)
         ' Unlike the single-argument overload, this one leaves out PTO entries.
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False
                                ).ToList
 
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal Invoice As Invoice)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.InvoiceID = Invoice.InvoiceID).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal Invoices As List(Of Invoice))
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where Invoices.Any(Function(inv) inv.InvoiceID = tc.InvoiceID)).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal dtDate As DateTime, ByVal IncludePTO As Boolean)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where (tc.fldContactID = EmployeeID AndAlso shouldloadtimecard(EmployeeID)) AndAlso
                                      tc.fldTCDateTime.Value.ToShortDateString = dtDate.ToShortDateString AndAlso
                                      tc.fldPTO = If(IncludePTO, tc.fldPTO, False)).ToList
 
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal ContactID As Integer, ByVal ProjectID As Integer, ByVal WorkCodeIDs As List(Of Integer))
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldContactID = ContactID AndAlso
                                      tc.fldProjectID = ProjectID AndAlso
                                      WorkCodeIDs.Contains(tc.fldWorkCodeID)).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal ContactID As Integer, ByVal ProjectIDs As List(Of Integer), ByVal WorkCodeIDs As List(Of Integer), ByVal StartDate As DateTime, ByVal EndDate As DateTime)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldContactID = ContactID AndAlso
                                      ProjectIDs.Contains(tc.fldProjectID) AndAlso
                                      WorkCodeIDs.Contains(tc.fldWorkCodeID) AndAlso
                                      tc.fldTCDateTime >= StartDate AndAlso
                                      tc.fldTCDateTime <= EndDate).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
 
 
     Overloads Sub Load(ByVal StartDate As DateTime, ByVal EndDate As DateTime, Optional ByVal InvoicedOnly As Boolean = False)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldTCDateTime >= StartDate AndAlso
                                      tc.fldTCDateTime <= EndDate AndAlso
                                      If(InvoicedOnly, tc.fldInvoiced = True, True)).ToList
 
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
 
 
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal ProjectID As Integer)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where tc.fldContactID = EmployeeID AndAlso
                                      tc.fldProjectID = ProjectID).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
 
     Overloads Sub Load(ByVal ID As Integer, ByVal idT As IDType)
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
                                Where If(idT = IDType.TimeCard, tc.fldTimeCardID, If(idT = IDType.Employee, tc.fldContactID, tc.fldProjectID)) = ID).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal selector As System.Func(Of PelriNorDataContext, IQueryable(Of tblTimeCard)))
         ' The filter comes entirely from the caller's selector and is rerun as given on
         ' refresh.
-        LoadData = Function() (From tc In LoadQuery(Of tblTimeCard)(selector)).ToList
+        client = Function() (From tc In LoadQuery(Of tblTimeCard)(selector)).ToList
         Me.Clear()
-        Me.AddRange(LoadData.Invoke())
+        Me.AddRange(client.Invoke())
     End Sub
 
     'adds a single timecard to an existing list of timecards.

@@ -7,6 +7,10 @@ Imports otSchedCommon
 Partial Public Class ToDo
     Inherits ManagedDTO
     Implements ICalendarEvent
+    Public Delegate Sub ToDoEventHandler(ByRef sender As ToDo)
+    Private _ToDoTable As tblToDo
+    Private _CheckListItems As CheckListManager
+    Private _identity As Integer
     ''' <summary>
     ''' Raised only from the Completed setter, after the completion stamps are written.
     ''' </summary>
@@ -22,6 +26,8 @@ Partial Public Class ToDo
 
 #Region "XML API Properties"
     Public Property IsOTApiRequest As Boolean = False
+    Public _otApiCreatedDate As Date = NullDate
+    Public _otApiModifedDate As Date = NullDate
 #End Region
     ''' <summary>
     ''' A new task starts as the current employee's own, with a popup reminder of 15 units of
@@ -52,7 +58,7 @@ Partial Public Class ToDo
     ''' The id is cached on the first non-zero read. While the row is unsaved it reads 0, so the
     ''' lookup repeats until a real id appears.
     ''' </summary>
-    Public Overrides ReadOnly Property Identity As Integer
+    Public Overrides ReadOnly Property Identity As Integer Implements ICalendarEvent.Identity
         Get
             If _identity = 0 Then
                 _identity = AppointmentID
@@ -111,7 +117,7 @@ Partial Public Class ToDo
             ChangeSeverity = SeverityLevel.Major
         End Set
     End Property
-    Public Property Notes As String Implements ICalendarEvent.Notes
+    Public Property Notes As String
         Get
             Return Utility.nz(ToDoTable.fldToDoNotes, "")
         End Get
@@ -126,7 +132,7 @@ Partial Public Class ToDo
     ''' Subjects longer than 100 characters are cut to their first 100 before the change check.
     ''' A 120-character subject is stored and compared as its first 100.
     ''' </summary>
-    Public Property EditString As String Implements ICalendarEvent.Subject
+    Public Property EditString As String
         Get
             Return Utility.nz(ToDoTable.fldToDoSubject, "")
         End Get
@@ -146,7 +152,7 @@ Partial Public Class ToDo
     ''' - &lt;subject&gt;". Without one it is "&lt;initials&gt; &lt;company&gt; -
     ''' &lt;subject&gt;". The initials part appears only when ShowInitialsOnDisplay is set.
     ''' </summary>
-    Public ReadOnly Property Display As String Implements ICalendarEvent.Display
+    Public ReadOnly Property Display As String
         Get
             Dim sVal As String
             If ShowInitialsOnDisplay Then
@@ -163,7 +169,7 @@ Partial Public Class ToDo
             Return sVal
         End Get
     End Property
-    Public Property ToDoDate As Date Implements ICalendarEvent.EventDate
+    Public Property ToDoDate As Date
         Get
             Return Utility.nz(ToDoTable.fldToDoDate, Utility.NullDate)
         End Get
@@ -194,7 +200,7 @@ Partial Public Class ToDo
     ''' <summary>
     ''' Begin time is rebuilt from the separate date and time columns.
     ''' </summary>
-    Public Property BeginTime As Date Implements ICalendarEvent.BeginTime
+    Public Property BeginTime As Date
         Get
             Return Utility.StealTime(Me.ToDoDate, Me.ToDoTime)
 
@@ -209,7 +215,7 @@ Partial Public Class ToDo
     ''' <summary>
     ''' End is derived, not stored: begin 09:00 with BudgetHours 1.5 gives 10:30.
     ''' </summary>
-    Public Property EndTime As Date Implements ICalendarEvent.EndTime
+    Public Property EndTime As Date
         Get
             Return Me.BeginTime.AddHours(BudgetHours)
 
@@ -337,7 +343,7 @@ Partial Public Class ToDo
         End Set
     End Property
 
-    Public Property ReminderOn As Boolean Implements ICalendarEvent.NoticeOn
+    Public Property ReminderOn As Boolean
         Get
             Return Utility.nz(ToDoTable.fldToDoReminderOn, False)
         End Get
@@ -347,7 +353,7 @@ Partial Public Class ToDo
         End Set
     End Property
 
-    Public Property ReminderUnit As Integer Implements ICalendarEvent.NoticeUnit
+    Public Property ReminderUnit As Integer
         Get
             Return Utility.nz(ToDoTable.fldToDoReminderUnit, 0)
         End Get
@@ -372,7 +378,7 @@ Partial Public Class ToDo
         End Get
 
     End Property
-    Public Property ReminderValue As Integer Implements ICalendarEvent.NoticeValue
+    Public Property ReminderValue As Integer
         Get
             Return Utility.nz(ToDoTable.fldToDoReminderValue, 0)
         End Get
@@ -453,7 +459,7 @@ Partial Public Class ToDo
         End Set
     End Property
 
-    Public Property Popup As Boolean Implements ICalendarEvent.Popup
+    Public Property Popup As Boolean
         Get
             Return Utility.nz(ToDoTable.fldToDoPopup, False)
         End Get
@@ -508,7 +514,7 @@ Partial Public Class ToDo
 #Region "Common"
 
 
-    Public Property CreatedDate As Date Implements ICalendarEvent.CreatedDate
+    Public Property CreatedDate As Date
         Get
             Return Utility.nz(ToDoTable.fldCreatedDate, Utility.NullDate)
 
@@ -731,7 +737,7 @@ Partial Public Class ToDo
             Me.HasChanged = True
         End Set
     End Property
-    Public Property PhoneNumber As String Implements ICalendarEvent.PhoneNumber
+    Public Property PhoneNumber As String
         Get
             Return Utility.nz(ToDoTable.fldPhoneNumber, "")
         End Get
@@ -781,7 +787,7 @@ Partial Public Class ToDo
 
         End Set
     End Property
-    Public ReadOnly Property EventTypeDescription As String Implements ICalendarEvent.EventDescription
+    Public ReadOnly Property EventTypeDescription As String
         Get
             ' The type id is concatenated straight into the lookup criteria. A 0 type matches
             ' no colour row and yields "".
@@ -818,7 +824,7 @@ Partial Public Class ToDo
         End Set
     End Property
 
-    Public Property RecurOn As Boolean Implements ICalendarEvent.RecurOn
+    Public Property RecurOn As Boolean
         Get
             Return Utility.nz(ToDoTable.RecurOn, False)
 
@@ -1026,7 +1032,7 @@ Partial Public Class ToDo
     ''' A null column counts as different from any value, so the first explicit set always
     ''' writes and stamps the modification.
     ''' </summary>
-    Public Property ShowOnCalendar As Boolean Implements ICalendarEvent.ShowOnCalendar
+    Public Property ShowOnCalendar As Boolean
         Get
             Return Utility.nz(ToDoTable.ShowOnCalendar, False)
         End Get
@@ -1049,7 +1055,7 @@ Partial Public Class ToDo
     ''' Maps to the IsCalendarReminder column and follows the same null-first and stamping rules
     ''' as ShowOnCalendar.
     ''' </summary>
-    Public Property IsAllDay As Boolean Implements ICalendarEvent.IsAllDay
+    Public Property IsAllDay As Boolean
         Get
             Return Utility.nz(ToDoTable.IsCalendarReminder, False)
         End Get
@@ -1106,7 +1112,7 @@ Partial Public Class ToDo
 
     End Property
 
-    Public ReadOnly Property Tag As Object Implements ICalendarEvent.Tag
+    Public ReadOnly Property Tag As Object
         Get
             Return Me
 
@@ -1117,7 +1123,7 @@ Partial Public Class ToDo
     ''' </summary>
     Private _recid As Integer
 
-    Public Property ResourceID As Integer Implements ICalendarEvent.ResourceID
+    Public Property ResourceID As Integer
         Get
             Return _recid
         End Get
@@ -1126,23 +1132,23 @@ Partial Public Class ToDo
         End Set
     End Property
 
-    Public ReadOnly Property BackColor As Color Implements ICalendarEvent.BackColor
+    Public ReadOnly Property BackColor As Color
         Get
             Return EventType.getColorValue(Me.ColorID)
         End Get
     End Property
-    Public ReadOnly Property BackImage As Image Implements ICalendarEvent.BackImage
+    Public ReadOnly Property BackImage As Image
         Get
             Return _ico
         End Get
     End Property
 
-    Public ReadOnly Property DocImage As Image Implements ICalendarEvent.DocImage
+    Public ReadOnly Property DocImage As Image
         Get
             Return _doc
         End Get
     End Property
-    Public ReadOnly Property ForeColor As Color Implements ICalendarEvent.ForeColor
+    Public ReadOnly Property ForeColor As Color
         Get
             Dim back As Color = Me.BackColor
             ' Text colour is the same grey for every event type, whatever the background.
@@ -1151,7 +1157,7 @@ Partial Public Class ToDo
         End Get
     End Property
 
-    Public Property ShowInitialsOnDisplay As Boolean Implements ICalendarEvent.ShowInitialsOnDisplay
+    Public Property ShowInitialsOnDisplay As Boolean
 
 
 #End Region

@@ -292,7 +292,7 @@ Err_ValidateTime:
             Dim lfpm As New LacerteFilePathManager(CompanyID)
             ' True only when the sync setting is on and the given company has a path mapping for
             ' this entity type.
-            Return lfpm.Where(Function(x) x.EntityTypeID = entityTypeID).Count > 0
+            Return lfpm.Where(Function(x) x.lstEntityIDs.Contains(entityTypeID)).Count > 0
         Else
             Return False
         End If
@@ -375,7 +375,7 @@ Err_ValidateTime:
     ''' cannot be created. Segments are joined with no separator, so the configured base path must
     ''' end with a backslash.
     ''' </summary>
-    Public Function GetDocumentFolderPath(ByVal ContactID As Integer, ByVal ProjectID As Integer, ByVal InvoiceID As Integer, ByVal CategoryID As Integer, ByVal Year As Integer, Optional ByVal isProFile As Boolean = False) As String
+    Public Function GetDocumentFolderPath(ByVal ContactID As Integer, ByVal ProjectID As Integer, Optional ByVal InvoiceID As Integer = 0, Optional ByVal CategoryID As Integer = 0, Optional ByVal Year As Integer = 0, Optional ByVal isProFile As Boolean = False) As String
         Dim stringOfPath As String
         Dim FolderName As String
         Dim CategoryDescription As String
@@ -691,7 +691,7 @@ Err_ValidateTime:
                 AcctNumber = "1"
             End If
             'determine if padded with zeroes
-            If OTMy.MyCompany.Cache.MyCompany1.AGANLeadingZeroes = True Then
+            If MyCompany.Cache.MyCompany1.AGANLeadingZeroes = True Then
                 ' PadLeft never truncates, so a longer number keeps all its digits.
                 AcctNumber = AcctNumber.PadLeft(numbersInAccount, "0")
             End If

@@ -308,7 +308,7 @@ Partial Public Module Utility
     ''' Loads on a background task and returns before AltContacts is filled. Callers reading it
     ''' right away may see no entries.
     ''' </summary>
-    Public Sub GetAltContacts(ByVal cnm As ContactNameManager)
+    Public Sub GetAltContacts(ByVal cnm As ContactName)
         System.Threading.Tasks.Task.Factory.Start(
             Sub()
                 Dim result = GetAltContacts(cnm.ContactID)

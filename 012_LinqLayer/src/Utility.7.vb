@@ -25,7 +25,7 @@ Partial Public Module Utility
     ''' Shared by every create and delete method here, so entry lookups, inserts and deletes do not
     ''' interleave.
     ''' </summary>
-    Private _activityCreateLock As Object
+    Private _activityCreateLock As New Object
 
     ''' <summary>
     ''' Adds or updates the type-4 list entry for a project, dated by its extension state and marked
@@ -374,7 +374,7 @@ Partial Public Module Utility
         End If
     End Sub
 
-    Public Sub CreateActivityListEvent(ByVal b As ProjectBudgetInfo, Optional ByVal PostponeRefresh As Boolean = False)
+    Public Sub CreateActivityListEvent(ByVal b As BudgetInfo, Optional ByVal PostponeRefresh As Boolean = False)
     End Sub
 
     ''' <summary>
@@ -388,7 +388,7 @@ Partial Public Module Utility
         End If
         ' The employee-id overload is run once per person. The owner is added first unless already
         ' in AssociatedEmployees, so the owner is never handled twice from that list.
-        Dim CF As New EachSub(Of Integer)(AddressOf CreateActivityListEvent)
+        Dim CF As New EachSub(Of Integer)(Sub(empID) CreateActivityListEvent(s, empID, am))
         If Not s.AssociatedEmployees.Contains(s.EmployeeID) Then CF(s.EmployeeID)
 
         For Each associatedEmployee As Integer In s.AssociatedEmployees

@@ -337,7 +337,7 @@ Partial Public Module Utility
 
     End Sub
 
-    Public Sub CompleteActivityListEvent(b As ProjectBudgetInfo)
+    Public Sub CompleteActivityListEvent(b As BudgetInfo)
 
     End Sub
 
@@ -502,7 +502,7 @@ Partial Public Module Utility
 
     End Sub
 
-    Public Sub UncompleteActivityListRelatedEvent(ByRef b As ProjectBudgetInfo)
+    Public Sub UncompleteActivityListRelatedEvent(ByRef b As BudgetInfo)
 
     End Sub
 

@@ -10,23 +10,8 @@ Imports System.Collections.ObjectModel
 Partial Public Class WPFActivityList
     Inherits System.Windows.Controls.UserControl
 
-    Friend WithEvents GridPanel As Global.System.Windows.Controls.Grid
-
-    Friend WithEvents GridToolBar As Global.System.Windows.Controls.Grid
-
-    Friend WithEvents imgToolBar As Global.System.Windows.Controls.Image
-
-    Friend WithEvents imgSearchLeft As Global.System.Windows.Controls.Image
-
-    Friend WithEvents searchContext As Global.System.Windows.Controls.ContextMenu
-
-    Friend WithEvents itmDesc As Global.System.Windows.Controls.MenuItem
-
-    Friend WithEvents itmContact As Global.System.Windows.Controls.MenuItem
-
-    Friend WithEvents itmStaff As Global.System.Windows.Controls.MenuItem
-
-    Friend WithEvents imgSearchRight As Global.System.Windows.Controls.Image
+    ' GridPanel, GridToolBar, imgToolBar, imgSearchLeft, searchContext, itmDesc, itmContact, itmStaff and
+    ' imgSearchRight are named in WPFActivityList.xaml: the XAML build declares them.
 
     Private Sub PrepareTimeTrackingData()
         Dim tDate = Date.Today
@@ -171,15 +156,15 @@ Partial Public Class WPFActivityList
         RaiseEvent OnSeriesPointClicked(String.Concat(e.SeriesPoint, " Assignments"), Activities)
     End Sub
 
-    Private Sub OnDateChanged(sender As Object, e As Date)
+    Private Sub OnDateChanged(sender As Object, e As Date) Handles AppointmentControl.DateChanged
         PrepareScheduleData(e)
     End Sub
 
-    Private Sub OnDashboardEventClicked(ByVal sender As Object, ByVal e As Integer)
+    Private Sub OnDashboardEventClicked(ByVal sender As Object, ByVal e As Integer) Handles AppointmentControl.EventClicked
         RaiseEvent OnSelectItem(e)
     End Sub
 
-    Private Sub OnNoteContentChanged(sender As Object, e As NoteEventArgs)
+    Private Sub OnNoteContentChanged(sender As Object, e As NoteEventArgs) Handles NoteControl.NoteContentChanged
         'save the content to the database
         Using mgr As New EmployeeManager(Utility.GetEmployeeID)
             Dim emp = mgr.FirstOrDefault
@@ -463,7 +448,7 @@ Partial Public Class WPFActivityList
         If Not tabDashboard.IsSelected Then tabDashboard.IsSelected = True
     End Sub
 
-    Private Sub TabControl_SelectionChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs)
+    Private Sub TabControl_SelectionChanged(sender As Object, e As System.Windows.Controls.SelectionChangedEventArgs) Handles tcActivityList.SelectionChanged
         ' Tab changes during loading are ignored so Filter does not run on a half-built control.
         If IsLoading Then Exit Sub
 
@@ -481,6 +466,7 @@ Partial Public Class WPFActivityList
             StackPanel1.Children.Clear()
             StackPanel1.Children.Add(DashControl)
             DashControl.Visibility = Visibility.Visible
+            DashboardStack.Visibility = Visibility.Visible
             RegistrySettings.ALActiveTab = "Dashboard"
         End If
     End Sub

@@ -43,7 +43,7 @@ Partial Public Class WPFActivityList
             Return
         End If
         _contentLoaded = True
-        Dim resourceLocater As System.Uri = New System.Uri("/OTP_qniL;component/controls/activity%20list/wpfactivitylist.xaml", System.UriKind.Relative)
+        Dim resourceLocater As System.Uri = New System.Uri("/LinqLayer;component/wpfactivitylist.xaml", System.UriKind.Relative)
         System.Windows.Application.LoadComponent(Me, resourceLocater)
     End Sub
 

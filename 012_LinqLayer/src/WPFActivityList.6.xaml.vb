@@ -107,6 +107,9 @@ Partial Public Class WPFActivityList
         ReceivedDate = 2
         DeliveryDate = 3
         ProjDueDate = 4
+        AllView = 5
+        ApprovedView = 6
+        PendingView = 7
     End Enum
 
 End Class

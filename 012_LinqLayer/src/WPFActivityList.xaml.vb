@@ -59,18 +59,12 @@ Partial Public Class WPFActivityList
 #End Region
 
 #Region "Controls"
-    Friend WithEvents cmdPriority1 As System.Windows.Controls.Image
-    Friend WithEvents cmdPriority2 As System.Windows.Controls.Image
-    Friend WithEvents cmdPriority3 As System.Windows.Controls.Image
-    Friend WithEvents cmdPriority4 As System.Windows.Controls.Image
-    Friend WithEvents cmdPriority5 As System.Windows.Controls.Image
-    Friend WithEvents cmdPriority6 As System.Windows.Controls.Image
-    Friend WithEvents StackPanel1 As System.Windows.Controls.StackPanel
-    Friend WithEvents DashControl As DevExpress.Xpf.LayoutControl.TileLayoutControl
+    ' cmdPriority1..6, StackPanel1 and DashControl are named in WPFActivityList.xaml: the XAML build
+    ' declares them with the other named elements.
 #End Region
 
 #Region "Transferred"
-    Private Sub WPFActivityList_Loaded(sender As Object, e As RoutedEventArgs)
+    Private Sub WPFActivityList_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Dim EmployeeID As Integer = Utility.GetEmployeeID
         cmdPriority1.Source = ImageList(-11)
         cmdPriority2.Source = ImageList(-12)
@@ -149,12 +143,12 @@ Partial Public Class WPFActivityList
     End Sub
 
 
-    Private Sub WPFActivityList_SizeChanged(sender As Object, e As SizeChangedEventArgs)
+    Private Sub WPFActivityList_SizeChanged(sender As Object, e As SizeChangedEventArgs) Handles Me.SizeChanged
         For Each V In DisplayedItems
             V.Width = StackPanel1.Width
         Next
     End Sub
-    Private Sub WPFActivityList_LayoutUpdated()
+    Private Sub WPFActivityList_LayoutUpdated() Handles Me.LayoutUpdated
 
         ' Tile sizing is skipped while loading and in single-activity mode.
         If IsLoading OrElse IsSingleActivity Then

@@ -43,4 +43,6 @@ End Class
 
 Public Interface IAuditable
     ReadOnly Property Table As String
+    Property ObjectID As Integer
+    Property ReferenceID As Integer
 End Interface

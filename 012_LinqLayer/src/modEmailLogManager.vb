@@ -29,28 +29,28 @@ Public Class EmailLogManager
 
 #Region "Record Retrieval Functions"
     Public Overloads Sub Load()
-        ' LoadFunction is kept so the same query can run again. The first run uses the context
+        ' client is kept so the same query can run again. The first run uses the context
         ' as-is, and later runs refresh it first.
-        LoadFunction = Function()
+        client = Function()
                            If Not InitialLoad Then RefreshDataContext()
                            InitialLoad = False
                            Return (From x In db.tblEmailLogs Select New EmailLog(x)).ToList()
                        End Function
         ' The list is replaced, not merged.
         Clear()
-        AddRange(LoadFunction.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Overloads Sub Load(ScheduleID As Integer)
-        LoadFunction = Function()
+        client = Function()
                            If Not InitialLoad Then RefreshDataContext()
                            InitialLoad = False
                            Return (From x In db.tblEmailLogs Where x.fldScheduleID = ScheduleID Select New EmailLog(x)).ToList()
                        End Function
         Clear()
-        AddRange(LoadFunction.Invoke())
+        AddRange(client.Invoke())
     End Sub
     Public Overloads Sub Load(emailLogID As Object)
-        LoadFunction = Function()
+        client = Function()
                            If Not InitialLoad Then RefreshDataContext()
                            InitialLoad = False
                            ' emailLogID must convert to a string that Integer.Parse accepts, or
@@ -58,7 +58,7 @@ Public Class EmailLogManager
                            Return (From x In db.tblEmailLogs Where x.fldEmailLogID = Integer.Parse(CStr(emailLogID)) Select New EmailLog(x)).ToList()
                        End Function
         Clear()
-        AddRange(LoadFunction.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Sub AddRecord(apptID As Integer, template As ITemplate)

@@ -12,10 +12,10 @@ Partial Public Class PortManager
     End Sub
 
     Public Sub Load()
-        ' The query is kept in LoadFunction so it can be run again. The context refresh is skipped
+        ' The query is kept in client so it can be run again. The context refresh is skipped
         ' while InitialLoad is true, and every run sets InitialLoad to false, so later runs
         ' refresh first.
-        LoadFunction = Function()
+        client = Function()
                            If Not InitialLoad Then
                                RefreshDataContext()
                            End If
@@ -23,23 +23,23 @@ Partial Public Class PortManager
                            Return (From p As PortConfig In db.PortConfigs Select New Ports(p)).ToList
                        End Function
         Clear()
-        AddRange(LoadFunction.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     Public Sub Load(employeeID As Integer)
-        LoadFunction = Function()
+        client = Function()
                            If Not InitialLoad Then
                                RefreshDataContext()
                            End If
                            InitialLoad = False
                            ' employeeID is captured by the closure, so every later run of
-                           ' LoadFunction keeps the same employee filter.
+                           ' client keeps the same employee filter.
                            Return (From p As PortConfig In db.PortConfigs
                                    Where p.EmployeeID = employeeID
                                    Select New Ports(p)).ToList
                        End Function
         Clear()
-        AddRange(LoadFunction.Invoke())
+        AddRange(client.Invoke())
     End Sub
 
     ''' <summary>
@@ -86,7 +86,7 @@ Partial Public Class PortManager
         Add(prt)
         Return prt
     End Function
-    Public Overrides Sub Attach(itm As Ports)
+    Public Sub Attach(itm As Ports)
         db.PortConfigs.Attach(itm.OTPorts)
     End Sub
     Public Overrides Sub Delete(itm As Ports)

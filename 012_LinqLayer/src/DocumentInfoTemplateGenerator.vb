@@ -1,0 +1,13 @@
+Public Class DocumentInfoTemplateGenerator
+    Inherits BaseTemplateGenerator
+
+    Public Sub New()
+        MyBase.New(ReplaceDocumentInfo)
+    End Sub
+
+    Public Overrides Function GenerateTemplate(ID As Integer, ID_Type As String, templateData As TemplateData) As ITemplate
+        templateData.ResolveIDType(ID, ID_Type)
+
+        Return ProcessTemplate(TemplateTypes.DocumentsEmailDoc, templateData)
+    End Function
+End Class

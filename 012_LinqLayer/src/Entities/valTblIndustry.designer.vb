@@ -1,0 +1,83 @@
+Option Strict On
+Option Explicit On
+
+''' <summary>
+''' Row of dbo.valTblIndustry. Columns are the ones LinqLayer and the other parts read or write.
+''' </summary>
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.valTblIndustry")>  _
+Partial Public Class valTblIndustry
+    Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
+    
+    Private Shared emptyChangingEventArgs As System.ComponentModel.PropertyChangingEventArgs = New System.ComponentModel.PropertyChangingEventArgs(String.Empty)
+    
+    Private _fldIndustryID As Integer
+    
+    Private _fldCurrent As System.Nullable(Of Boolean)
+    
+    Private _fldIndustry As String
+    
+    Public Sub New()
+        MyBase.New
+    End Sub
+    
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_fldIndustryID", AutoSync:=Global.System.Data.Linq.Mapping.AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true, UpdateCheck:=Global.System.Data.Linq.Mapping.UpdateCheck.Never)>  _
+    Public Property fldIndustryID() As Integer
+        Get
+            Return Me._fldIndustryID
+        End Get
+        Set
+            If ((Me._fldIndustryID = value)  _
+                        = false) Then
+                Me.SendPropertyChanging
+                Me._fldIndustryID = value
+                Me.SendPropertyChanged("fldIndustryID")
+            End If
+        End Set
+    End Property
+    
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_fldCurrent", DbType:="Bit", UpdateCheck:=Global.System.Data.Linq.Mapping.UpdateCheck.Never)>  _
+    Public Property fldCurrent() As System.Nullable(Of Boolean)
+        Get
+            Return Me._fldCurrent
+        End Get
+        Set
+            If (Me._fldCurrent.Equals(value) = false) Then
+                Me.SendPropertyChanging
+                Me._fldCurrent = value
+                Me.SendPropertyChanged("fldCurrent")
+            End If
+        End Set
+    End Property
+    
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_fldIndustry", DbType:="NVarChar(50)", UpdateCheck:=Global.System.Data.Linq.Mapping.UpdateCheck.Never)>  _
+    Public Property fldIndustry() As String
+        Get
+            Return Me._fldIndustry
+        End Get
+        Set
+            If (String.Equals(Me._fldIndustry, value) = false) Then
+                Me.SendPropertyChanging
+                Me._fldIndustry = value
+                Me.SendPropertyChanged("fldIndustry")
+            End If
+        End Set
+    End Property
+    
+    Public Event PropertyChanging As System.ComponentModel.PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging
+    
+    Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+    
+    Protected Overridable Sub SendPropertyChanging()
+        If ((Not (Me.PropertyChangingEvent) Is Nothing)  _
+                    = true) Then
+            RaiseEvent PropertyChanging(Me, valTblIndustry.emptyChangingEventArgs)
+        End If
+    End Sub
+    
+    Protected Overridable Sub SendPropertyChanged(ByVal propertyName As String)
+        If ((Not (Me.PropertyChangedEvent) Is Nothing)  _
+                    = true) Then
+            RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs(propertyName))
+        End If
+    End Sub
+End Class
