@@ -4,6 +4,8 @@ using Ninject.Extensions.Conventions;
 using AlneBex.Client.Authentication;
 using AlneBex.Client.Transport;
 using AlneBex.Client.Relay.KillSwitch;
+using Nancy.Bootstrapper;
+using Nancy.Hosting.Wcf;
 
 namespace AlneBex.Client.Composition
 {
@@ -29,6 +31,10 @@ namespace AlneBex.Client.Composition
             }).InSingletonScope();
 
             Rebind<IHttpKillSwitch>().To<HttpKillSwitch>().InSingletonScope();
+
+            // The relay's Nancy modules are made by the kernel, so the kill module fires the
+            // singleton kill switch above.
+            Bind<NancyWcfGenericService>().ToMethod(ctx => new NancyWcfGenericService(new DefaultNancyBootstrapper(ctx.Kernel.Get))).InSingletonScope();
         }
     }
 }

@@ -319,18 +319,12 @@ namespace AlneBex.Client.Transport
             {
                 conn.Read();
 
-                var tasks = new List<Task>();
-
+                // Handled on this thread, which holds sync: a packet routed on to other clients
+                // takes sync again in EnqueueMessage, which a pool thread waited on here could not.
                 while (conn.HasUnreadPackets)
                 {
-                    var packet = conn.Dequeue();
-
-                    tasks.Add(Task.Run(() =>
-                    {
-                        HandlePacket(conn, packet);
-                    }));
+                    HandlePacket(conn, conn.Dequeue());
                 }
-                Task.WaitAll(tasks.ToArray());
                 conn.Write();
             }
             else
