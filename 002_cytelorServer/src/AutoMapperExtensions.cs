@@ -1,5 +1,4 @@
 using System.Linq;
-using cytelor.Context.DataModels;
 using AutoMapper;
 using AutoMapper.QueryableExtensions;
 using cytelor.ObjectMapping;
@@ -16,7 +15,7 @@ namespace cytelor.Server
             this IQueryable<TSource> source,
             IMappingService mapper)
         {
-            return source.Project(mapper.GetEngine<TSource, TDestination>()).To<TDestination>();
+            return source.ProjectTo<TDestination>(mapper.GetEngine<TSource, TDestination>().ConfigurationProvider);
         }
     }
 }

@@ -2,11 +2,8 @@ using System;
 using System.Threading.Tasks;
 using System.Threading;
 
-using cytelor.Context.Model;
-using cytelor.Context.DataAccess;
 using Ninject;
 using Ninject.Extensions.Conventions;
-using cytelor.Server.Properties;
 using Microsoft.ServiceBus;
 using Nancy.Hosting.Wcf;
 using System.ServiceModel.Description;

@@ -6,12 +6,16 @@ using System.Threading.Tasks;
 namespace cytelor.ManagementContract
 {
     /// <summary>
-    /// Bits can be combined. No member is zero, so a zero value matches no named status, and
+    /// Bits can be combined. None is zero, the status of a config the server has not seen;
     /// NoStatus is 1 rather than an empty set.
     /// </summary>
     [Flags]
     public enum ConfigStatus
     {
+        /// <summary>
+        /// no status known for the config
+        /// </summary>
+        None = 0,
         /// <summary>
         /// it may or may not have a service
         /// </summary>
@@ -49,6 +53,42 @@ namespace cytelor.ManagementContract
         /// process is faulted
         /// </summary>
         Faulted = 1 << 8,
+        /// <summary>
+        /// the parent is starting a child for the config
+        /// </summary>
+        Starting = 1 << 9,
+        /// <summary>
+        /// the child process is created, its channel not yet open
+        /// </summary>
+        StartingProcess = 1 << 10,
+        /// <summary>
+        /// the config is sent to the child
+        /// </summary>
+        StartingConfig = 1 << 11,
+        /// <summary>
+        /// the child is connecting its server
+        /// </summary>
+        Connecting = 1 << 12,
+        /// <summary>
+        /// the child's server is connected
+        /// </summary>
+        Connected = 1 << 13,
+        /// <summary>
+        /// the server is started
+        /// </summary>
+        Started = 1 << 14,
+        /// <summary>
+        /// the child is disconnecting its server
+        /// </summary>
+        Disconnecting = 1 << 15,
+        /// <summary>
+        /// the child's server is disconnected
+        /// </summary>
+        Disconnected = 1 << 16,
+        /// <summary>
+        /// the child process has stopped cleanly
+        /// </summary>
+        Stopped = 1 << 17,
     }
 
     /// <summary>
