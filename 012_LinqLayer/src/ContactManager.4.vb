@@ -22,6 +22,156 @@ Partial Public Class ContactManager
         Private _EntityType As Boolean
         Private _EmailAddress As Boolean
 
+        ' The export flags (one per column GetFieldList can add); all start False.
+        Public Property ForBizActions As Boolean
+        Public Property AccountManager As Boolean
+        Public Property AccountNum As Boolean
+        Public Property Address3 As Boolean
+        Public Property AltPhoneDesc As Boolean
+        Public Property BillingContact As Boolean
+        Public Property BillingManager As Boolean
+        Public Property BirthDate As Boolean
+        Public Property ClientSince As Boolean
+        Public Property ContactType As Boolean
+        Public Property Country As Boolean
+        Public Property Custom1 As Boolean
+        Public Property Custom2 As Boolean
+        Public Property Custom3 As Boolean
+        Public Property Custom4 As Boolean
+        Public Property Custom5 As Boolean
+        Public Property EDDNum As Boolean
+        Public Property FEIN As Boolean
+        Public Property FYEnding As Boolean
+        Public Property FacebookPage As Boolean
+        Public Property HomePhone As Boolean
+        Public Property Industry As Boolean
+        Public Property IntPhone As Boolean
+        Public Property LinkedInPage As Boolean
+        Public Property MobilePhone As Boolean
+        Public Property Notes As Boolean
+        Public Property Pager As Boolean
+        Public Property PrintAs As Boolean
+        Public Property ProductLine1 As Boolean
+        Public Property ProductLine2 As Boolean
+        Public Property ProductLine3 As Boolean
+        Public Property Profession As Boolean
+        Public Property Salutation As Boolean
+        Public Property SocialSecNum As Boolean
+        Public Property StateBoardNum As Boolean
+        Public Property StateIDNum As Boolean
+        Public Property TaxRegionID As Boolean
+        Public Property Title As Boolean
+        Public Property TwitterPage As Boolean
+        Public Property WebAddress As Boolean
+        Public Property WorkPhone As Boolean
+
+        Public Property CompanyName() As Boolean
+            Get
+                Return _CompanyName
+            End Get
+            Set(ByVal value As Boolean)
+                _CompanyName = value
+            End Set
+        End Property
+
+        Public Property FirstName() As Boolean
+            Get
+                Return _FirstName
+            End Get
+            Set(ByVal value As Boolean)
+                _FirstName = value
+            End Set
+        End Property
+
+        Public Property LastName() As Boolean
+            Get
+                Return _LastName
+            End Get
+            Set(ByVal value As Boolean)
+                _LastName = value
+            End Set
+        End Property
+
+        Public Property Address1() As Boolean
+            Get
+                Return _Address1
+            End Get
+            Set(ByVal value As Boolean)
+                _Address1 = value
+            End Set
+        End Property
+
+        Public Property Address2() As Boolean
+            Get
+                Return _Address2
+            End Get
+            Set(ByVal value As Boolean)
+                _Address2 = value
+            End Set
+        End Property
+
+        Public Property City() As Boolean
+            Get
+                Return _City
+            End Get
+            Set(ByVal value As Boolean)
+                _City = value
+            End Set
+        End Property
+
+        Public Property State() As Boolean
+            Get
+                Return _State
+            End Get
+            Set(ByVal value As Boolean)
+                _State = value
+            End Set
+        End Property
+
+        Public Property Zip() As Boolean
+            Get
+                Return _Zip
+            End Get
+            Set(ByVal value As Boolean)
+                _Zip = value
+            End Set
+        End Property
+
+        Public Property MainPhone() As Boolean
+            Get
+                Return _MainPhone
+            End Get
+            Set(ByVal value As Boolean)
+                _MainPhone = value
+            End Set
+        End Property
+
+        Public Property Fax() As Boolean
+            Get
+                Return _Fax
+            End Get
+            Set(ByVal value As Boolean)
+                _Fax = value
+            End Set
+        End Property
+
+        Public Property EntityType() As Boolean
+            Get
+                Return _EntityType
+            End Get
+            Set(ByVal value As Boolean)
+                _EntityType = value
+            End Set
+        End Property
+
+        Public Property EmailAddress() As Boolean
+            Get
+                Return _EmailAddress
+            End Get
+            Set(ByVal value As Boolean)
+                _EmailAddress = value
+            End Set
+        End Property
 
         ''' <summary>
         ''' Builds a comma-separated list from the selected flags, in the order the checks appear
@@ -756,6 +906,132 @@ Partial Public Class ContactManager
             End Get
             Set(ByVal value As Boolean)
                 _SocialSecNum = value
+            End Set
+        End Property
+
+        Public Property EDDNum() As Boolean
+            Get
+                Return _EDDNum
+            End Get
+            Set(ByVal value As Boolean)
+                _EDDNum = value
+            End Set
+        End Property
+
+        Public Property StateBoardNum() As Boolean
+            Get
+                Return _StateBoardNum
+            End Get
+            Set(ByVal value As Boolean)
+                _StateBoardNum = value
+            End Set
+        End Property
+
+        Public Property StateIDNum() As Boolean
+            Get
+                Return _StateIDNum
+            End Get
+            Set(ByVal value As Boolean)
+                _StateIDNum = value
+            End Set
+        End Property
+
+        Public Property FYEnding() As Boolean
+            Get
+                Return _FYEnding
+            End Get
+            Set(ByVal value As Boolean)
+                _FYEnding = value
+            End Set
+        End Property
+
+        Public Property EmailAddress() As Boolean
+            Get
+                Return _EmailAddress
+            End Get
+            Set(ByVal value As Boolean)
+                _EmailAddress = value
+            End Set
+        End Property
+
+        Public Property WebAddress() As Boolean
+            Get
+                Return _WebAddress
+            End Get
+            Set(ByVal value As Boolean)
+                _WebAddress = value
+            End Set
+        End Property
+
+        Public Property Title() As Boolean
+            Get
+                Return _Title
+            End Get
+            Set(ByVal value As Boolean)
+                _Title = value
+            End Set
+        End Property
+
+        Public Property ProductLine1() As Boolean
+            Get
+                Return _ProductLine1
+            End Get
+            Set(ByVal value As Boolean)
+                _ProductLine1 = value
+            End Set
+        End Property
+
+        Public Property ProductLine2() As Boolean
+            Get
+                Return _ProductLine2
+            End Get
+            Set(ByVal value As Boolean)
+                _ProductLine2 = value
+            End Set
+        End Property
+
+        Public Property ProductLine3() As Boolean
+            Get
+                Return _ProductLine3
+            End Get
+            Set(ByVal value As Boolean)
+                _ProductLine3 = value
+            End Set
+        End Property
+
+        Public Property TwitterPage() As Boolean
+            Get
+                Return _TwitterPage
+            End Get
+            Set(ByVal value As Boolean)
+                _TwitterPage = value
+            End Set
+        End Property
+
+        Public Property FacebookPage() As Boolean
+            Get
+                Return _FacebookPage
+            End Get
+            Set(ByVal value As Boolean)
+                _FacebookPage = value
+            End Set
+        End Property
+
+        Public Property LinkedInPage() As Boolean
+            Get
+                Return _LinkedInPage
+            End Get
+            Set(ByVal value As Boolean)
+                _LinkedInPage = value
+            End Set
+        End Property
+
+        Public Property TaxRegionID() As Boolean
+            Get
+                Return _TaxRegionID
+            End Get
+            Set(ByVal value As Boolean)
+                _TaxRegionID = value
             End Set
         End Property
 

@@ -128,6 +128,7 @@ Public Class CustomReports
             Return AutomationSettings.NextDeliveryDate.Date.Add(AutomationSettings.DeliveryTime.TimeOfDay)
         End Get
     End Property
+    <XmlIgnore>
     Public ReadOnly Property SelectedStaffEmails As List(Of String)
         Get
             Return If(AutomationSettings.SelectedStaffEmails, New List(Of String))

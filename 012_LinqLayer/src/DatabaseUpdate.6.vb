@@ -395,7 +395,7 @@ Partial Public Class DatabaseUpdate
                pasg.EndDate = Nothing
             Else
                pasg = (From pa As ProjectAssignment In pam
-                       Where pa.ProjectAssignmentID = assignmentID).FirstOrDefault()
+                       Where pa.StatusID = assignmentID).FirstOrDefault()
 
                If pasg IsNot Nothing Then
                   pasg.TimeEstimate = binfo.Hours

@@ -159,6 +159,15 @@ Partial Public Class DatabaseUpdate
     ''' </summary>
     Public Function AddTables(version As Double, updates As DataTable) As Integer
         Dim count As Integer = 0
+        ' A new database (no tblDBVersion yet): the Tables script creates every table, States and
+        ' averyLabels fill the state list and the preset label layouts.
+        If Not TableExists("tblDBVersion") Then
+            Dim tables As String() = ParseTuningScript(My.Resources.Tables)
+            RunCompoundScript("Creating the database tables", tables)
+            RunCompoundScript("Adding the states", ParseTuningScript(My.Resources.States))
+            RunCompoundScript("Adding the label layouts", ParseTuningScript(My.Resources.averyLabels))
+            count = tables.Count(Function(s) s.Contains("CREATE TABLE"))
+        End If
         For Each table In FieldRows(updates, version).Select(Function(r) CStr(r("Table"))).Distinct.ToList
             If TableExists(table) Then Continue For
             Dim columns = From r In FieldRows(updates, 0) Where CStr(r("Table")) = table

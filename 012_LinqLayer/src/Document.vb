@@ -287,7 +287,7 @@ Partial Public Class Document
             ' gives an archive date 3 years 6 months after DocumentDate.
             If nz(Value, 0) <> FileTypeID Then
                 If Value Then
-                    Dim catMan As New DocCategoryManager(nz(Value, 0))
+                    Dim catMan As New DocCategoryManager(CInt(nz(Value, 0)))
                     ArchiveDate = DocumentDate.AddYears(catMan(0).ArchiveYearInterval).AddMonths(catMan(0).ArchiveMonthInterval)
                 End If
                 DocumentTable.fldDocumentFileTypeID = Value

@@ -199,6 +199,14 @@ Partial Public Class InvLineItem
         End Set
     End Property
 
+    ''' <summary>
+    ''' A line item kind beyond the invoice layouts that LineItemTypeID otherwise holds
+    ''' (InvoiceManager.InvoiceType runs to 10): an expense line, which has no time card behind it.
+    ''' </summary>
+    Public Enum LineItemType
+        Expense = 11
+    End Enum
+
     Public Property LineItemTypeID() As InvoiceManager.InvoiceType
         Get
             Return nz(Me._InvoiceLineItemsTable.LineItemTypeID, 0)

@@ -197,7 +197,7 @@ Public Class InvLineItemManager
     Public Overrides Sub RefreshItem(itm As InvLineItem)
         ' OverwriteCurrentValues throws away any unsaved edits on the item. HasChanged is cleared
         ' to match the reloaded values.
-        db.Refresh(RefreshMode.OverwriteCurrentValues, itm.InvoiceLineItemsTable)
+        db.Refresh(System.Data.Linq.RefreshMode.OverwriteCurrentValues, itm.InvoiceLineItemsTable)
         itm.HasChanged = False
     End Sub
 

@@ -304,8 +304,8 @@ Partial Public Class Invoice
                      g = Group).Select(Function(g) New With {
                          .ServiceDate = g.TimeCardDate,
                          .Description = g.g.Aggregate("", Function(d, x) makeDescriptionLine(d, x.w)),
-                         .Amount = g.g.Sum(Function(x) CDbl(x.t.Amount)),
-                         .Quantity = g.g.Sum(Function(x) CDbl(x.t.Quantity)),
+                         .Amount = g.g.Sum(Function(x) CDbl(x.t.BillableAmountPlusOverRide)),
+                         .Quantity = g.g.Sum(Function(x) CDbl(x.t.BillableTimeWithMarkups)),
                          .TimeCards = g.g.Select(Function(x) x.t)})
 
 

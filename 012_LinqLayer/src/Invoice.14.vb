@@ -1,12 +1,12 @@
-Imports otsc = LinqModel.DataTransferObjects
-Imports otpd = LinqModel.DataTransferObjects
+Imports otsc = LinqLayer
+Imports otpd = LinqLayer
 Partial Public Class Invoice
     Inherits ManagedDTO
     Implements IQbRefItem, IComparable(Of Invoice)
 
     ''' <summary>
     ''' Makes one item per day per employee when DefaultPrintStaff is set, otherwise one per day per
-    ''' work code. Items with a ParentID are never deleted here.
+    ''' work code. Custom line items (added by hand) are never deleted here.
     ''' </summary>
     Private Sub CreateDatePartialLineItems()
         Dim lineitemmanager As New InvLineItemManager(Me.InvoiceID)
@@ -37,14 +37,14 @@ Partial Public Class Invoice
                                          EmployeeID
 
             'Delete the old line items
-            Dim itemstodelete = lineitemmanager.Where(Function(x) Not x.ParentID.HasValue AndAlso Not employeeconcats.Any(Function(eg) eg.ServiceDate = x.ServiceDate AndAlso x.EmployeeID.HasValue AndAlso x.EmployeeID.Value = eg.EmployeeID))
+            Dim itemstodelete = lineitemmanager.Where(Function(x) Not x.IsCustomLineItem AndAlso Not employeeconcats.Any(Function(eg) eg.ServiceDate = x.ServiceDate AndAlso x.EmployeeID <> 0 AndAlso x.EmployeeID = eg.EmployeeID))
             ' The query is deferred and is rerun for each line item. ToList materializes it before
             ' Delete, so the collection is not changed while it is being read.
             lineitemmanager.Delete(itemstodelete.ToList)
             For Each eg In employeeconcats
                 ' Matches on service date plus employee. An existing item keeps its description,
                 ' and only a new item gets the work code list.
-                Dim theitem = LineItemExistsForGroup(lineitemmanager, Function(f) f.ServiceDate = eg.ServiceDate AndAlso f.EmployeeID.HasValue AndAlso f.EmployeeID.Value = eg.EmployeeID)
+                Dim theitem = LineItemExistsForGroup(lineitemmanager, Function(f) f.ServiceDate = eg.ServiceDate AndAlso f.EmployeeID <> 0 AndAlso f.EmployeeID = eg.EmployeeID)
                 If theitem IsNot Nothing Then 'update existing
                     theitem.AssociateTimeCards(New TimeCardManager((From x In eg.TimeCards Select x.TimeCardID).ToList))
                     theitem.Amount = eg.Amount
@@ -83,10 +83,10 @@ Partial Public Class Invoice
                                          Quantity = TimeCards.Sum(Function(y) y.BillableTimeWithMarkups), _
                                          TimeCards, _
                                          WorkCodeID
-            Dim itemstodelete = lineitemmanager.Where(Function(x) Not x.ParentID.HasValue AndAlso Not employeeconcats.Any(Function(eg) eg.ServiceDate = x.ServiceDate AndAlso x.WorkCodeID.HasValue AndAlso x.WorkCodeID.Value = eg.WorkCodeID.Value))
+            Dim itemstodelete = lineitemmanager.Where(Function(x) Not x.IsCustomLineItem AndAlso Not employeeconcats.Any(Function(eg) eg.ServiceDate = x.ServiceDate AndAlso x.WorkCodeID <> 0 AndAlso x.WorkCodeID = eg.WorkCodeID.Value))
             lineitemmanager.Delete(itemstodelete.ToList)
             For Each eg In employeeconcats
-                Dim theitem = LineItemExistsForGroup(lineitemmanager, Function(f) f.ServiceDate = eg.ServiceDate AndAlso f.WorkCodeID.HasValue AndAlso f.WorkCodeID.Value = eg.WorkCodeID.Value)
+                Dim theitem = LineItemExistsForGroup(lineitemmanager, Function(f) f.ServiceDate = eg.ServiceDate AndAlso f.WorkCodeID <> 0 AndAlso f.WorkCodeID = eg.WorkCodeID.Value)
                 If theitem IsNot Nothing Then 'update existing
                     theitem.AssociateTimeCards(New TimeCardManager((From x In eg.TimeCards Select x.TimeCardID).ToList))
                     theitem.Amount = eg.Amount

@@ -169,9 +169,9 @@ Partial Public Class Invoice
     ''' <returns></returns>
     Public ReadOnly Property LegacyTaxRequired() As Boolean
         Get
-            ' Legacy means no stored SalesTax on an invoice that is Printed or later. Tax then
+            ' Legacy means no stored SalesTax on an invoice that is Final (printed) or later. Tax then
             ' comes from sales tax expense line items, not from the column.
-            Return Not InvoiceTable.SalesTax.HasValue AndAlso Not Me.InvoiceStatus < InvoiceManager.InvoiceStatus.Printed
+            Return Not InvoiceTable.SalesTax.HasValue AndAlso Not Me.InvoiceStatus < InvoiceManager.InvoiceStatus.Final
         End Get
     End Property
 

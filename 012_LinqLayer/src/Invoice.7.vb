@@ -92,4 +92,29 @@ Partial Public Class Invoice
         Return dblPayments * -1
     End Function
 
+    ''' <summary>
+    ''' Sum of the payment applications (tblPaymentInvoices rows that belong to a payment) to the
+    ''' invoices invoicePredicate selects: with fromDate only those dated after it, with toDate only
+    ''' those dated on or before it (the same window as the credit memo sums in GetCurrentPayments),
+    ''' with paymentPredicate only those of the payments it selects. Null and non-positive amounts
+    ''' are skipped.
+    ''' </summary>
+    Private Function GetPaymentAmount(db As PelriNorDataContext, fromDate As Date?, toDate As Date?,
+                                      invoicePredicate As Expression(Of Func(Of tblInvoice, Boolean)),
+                                      paymentPredicate As Expression(Of Func(Of tblPayment, Boolean))) As Double
+        Dim payments As IQueryable(Of tblPayment) = db.tblPayments
+        If paymentPredicate IsNot Nothing Then payments = payments.Where(paymentPredicate)
+        Dim applications = From p In db.tblPaymentInvoices
+                           Join i In db.tblInvoices.Where(invoicePredicate) On p.fldPIInvoiceID Equals i.fldInvoiceID
+                           Join pay In payments On p.fldPIPaymentID Equals pay.fldPaymentID
+                           Select p
+        If fromDate.HasValue Then applications = applications.Where(Function(p) p.fldPIDate > fromDate.Value)
+        If toDate.HasValue Then applications = applications.Where(Function(p) p.fldPIDate <= toDate.Value)
+        Dim total As Double = 0
+        For Each appliedAmount In applications.Select(Function(p) p.fldPIAmount)
+            If nz(appliedAmount, 0) > 0 Then total += appliedAmount.Value
+        Next
+        Return total
+    End Function
+
 End Class

@@ -470,11 +470,9 @@ Partial Public Class Invoice
         ' in the manager. Otherwise it returns Nothing.
         If nz(tc.LineItemID, 0) <> 0 AndAlso _
                                         itmManager.Where(Function(x As InvLineItem) _
-                                                         Not x.LineItemID Is Nothing AndAlso _
                                                          x.LineItemID = tc.LineItemID).Count > 0 Then
 
-            Return itmManager.Where(Function(x As InvLineItem) Not x.LineItemID Is Nothing AndAlso _
-                                                    x.LineItemID = tc.LineItemID).First
+            Return itmManager.Where(Function(x As InvLineItem) x.LineItemID = tc.LineItemID).First
         End If
 
         Return Nothing

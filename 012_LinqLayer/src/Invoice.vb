@@ -89,8 +89,8 @@ Partial Public Class Invoice
 		End If
 
 		' Sales tax is recalculated only when none is stored and the status is earlier than
-		' Emailed in the enum order, so a sent invoice keeps its stored tax.
-		If Not InvoiceTable.SalesTax.HasValue AndAlso Me.InvoiceStatus < InvoiceManager.InvoiceStatus.Emailed Then
+		' Final (sent) in the enum order, so a sent invoice keeps its stored tax.
+		If Not InvoiceTable.SalesTax.HasValue AndAlso Me.InvoiceStatus < InvoiceManager.InvoiceStatus.Final Then
 			ValidateSalesTax()
 		End If
 	End Sub

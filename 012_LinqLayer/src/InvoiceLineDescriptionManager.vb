@@ -203,6 +203,31 @@ Partial Public Class InvoiceLineDescriptionManager
         Return l
     End Function
 #End Region
+#Region "GetDateLineDetail"
+    ''' <summary>
+    ''' A date-sorted invoice's lines are its Date_Invoice line items (built by
+    ''' Invoice.CreateDatePartialLineItems / CreateDateFullLineItems), keyed by line item ID with
+    ''' their description.
+    ''' </summary>
+    Private Function GetDateLineDetail(ByVal InvoiceID As Integer) As Dictionary(Of Integer, String)
+        Dim l As New Dictionary(Of Integer, String)
+        Dim lst = (From x In db.InvoiceLineItems
+                   Where x.InvoiceID = InvoiceID AndAlso x.LineItemTypeID = InvoiceManager.InvoiceType.Date_Invoice)
+        For Each x In lst
+            l.Add(x.LineItemID, nz(x.Description, ""))
+        Next
+        Return l
+    End Function
+    Private Function GetDateLineTotal(ByVal InvoiceID As Integer) As Dictionary(Of Integer, Double)
+        Dim l As New Dictionary(Of Integer, Double)
+        Dim lst = (From x In db.InvoiceLineItems
+                   Where x.InvoiceID = InvoiceID AndAlso x.LineItemTypeID = InvoiceManager.InvoiceType.Date_Invoice)
+        For Each x In lst
+            l.Add(x.LineItemID, nz(x.Amount, 0.0))
+        Next
+        Return l
+    End Function
+#End Region
 #Region "GetSummaryLineDetail"
 
     Private Function GetSummaryLineDetail(ByVal InvoiceID As Integer) As Dictionary(Of Integer, String)

@@ -4,6 +4,14 @@ Partial Public Class InvoiceManager
     Inherits IRefreshableList(Of Invoice)
     Implements IDisposable
 
+    ''' <summary>
+    ''' What the loaders of this file read: the contact whose invoices they return (set by the caller).
+    ''' </summary>
+    Public Property MyObjectLoader As New ObjectLoaderCriteria
+    Public Class ObjectLoaderCriteria
+        Public Property ContactID As Integer
+    End Class
+
     'DATE RANGE
     'used primarily for transaction-level list
     Public Function GetInvoiceByCreatedDate(ByVal startDate As Date, ByVal endDate As Date) As List(Of Invoice)

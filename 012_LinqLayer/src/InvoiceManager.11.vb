@@ -93,6 +93,11 @@ Partial Public Class InvoiceManager
 
 #Region "Properties"
 
+    ''' <summary>The date range and pay-now filter Records applies (NullDate: no range).</summary>
+    Private Property DateStart As Date = NullDate
+    Private Property DateEnd As Date = NullDate
+    Private Property NoDuplicateRefNum As Boolean = False
+
     Private _records As List(Of Invoice)
     ''' <summary> Set of invoices </summary>
     Private Property Records() As List(Of Invoice)

@@ -69,7 +69,7 @@ Partial Public Class InvoiceManager
             If SelectedTimeCards IsNot Nothing Then
                 ' The filter applies after grouping, so a billing contact whose cards are all
                 ' filtered out still gets an invoice and is counted.
-                Tm.RemoveAll(Function(t) Not SelectedTimeCards.Contains(t.fldTimeCardID))
+                Tm.RemoveAll(Function(t) Not SelectedTimeCards.Contains(t.TimeCardID))
             End If
 
             ' The group key is a nullable billing contact ID, so .Value throws for cards whose
@@ -102,12 +102,12 @@ Partial Public Class InvoiceManager
                         Select(Function(tc) tc.fldTimeCardID).ToList())
 
         If SelectedTimeCards IsNot Nothing Then
-            Tm.RemoveAll(Function(t) Not SelectedTimeCards.Contains(t.fldTimeCardID))
+            Tm.RemoveAll(Function(t) Not SelectedTimeCards.Contains(t.TimeCardID))
         End If
 
         If SelectedTimeCardID > 0 Then
             ' Applied after the list filter, so the card must pass both to be kept.
-            Tm.RemoveAll(Function(t) t.fldTimeCardID <> SelectedTimeCardID)
+            Tm.RemoveAll(Function(t) t.TimeCardID <> SelectedTimeCardID)
         End If
 
         Dim Inv = CreateNewInvoice(ContactID, Tm)

@@ -66,7 +66,7 @@ Partial Public Class InvoiceManager
             End If
 
             Dim dfltType As InvoiceType = Utility.nz(Utility.DLookup("fldInvoiceDefaultTypeNew", "tblMyCompanyInfo", "fldCompanyID = " & GetContactCompanyID(ct.fldBillingContactID)), 1)
-            Dim dfltDetailLevel As InvoiceDetailLevel = Utility.nz(Utility.DLookup("fldInvoiceDefaultLevelOfDetail", "tblMyCompanyInfo", "fldCompanyID = " & GetContactCompanyID(ct.fldBillingContactID)), InvoiceDetailLevel.HourByHourAdvanced)
+            Dim dfltDetailLevel As InvoiceDetailLevel = Utility.nz(Utility.DLookup("fldInvoiceDefaultLevelOfDetail", "tblMyCompanyInfo", "fldCompanyID = " & GetContactCompanyID(ct.fldBillingContactID)), InvoiceDetailLevel.Full_Detail)
             ' A contact whose type source is 2 overrides the company defaults for type and detail
             ' level. Where the contact's field is null, the company value stays.
             If Utility.nz(Utility.DLookup("fldInvoiceTypeSource", "tblContacts", "fldContactID = " & ct.fldBillingContactID), 1) = 2 Then
@@ -74,7 +74,7 @@ Partial Public Class InvoiceManager
                 dfltDetailLevel = Utility.nz(Utility.DLookup("fldInvoiceDefaultLevelofDetail", "tblContacts", "fldContactID = " & ct.fldBillingContactID), dfltDetailLevel)
             End If
 
-            Dim TCM As New TimeCardManager(ct.fldBillingContactID, TimeCardManager.InvoicedType.Not_Invoiced)
+            Dim TCM As New TimeCardManager(ct.fldBillingContactID.GetValueOrDefault, TimeCardManager.InvoicedType.Not_Invoiced)
 
 
             If ProjectID > 0 Then

@@ -447,6 +447,7 @@ WHERE fldInvoiceTypeNewID <> 10 AND (fldInvoiceAmount + fldInvoiceDiscount + fld
 
 
 #Region "Dispose"
+    Private _listeners As List(Of [Delegate])
     ''' <summary>
     ''' Releases listeners and the data context before the base dispose. Any later query on this
     ''' manager hits a disposed DataContext, which LINQ to SQL rejects with

@@ -97,7 +97,7 @@ Partial Public Class InvoiceManager
         ' The loader is kept in client, so the field always holds the criteria of the most
         ' recent Load. Clear comes first so a reload replaces the contents instead of appending.
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With1:=optimizations)
+                             Return LoadInvoices(db.tblInvoices)
                          End Function
 
         Clear()
@@ -113,7 +113,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With3:=ContactID)
+                             Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceContactID = ContactID)
                          End Function
 
         Clear()
@@ -128,7 +128,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(IsPortal2ID As Boolean, PortalID As Integer)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With5:=New Portal2Home.PortalID2(IsPortal2ID, PortalID))
+                             Return LoadInvoices(From x In db.tblInvoices Where If(IsPortal2ID, x.Portal2ID, x.PortalID) = PortalID)
                          End Function
 
         Clear()
@@ -145,7 +145,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(invoiceIDs As IEnumerable(Of Integer), Optional optimizations As Optimization_Type = Optimization_Type.None)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With9:=invoiceIDs)
+                             Return LoadInvoices(From x In db.tblInvoices Where invoiceIDs.Contains(x.fldInvoiceID))
                          End Function
 
         Clear()
@@ -160,7 +160,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, OrderBy As String)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With10:={ContactID, OrderBy})
+                             Return LoadInvoices(db.ExecuteQuery(Of tblInvoice)("SELECT * FROM tblInvoice WHERE fldInvoiceContactID = {0} ORDER BY " & OrderBy, ContactID))
                          End Function
 
         Clear()
@@ -177,11 +177,12 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, ID As Object, IDType As ID_Type, Optional Remove As Boolean = False)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With11:={ContactID, ID, IDType, Remove})
+                             Return LoadInvoices(ByIDType(ContactID, ID, IDType))
                          End Function
 
         Clear()
         AddRange(client())
+        If Remove Then DeleteLoaded()
     End Sub
 
 #Region "Specialized Load Routines"
@@ -193,7 +194,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, InvoiceID As Integer)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With6:=InvoiceID)
+                             Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceID = InvoiceID)
                          End Function
 
         Clear()
@@ -210,11 +211,12 @@ Partial Public Class InvoiceManager
     ''' process. Don' use it otherwise</remarks>
     Public Sub Load(ContactID As Integer, InvoiceIDs As List(Of Integer), Optional Remove As Boolean = False)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With8:=ContactID, setID:=InvoiceIDs, Remove:=Remove)
+                             Return LoadInvoices(From x In db.tblInvoices Where (ContactID = 0 OrElse x.fldInvoiceContactID = ContactID) AndAlso InvoiceIDs.Contains(x.fldInvoiceID))
                          End Function
 
         Clear()
         AddRange(client())
+        If Remove Then DeleteLoaded()
     End Sub
 
     ''' <summary>
@@ -224,7 +226,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, ProgressBillID As Integer, UseProgressBill As Boolean)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With7:=ProgressBillID)
+                             Return LoadInvoices(ByIDType(ContactID, ProgressBillID, ID_Type.ProgressBillID))
                          End Function
 
         Clear()
@@ -238,7 +240,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, InvoiceNumber As String, useInvoiceNum As Boolean)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With2:={ContactID, InvoiceNumber})
+                             Return LoadInvoices(ByIDType(ContactID, InvoiceNumber, ID_Type.InvoiceNumber))
                          End Function
 
         Clear()
@@ -252,7 +254,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, InvoiceNumbers As List(Of String), useInvoiceNum As Boolean)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With8:=ContactID, setString:=InvoiceNumbers, byInvoiceNumber:=True)
+                             Return LoadInvoices(ByIDType(ContactID, InvoiceNumbers, ID_Type.InvoiceNumbers))
                          End Function
 
         Clear()
@@ -261,7 +263,7 @@ Partial Public Class InvoiceManager
 
     Public Sub Load(InvoiceNumbers As List(Of String))
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With8:=0, setString:=InvoiceNumbers, byInvoiceNumber:=True)
+                             Return LoadInvoices(ByIDType(0, InvoiceNumbers, ID_Type.InvoiceNumbers))
                          End Function
 
         Clear()
@@ -276,7 +278,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, Paid As Boolean)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With2:={ContactID, Paid})
+                             Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceContactID = ContactID AndAlso (If(x.fldInvoiceStatusID, 0) >= InvoiceStatus.Paid_In_Full) = Paid)
                          End Function
 
         Clear()
@@ -291,7 +293,8 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, Paid As Boolean, NonCreditMemo As Boolean)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(With12:={ContactID, Paid, NonCreditMemo})
+                             Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceContactID = ContactID AndAlso (If(x.fldInvoiceStatusID, 0) >= InvoiceStatus.Paid_In_Full) = Paid AndAlso
+                                                 (Not NonCreditMemo OrElse (If(x.fldInvoiceTypeNewID, 0) <> InvoiceType.Credit_Memo AndAlso If(x.fldInvoiceSummaryAmount, 0) >= 0)))
                          End Function
 
         Clear()
@@ -307,9 +310,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, ShowAll As Boolean, StatusFilter As Integer)
         client = Function() As List(Of Invoice)
-                             ' CInt on a Boolean gives -1 for True and 0 for False. The array is
-                             ' therefore {ContactID, -1 or 0, StatusFilter}.
-                             Return lz_InvoiceLoad(With1:=OptimizeLoadInvs, setID:={ContactID, CInt(ShowAll), StatusFilter})
+Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceContactID = ContactID AndAlso (ShowAll OrElse x.fldInvoiceStatusID = StatusFilter))
                          End Function
 
         Clear()
@@ -325,12 +326,9 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, StartDate As DateTime, EndDate As DateTime)
         client = Function() As List(Of Invoice)
-                             ' The culture's short date format must use "/" as its only separator.
-                             ' The digits that remain are joined into one number. If another
-                             ' separator such as "." or "-" is left in, CInt throws.
-                             Return lz_InvoiceLoad(With7:={ContactID,
-                                                           CInt(StartDate.Date.ToShortDateString.Replace("/", "")),
-                                                           CInt(EndDate.Date.ToShortDateString.Replace("/", ""))})
+' Both ends are whole days and inclusive.
+                             Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceContactID = ContactID AndAlso
+                                                 x.fldInvoiceDate >= StartDate.Date AndAlso x.fldInvoiceDate < EndDate.Date.AddDays(1))
                          End Function
 
         Clear()
@@ -347,12 +345,9 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(ContactID As Integer, StartDate As DateTime, EndDate As DateTime, Paid As Boolean)
         client = Function() As List(Of Invoice)
-                             ' Same date-to-integer conversion and culture requirement as the
-                             ' plain date-range Load.
-                             Return lz_InvoiceLoad(setID:={ContactID,
-                                                           CInt(StartDate.Date.ToShortDateString.Replace("/", "")),
-                                                           CInt(EndDate.Date.ToShortDateString.Replace("/", "")),
-                                                           BoolIntWhatever(Paid)})
+' Same whole-day range as the plain date-range Load.
+                             Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceContactID = ContactID AndAlso
+                                                 x.fldInvoiceDate >= StartDate.Date AndAlso x.fldInvoiceDate < EndDate.Date.AddDays(1) AndAlso (If(x.fldInvoiceStatusID, 0) >= InvoiceStatus.Paid_In_Full) = Paid)
                          End Function
 
         Clear()
@@ -366,7 +361,7 @@ Partial Public Class InvoiceManager
     ''' <remarks></remarks>
     Public Sub Load(statusIDs As List(Of Integer), dt As DateTime)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(setID:=statusIDs, setDate:=dt)
+                             Return LoadInvoices(From x In db.tblInvoices Where statusIDs.Contains(If(x.fldInvoiceStatusID, 0)) AndAlso x.fldInvoiceDate <= dt)
                          End Function
 
         Clear()
@@ -387,10 +382,16 @@ Partial Public Class InvoiceManager
     Public Sub Load(contactID As Integer, beginDate As Date, endDate As Date, toBePrinted As Boolean,
                     statusID As InvoiceStatus, accountManagerID As Integer, billingManagerID As Integer, hasLateCharge As Boolean)
         client = Function() As List(Of Invoice)
-                             ' CInt gives -1 or 0 for toBePrinted and hasLateCharge, as in the
-                             ' ShowAll overload. The array order must match what lz_InvoiceLoad
-                             ' reads from setID.
-                             Return lz_InvoiceLoad(setID:={contactID, beginDate.ToInt, endDate.ToInt, CInt(toBePrinted), statusID, accountManagerID, billingManagerID, CInt(hasLateCharge)})
+' A zero ID or status and a False flag leave that filter out.
+                             Return LoadInvoices(From x In db.tblInvoices Join c In db.tblContacts On x.fldInvoiceContactID Equals c.fldContactID
+                                                 Where (contactID = 0 OrElse x.fldInvoiceContactID = contactID) AndAlso
+                                                       x.fldInvoiceDate >= beginDate.Date AndAlso x.fldInvoiceDate < endDate.Date.AddDays(1) AndAlso
+                                                       (Not toBePrinted OrElse If(x.fldInvoiceToBePrinted, False)) AndAlso
+                                                       (statusID = 0 OrElse x.fldInvoiceStatusID = statusID) AndAlso
+                                                       (accountManagerID = 0 OrElse c.fldAssignedEmpID = accountManagerID) AndAlso
+                                                       (billingManagerID = 0 OrElse c.fldBillingManagerID = billingManagerID) AndAlso
+                                                       (Not hasLateCharge OrElse If(x.fldHasLateCharge, False))
+                                                 Select x)
                          End Function
 
         Clear()
@@ -399,7 +400,9 @@ Partial Public Class InvoiceManager
 
     Public Sub Load(allWithPayNow As Boolean, startDate As Date, endDate As Date, includeCanceled As Boolean)
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(allWithPayNow:={startDate, endDate, includeCanceled})
+                             Return LoadInvoices(From x In db.tblInvoices Where x.fldPayNowToken IsNot Nothing AndAlso
+                                                 x.PayNowIssueDate >= startDate.Date AndAlso x.PayNowIssueDate < endDate.Date.AddDays(1) AndAlso
+                                                 (includeCanceled OrElse Not If(x.PayNowIsCanceled, False)))
                          End Function
 
         Clear()
@@ -416,10 +419,51 @@ Partial Public Class InvoiceManager
         ' query.
         DisposeOnRemove = False
         client = Function() As List(Of Invoice)
-                             Return lz_InvoiceLoad(query:=query)
+                             Return LoadInvoices(query)
                          End Function
 
         AddRange(client())
+    End Sub
+
+    ''' <summary>
+    ''' Wraps the tblInvoice rows of a query for this manager; every Load keeps such a call in client,
+    ''' so a refresh runs the query again.
+    ''' </summary>
+    Private Function LoadInvoices(ByVal rows As IEnumerable(Of tblInvoice)) As List(Of Invoice)
+        Return (From x In rows Select New Invoice(x, Me)).ToList
+    End Function
+
+    ''' <summary>
+    ''' The invoices an ID of the given kind names (a single ID or number, or a list of them), limited
+    ''' to the contact when ContactID is above 0.
+    ''' </summary>
+    Private Function ByIDType(ByVal ContactID As Integer, ByVal ID As Object, ByVal IDType As ID_Type) As IQueryable(Of tblInvoice)
+        Dim rows = From x In db.tblInvoices Where ContactID <= 0 OrElse x.fldInvoiceContactID = ContactID
+        If IDType = ID_Type.InvoiceNumber OrElse IDType = ID_Type.InvoiceNumbers Then
+            Dim numbers As List(Of Integer) = If(TypeOf ID Is IEnumerable(Of String), DirectCast(ID, IEnumerable(Of String)).Select(Function(n) CInt(n)).ToList, New List(Of Integer) From {CInt(ID)})
+            Return rows.Where(Function(x) numbers.Contains(If(x.fldInvoiceNumber, 0)))
+        End If
+        Dim ids As List(Of Integer) = If(TypeOf ID Is IEnumerable(Of Integer), DirectCast(ID, IEnumerable(Of Integer)).ToList, New List(Of Integer) From {CInt(ID)})
+        Select Case IDType
+            Case ID_Type.ProgressBillID
+                Return rows.Where(Function(x) db.ProgressBillingInvoices.Any(Function(p) ids.Contains(If(p.ProgressBillID, 0)) AndAlso p.InvoiceID = x.fldInvoiceID))
+            Case ID_Type.ProFileID
+                Dim proFileIDs = ids.Select(Function(i) CStr(i)).ToList
+                Return rows.Where(Function(x) proFileIDs.Contains(x.ProFileID))
+            Case ID_Type.ProjectID
+                Return rows.Where(Function(x) ids.Contains(If(x.fldInvoiceProjectID, 0)))
+            Case Else
+                Return rows.Where(Function(x) ids.Contains(x.fldInvoiceID))
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' Deletes every invoice this manager holds (the Remove option of the invoice ID loads).
+    ''' </summary>
+    Private Sub DeleteLoaded()
+        For Each inv In Me.ToList
+            Delete(inv)
+        Next
     End Sub
 #End Region
 #End Region

@@ -324,6 +324,20 @@ Public Class InvoiceFlatRate
     Private wipamt As Double
     Private processedwipamt As Boolean = False
 
+    ''' <summary>
+    ''' True when a flat rate schedule of the contact lists the project or the work code: the rule
+    ''' RemainingWIPExists applies in SQL (fldProjectIDs / fldWorkCodeIDs comma lists).
+    ''' </summary>
+    Private Shared Function IsFlatRate(ByVal contactID As Integer?, ByVal workCodeID As Integer?, ByVal projectID As Integer?) As Boolean
+        Using db As New PelriNorDataContext(GetSQLConnectionString(120))
+            For Each fr In db.tblInvoiceFlatRates.Where(Function(x) x.fldContactID = contactID)
+                If projectID.HasValue AndAlso GetIntListFromDelimitedString(fr.fldProjectIDs).Contains(projectID.Value) Then Return True
+                If workCodeID.HasValue AndAlso GetIntListFromDelimitedString(fr.fldWorkCodeIDs).Contains(workCodeID.Value) Then Return True
+            Next
+        End Using
+        Return False
+    End Function
+
     Public ReadOnly Property RemainingWIPAmount() As Double
         Get
             ' Cached once per instance like RemainingWIPExists, but without a lock. While

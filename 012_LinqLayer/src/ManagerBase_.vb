@@ -438,10 +438,10 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
 
   End Sub
   Private Sub ItemModifiedHandler(ByVal arg As ManagedObjectEventArgs(Of TEntity))
-    ' Only changes of Comprehensive severity or higher are handled. The predicate matches the
+    ' Only changes of Major severity are handled. The predicate matches the
     ' same record identity held in a different instance, so the copy that raised the event is
     ' never refreshed or removed by its own change.
-    If arg.Severity >= SeverityLevel.Comprehensive Then
+    If arg.Severity >= SeverityLevel.Major Then
       Dim itm As TEntity = Me.FirstOrDefault(Function(x) (x.Identity = arg.Identity AndAlso x.ItemGuid <> arg.ItemGuid))
 
       If itm IsNot Nothing Then
@@ -458,7 +458,7 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
 
   End Sub
   Private Sub ItemDeletedHandler(ByVal arg As ManagedObjectEventArgs(Of TEntity))
-    If arg.Severity >= SeverityLevel.Comprehensive Then
+    If arg.Severity >= SeverityLevel.Major Then
       Dim itm As TEntity = Me.FirstOrDefault(Function(x) (x.Identity = arg.Identity AndAlso x.ItemGuid <> arg.ItemGuid))
       If itm IsNot Nothing Then
         PostOrSendCallbackForDelete(itm)

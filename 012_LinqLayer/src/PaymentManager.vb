@@ -51,6 +51,20 @@ Public Class PaymentManager
     End Sub
 
     ''' <summary>
+    ''' Deposited False: the payments that no deposit holds yet (a deposit's available payments);
+    ''' True: the payments that some deposit holds.
+    ''' </summary>
+    Public Sub New(Deposited As Boolean)
+        MyBase.New()
+        Dim pmts = From x In db.tblPayments Where db.tblDepositPayments.Any(Function(y) If(y.fldDPPaymentID, 0) = x.fldPaymentID) = Deposited Order By (x.fldPaymentDate)
+        For Each pmt As tblPayment In pmts
+            Dim payment As New Payment(pmt)
+            Me.Add(payment)
+            AddHandler payment.SaveRequested, AddressOf Save
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Deposited only selects this overload. A payment linked more than once to the deposit is
     ''' added once per link.
     ''' </summary>

@@ -3398,6 +3398,18 @@ Partial Public Class Project
     p.Save()
   End Sub
 
+  ''' <summary>
+  ''' Renews the activity list reminders of the project's open assignments, after the project's
+  ''' contact or dates changed (ProjectManager runs it when AssignmentReminderNeedsUpdate is set).
+  ''' </summary>
+  Public Shared Sub CreateAssignmentReminder(ByVal projectID As Integer, Optional ByVal postponeRefresh As Boolean = False)
+    Using pam As New ProjectAssignmentManager(projectID, False)
+      For Each a As ProjectAssignment In pam
+        Utility.CreateActivityListEvent(a, postponeRefresh)
+      Next
+    End Using
+  End Sub
+
   Public Shared Function GetCurrentStatusStatusID(ProjectID As Integer) As Integer
     ' This shared version breaks begin-date ties by end date, not by begin time as the instance
     ' version does, so the two can pick different statuses.

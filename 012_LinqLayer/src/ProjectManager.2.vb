@@ -477,6 +477,16 @@ SKIP:
         ip.Dispose() : am.Dispose() : nm.Dispose() : info.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' The budget a rolled-over assignment takes from its source assignment (RolloverWorkList calls
+    ''' it when the project type copies budget information): estimate, rate, then the budget dollars.
+    ''' </summary>
+    Private Shared Sub CopyAssignmentFields(ByVal source As ProjectAssignment, ByVal destination As ProjectAssignment)
+        destination.TimeEstimate = source.TimeEstimate
+        destination.BudgetRate = source.BudgetRate
+        destination.BudgetDollars = source.BudgetDollars
+    End Sub
+
     Public Sub CopyProjectNotes(OldProjectID As Integer, NewProjectID As Integer)
         Dim ono As ProjectNotesManager = New ProjectNotesManager(OldProjectID)
         Dim nno As ProjectNotesManager = New ProjectNotesManager(NewProjectID)

@@ -326,10 +326,10 @@ Partial Public Class ProjectManager
 
         Dim loadFunc As Func(Of List(Of Project)) = Function()
                                                         Dim result As New List(Of Project)
-                                                        ' This overload builds each Project from an ID
-                                                        ' rather than from the loaded row.
+                                                        ' This overload builds each Project from the row
+                                                        ' of each ID the filter returns.
                                                         For Each projectid As Integer In db.GetProjectsMgrByFilter(ProjDesc, ProjAlias, Year, ContactID, usePartials)
-                                                            result.Add(New Project(projectid))
+                                                            result.Add(New Project(db.tblProjects.First(Function(p) p.fldProjectID = projectid)))
                                                         Next
                                                         Return result
                                                     End Function
@@ -346,7 +346,7 @@ Partial Public Class ProjectManager
                                                         ' and each Project is built from its ID. This
                                                         ' overload does not run FixCanAssign.
                                                         For Each projectid As Integer In selector(db).Select(Function(p) p.fldProjectID).ToList
-                                                            result.Add(New Project(projectid))
+                                                            result.Add(New Project(db.tblProjects.First(Function(p) p.fldProjectID = projectid)))
                                                         Next
                                                         Return result
                                                     End Function
@@ -597,6 +597,21 @@ Partial Public Class ProjectManager
             ' here if no handler is attached.
             RaiseEvent ProjectNeedsSyncToPortal(proj)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Moves the project's documents, in the background, to the folder the project's current details
+    ''' give (DocumentManager.Save moves every document flagged NeedsMoved).
+    ''' </summary>
+    Private Shared Sub UpdateDocumentsAsync(ByVal projectID As Integer)
+        Task.Factory.StartNew(Sub()
+                                  Using dm As New DocumentManager(projectID, DocumentManager.IDType.ProjectID)
+                                      For Each d In dm
+                                          d.NeedsMoved = True
+                                      Next
+                                      dm.Save()
+                                  End Using
+                              End Sub)
     End Sub
 
     Private Shared project_type As Type

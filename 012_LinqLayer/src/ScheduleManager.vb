@@ -51,8 +51,8 @@ Partial Public Class ScheduleManager
             ' is replaced by 3 and 5.
             If MyCompany.Cache.MyCompany.SchedulePopup Then
                 result.PopupOn = True
-                result.PopupUnit = MyCompany.Cache.MyCompany.SchedulePopupUnit
-                result.PopupValue = MyCompany.Cache.MyCompany.SchedulePopupValue
+                result.PopupUnit = MyCompany.Cache.MyCompany2.SchedulePopupUnit
+                result.PopupValue = MyCompany.Cache.MyCompany2.SchedulePopupValue
 
                 If result.PopupUnit = 0 Then result.PopupUnit = 3
                 If result.PopupValue = 0 Then result.PopupValue = 5

@@ -216,7 +216,7 @@ Public Class TimeCard
                     Dim rp As Boolean = nz(DLookup("fldProjectRequire", "tblMyCompanyInfo", "fldCompanyID = " & GetContactCompanyID(value)), False)
                     Dim sc As Boolean = nz(DLookup("fldTimeCardShowCompletedProjects", "tblMyCompanyInfo", "fldCompanyID= " & GetContactCompanyID(value)), False)
                     If rp Then
-                        Using pm As New ProjectManager(value, sc)
+                        Using pm As New ProjectManager(value.Value, sc)
                             ' A project is chosen automatically only when the company requires
                             ' projects, the contact has exactly one, and AutoPopulateProjects is
                             ' on.
@@ -734,6 +734,15 @@ Public Class TimeCard
             End If
         End Set
     End Property
+    ''' <summary>
+    ''' Invoice codes (InvoiceCodeID) whose cards never reach an invoice: the codes 2 and 3 that the
+    ''' billing loads of TimeCardManager leave out.
+    ''' </summary>
+    Public Enum InvoiceCode
+        NEVER = 2
+        RETAINER = 3
+    End Enum
+
     Public Property InvoiceCodeID As Integer
         Get
             Return nz(_TimeCardTable.fldTimeCardInvoiceCodeID, 0)
@@ -1092,7 +1101,7 @@ Public Class TimeCard
                     If EndTime <> NullDate Then
                         ' Minutes between the ends over 60, rounded to two places. For example,
                         ' 9:00 to 10:20 is 80 / 60 = 1.33.
-                        TotalTime = Math.Round(DateDiff(DateInterval.Minute, Me.StartTime, Me.EndTime) / 60, 2)
+                        TotalTime = Math.Round(DateDiff(DateInterval.Minute, Me.StartTime.Value, Me.EndTime.Value) / 60, 2)
                     End If
                 End If
             Catch ex As Exception

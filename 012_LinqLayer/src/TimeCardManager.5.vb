@@ -6,6 +6,9 @@ Partial Public Class TimeCardManager
     Inherits IRefreshableList(Of TimeCard)
 
     Partial Friend NotInheritable Class BillingQuery
+        Friend Manager As TimeCardManager
+        Friend InvoicedFilter As InvoicedType
+        Friend BillingClientID As Integer
 
         ''' <summary>
         ''' Returns the billing client's time cards filtered by invoiced status, newest first.

@@ -5,8 +5,8 @@ Partial Public Class TimeCardManager
 
     Public Function GetList(ByVal inv As InvoicedType) As List(Of TimeCard)
 
-        Dim empID As Integer = LinqDB.GetLoggedInEmployee.fldContactEmployeeID
-        Dim coid As Integer = LoggedInCoid
+        Dim empID As Integer = OTMy.EmployeeID
+        Dim coid As Integer = OTMy.CompanyID
 
         ' Every call after the first rebuilds the data context so later lists re-read the database
         ' instead of returning entities already cached by the old context. Only the very first

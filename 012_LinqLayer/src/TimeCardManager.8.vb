@@ -22,7 +22,7 @@ Partial Public Class TimeCardManager
         ' List for all contacts that have this client as a Billing Contact.
         Dim chc = (From c In db.tblContacts
                   Where c.fldBillingContactID = client.tblContact.fldContactID
-                  Select c.ContactID).ToList()
+                  Select c.fldContactID).ToList()
 
         ' Sort time cards by date and filter on the invoiced state.
         Select Case invoiceType

@@ -123,7 +123,7 @@ Partial Public Class TimeCardManager
                 ' arguments. Every Load overload sets client first, then clears the list and
                 ' fills it from that query.
                 Dim tcFunc = Function() As List(Of TimeCard)
-                                 Return (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)).ToList
+                                 Return (From tc In db.tblTimeCards Select New TimeCard(tc)).ToList
                              End Function
                 client = tcFunc
                 Me.Clear()
@@ -136,26 +136,26 @@ Partial Public Class TimeCardManager
         End Select
     End Sub
     Overloads Sub Load(ByVal idList As List(Of Integer))
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where idList.Contains(tc.fldTimeCardID)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where idList.Contains(tc.fldTimeCardID) Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal ProjectID As Integer, ByVal Invoiced As Boolean)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldProjectID = ProjectID AndAlso tc.fldInvoiced = Invoiced).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardProjectID = ProjectID AndAlso If(tc.fldTimeCardInvoiced, False) = Invoiced Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal EmployeeID As Integer)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldContactID = EmployeeID).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardEmployeeID = EmployeeID Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal dtDate As DateTime)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldContactID = EmployeeID AndAlso tc.fldTCDateTime.Value.ToShortDateString = dtDate.ToShortDateString).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardEmployeeID = EmployeeID AndAlso tc.fldTimeCardDate.Value.Date = dtDate.Date Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
 
@@ -165,17 +165,18 @@ Partial Public Class TimeCardManager
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal StartDate As DateTime, ByVal EndDate As DateTime)
         ' Both ends are inclusive and compare full date and time. An EndDate of midnight
         ' leaves out a 9:00 AM entry on that same day.
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldContactID = EmployeeID AndAlso
-                                   tc.fldTCDateTime >= StartDate AndAlso
-                                   tc.fldTCDateTime <= EndDate).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardEmployeeID = EmployeeID AndAlso
+                                   tc.fldTimeCardDate >= StartDate AndAlso
+                                   tc.fldTimeCardDate <= EndDate Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal BillingContactID As Integer, ByVal Invoiced As InvoicedType)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.tblProject.fldBillingContactID = BillingContactID AndAlso
-                                   (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Join c In db.tblContacts On tc.fldTimeCardContactID Equals c.fldContactID
+                               Where c.fldBillingContactID = BillingContactID AndAlso
+                                   ((Invoiced = InvoicedType.Dont_Care OrElse Invoiced = InvoicedType.Include_Non_Billable OrElse (If(tc.fldTimeCardInvoiceID, 0) <> 0) = (Invoiced = InvoicedType.Invoiced)) AndAlso Not db.valTblWorkCodes.Any(Function(w) w.fldWorkCodeID = If(tc.fldTimeCardWorkCodeID, 0) AndAlso If(w.fldPaidTimeOff, False))) Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
@@ -183,94 +184,97 @@ Partial Public Class TimeCardManager
     'BillingContactID refers to dropshippers;
     'Maybe the original billing contact is inactive or hasn't had a reason to create an invoice for the project, but the dropshipper needed one;
     Overloads Sub Load(ByVal BillingContactID As Integer, ByVal employeeID As Integer, ByVal Invoiced As InvoicedType)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.tblProject.fldBillingContactID = BillingContactID AndAlso tc.tblProject.fldPrimContactID = employeeID AndAlso
-                                   (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Join c In db.tblContacts On tc.fldTimeCardContactID Equals c.fldContactID
+                               Where c.fldBillingContactID = BillingContactID AndAlso tc.fldTimeCardEmployeeID = employeeID AndAlso
+                                   ((Invoiced = InvoicedType.Dont_Care OrElse Invoiced = InvoicedType.Include_Non_Billable OrElse (If(tc.fldTimeCardInvoiceID, 0) <> 0) = (Invoiced = InvoicedType.Invoiced)) AndAlso Not db.valTblWorkCodes.Any(Function(w) w.fldWorkCodeID = If(tc.fldTimeCardWorkCodeID, 0) AndAlso If(w.fldPaidTimeOff, False))) Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
 
     Overloads Sub Load(ByVal BillingContactIDs As List(Of Integer), ByVal Invoiced As InvoicedType)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where BillingContactIDs.Contains(tc.tblProject.fldBillingContactID) AndAlso
-                                     (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Join c In db.tblContacts On tc.fldTimeCardContactID Equals c.fldContactID
+                               Where BillingContactIDs.Contains(If(c.fldBillingContactID, 0)) AndAlso
+                                     ((Invoiced = InvoicedType.Dont_Care OrElse Invoiced = InvoicedType.Include_Non_Billable OrElse (If(tc.fldTimeCardInvoiceID, 0) <> 0) = (Invoiced = InvoicedType.Invoiced)) AndAlso Not db.valTblWorkCodes.Any(Function(w) w.fldWorkCodeID = If(tc.fldTimeCardWorkCodeID, 0) AndAlso If(w.fldPaidTimeOff, False))) Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
 
     Overloads Sub Load(ByVal BillingContactID As Integer, ByVal Invoiced As InvoicedType, ByVal startDate As DateTime, ByVal endDate As DateTime)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.tblProject.fldBillingContactID = BillingContactID AndAlso
-                                   (If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False) AndAlso
-                                   tc.fldTCDateTime >= startDate AndAlso
-                                   tc.fldTCDateTime <= endDate).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Join c In db.tblContacts On tc.fldTimeCardContactID Equals c.fldContactID
+                               Where c.fldBillingContactID = BillingContactID AndAlso
+                                   ((Invoiced = InvoicedType.Dont_Care OrElse Invoiced = InvoicedType.Include_Non_Billable OrElse (If(tc.fldTimeCardInvoiceID, 0) <> 0) = (Invoiced = InvoicedType.Invoiced)) AndAlso Not db.valTblWorkCodes.Any(Function(w) w.fldWorkCodeID = If(tc.fldTimeCardWorkCodeID, 0) AndAlso If(w.fldPaidTimeOff, False))) AndAlso
+                                   tc.fldTimeCardDate >= startDate AndAlso
+                                   tc.fldTimeCardDate <= endDate Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
         Call AddEventHandlers()
     End Sub
     Overloads Sub Load(ByVal Invoiced As InvoicedType)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced
-                               ).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where (Invoiced = InvoicedType.Dont_Care OrElse Invoiced = InvoicedType.Include_Non_Billable OrElse (If(tc.fldTimeCardInvoiceID, 0) <> 0) = (Invoiced = InvoicedType.Invoiced))
+                               Select New TimeCard(tc)).ToList
 
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal Invoiced As InvoicedType, current As Boolean)
         ' Unlike the single-argument overload, this one leaves out PTO entries.
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where If(Invoiced = InvoicedType.ProjTable, tc.fldInvoiced, tc.InvoiceID IsNot Nothing) = Invoiced AndAlso tc.fldPTO = False
-                               ).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where (Invoiced = InvoicedType.Dont_Care OrElse Invoiced = InvoicedType.Include_Non_Billable OrElse (If(tc.fldTimeCardInvoiceID, 0) <> 0) = (Invoiced = InvoicedType.Invoiced)) AndAlso Not db.valTblWorkCodes.Any(Function(w) w.fldWorkCodeID = If(tc.fldTimeCardWorkCodeID, 0) AndAlso If(w.fldPaidTimeOff, False))
+                               Select New TimeCard(tc)).ToList
 
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal Invoice As Invoice)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.InvoiceID = Invoice.InvoiceID).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardInvoiceID = Invoice.InvoiceID Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal Invoices As List(Of Invoice))
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where Invoices.Any(Function(inv) inv.InvoiceID = tc.InvoiceID)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where Invoices.Select(Function(inv) inv.InvoiceID).Contains(If(tc.fldTimeCardInvoiceID, 0)) Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal dtDate As DateTime, ByVal IncludePTO As Boolean)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where (tc.fldContactID = EmployeeID AndAlso shouldloadtimecard(EmployeeID)) AndAlso
-                                     tc.fldTCDateTime.Value.ToShortDateString = dtDate.ToShortDateString AndAlso
-                                     tc.fldPTO = If(IncludePTO, tc.fldPTO, False)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardEmployeeID = EmployeeID AndAlso
+                                     tc.fldTimeCardDate.Value.Date = dtDate.Date AndAlso
+                                     (IncludePTO OrElse Not db.valTblWorkCodes.Any(Function(w) w.fldWorkCodeID = If(tc.fldTimeCardWorkCodeID, 0) AndAlso If(w.fldPaidTimeOff, False))) Select New TimeCard(tc)).ToList
 
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal ContactID As Integer, ByVal ProjectID As Integer, ByVal WorkCodeIDs As List(Of Integer))
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldContactID = ContactID AndAlso
-                                     tc.fldProjectID = ProjectID AndAlso
-                                     WorkCodeIDs.Contains(tc.fldWorkCodeID)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardContactID = ContactID AndAlso
+                                     tc.fldTimeCardProjectID = ProjectID AndAlso
+                                     WorkCodeIDs.Contains(If(tc.fldTimeCardWorkCodeID, 0)) Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal ContactID As Integer, ByVal ProjectIDs As List(Of Integer), ByVal WorkCodeIDs As List(Of Integer), ByVal StartDate As DateTime, ByVal EndDate As DateTime)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldContactID = ContactID AndAlso
-                                     ProjectIDs.Contains(tc.fldProjectID) AndAlso
-                                     WorkCodeIDs.Contains(tc.fldWorkCodeID) AndAlso
-                                     tc.fldTCDateTime >= StartDate AndAlso
-                                     tc.fldTCDateTime <= EndDate).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardContactID = ContactID AndAlso
+                                     ProjectIDs.Contains(If(tc.fldTimeCardProjectID, 0)) AndAlso
+                                     WorkCodeIDs.Contains(If(tc.fldTimeCardWorkCodeID, 0)) AndAlso
+                                     tc.fldTimeCardDate >= StartDate AndAlso
+                                     tc.fldTimeCardDate <= EndDate Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
 
 
     Overloads Sub Load(ByVal StartDate As DateTime, ByVal EndDate As DateTime, Optional ByVal InvoicedOnly As Boolean = False)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldTCDateTime >= StartDate AndAlso
-                                     tc.fldTCDateTime <= EndDate AndAlso
-                                     If(InvoicedOnly, tc.fldInvoiced = True, True)).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardDate >= StartDate AndAlso
+                                     tc.fldTimeCardDate <= EndDate AndAlso
+                                     (Not InvoicedOnly OrElse If(tc.fldTimeCardInvoiced, False)) Select New TimeCard(tc)).ToList
 
         Me.Clear()
         Me.AddRange(client.Invoke())
@@ -278,23 +282,25 @@ Partial Public Class TimeCardManager
 
 
     Overloads Sub Load(ByVal EmployeeID As Integer, ByVal ProjectID As Integer)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where tc.fldContactID = EmployeeID AndAlso
-                                     tc.fldProjectID = ProjectID).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where tc.fldTimeCardEmployeeID = EmployeeID AndAlso
+                                     tc.fldTimeCardProjectID = ProjectID Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
 
     Overloads Sub Load(ByVal ID As Integer, ByVal idT As IDType)
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(Function(db As PelriNorDataContext) db.tblTimeCards, True)
-                               Where If(idT = IDType.TimeCard, tc.fldTimeCardID, If(idT = IDType.Employee, tc.fldContactID, tc.fldProjectID)) = ID).ToList
+        client = Function() (From tc In db.tblTimeCards
+                               Where If(idT = IDType.ContactID, tc.fldTimeCardContactID, If(idT = IDType.ProjectID, tc.fldTimeCardProjectID, If(idT = IDType.InvoiceID, tc.fldTimeCardInvoiceID,
+                                     If(idT = IDType.WorkCodeID, tc.fldTimeCardWorkCodeID, If(idT = IDType.EmployeeID, tc.fldTimeCardEmployeeID, tc.LineItemID))))) = ID
+                               Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub
     Overloads Sub Load(ByVal selector As System.Func(Of PelriNorDataContext, IQueryable(Of tblTimeCard)))
         ' The filter comes entirely from the caller's selector and is rerun as given on
         ' refresh.
-        client = Function() (From tc In LoadQuery(Of tblTimeCard)(selector)).ToList
+        client = Function() (From tc In selector(db) Select New TimeCard(tc)).ToList
         Me.Clear()
         Me.AddRange(client.Invoke())
     End Sub

@@ -18,10 +18,10 @@ Imports LinqLayer.OTMy 'Please do not remove this. This is needed for the Window
 Imports OTEntities
 
 Partial Public Module Utility
-    Private CompanyIDCacheLock As Object
-    Private CompanyIDCache As Dictionary(Of Integer, Integer)
-    Private DecimalPlacesCache As Dictionary(Of Integer, Integer)
-    Private DecimalPlacesActualCache As Dictionary(Of Integer, Integer)
+    Private CompanyIDCacheLock As New Object
+    Private CompanyIDCache As New Dictionary(Of Integer, Integer)
+    Private DecimalPlacesCache As New Dictionary(Of Integer, Integer)
+    Private DecimalPlacesActualCache As New Dictionary(Of Integer, Integer)
 
     ''' <summary>
     ''' The result always ends with a backslash.
@@ -160,7 +160,7 @@ Partial Public Module Utility
             ' rule, or an ACL that cannot be read, gives False.
             Dim acl As AuthorizationRuleCollection = Directory.GetAccessControl(folderLocation).GetAccessRules(True, True, GetType(NTAccount))
             For Each rules As System.Security.AccessControl.FileSystemAccessRule In acl
-                If rules.AccessControlType = Security.AccessControl.AccessControlType.Allow Then
+                If rules.AccessControlType = System.Security.AccessControl.AccessControlType.Allow Then
                     GetWritePermission = True
                     Exit Function
                 End If
@@ -460,6 +460,16 @@ Partial Public Module Utility
         ' The last part of the domain must be 2 to 4 letters.
         Return RunRegex(s, "^[A-Za-z0-9_\+-]+(\.[A-Za-z0-9_\+-]+)*@[A-Za-z0-9-]+(\.[A-Za-z0-9-]+)*\.([A-Za-z]{2,4})$")
     End Function
+    ''' <summary>
+    ''' The desktop mail client SendEmailUsingOutlook drives. There is no COM here, so asking for it
+    ''' throws and SendEmailUsingOutlook reports that nothing was sent.
+    ''' </summary>
+    Private ReadOnly Property OutlookApp As Object
+        Get
+            Throw New NotSupportedException("Outlook is not available on this machine.")
+        End Get
+    End Property
+
     Public Function SendEmailUsingOutlook(ByVal SendTo As String, ByVal Subject As String, ByVal Body As String) As Boolean
         Try
             With OutlookApp

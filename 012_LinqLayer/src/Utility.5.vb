@@ -6,7 +6,8 @@ Imports NLog
 Partial Public Module Utility
     Private _db As PelriNorDataContext
 
-    Private _ActivityForm As WPFActivityList
+    ' Held as Object so that this module loads where WPF is absent (Mono); ActivityForm casts it.
+    Private _ActivityForm As Object
     Private BillingRateCache As BillingRateDictionary
     Private _isSample As Nullable(Of Boolean)
 
@@ -15,8 +16,8 @@ Partial Public Module Utility
     Private _loggingFactory As NLog.LogFactory
     Private _objectLoggingFactory As NLog.LogFactory
 
-    Private _loggers As Dictionary(Of String, NLog.Logger)
-    Private _objectLoggers As Dictionary(Of String, NLog.Logger)
+    Private _loggers As New Dictionary(Of String, NLog.Logger)
+    Private _objectLoggers As New Dictionary(Of String, NLog.Logger)
     Public Sub SetupLogger()
         Dim loggingConfig As NLog.Config.LoggingConfiguration = New NLog.Config.LoggingConfiguration()
         Dim logFileLayout As String = "${longdate} [${level:uppercase=true}] ${logger}: ${message}${onexception:inner= ${exception:format=ToString}"

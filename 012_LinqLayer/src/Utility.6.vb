@@ -156,6 +156,10 @@ Partial Public Module Utility
         End If
     End Sub
 
+    Private Sub DoDisplayStatusText(ByVal title As String, ByVal note As String)
+        DisplayStatusText(note, title)
+    End Sub
+
     Public Sub DisplayStatusText2(ByVal Title As String, ByVal Note As String)
         Dim stb = New StatusTextDelegate(AddressOf DoDisplayStatusText)
 

@@ -13,7 +13,7 @@ Partial Public Module Utility
         ' the company setting does not require finished checklists. The count only decides
         ' anything when that setting is on.
         Using ClManager As New CheckListManager(a.ID, a.EventTypeID)
-            AllChekListsCompleted = IIf(_cache.MyCompany2.CompleteCheckListBeforeTask, ClManager.Count(Function(c) Not c.Completed) = 0, True)
+            AllChekListsCompleted = IIf(MyCompany.Cache.MyCompany2.CompleteCheckListBeforeTask, ClManager.Where(Function(c) Not c.Completed).Count = 0, True)
         End Using
 
         ' Only calls, to-dos and appointments are held back by unfinished checklist items. Project
@@ -500,41 +500,37 @@ Partial Public Module Utility
     ''' </summary>
     Public Sub CreateActivityListEventAsync(ByVal c As Calls, Optional PostponeRefresh As Boolean = False)
         Task.Factory.Start(Sub()
-                               CreateActivityListEvent(c.AppointmentID, PostponeRefresh)
+                               CreateActivityListEvent(c, PostponeRefresh)
                            End Sub)
     End Sub
     Public Sub CreateActivityListEventAsync(ByVal n As ProjectNotes, Optional PostponeRefresh As Boolean = False)
         Task.Factory.Start(Sub()
-                               ' Project notes pass ProjectNoteID rather than an appointment ID,
-                               ' together with the note's activity-list employee.
-                               CreateActivityListEvent(n.ProjectNoteID, n.ActivityListEmployeeID, PostponeRefresh)
+                               ' Project notes pass the note's activity-list employee as well.
+                               CreateActivityListEvent(n, n.ActivityListEmployeeID, PostponeRefresh)
                            End Sub)
     End Sub
     Public Sub CreateActivityListEventAsync(ByVal n As Note, Optional PostponeRefresh As Boolean = False)
         Task.Factory.Start(Sub()
-                               CreateActivityListEvent(n.AppointmentID, n.ActivityListEmployeeID, PostponeRefresh)
+                               CreateActivityListEvent(n, n.ActivityListEmployeeID, PostponeRefresh)
                            End Sub)
     End Sub
     Public Sub CreateActivityListEventAsync(ByVal td As ToDo, Optional PostponeRefresh As Boolean = False)
         Task.Factory.Start(Sub()
-                               CreateActivityListEvent(td.AppointmentID, PostponeRefresh)
+                               CreateActivityListEvent(td, PostponeRefresh)
                            End Sub)
     End Sub
 
-    ''' <summary>
-    ''' A document's event is created from its DocumentID.
-    ''' </summary>
     Public Sub CreateActivityListEventAsync(ByVal d As Document, Optional PostponeRefresh As Boolean = False)
         Task.Factory.Start(Sub()
-                               CreateActivityListEvent(d.DocumentID, PostponeRefresh)
+                               CreateActivityListEvent(d, PostponeRefresh)
                            End Sub)
     End Sub
 
     Public Sub CreateActivityListEventAsync(ByVal p As Project, Optional PostponeRefresh As Boolean = False)
-        Task.Factory.Start(Sub() CreateActivityListEvent(p.ProjectID, PostponeRefresh))
+        Task.Factory.Start(Sub() CreateActivityListEvent(p, PostponeRefresh))
     End Sub
     Public Sub CreateActivityListEventAsync(ByVal p As Project, ByVal eventType As Integer, Optional PostponeRefresh As Boolean = False)
-        Task.Factory.Start(Sub() CreateActivityListEvent(p.ProjectID, eventType, PostponeRefresh))
+        Task.Factory.Start(Sub() CreateActivityListEvent(p, eventType, PostponeRefresh))
     End Sub
 
 

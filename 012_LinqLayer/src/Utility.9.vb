@@ -20,17 +20,17 @@ Partial Public Module Utility
     Public Const PELRINOR_TITLE As String = "PelriNor™"
 
     Public Sub CreateActivityListEventAsync(a As ProjectAssignment, Optional PostponeRefresh As Boolean = False)
-        ' The lambda captures the object, so StatusID is read when the task runs, not when this
+        ' The lambda captures the object, so it is read when the task runs, not when this
         ' method is called. Nothing awaits or observes the task.
-        Task.Factory.StartNew(Sub() CreateActivityListEvent(a.StatusID, PostponeRefresh))
+        Task.Factory.StartNew(Sub() CreateActivityListEvent(a, PostponeRefresh))
     End Sub
 
     Public Sub CreateActivityListEventAsync(s As Schedule, Optional PostponeRefresh As Boolean = False)
-        Task.Factory.StartNew(Sub() CreateActivityListEvent(s.AppointmentID, PostponeRefresh))
+        Task.Factory.StartNew(Sub() CreateActivityListEvent(s, PostponeRefresh))
     End Sub
 
     Public Sub CreateActivityListEventAsync(dr As DocumentReview, Optional PostponeRefresh As Boolean = False)
-        Task.Factory.StartNew(Sub() CreateActivityListEvent(dr.DocumentReviewID, PostponeRefresh))
+        Task.Factory.StartNew(Sub() CreateActivityListEvent(dr, PostponeRefresh))
     End Sub
 
     Public Function GetUnhandledFile() As FileInfo
@@ -524,6 +524,49 @@ Partial Public Module Utility
         Return newText
     End Function
 
+    ''' <summary>
+    ''' The bitmap as a frozen WPF image (PNG-encoded in memory), for WPF bindings.
+    ''' </summary>
+    Public Function GetBitmapImageFromBitmap(ByVal bmp As Bitmap) As System.Windows.Media.Imaging.BitmapImage
+        Dim img As New System.Windows.Media.Imaging.BitmapImage
+        Using ms As New MemoryStream
+            bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+            ms.Position = 0
+            img.BeginInit()
+            img.CacheOption = System.Windows.Media.Imaging.BitmapCacheOption.OnLoad
+            img.StreamSource = ms
+            img.EndInit()
+        End Using
+        img.Freeze()
+        Return img
+    End Function
+
+    ''' <summary>
+    ''' A letterhead drawn from the office's name and address lines, as
+    ''' FormLetterTemplate.CreateLetterheadFromText draws it, centred on a white width x height image
+    ''' with fonts scaled to the height.
+    ''' </summary>
+    Public Function CreateLetterheadImageFromText(ByVal CompanyID As Integer, ByVal width As Integer, ByVal height As Integer) As Image
+        Dim co = MyCompany.Cache(CompanyID).MyCompany1
+        Dim address As String = co.AddressLine1
+        If Not Trim(co.AddressLine2) = "" Then address &= ", " & co.AddressLine2
+        Dim lines() As String = {co.CompanyName, address, String.Format("{0}, {1} {2}", co.City, co.State, co.Zip)}
+        Dim image1 As New Bitmap(width, height)
+        Using g As Graphics = Graphics.FromImage(image1),
+              nameFont As New Font("Arial", CSng(height / 6), FontStyle.Bold, GraphicsUnit.Pixel),
+              textFont As New Font("Arial", CSng(height / 8), GraphicsUnit.Pixel)
+            g.FillRectangle(Brushes.White, 0, 0, width, height)
+            Dim y As Single = CSng(height / 20)
+            For i As Integer = 0 To lines.Length - 1
+                Dim f As Font = If(i = 0, nameFont, textFont)
+                Dim size As SizeF = g.MeasureString(lines(i), f)
+                g.DrawString(lines(i), f, Brushes.Black, (width - size.Width) / 2, y)
+                y += size.Height + CSng(height / 40)
+            Next
+        End Using
+        Return image1
+    End Function
+
     Public Function ConvertImageToByte(ByVal img As Image) As Byte()
         Dim inBytes As Byte() = Nothing
         ' CInt of the OLE date drops the time of day, so every call on the same day uses the same
@@ -543,10 +586,10 @@ Partial Public Module Utility
         Return inBytes
     End Function
 
-    Private _letterheadBytes As Dictionary(Of Integer, Byte())
+    Private _letterheadBytes As New Dictionary(Of Integer, Byte())
 
-    Private _letterheadTTL As Dictionary(Of Integer, Date)
-    Private _letterheadSize As Dictionary(Of Integer, Size)
+    Private _letterheadTTL As New Dictionary(Of Integer, Date)
+    Private _letterheadSize As New Dictionary(Of Integer, Size)
 
     ''' <summary>
     ''' Letterhead bytes are cached per company ID along with the time they were built and their

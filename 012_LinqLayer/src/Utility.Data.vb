@@ -148,9 +148,27 @@ Partial Public Module Utility
     Public Function DTable(sql As String, ParamArray params() As SqlParameter) As DataTable
         Return ScalarConnection.DTable(sql, params)
     End Function
+
+    ''' <summary>
+    ''' The first row the query returns, or Nothing when it returns none.
+    ''' </summary>
+    Public Function DRow(sql As String, ParamArray params() As SqlParameter) As DataRow
+        Dim dt As DataTable = DTable(sql, params)
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then Return Nothing
+        Return dt.Rows(0)
+    End Function
 #End Region
 
 #Region "Environment"
+    ''' <summary>
+    ''' The major version number of the running operating system (Windows: 6 from Vista on).
+    ''' </summary>
+    Public ReadOnly Property WindowsVersion As Integer
+        Get
+            Return Environment.OSVersion.Version.Major
+        End Get
+    End Property
+
     ''' <summary>
     ''' True for the sample database shipped with the program, whose name contains "Sample".
     ''' </summary>
@@ -168,7 +186,7 @@ Partial Public Module Utility
     ''' </summary>
     Public Property ActivityForm As WPFActivityList
         Get
-            Return _ActivityForm
+            Return DirectCast(_ActivityForm, WPFActivityList)
         End Get
         Set(value As WPFActivityList)
             _ActivityForm = value
@@ -254,6 +272,20 @@ Partial Public Module Utility
         End If
         _progressForm = Nothing
     End Sub
+#End Region
+
+#Region "Background work"
+    ''' <summary>
+    ''' The data layer's background task queue (Tasks.TaskQueue "linqlayer_core"); jobs added to it
+    ''' run one at a time on its worker thread.
+    ''' </summary>
+    Public ReadOnly Property Queue As Tasks.TaskQueue
+        Get
+            Dim q = Tasks.TaskQueue.Instance(Tasks.TaskQueue.Constants.LINQLAYER_CORE)
+            q.Start()
+            Return q
+        End Get
+    End Property
 #End Region
 
 End Module

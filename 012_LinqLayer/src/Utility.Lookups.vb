@@ -217,6 +217,13 @@ Partial Public Module Utility
         Return If(forHTML, Web.HttpUtility.HtmlEncode(line), line)
     End Function
 
+    ''' <summary>
+    ''' The invoice's open balance: its total less the payments applied to it (Invoice.Balance).
+    ''' </summary>
+    Public Function GetInvoiceBalance(inv As Invoice) As Double
+        Return inv.Balance
+    End Function
+
     Public Function GetMyCompanyPhone(companyID As Integer, forHTML As Boolean) As String
         Dim phone As String = MyCompany.Cache(companyID).MyCompany1.VoicePhone1
         Return If(forHTML, Web.HttpUtility.HtmlEncode(phone), phone)
@@ -249,6 +256,25 @@ Partial Public Module Utility
     Public Function StripNumber(value As String) As String
         If value Is Nothing Then Return ""
         Return New String(value.Where(Function(c) Char.IsDigit(c)).ToArray)
+    End Function
+
+    ''' <summary>
+    ''' A US federal employer ID: nine digits become "12-3456789"; anything else is returned as given.
+    ''' </summary>
+    Public Function FormatFEIN(value As String) As String
+        Dim digits As String = StripNumber(value)
+        If digits.Length <> 9 Then Return nz(value, "").ToString
+        Return digits.Substring(0, 2) & "-" & digits.Substring(2)
+    End Function
+
+    ''' <summary>
+    ''' A Canadian business number: with style 0, nine digits become "123 456 789"; anything else is
+    ''' returned as given.
+    ''' </summary>
+    Public Function FormatCanadaFEIN(value As String, style As Integer) As String
+        Dim digits As String = StripNumber(value)
+        If style <> 0 OrElse digits.Length <> 9 Then Return nz(value, "").ToString
+        Return String.Format("{0} {1} {2}", digits.Substring(0, 3), digits.Substring(3, 3), digits.Substring(6))
     End Function
 
     ''' <summary>

@@ -36,9 +36,11 @@ Partial Public Module Utility
     End Enum
 
     ''' <summary>
-    ''' Which occurrence of the weekday within the month a monthly or yearly delivery uses.
+    ''' Which occurrence of the weekday within the month a monthly or yearly delivery uses (None: a
+    ''' schedule that does not use one; unset settings hold it and serialize as such).
     ''' </summary>
     Public Enum AutomationInstance
+        None = 0
         First = 1
         Second = 2
         Third = 3
@@ -47,6 +49,7 @@ Partial Public Module Utility
     End Enum
 
     Public Enum AutomationMonths
+        None = 0
         January = 1
         February = 2
         March = 3

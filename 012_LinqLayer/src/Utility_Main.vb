@@ -101,9 +101,21 @@ Partial Public Module Utility
 
     End Function
 
+    Private Delegate Sub BeginActivityListRefresh()
+
+    ''' <summary>
+    ''' Queued by CompleteActivityListEvent(Schedule) once an employee's copy of a completed
+    ''' appointment has been saved: the employee's activity row is stored as done, so another
+    ''' manager's context that still holds it open reads it completed.
+    ''' </summary>
+    Private Sub DelayedUpdateSchedule(ByVal employeeID As Integer, ByVal activityID As Integer)
+        RunSQL("UPDATE tblCurrentEvents SET fldDone = 1 WHERE fldEventID = @p0 AND fldEmployeeID = @p1",
+               New SqlParameter("@p0", activityID), New SqlParameter("@p1", employeeID))
+    End Sub
+
     Public Sub RefreshActivityList()
 
-        If Not ActivityForm Is Nothing Then
+        If _ActivityForm IsNot Nothing Then
             ' The list belongs to the WPF form, so the refresh is queued and then marshalled onto
             ' the form's dispatcher. Nothing happens when the form is not open.
             Queue.Add(Sub() ActivityForm.Dispatcher.Invoke(New BeginActivityListRefresh(AddressOf ActivityForm.Filter)), "RefreshActivityList", False)

@@ -160,17 +160,7 @@ Partial Public Class WPFActivityList
 
 #Region "Images"
     Private Shared Function ToImage(ByVal bmp As System.Drawing.Bitmap) As BitmapImage
-        Dim img As New BitmapImage
-        Using ms As New IO.MemoryStream
-            bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
-            ms.Position = 0
-            img.BeginInit()
-            img.CacheOption = BitmapCacheOption.OnLoad
-            img.StreamSource = ms
-            img.EndInit()
-        End Using
-        img.Freeze()
-        Return img
+        Return Utility.GetBitmapImageFromBitmap(bmp)
     End Function
 
     Private Shared Sub SetImage(ByVal target As System.Windows.Controls.Image, ByVal bmp As System.Drawing.Bitmap)

@@ -54,6 +54,8 @@ namespace SqlServerStandIn
             {
                 "CREATE DATABASE IF NOT EXISTS `" + database + "`",
                 "CREATE DATABASE IF NOT EXISTS sys",
+                // procedures and inline table-valued functions, kept as T-SQL (Routines.cs)
+                "CREATE TABLE IF NOT EXISTS sys.tsql_routines (name VARCHAR(128) PRIMARY KEY, kind VARCHAR(2), params LONGTEXT, body LONGTEXT)",
                 "CREATE OR REPLACE VIEW sys.tables AS SELECT CRC32(TABLE_NAME) AS object_id, TABLE_NAME AS name, CREATE_TIME AS create_date FROM information_schema.TABLES WHERE " + schema + " AND TABLE_TYPE = 'BASE TABLE'",
                 "CREATE OR REPLACE VIEW sys.columns AS SELECT CRC32(TABLE_NAME) AS object_id, COLUMN_NAME AS name, ORDINAL_POSITION AS column_id, "
                     + "IF(EXTRA LIKE '%auto_increment%', 1, 0) AS is_identity, IF(IS_NULLABLE = 'YES', 1, 0) AS is_nullable, "
@@ -64,7 +66,9 @@ namespace SqlServerStandIn
                     + "FROM information_schema.COLUMNS WHERE " + schema + " AND TABLE_NAME <> 'sysobjects'",
                 "CREATE OR REPLACE VIEW sys.indexes AS SELECT DISTINCT CRC32(TABLE_NAME) AS object_id, INDEX_NAME AS name, IF(NON_UNIQUE = 0, 1, 0) AS is_unique FROM information_schema.STATISTICS WHERE " + schema,
                 "CREATE OR REPLACE VIEW sys.sysobjects AS SELECT CRC32(TABLE_NAME) AS id, TABLE_NAME AS name, IF(TABLE_TYPE = 'VIEW', 'V', 'U') AS xtype FROM information_schema.TABLES WHERE " + schema
-                    + " UNION ALL SELECT CRC32(ROUTINE_NAME), ROUTINE_NAME, IF(ROUTINE_TYPE = 'FUNCTION', 'FN', 'P') FROM information_schema.ROUTINES WHERE ROUTINE_SCHEMA = '" + database + "' AND ROUTINE_NAME <> 'OBJECT_ID'",
+                    + " UNION ALL SELECT CRC32(ROUTINE_NAME), ROUTINE_NAME, IF(ROUTINE_TYPE = 'FUNCTION', 'FN', 'P') FROM information_schema.ROUTINES WHERE ROUTINE_SCHEMA = '" + database + "' AND ROUTINE_NAME <> 'OBJECT_ID'"
+                    + " UNION ALL SELECT CRC32(name), name, kind FROM sys.tsql_routines"
+                    + " UNION ALL SELECT CRC32(TRIGGER_NAME), TRIGGER_NAME, 'TR' FROM information_schema.TRIGGERS WHERE TRIGGER_SCHEMA = '" + database + "' AND TRIGGER_NAME NOT LIKE '%\\_\\_%'",
                 "CREATE OR REPLACE VIEW `" + database + "`.sysobjects AS SELECT * FROM sys.sysobjects",
                 "CREATE OR REPLACE FUNCTION `" + database + "`.OBJECT_ID(objectName VARCHAR(400)) RETURNS BIGINT READS SQL DATA "
                     + "RETURN (SELECT id FROM sys.sysobjects WHERE name = REPLACE(REPLACE(SUBSTRING_INDEX(objectName, '.', -1), '[', ''), ']', '') LIMIT 1)",

@@ -2,8 +2,10 @@
 // statements and rewrites only what MariaDB lacks or reads differently: [names], N'' and US date
 // literals, TOP, string '+', GETDATE(), ISNULL, LEN, CHARINDEX, CONVERT/CAST types, DATEADD/DATEDIFF/
 // DATEPART, SCOPE_IDENTITY()/@@IDENTITY, NEWID(), IIF, SET options, BEGIN/COMMIT/ROLLBACK TRAN,
-// DECLARE @v, SELECT @v = ..., UPDATE ... FROM, table hints and the basic T-SQL column types of
-// CREATE/ALTER TABLE. Parameters (@name) become positional ? markers with their values.
+// DECLARE @v, DECLARE @t TABLE (a temporary table), SELECT @v = ..., UPDATE ... FROM, table hints, PATINDEX,
+// STUFF, DATENAME, ISNUMERIC, DBCC CHECKIDENT and the basic T-SQL column types of CREATE/ALTER TABLE
+// (rowversion too). Parameters (@name) become positional ? markers with their values. Procedures,
+// functions and triggers: Routines.cs.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -23,14 +25,15 @@ namespace SqlServerStandIn
         public List<object> Values = new List<object>();
     }
 
-    internal static class TSqlRewriter
+    internal static partial class TSqlRewriter
     {
-        private enum K { Word, Ident, Str, Num, Var, SysVar, Op }
+        internal enum K { Word, Ident, Str, Num, Var, SysVar, Op }
 
-        private sealed class Tok
+        internal sealed class Tok
         {
             public K Kind;
             public string Text; // Word/Num/Op as written; Ident and Str unquoted; Var/SysVar with the @
+            public int Pos;     // where it starts in the batch
             public string Upper => Text.ToUpperInvariant();
         }
 
@@ -70,15 +73,35 @@ namespace SqlServerStandIn
         public static List<Statement> Translate(string sql, IDictionary<string, object> parameters, Schema schema)
         {
             var statements = new List<Statement>();
-            foreach (List<Tok> part in Split(Tokenize(sql)))
+            List<Tok> tokens = Tokenize(sql);
+            // CREATE PROCEDURE / FUNCTION / TRIGGER take the whole batch (Routines.cs)
+            if (DefinesRoutine(tokens))
             {
-                int pos = 0;
-                List<Node> nodes = Parse(part, ref pos);
-                if (pos < part.Count) throw new FormatException("Incorrect syntax near ')'.");
-                FoldNames(nodes, schema.Tables);
-                statements.Add(new Translator(parameters, schema.TextColumns).Statement(nodes));
+                statements.Add(DefineRoutine(sql, tokens, schema));
+                return statements;
+            }
+            var tableVariables = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            foreach (List<Tok> part in Split(tokens))
+            {
+                if (IsWord(part[0], "EXEC") || IsWord(part[0], "EXECUTE"))
+                {
+                    statements.AddRange(Exec(part, parameters, schema));
+                    continue;
+                }
+                statements.Add(TranslateStatement(part, parameters, schema, tableVariables, null));
             }
             return statements;
+        }
+
+        private static Statement TranslateStatement(List<Tok> part, IDictionary<string, object> parameters, Schema schema,
+            HashSet<string> tableVariables, IDictionary<string, string> locals)
+        {
+            int pos = 0;
+            List<Node> nodes = Parse(part, ref pos);
+            if (pos < part.Count) throw new FormatException("Incorrect syntax near ')'.");
+            InlineTableFunctions(nodes, schema);
+            FoldNames(nodes, schema.Tables);
+            return new Translator(parameters, schema.TextColumns, tableVariables, locals, schema.Tables).Statement(nodes);
         }
 
         // ---- tokens ----
@@ -123,7 +146,7 @@ namespace SqlServerStandIn
                         }
                         text.Append(s[j++]);
                     }
-                    list.Add(new Tok { Kind = c == '\'' ? K.Str : K.Ident, Text = text.ToString() });
+                    list.Add(new Tok { Kind = c == '\'' ? K.Str : K.Ident, Text = text.ToString(), Pos = i });
                     i = j + 1;
                     continue;
                 }
@@ -132,7 +155,7 @@ namespace SqlServerStandIn
                     int j = i + 1;
                     if (j < s.Length && s[j] == '@') j++;
                     while (j < s.Length && IsWordChar(s[j])) j++;
-                    list.Add(new Tok { Kind = s.Length > i + 1 && s[i + 1] == '@' ? K.SysVar : K.Var, Text = s.Substring(i, j - i) });
+                    list.Add(new Tok { Kind = s.Length > i + 1 && s[i + 1] == '@' ? K.SysVar : K.Var, Text = s.Substring(i, j - i), Pos = i });
                     i = j;
                     continue;
                 }
@@ -153,7 +176,7 @@ namespace SqlServerStandIn
                             while (j < s.Length && char.IsDigit(s[j])) j++;
                         }
                     }
-                    list.Add(new Tok { Kind = K.Num, Text = s.Substring(i, j - i) });
+                    list.Add(new Tok { Kind = K.Num, Text = s.Substring(i, j - i), Pos = i });
                     i = j;
                     continue;
                 }
@@ -161,18 +184,18 @@ namespace SqlServerStandIn
                 {
                     int j = i;
                     while (j < s.Length && IsWordChar(s[j])) j++;
-                    list.Add(new Tok { Kind = K.Word, Text = s.Substring(i, j - i) });
+                    list.Add(new Tok { Kind = K.Word, Text = s.Substring(i, j - i), Pos = i });
                     i = j;
                     continue;
                 }
                 string two = s.Substring(i, Math.Min(2, s.Length - i));
                 if (two == "<>" || two == "!=" || two == ">=" || two == "<=" || two == "!<" || two == "!>")
                 {
-                    list.Add(new Tok { Kind = K.Op, Text = two == "!<" ? ">=" : two == "!>" ? "<=" : two });
+                    list.Add(new Tok { Kind = K.Op, Text = two == "!<" ? ">=" : two == "!>" ? "<=" : two, Pos = i });
                     i += 2;
                     continue;
                 }
-                list.Add(new Tok { Kind = K.Op, Text = c.ToString() });
+                list.Add(new Tok { Kind = K.Op, Text = c.ToString(), Pos = i });
                 i++;
             }
             return list;
@@ -234,7 +257,7 @@ namespace SqlServerStandIn
                     return first != "DROP" && first != "CREATE" && first != "ALTER"; // DROP TABLE IF EXISTS
                 case "INSERT": case "UPDATE": case "DELETE": case "MERGE": case "TRUNCATE": case "EXEC": case "EXECUTE":
                 case "DECLARE": case "PRINT": case "BEGIN": case "COMMIT": case "ROLLBACK": case "SAVE": case "CREATE":
-                case "USE":
+                case "USE": case "DBCC":
                     return p != "ON" && p != "FOR" && p != "OF" && p != "INSTEAD" && p != "AFTER" && p != "," && first != "GRANT";
                 case "SET":
                     return first != "UPDATE" && first != "ALTER" && p != "DELETE" && p != "UPDATE";
@@ -317,13 +340,20 @@ namespace SqlServerStandIn
         {
             private readonly IDictionary<string, object> parameters;
             private readonly HashSet<string> textColumns;
+            private readonly HashSet<string> tableVariables;       // DECLARE @t TABLE: temporary tables of this batch
+            private readonly IDictionary<string, string> locals;   // in a function body: @name -> MariaDB local
+            private readonly IDictionary<string, string> tables;   // stored table names by any case
             private readonly List<object> found = new List<object>();
             private bool ddl;
 
-            public Translator(IDictionary<string, object> parameters, HashSet<string> textColumns)
+            public Translator(IDictionary<string, object> parameters, HashSet<string> textColumns,
+                HashSet<string> tableVariables = null, IDictionary<string, string> locals = null, IDictionary<string, string> tables = null)
             {
+                this.tables = tables;
                 this.parameters = parameters;
                 this.textColumns = textColumns;
+                this.tableVariables = tableVariables ?? new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+                this.locals = locals;
             }
 
             public Statement Statement(List<Node> nodes)
@@ -341,9 +371,34 @@ namespace SqlServerStandIn
                         break;
                     case "COMMIT":
                         return Finish("COMMIT", 0);
+                    case "DBCC":
+                        // CHECKIDENT (table, RESEED, n): an emptied table counts from n again (MariaDB keeps the next
+                        // value above the rows still there); other DBCC commands are not run
+                        if (second == "CHECKIDENT" && nodes.Count > 2 && nodes[2].Kids != null)
+                        {
+                            List<List<Node>> args = SplitArgs(nodes[2].Kids);
+                            if (args.Count == 3 && args[0].Count == 1 && args[2].Count == 1 && IsIdentOrWord(args[1][0].Tok, "RESEED"))
+                            {
+                                string table = args[0][0].Tok.Text;
+                                table = table.Substring(table.LastIndexOf('.') + 1).Trim('[', ']');
+                                if (tables != null && tables.TryGetValue(table, out string stored)) table = stored;
+                                Statement reseed = Finish("ALTER TABLE `" + table + "` AUTO_INCREMENT = " + long.Parse(args[2][0].Tok.Text), 0);
+                                reseed.Ddl = true;
+                                return reseed;
+                            }
+                        }
+                        return new Statement { Directive = "" };
                     case "ROLLBACK":
                         return Finish("ROLLBACK", 0);
                     case "DECLARE":
+                        if (nodes.Count == 4 && nodes[1].Tok?.Kind == K.Var && IsWord(nodes[2].Tok, "TABLE") && nodes[3].Kids != null)
+                        {
+                            // a table variable: a temporary table of this connection, made anew by each batch
+                            string name = "`" + nodes[1].Tok.Text + "`";
+                            tableVariables.Add(nodes[1].Tok.Text);
+                            ddl = true;
+                            return Finish("DROP TEMPORARY TABLE IF EXISTS " + name + "; CREATE TEMPORARY TABLE " + name + " (" + Emit(nodes[3].Kids) + ")", 0);
+                        }
                         return Finish(Declare(nodes), 0);
                     case "CREATE":
                         if (nodes.Any(n => IsWord(n.Tok, "STATISTICS"))) return new Statement { Directive = "" };
@@ -390,6 +445,7 @@ namespace SqlServerStandIn
                         }
                         break;
                 }
+                string rowVersionTriggers = first == "CREATE" && second == "TABLE" ? RowVersionTriggers(nodes) : "";
                 byte cmd = 0;
                 switch (first)
                 {
@@ -398,7 +454,7 @@ namespace SqlServerStandIn
                     case "DELETE": cmd = 0xC4; break;
                     case "UPDATE": cmd = 0xC5; break;
                 }
-                Statement result = Finish(Emit(nodes), cmd);
+                Statement result = Finish(Emit(nodes) + rowVersionTriggers, cmd);
                 result.Ddl = ddl;
                 return result;
             }
@@ -609,6 +665,8 @@ namespace SqlServerStandIn
                 switch (t.Kind)
                 {
                     case K.Var:
+                        if (locals != null && locals.TryGetValue(t.Text, out string local)) return local;
+                        if (tableVariables.Contains(t.Text)) return "`" + t.Text + "`";
                         if (!IsParameter(t.Text)) return t.Text;
                         found.Add(parameters[t.Text]);
                         string marker = "\u0001" + (found.Count - 1) + "\u0002";
@@ -767,6 +825,24 @@ namespace SqlServerStandIn
                         text = "IF(EXTRA LIKE '%auto_increment%', 1, 0)";
                         break;
                     case "REPLICATE": text = "REPEAT(" + Arg(0) + ", " + Arg(1) + ")"; stringy = true; break;
+                    case "ISNUMERIC": text = "(CAST(" + Arg(0) + " AS CHAR) REGEXP '^[[:space:]]*[-+]?([0-9]+[.]?[0-9]*|[.][0-9]+)[[:space:]]*$')"; break;
+                    case "STUFF": text = "INSERT(" + Arg(0) + ", " + Arg(1) + ", " + Arg(2) + ", " + Arg(3) + ")"; stringy = true; break;
+                    case "PATINDEX":
+                    {
+                        // the LIKE pattern ('%[^0-9]%') as a regular expression ('[^0-9]')
+                        string p = Arg(0);
+                        text = "REGEXP_INSTR(" + Arg(1) + ", CONCAT(IF(LEFT(" + p + ", 1) = '%', '', '^'), REPLACE(REPLACE(TRIM(BOTH '%' FROM " + p
+                            + "), '%', '.*'), '_', '.'), IF(RIGHT(" + p + ", 1) = '%', '', '$')))";
+                        break;
+                    }
+                    case "DATENAME":
+                    {
+                        string part = DatePart(args[0]);
+                        text = part == "MONTH" ? "MONTHNAME(" + Arg(1) + ")" : part == "WEEKDAY" ? "DAYNAME(" + Arg(1) + ")"
+                            : "CAST(EXTRACT(" + part + " FROM " + Arg(1) + ") AS CHAR)";
+                        stringy = true;
+                        break;
+                    }
                     case "CONVERT":
                         stringy = IsCharType(args[0]);
                         text = stringy && args.Count > 2 ? FormatDate(Arg(1), Arg(2)) : "CAST(" + Arg(1) + " AS " + CastType(args[0]) + ")";
@@ -916,6 +992,7 @@ namespace SqlServerStandIn
                     case "SMALLMONEY": return "DECIMAL(10,4)";
                     case "DATETIME": case "DATETIME2": case "SMALLDATETIME": return "DATETIME(3)";
                     case "UNIQUEIDENTIFIER": return "UUID";
+                    case "ROWVERSION": case "TIMESTAMP": return "BINARY(8) DEFAULT 0x0000000000000000";
                     case "FLOAT": return "DOUBLE";
                     case "REAL": return "FLOAT";
                     case "BIT": return "BIT";

@@ -273,7 +273,8 @@ namespace SqlServerStandIn
             {
                 db = new MySqlConnection(connectionString);
                 db.Open();
-                using (var cmd = new MySqlCommand("SET SESSION sql_mode = 'MSSQL'", db)) cmd.ExecuteNonQuery();
+                // innodb_strict_mode off: a wide table (many short nvarchar columns) may be created, as on SQL Server
+                using (var cmd = new MySqlCommand("SET SESSION sql_mode = 'MSSQL', innodb_strict_mode = OFF", db)) cmd.ExecuteNonQuery();
             }
             catch (Exception e)
             {
@@ -340,6 +341,14 @@ namespace SqlServerStandIn
                 pos += 1 + m[pos] * 2;
                 pos++; // status flags
                 values.Add((name, TdsValues.Read(m, ref pos)));
+            }
+            if (!procedure.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) && values.All(v => v.name.StartsWith("@")))
+            {
+                // a stored procedure of the database, called by name
+                var arguments = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+                foreach (var p in values) arguments[p.name] = p.value;
+                Execute("EXEC " + procedure + string.Join(",", values.Select(v => " " + v.name + " = " + v.name)), arguments, true);
+                return;
             }
             if (!procedure.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) || values.Count == 0)
             {

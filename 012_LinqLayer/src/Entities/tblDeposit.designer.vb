@@ -4,7 +4,7 @@ Option Explicit On
 ''' <summary>
 ''' Row of dbo.tblDeposits. Columns are the ones LinqLayer and the other parts read or write.
 ''' </summary>
-<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.tblDeposits")>  _
+<Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.tblDeposit")>  _
 Partial Public Class tblDeposit
     Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
     

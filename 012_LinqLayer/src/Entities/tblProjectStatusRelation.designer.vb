@@ -23,7 +23,7 @@ Partial Public Class tblProjectStatusRelation
         Me._tblProjectStatus = CType(Nothing, System.Data.Linq.EntityRef(Of tblProjectStatus))
     End Sub
     
-    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_fldProjectStatusRelationID", AutoSync:=Global.System.Data.Linq.Mapping.AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true, UpdateCheck:=Global.System.Data.Linq.Mapping.UpdateCheck.Never)>  _
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Name:="fldID", Storage:="_fldProjectStatusRelationID", AutoSync:=Global.System.Data.Linq.Mapping.AutoSync.OnInsert, DbType:="Int NOT NULL IDENTITY", IsPrimaryKey:=true, IsDbGenerated:=true, UpdateCheck:=Global.System.Data.Linq.Mapping.UpdateCheck.Never)>  _
     Public Property fldProjectStatusRelationID() As Integer
         Get
             Return Me._fldProjectStatusRelationID

@@ -84,7 +84,7 @@ Namespace Tasks
         ''' calls Task.Start, which throws on a started task.
         ''' </summary>
         Public Sub Add(ByVal task As System.Threading.Tasks.Task, Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(task, Nothing, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(task, Nothing, ""))
@@ -94,7 +94,7 @@ Namespace Tasks
             _Add(New Queueable(task, Nothing, name))
         End Sub
         Public Sub Add(ByVal task As System.Threading.Tasks.Task, Callback As TaskCallback, Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(task, Callback, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(task, Callback, ""))
@@ -104,7 +104,7 @@ Namespace Tasks
             _Add(New Queueable(task, Callback, name))
         End Sub
         Public Sub Add(Of T)(ByVal task As System.Threading.Tasks.Task(Of T), Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(Of T)(task, Nothing, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(Of T)(task, Nothing, ""))
@@ -114,7 +114,7 @@ Namespace Tasks
             _Add(New Queueable(Of T)(task, Nothing, name))
         End Sub
         Public Sub Add(Of T)(ByVal task As System.Threading.Tasks.Task(Of T), Callback As TaskCallback, Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(Of T)(task, Callback, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(Of T)(task, Callback, ""))
@@ -128,7 +128,7 @@ Namespace Tasks
         ''' comes.
         ''' </summary>
         Public Sub Add(ByVal action As Action, Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(New System.Threading.Tasks.Task(action), Nothing, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(New System.Threading.Tasks.Task(action), Nothing, ""))
@@ -138,7 +138,7 @@ Namespace Tasks
             _Add(New Queueable(New System.Threading.Tasks.Task(action), Nothing, name))
         End Sub
         Public Sub Add(ByVal action As Action, Callback As TaskCallback, Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(New System.Threading.Tasks.Task(action), Callback, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(New System.Threading.Tasks.Task(action), Callback, ""))
@@ -148,7 +148,7 @@ Namespace Tasks
             _Add(New Queueable(New System.Threading.Tasks.Task(action), Callback, name))
         End Sub
         Public Sub Add(Of T)(ByVal func As Func(Of T), Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(Of T)(New System.Threading.Tasks.Task(Of T)(func), Nothing, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(Of T)(New System.Threading.Tasks.Task(Of T)(func), Nothing, ""))
@@ -158,7 +158,7 @@ Namespace Tasks
             _Add(New Queueable(Of T)(New System.Threading.Tasks.Task(Of T)(func), Nothing, name))
         End Sub
         Public Sub Add(Of T)(ByVal func As Func(Of T), Callback As TaskCallback, Optional allowDuplicates As Boolean = True)
-            If DebugLogging Then
+            If RegistrySettings.DebugLogging Then
                 _Add(New Queueable(Of T)(New System.Threading.Tasks.Task(Of T)(func), Callback, "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)))
             Else
                 _Add(New Queueable(Of T)(New System.Threading.Tasks.Task(Of T)(func), Callback, ""))
@@ -172,7 +172,7 @@ Namespace Tasks
         ''' logging is on.
         ''' </summary>
         Public Sub Add(ByVal task As TaskQueue.IQueueable, Optional allowDuplicates As Boolean = True)
-            If DebugLogging AndAlso task.Name.IsNullOrEmpty Then
+            If RegistrySettings.DebugLogging AndAlso task.Name.IsNullOrEmpty Then
                 task.Name = "_Queueable(Task)_({0})".FormatA(taskCountTotal + 1)
             End If
             _Add(task)
@@ -214,7 +214,7 @@ Namespace Tasks
         Private Sub _Add(ByVal task As TaskQueue.IQueueable, Optional allowDuplicates As Boolean = True)
             If Not disposedValue Then
                 System.Threading.Tasks.Task.Factory.Start(Sub()
-                                                              If DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Adding, task.Name)
+                                                              If RegistrySettings.DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Adding, task.Name)
                                                               taskCountTotal += 1
                                                               SyncLock queueLock
                                                                   ' Dedup applies only to non-empty names and only to
@@ -253,15 +253,15 @@ Namespace Tasks
                 ' RemoveHandler pair. RemoveHandler only detaches the same delegate instance.
                 Dim onStarted As QueueableHandler = Sub(t)
                                                         RaiseStarted(t)
-                                                        If DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Processing, t.Name)
+                                                        If RegistrySettings.DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Processing, t.Name)
                                                     End Sub
                 Dim onFinished As QueueableHandler = Sub(t)
                                                          RaiseFinished(t)
-                                                         If DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Finished, t.Name)
+                                                         If RegistrySettings.DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Finished, t.Name)
                                                      End Sub
                 Dim onFaulted As QueueableFaultedHandler = Sub(t, ex)
                                                                RaiseFaulted(t)
-                                                               If DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Faulted, String.Format("{0} : {1}".FormatA(t.Name, t.Exception)))
+                                                               If RegistrySettings.DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Faulted, String.Format("{0} : {1}".FormatA(t.Name, t.Exception)))
                                                            End Sub
                 Dim task As TaskQueue.IQueueable = Pop()
                 While task IsNot Nothing
@@ -290,9 +290,9 @@ Namespace Tasks
             SyncLock queueLock
                 If Queue.Count > 0 Then
                     Pop = Queue.Item(0)
-                    If DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Fetched, Pop.Name)
+                    If RegistrySettings.DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Fetched, Pop.Name)
                     Queue.RemoveAt(0)
-                    If DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Removed, Pop.Name & " Remaining Tasks:" & Queue.Count)
+                    If RegistrySettings.DebugLogging Then LinqLayer.Logging.Log.Info(Log.App.PelriNorPro, Log.Category.Queue, Log.EventType.Removed, Pop.Name & " Remaining Tasks:" & Queue.Count)
                 End If
             End SyncLock
         End Function
@@ -427,7 +427,7 @@ Namespace Tasks
                                         ' The callback runs on the continuation's thread after the
                                         ' events, for both outcomes.
                                         If Me.Callback IsNot Nothing Then
-                                            Me.Callback(Me)
+                                            Me.Callback.Invoke(Me)
                                         End If
                                     End Sub)
                 queued.Start()
@@ -486,7 +486,7 @@ Namespace Tasks
                                             RaiseFinished()
                                         End If
                                         If Me.Callback IsNot Nothing Then
-                                            Me.Callback(Me)
+                                            Me.Callback.Invoke(Me)
                                         End If
                                     End Sub)
                 queued.Start()

@@ -1,0 +1,40 @@
+Imports System.Data.SqlClient
+Imports Xunit
+
+''' <summary>
+''' The time cards the invoice run bills to a billing contact (InvoiceManager creates invoices from
+''' them). Needs the SQL Server stand-in on 127.0.0.1 at STANDIN_PORT (default 14330), as
+''' DatabaseInstallTests; the program installs its database there first (SilentDatabaseUpdate).
+''' </summary>
+Public Class TimeCardBillingTests
+
+    <Fact>
+    Public Sub UninvoicedCardsOfTheBilledContactsWithoutPaidTimeOff()
+        Dim connectionString As String = "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("STANDIN_PORT"), "14330") & ";Initial Catalog=PelriNorPro;User ID=sa;Password=stand-in"
+        Utility.ForceOverrideSQLConnectionString(connectionString)
+        SilentDatabaseUpdate.DoUpdates()
+        Dim billTo As New tblContact With {.fldCompanyName = "Billing office", .fldCurrent = True}
+        Dim client As New tblContact With {.fldCompanyName = "Client", .fldCurrent = True}
+        Dim work As New valTblWorkCode With {.fldWorkCodeDesc = "Preparation", .fldPaidTimeOff = False}
+        Dim vacation As New valTblWorkCode With {.fldWorkCodeDesc = "Vacation", .fldPaidTimeOff = True}
+        Using db As New PelriNorDataContext(connectionString)
+            db.tblContacts.InsertAllOnSubmit({billTo, client})
+            db.valTblWorkCodes.InsertAllOnSubmit({work, vacation})
+            db.SubmitChanges()
+            client.fldBillingContactID = billTo.fldContactID
+            Dim card = Function(workCodeID As Integer, invoiceID As Integer?) New tblTimeCard With {
+                .fldTimeCardContactID = client.fldContactID, .fldTimeCardWorkCodeID = workCodeID,
+                .fldTimeCardDate = #3/1/2024#, .fldTimeCardBillable = True, .fldTimeCardInvoiceID = invoiceID}
+            db.tblTimeCards.InsertAllOnSubmit({card(work.fldWorkCodeID, Nothing), card(vacation.fldWorkCodeID, Nothing), card(work.fldWorkCodeID, 42)})
+            db.SubmitChanges()
+        End Using
+
+        Using open As New TimeCardManager(billTo.fldContactID, TimeCardManager.InvoicedType.Not_Invoiced),
+              billed As New TimeCardManager(billTo.fldContactID, TimeCardManager.InvoicedType.Invoiced)
+            Assert.Equal(work.fldWorkCodeID, Assert.Single(open).WorkCodeID)
+            Assert.Equal(42, Assert.Single(billed).InvoiceID)
+        End Using
+        Utility.ForceOverrideSQLConnectionString(Nothing)
+    End Sub
+
+End Class
