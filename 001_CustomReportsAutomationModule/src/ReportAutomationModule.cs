@@ -14,10 +14,11 @@ namespace CustomReportsAutomation.Module
             // below then override chosen ones.
             Kernel.Bind(x => { x.FromThisAssembly().SelectAllClasses().BindDefaultInterface(); });
 
-            // Listener and email service are singletons, so one instance serves every resolve; the
-            // other two get a new instance per resolve.
+            // Listener, scheduler and email service are singletons, so one instance serves every
+            // resolve (the start-up module and the message handler share the scheduler's jobs); the
+            // reports service gets a new instance per resolve.
             Rebind<ITransportListener>().To<TransportListener>().InSingletonScope();
-            Rebind<IReportAutomationJobScheduler>().To<ReportAutomationJobScheduler>();
+            Rebind<IReportAutomationJobScheduler>().To<ReportAutomationJobScheduler>().InSingletonScope();
             Rebind<ICustomReportsService>().To<CustomReportsService>();
             Rebind<IEmailService>().To<EmailService>().InSingletonScope();
         }

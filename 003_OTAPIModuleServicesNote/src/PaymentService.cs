@@ -48,12 +48,12 @@ namespace OTAPI.Module.Services.Note
 
                 // If the provider does not report the token as paid, the method returns without
                 // writing anything and without throwing.
-                if (payNow.IsPaid(invoice.PayNowToken))
+                if (payNow.OldIsPaid(invoice.PayNowToken))
                 {
-                    var paymentStatus = payNow.GetPaymentStatus(invoice.PayNowToken);
-                    var paymentHistory = payNow.GetPaymentHistory(invoice.PayNowToken);
+                    var paymentStatus = payNow.OldGetPaymentStatus(invoice.PayNowToken);
+                    var paymentHistory = payNow.OldGetPaymentHistory(invoice.PayNowToken);
                     // Only the first status item is stored; with no items, null is passed on.
-                    invoiceRepository.PayNowCreatePayment(invoice,paymentStatus.Item.FirstOrDefault(),paymentHistory);
+                    invoiceRepository.OldPayNowCreatePayment(invoice,paymentStatus.Item.FirstOrDefault(),paymentHistory);
                 }
             }
         }

@@ -5,6 +5,7 @@ using System.Diagnostics;
 using System.Threading;
 using LinqLayer;
 using AutoReminderEngine.NotificationHubService;
+using TextMessage = AutoReminderEngine.NotificationHubService.TextMessage;
 using System.Data.SqlClient;
 using TXTextControl;
 using System.Windows.Forms;
@@ -512,7 +513,7 @@ namespace AutoReminderEngine.Classes
         }
         private EmailTemplateManager GetManager(ScheduleItem myEvent)
         {
-            EmailTemplateManager templateManager = new EmailTemplateManager(myEvent.CompanyID, LinqLayer.EmailTemplateManager.TemplateType.System);
+            EmailTemplateManager templateManager = new EmailTemplateManager(myEvent.CompanyID, LinqLayer.EmailTemplateManager.TemplateType.Standard);
             return templateManager;
         }
         private EmailTemplate GetTemplate(EmailTemplateManager myTemplateManager, TemplateTypes myType)
@@ -558,17 +559,17 @@ namespace AutoReminderEngine.Classes
         /// </summary>
         private TemplateTypes GetTemplateType(ScheduleItem myEvent)
         {
-            TemplateTypes myType = TemplateTypes.AutoReminderEmail1;
+            TemplateTypes myType = TemplateTypes.ScheduleAutoEmailReminder1;
             switch (myEvent.ReminderNum)
             {
                 case 1:
-                    myType = TemplateTypes.AutoReminderEmail1;
+                    myType = TemplateTypes.ScheduleAutoEmailReminder1;
                     break;
                 case 2:
-                    myType = TemplateTypes.AutoReminderEmail2;
+                    myType = TemplateTypes.ScheduleAutoEmailReminder2;
                     break;
                 default:
-                    myType = TemplateTypes.AutoReminderEmail3;
+                    myType = TemplateTypes.ScheduleAutoEmailReminder3;
                     break;
             }
             if (testing)

@@ -7,12 +7,12 @@ Public Class APXPayNow
     Implements IDisposable
 
     ''' <summary>
-    ''' True when any payment on the link reports the status "Paid".
+    ''' True when any payment on the link reports the paid status (APXConstants.StatusPaid).
     ''' </summary>
     Public Function IsPaid(payNowToken As String) As Boolean
         Dim status = GetPaymentStatus(payNowToken)
         Return status IsNot Nothing AndAlso status.Item IsNot Nothing AndAlso
-               status.Item.Any(Function(i) String.Equals(i.Status, "Paid", StringComparison.OrdinalIgnoreCase))
+               status.Item.Any(Function(i) String.Equals(i.Status, APXConstants.StatusPaid, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Function GetPaymentStatus(payNowToken As String) As APXPayNowPaymentStatusResponse
@@ -26,7 +26,7 @@ Public Class APXPayNow
     Public Function OldIsPaid(payNowToken As String) As Boolean
         Dim status = OldGetPaymentStatus(payNowToken)
         Return status IsNot Nothing AndAlso status.Item IsNot Nothing AndAlso
-               status.Item.Any(Function(i) String.Equals(i.Status, "Paid", StringComparison.OrdinalIgnoreCase))
+               status.Item.Any(Function(i) String.Equals(i.Status, APXConstants.OldStatusPaid, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Function OldGetPaymentStatus(payNowToken As String) As OldAPXPayNowPaymentStatusResponse

@@ -486,6 +486,12 @@ Partial Public Class Contact
         End Set
     End Property
 
+    Public ReadOnly Property ContactMiddleInitial As String
+        Get
+            Return nz(ContactTable.fldContactMiddleInitial, "")
+        End Get
+    End Property
+
     Public Property FirstName As String
         Get
             Return nz(ContactTable.fldFirstName, "")
@@ -502,6 +508,15 @@ Partial Public Class Contact
                 NotifyPropertyChanged("FirstName")
             End If
         End Set
+    End Property
+
+    ''' <summary>
+    ''' The contact's file-as name (fldCompanyName), as FullName; the C# callers read it under this name.
+    ''' </summary>
+    Public ReadOnly Property CompanyName As String
+        Get
+            Return FullName
+        End Get
     End Property
 
     Public Property FullName As String

@@ -41,9 +41,10 @@ Partial Public Class ContactManager
     End Sub
 
     ''' <summary>
-    ''' Current (or not current) contacts of one company; companyID -1 means every company.
+    ''' Current (or not current) contacts of one company; companyID -1 (the default) means every
+    ''' company.
     ''' </summary>
-    Public Sub New(current As Boolean, companyID As Integer)
+    Public Sub New(current As Boolean, Optional companyID As Integer = -1)
         LoadQuery(From x In db.tblContacts
                   Where If(x.fldCurrent, False) = current AndAlso (companyID = -1 OrElse x.fldCompanyID = companyID))
     End Sub

@@ -99,7 +99,7 @@ Partial Public Class ContactManager
                     Next
                 End If
 
-                MyBase.Add(contact)
+                Add(contact)
                 listOfEntities.Add(contact)
             Else
                 listOfEntities.Add(FirstOrDefault(itm.fldContactID))
@@ -185,11 +185,20 @@ Partial Public Class ContactManager
         Return listOfEntities
     End Function
 
-    Private Sub LoadQuery(query As System.Collections.Generic.IEnumerable(Of tblContact))
+    Private Sub LoadQuery(query As IQueryable(Of tblContact))
         DisposeOnRemove = False
-        ' The cast to List works because the public LoadQuery always builds a List.
-        client = Function() DirectCast(LoadQuery(Function(x) DirectCast(query, IQueryable(Of tblContact))), List(Of Contact))
-        AddRange(client())
+        ' The cast to List works because the public LoadQuery always builds a List. That LoadQuery
+        ' adds the contacts it loads to this manager itself. The query's own expression is the body:
+        ' a compiled query reads a captured query as one value ("Sequence contains more than one element").
+        client = Function() DirectCast(LoadQuery(Expression.Lambda(Of Func(Of PelriNorDataContext, IQueryable(Of tblContact)))(query.Expression, Expression.Parameter(GetType(PelriNorDataContext), "x"))), List(Of Contact))
+        ' Each contact comes with its ContactInformation row (deferred loading is off): Save adds that
+        ' row only to a contact that has none.
+        If db.LoadOptions Is Nothing Then
+            Dim options As New DataLoadOptions
+            options.LoadWith(Of tblContact)(Function(x) x.ContactInformations)
+            db.LoadOptions = options
+        End If
+        client()
     End Sub
 
     ''' <summary>

@@ -41,6 +41,14 @@ Public Class CustomReports
         End Get
     End Property
     ''' <summary>
+    ''' The Reports row the custom report was saved from (which report it runs), 0 when unset.
+    ''' </summary>
+    Public ReadOnly Property ReportID As Integer
+        Get
+            Return nz(ReportsCustomTable.ReportID, 0)
+        End Get
+    End Property
+    ''' <summary>
     ''' The report group (ReportManager.Group) the row belongs to.
     ''' </summary>
     Public ReadOnly Property Group As Integer

@@ -4253,7 +4253,7 @@ Partial Public Class Employee
             Return nz(EmployeeTable.fldExchangeContactLastSyncDate, Utility.NullDate)
         End Get
         Set(ByVal Value As DateTime)
-            If ExchangeUserOAuthExpirationDate <> Value Then
+            If ExchangeContactLastSyncDate <> Value Then
                 If ChangeSeverity < SeverityLevel.Moderate Then ChangeSeverity = SeverityLevel.Moderate
                 EmployeeTable.fldExchangeContactLastSyncDate = Value
                 HasChanged = True

@@ -31,7 +31,7 @@ Public Class PaymentInvoiceManager
 
     Public Sub New(ByVal loadPortal2Applications As Boolean)
         ' Loads only rows that have a portal ID.
-        For Each tbl In (From x In db.tblPaymentInvoices Where x.fldPortal2ID <> 0)
+        For Each tbl In (From x In db.tblPaymentInvoices Where x.Portal2ID <> 0)
             Me.Add(New PaymentInvoice(tbl))
         Next
     End Sub
@@ -44,7 +44,7 @@ Public Class PaymentInvoiceManager
         CreditMemo = 2
         DebitMemo = 3
     End Enum
-    Public Sub New(ByVal SearchID As Integer, ByVal id As IDType, Optional IncludeDebitItems As Boolean = False)
+    Public Sub New(ByVal SearchID As Integer, Optional ByVal id As IDType = IDType.PaymentID, Optional IncludeDebitItems As Boolean = False)
 
         db = New PelriNorDataContext(Utility.GetSQLConnectionString(120))
 

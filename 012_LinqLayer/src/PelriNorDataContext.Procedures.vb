@@ -72,14 +72,18 @@ Partial Public Class PelriNorDataContext
         Return CType(result.ReturnValue, ISingleResult(Of tblProject))
     End Function
 
+    <FunctionAttribute(Name:="dbo.GetProjectsMgrByFilter")>
+    Private Function GetProjectsMgrByFilterResult(<Parameter(Name:="ProjDesc", DbType:="NVarChar(255)")> ByVal projDesc As String, <Parameter(Name:="ProjAlias", DbType:="NVarChar(255)")> ByVal projAlias As String, <Parameter(Name:="Year", DbType:="Int")> ByVal year As System.Nullable(Of Integer), <Parameter(Name:="ContactID", DbType:="Int")> ByVal contactID As System.Nullable(Of Integer), <Parameter(Name:="UsePartials", DbType:="Bit")> ByVal usePartials As System.Nullable(Of Boolean)) As ISingleResult(Of ProjectIDResult)
+        Dim result As IExecuteResult = Me.ExecuteMethodCall(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), projDesc, projAlias, year, contactID, usePartials)
+        Return CType(result.ReturnValue, ISingleResult(Of ProjectIDResult))
+    End Function
+
     ''' <summary>
     ''' IDs of the projects matching description, alias, year and contact; a 0 or empty filter
     ''' is left out, and usePartials matches parts of the description and alias.
     ''' </summary>
-    <FunctionAttribute(Name:="dbo.GetProjectsMgrByFilter")>
-    Public Function GetProjectsMgrByFilter(<Parameter(Name:="ProjDesc", DbType:="NVarChar(255)")> ByVal projDesc As String, <Parameter(Name:="ProjAlias", DbType:="NVarChar(255)")> ByVal projAlias As String, <Parameter(Name:="Year", DbType:="Int")> ByVal year As System.Nullable(Of Integer), <Parameter(Name:="ContactID", DbType:="Int")> ByVal contactID As System.Nullable(Of Integer), <Parameter(Name:="UsePartials", DbType:="Bit")> ByVal usePartials As System.Nullable(Of Boolean)) As ISingleResult(Of Integer)
-        Dim result As IExecuteResult = Me.ExecuteMethodCall(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), projDesc, projAlias, year, contactID, usePartials)
-        Return CType(result.ReturnValue, ISingleResult(Of Integer))
+    Public Function GetProjectsMgrByFilter(ByVal projDesc As String, ByVal projAlias As String, ByVal year As System.Nullable(Of Integer), ByVal contactID As System.Nullable(Of Integer), ByVal usePartials As System.Nullable(Of Boolean)) As List(Of Integer)
+        Return GetProjectsMgrByFilterResult(projDesc, projAlias, year, contactID, usePartials).Select(Function(r) r.fldProjectID).ToList()
     End Function
 
     <FunctionAttribute(Name:="dbo.GetProjectsMgrByCompletedDateRange")>
@@ -89,16 +93,16 @@ Partial Public Class PelriNorDataContext
     End Function
 
     <FunctionAttribute(Name:="dbo.GetEventProjectIDsForPortal")>
-    Private Function GetEventProjectIDsForPortalResult(<Parameter(Name:="ContactID", DbType:="Int")> ByVal contactID As System.Nullable(Of Integer)) As ISingleResult(Of Integer)
+    Private Function GetEventProjectIDsForPortalResult(<Parameter(Name:="ContactID", DbType:="Int")> ByVal contactID As System.Nullable(Of Integer)) As ISingleResult(Of ProjectIDResult)
         Dim result As IExecuteResult = Me.ExecuteMethodCall(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), contactID)
-        Return CType(result.ReturnValue, ISingleResult(Of Integer))
+        Return CType(result.ReturnValue, ISingleResult(Of ProjectIDResult))
     End Function
 
     ''' <summary>
     ''' IDs of the projects the contact's portal shows.
     ''' </summary>
     Public Function GetEventProjectIDsForPortal(ByVal contactID As Integer) As List(Of Integer)
-        Return GetEventProjectIDsForPortalResult(contactID).ToList()
+        Return GetEventProjectIDsForPortalResult(contactID).Select(Function(r) r.fldProjectID).ToList()
     End Function
 
 #End Region
@@ -106,21 +110,34 @@ Partial Public Class PelriNorDataContext
 #Region "Activity list"
 
     ' The activity list composes these into its own queries, so they are table-valued
-    ' functions (IsComposable) returning the event IDs of tblCurrentEvents rows.
+    ' functions (IsComposable) returning the event IDs of tblCurrentEvents rows. LINQ to SQL reads
+    ' a routine's rows only into a class (EventIDResult); the public forms select the IDs.
 
     <FunctionAttribute(Name:="dbo.QuickFillAll", IsComposable:=True)>
+    Private Function QuickFillAllRows() As IQueryable(Of EventIDResult)
+        Return Me.CreateMethodCallQuery(Of EventIDResult)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo))
+    End Function
+
     Public Function QuickFillAll() As IQueryable(Of Integer)
-        Return Me.CreateMethodCallQuery(Of Integer)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo))
+        Return QuickFillAllRows().Select(Function(r) r.fldEventID)
     End Function
 
     <FunctionAttribute(Name:="dbo.QuickFillSavedSearches", IsComposable:=True)>
+    Private Function QuickFillSavedSearchesRows() As IQueryable(Of EventIDResult)
+        Return Me.CreateMethodCallQuery(Of EventIDResult)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo))
+    End Function
+
     Public Function QuickFillSavedSearches() As IQueryable(Of Integer)
-        Return Me.CreateMethodCallQuery(Of Integer)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo))
+        Return QuickFillSavedSearchesRows().Select(Function(r) r.fldEventID)
     End Function
 
     <FunctionAttribute(Name:="dbo.QuickFillCompleted", IsComposable:=True)>
+    Private Function QuickFillCompletedRows() As IQueryable(Of EventIDResult)
+        Return Me.CreateMethodCallQuery(Of EventIDResult)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo))
+    End Function
+
     Public Function QuickFillCompleted() As IQueryable(Of Integer)
-        Return Me.CreateMethodCallQuery(Of Integer)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo))
+        Return QuickFillCompletedRows().Select(Function(r) r.fldEventID)
     End Function
 
     ''' <summary>
@@ -128,8 +145,12 @@ Partial Public Class PelriNorDataContext
     ''' completed ones instead. One employee's open events when only employeeIDs is given.
     ''' </summary>
     <FunctionAttribute(Name:="dbo.QuickFillEmployee", IsComposable:=True)>
-    Public Function QuickFillEmployee(<Parameter(Name:="EmployeeIDs", DbType:="NVarChar(MAX)")> ByVal employeeIDs As String, <Parameter(Name:="Done", DbType:="Bit")> ByVal done As System.Nullable(Of Boolean)) As IQueryable(Of Integer)
-        Return Me.CreateMethodCallQuery(Of Integer)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), employeeIDs, done)
+    Private Function QuickFillEmployeeRows(<Parameter(Name:="EmployeeIDs", DbType:="NVarChar(MAX)")> ByVal employeeIDs As String, <Parameter(Name:="Done", DbType:="Bit")> ByVal done As System.Nullable(Of Boolean)) As IQueryable(Of EventIDResult)
+        Return Me.CreateMethodCallQuery(Of EventIDResult)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), employeeIDs, done)
+    End Function
+
+    Public Function QuickFillEmployee(ByVal employeeIDs As String, ByVal done As System.Nullable(Of Boolean)) As IQueryable(Of Integer)
+        Return QuickFillEmployeeRows(employeeIDs, done).Select(Function(r) r.fldEventID)
     End Function
 
     Public Function QuickFillEmployee(ByVal employeeID As Integer) As IQueryable(Of Integer)
@@ -141,8 +162,12 @@ Partial Public Class PelriNorDataContext
     End Function
 
     <FunctionAttribute(Name:="dbo.QuickFillEventType", IsComposable:=True)>
-    Public Function QuickFillEventType(<Parameter(Name:="EventType", DbType:="Int")> ByVal eventType As System.Nullable(Of Integer), <Parameter(Name:="EmployeeIDs", DbType:="NVarChar(MAX)")> ByVal employeeIDs As String) As IQueryable(Of Integer)
-        Return Me.CreateMethodCallQuery(Of Integer)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), eventType, employeeIDs)
+    Private Function QuickFillEventTypeRows(<Parameter(Name:="EventType", DbType:="Int")> ByVal eventType As System.Nullable(Of Integer), <Parameter(Name:="EmployeeIDs", DbType:="NVarChar(MAX)")> ByVal employeeIDs As String) As IQueryable(Of EventIDResult)
+        Return Me.CreateMethodCallQuery(Of EventIDResult)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), eventType, employeeIDs)
+    End Function
+
+    Public Function QuickFillEventType(ByVal eventType As System.Nullable(Of Integer), ByVal employeeIDs As String) As IQueryable(Of Integer)
+        Return QuickFillEventTypeRows(eventType, employeeIDs).Select(Function(r) r.fldEventID)
     End Function
 
     Public Function QuickFillEventType(ByVal eventType As Integer, ByVal employeeIDs As List(Of Integer)) As IQueryable(Of Integer)
@@ -154,8 +179,12 @@ Partial Public Class PelriNorDataContext
     ''' (order, view, descending, showCompleted); a Nothing parameter does not filter.
     ''' </summary>
     <FunctionAttribute(Name:="dbo.QuickFill", IsComposable:=True)>
-    Public Function QuickFill(<Parameter(Name:="ContactID", DbType:="Int")> ByVal contactID As System.Nullable(Of Integer), <Parameter(Name:="ContactType", DbType:="Int")> ByVal contactType As System.Nullable(Of Integer), <Parameter(Name:="OrderBy", DbType:="Int")> ByVal order As System.Nullable(Of Integer), <Parameter(Name:="View", DbType:="Int")> ByVal view As System.Nullable(Of Integer), <Parameter(Name:="Descending", DbType:="Bit")> ByVal descending As System.Nullable(Of Boolean), <Parameter(Name:="ShowCompleted", DbType:="Bit")> ByVal showCompleted As System.Nullable(Of Boolean)) As IQueryable(Of Integer)
-        Return Me.CreateMethodCallQuery(Of Integer)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), contactID, contactType, order, view, descending, showCompleted)
+    Private Function QuickFillRows(<Parameter(Name:="ContactID", DbType:="Int")> ByVal contactID As System.Nullable(Of Integer), <Parameter(Name:="ContactType", DbType:="Int")> ByVal contactType As System.Nullable(Of Integer), <Parameter(Name:="OrderBy", DbType:="Int")> ByVal order As System.Nullable(Of Integer), <Parameter(Name:="View", DbType:="Int")> ByVal view As System.Nullable(Of Integer), <Parameter(Name:="Descending", DbType:="Bit")> ByVal descending As System.Nullable(Of Boolean), <Parameter(Name:="ShowCompleted", DbType:="Bit")> ByVal showCompleted As System.Nullable(Of Boolean)) As IQueryable(Of EventIDResult)
+        Return Me.CreateMethodCallQuery(Of EventIDResult)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), contactID, contactType, order, view, descending, showCompleted)
+    End Function
+
+    Public Function QuickFill(ByVal contactID As System.Nullable(Of Integer), ByVal contactType As System.Nullable(Of Integer), ByVal order As System.Nullable(Of Integer), ByVal view As System.Nullable(Of Integer), ByVal descending As System.Nullable(Of Boolean), ByVal showCompleted As System.Nullable(Of Boolean)) As IQueryable(Of Integer)
+        Return QuickFillRows(contactID, contactType, order, view, descending, showCompleted).Select(Function(r) r.fldEventID)
     End Function
 
     Public Function QuickFill(ByVal contactID As Integer, ByVal contactType As Integer) As IQueryable(Of Integer)
@@ -167,10 +196,30 @@ Partial Public Class PelriNorDataContext
     End Function
 
     <FunctionAttribute(Name:="dbo.QuickFillFiltered", IsComposable:=True)>
-    Public Function QuickFillFiltered(<Parameter(Name:="EmployeeID", DbType:="Int")> ByVal employeeID As System.Nullable(Of Integer), <Parameter(Name:="OrderBy", DbType:="Int")> ByVal order As System.Nullable(Of Integer), <Parameter(Name:="View", DbType:="Int")> ByVal view As System.Nullable(Of Integer), <Parameter(Name:="Descending", DbType:="Bit")> ByVal descending As System.Nullable(Of Boolean), <Parameter(Name:="ShowCompleted", DbType:="Bit")> ByVal showCompleted As System.Nullable(Of Boolean)) As IQueryable(Of Integer)
-        Return Me.CreateMethodCallQuery(Of Integer)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), employeeID, order, view, descending, showCompleted)
+    Private Function QuickFillFilteredRows(<Parameter(Name:="EmployeeID", DbType:="Int")> ByVal employeeID As System.Nullable(Of Integer), <Parameter(Name:="OrderBy", DbType:="Int")> ByVal order As System.Nullable(Of Integer), <Parameter(Name:="View", DbType:="Int")> ByVal view As System.Nullable(Of Integer), <Parameter(Name:="Descending", DbType:="Bit")> ByVal descending As System.Nullable(Of Boolean), <Parameter(Name:="ShowCompleted", DbType:="Bit")> ByVal showCompleted As System.Nullable(Of Boolean)) As IQueryable(Of EventIDResult)
+        Return Me.CreateMethodCallQuery(Of EventIDResult)(Me, CType(MethodInfo.GetCurrentMethod, MethodInfo), employeeID, order, view, descending, showCompleted)
+    End Function
+
+    Public Function QuickFillFiltered(ByVal employeeID As System.Nullable(Of Integer), ByVal order As System.Nullable(Of Integer), ByVal view As System.Nullable(Of Integer), ByVal descending As System.Nullable(Of Boolean), ByVal showCompleted As System.Nullable(Of Boolean)) As IQueryable(Of Integer)
+        Return QuickFillFilteredRows(employeeID, order, view, descending, showCompleted).Select(Function(r) r.fldEventID)
     End Function
 
 #End Region
 
+End Class
+
+''' <summary>
+''' A row of a procedure that returns project IDs (GetProjectsMgrByFilter, GetEventProjectIDsForPortal).
+''' </summary>
+Public Class ProjectIDResult
+    <Column(DbType:="Int NOT NULL")>
+    Public Property fldProjectID As Integer
+End Class
+
+''' <summary>
+''' A row of the activity list's QuickFill functions: the event ID of a tblCurrentEvents row.
+''' </summary>
+Public Class EventIDResult
+    <Column(DbType:="Int NOT NULL")>
+    Public Property fldEventID As Integer
 End Class

@@ -482,7 +482,7 @@ Partial Public Class Schedule
     End Property
     Public ReadOnly Property LocationDescription As String
         Get
-            Return nz(DLookup("fldLocationDesc", "valTblLocations", "fldLocationID = @p0", New SqlParameter("@p0", Location)), "")
+            Return nz(DLookup("fldLocationDesc", "valTblLocation", "fldLocationID = @p0", New SqlParameter("@p0", Location)), "")
         End Get
     End Property
     Public Property IsAllDay As Boolean

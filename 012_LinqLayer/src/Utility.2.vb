@@ -13,7 +13,11 @@ Imports Telerik.WinControls.UI
 
 Partial Public Module Utility
 
-    Public NullDate As Date
+    ''' <summary>
+    ''' The date that stands for "no date" (later than the dates the code treats as unset, 1/1/1900 and
+    ''' before, and one SQL Server stores): 1/1/1970, the suite's missing-date mark.
+    ''' </summary>
+    Public NullDate As Date = #1/1/1970#
 
 
     ''' <summary>

@@ -152,17 +152,21 @@ Partial Public Module Utility
     Private Function GetLogger(callerTypeName As String) As NLog.Logger
         ' The cache keeps one logger per type name. The ContainsKey check stops Add from throwing
         ' on a repeat name.
-        If _loggers.ContainsKey(callerTypeName) = False Then
-            _loggers.Add(callerTypeName, _loggingFactory.GetLogger(callerTypeName))
-        End If
-        Return (_loggers(callerTypeName))
+        SyncLock _loggers
+            If _loggers.ContainsKey(callerTypeName) = False Then
+                _loggers.Add(callerTypeName, _loggingFactory.GetLogger(callerTypeName))
+            End If
+            Return (_loggers(callerTypeName))
+        End SyncLock
     End Function
 
     Private Function GetObjectLogger(callerTypeName As String) As NLog.Logger
-        If _objectLoggers.ContainsKey(callerTypeName) = False Then
-            _objectLoggers.Add(callerTypeName, _objectLoggingFactory.GetLogger(callerTypeName))
-        End If
-        Return (_objectLoggers(callerTypeName))
+        SyncLock _objectLoggers
+            If _objectLoggers.ContainsKey(callerTypeName) = False Then
+                _objectLoggers.Add(callerTypeName, _objectLoggingFactory.GetLogger(callerTypeName))
+            End If
+            Return (_objectLoggers(callerTypeName))
+        End SyncLock
     End Function
 
 

@@ -23,6 +23,16 @@ Partial Public Module Utility
     End Function
 
     ''' <summary>
+    ''' The contact linked to the portal's tax entity and its office (fldCompanyID, as the contact
+    ''' update queue files it); (0, 0) when no contact has that tax entity.
+    ''' </summary>
+    Public Function GetContactIDAndOfficeIDFromTaxEntityID(taxEntityID As Integer) As (ContactID As Integer, OfficeID As Integer)
+        Dim row As DataRow = DRow("SELECT TOP 1 fldContactID, fldCompanyID FROM tblContacts WHERE TaxEntityID = @p0 ORDER BY fldContactID", New SqlParameter("@p0", taxEntityID))
+        If row Is Nothing Then Return (0, 0)
+        Return (CInt(row("fldContactID")), CInt(nz(row("fldCompanyID"), 0)))
+    End Function
+
+    ''' <summary>
     ''' The contact whose company name is the given text, 0 when there is none.
     ''' </summary>
     Public Function GetContactID(companyName As String) As Integer
@@ -66,7 +76,7 @@ Partial Public Module Utility
     ''' The contact of the document under review, 0 when the document is unknown.
     ''' </summary>
     Public Function GetDocumentReviewContactID(documentID As Integer) As Integer
-        Return CInt(nz(DLookup("fldDocumentContactID", "tblDocuments", "fldDocumentID = @p0", New SqlParameter("@p0", documentID)), 0))
+        Return CInt(nz(DLookup("fldDocumentCompanyID", "tblDocuments", "fldDocumentID = @p0", New SqlParameter("@p0", documentID)), 0))
     End Function
 #End Region
 

@@ -21,13 +21,13 @@ namespace cytelor
 		{
 			// Truncates toward zero and overflows int for instants past early 2038; sub-second
 			// parts are dropped.
-			return (int) (source - Instant.FromTicksSinceUnixEpoch(0)).ToTimeSpan().TotalSeconds;
+			return (int) (source - Instant.FromUnixTimeTicks(0)).ToTimeSpan().TotalSeconds;
 		}
 
 		/// <summary>Converts an instant to the number of milliseconds since the Unix epoch.</summary>
 		public static Int64 ToMillisecondsSinceUnixEpoch(this Instant source)
 		{
-			return (Int64)(source - Instant.FromTicksSinceUnixEpoch(0)).ToTimeSpan().TotalMilliseconds;
+			return (Int64)(source - Instant.FromUnixTimeTicks(0)).ToTimeSpan().TotalMilliseconds;
 		}
 
 		

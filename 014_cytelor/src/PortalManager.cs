@@ -265,15 +265,15 @@ namespace cytelor
 				// After the contact syncs, each APX payment method not yet on the portal is added
 				// and its portal ID stored locally, one at a time, so a failure partway leaves the
 				// earlier ones recorded.
-				if (contact.APXPayerID != null)
+				if (!String.IsNullOrEmpty(contact.APXPayerID))
 				{
-					List<APXPaymentInfo> unsyncedPaymentMethods = contact.GetUnsyncedAPXPaymentMethods((int)contact.APXPayerID);
+					List<APXPaymentInfo> unsyncedPaymentMethods = contact.GetUnsyncedAPXPaymentMethods();
 					if (unsyncedPaymentMethods.Count > 0)
 					{
 						foreach (APXPaymentInfo paymentMethod in unsyncedPaymentMethods)
 						{
 							int portalID = AddAPXPaymentMethod(paymentMethod);
-							contact.UpdateAPXPaymentMethodPortalID((int)contact.APXPayerID, paymentMethod.PaymentMethodID, portalID);
+							contact.UpdateAPXPaymentMethodPortalID(contact.APXPayerID, paymentMethod.PaymentMethodID, portalID);
 						}
 					}
 				}

@@ -1,6 +1,5 @@
 using System.IO;
 using AlneBex.DAL.Optimizations;
-using AlneBex.DAL.Repositories.Ex;
 
 namespace QueueHandler.Module
 {

@@ -3,9 +3,9 @@
 // literals, TOP, string '+', GETDATE(), ISNULL, LEN, CHARINDEX, CONVERT/CAST types, DATEADD/DATEDIFF/
 // DATEPART, SCOPE_IDENTITY()/@@IDENTITY, NEWID(), IIF, SET options, BEGIN/COMMIT/ROLLBACK TRAN,
 // DECLARE @v, DECLARE @t TABLE (a temporary table), SELECT @v = ..., UPDATE ... FROM, table hints, PATINDEX,
-// STUFF, DATENAME, ISNUMERIC, DBCC CHECKIDENT and the basic T-SQL column types of CREATE/ALTER TABLE
-// (rowversion too). Parameters (@name) become positional ? markers with their values. Procedures,
-// functions and triggers: Routines.cs.
+// STUFF, DATENAME, ISNUMERIC, DBCC CHECKIDENT, OUTER APPLY (SELECT TOP (1) ...) and the basic T-SQL
+// column types of CREATE/ALTER TABLE (rowversion too). Parameters (@name) become positional ? markers
+// with their values. Procedures, functions and triggers: Routines.cs.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -100,6 +100,7 @@ namespace SqlServerStandIn
             List<Node> nodes = Parse(part, ref pos);
             if (pos < part.Count) throw new FormatException("Incorrect syntax near ')'.");
             InlineTableFunctions(nodes, schema);
+            InlineOuterApply(nodes);
             FoldNames(nodes, schema.Tables);
             return new Translator(parameters, schema.TextColumns, tableVariables, locals, schema.Tables).Statement(nodes);
         }
@@ -286,6 +287,67 @@ namespace SqlServerStandIn
             }
             return list;
         }
+
+        /// <summary>OUTER APPLY (SELECT TOP (1) x AS [a], t.b ... FROM ... WHERE ...) AS [r], which MariaDB lacks
+        /// (LINQ to SQL writes it for FirstOrDefault inside a projection): each r.a the statement reads becomes
+        /// the scalar subquery (SELECT TOP (1) x FROM ... WHERE ...), NULL where no row matches, as the apply gives.</summary>
+        private static void InlineOuterApply(List<Node> nodes)
+        {
+            foreach (Node n in nodes) if (n.Kids != null) InlineOuterApply(n.Kids);
+            for (int i = 0; i + 3 < nodes.Count; i++)
+            {
+                if (!IsWord(nodes[i].Tok, "OUTER") || !IsWord(nodes[i + 1].Tok, "APPLY") || nodes[i + 2].Kids == null) continue;
+                List<Node> sub = nodes[i + 2].Kids;
+                int from = sub.FindIndex(n => IsWord(n.Tok, "FROM"));
+                int end = IsWord(nodes[i + 3].Tok, "AS") ? i + 4 : i + 3;
+                if (sub.Count < 4 || !IsWord(sub[0].Tok, "SELECT") || !IsWord(sub[1].Tok, "TOP") || sub[2].Kids == null
+                    || from < 4 || end >= nodes.Count || !IsName(nodes[end].Tok)) continue;
+                // the select list by column name: "expr AS [name]" or "[t].[name]"
+                var columns = new Dictionary<string, List<Node>>(StringComparer.OrdinalIgnoreCase);
+                var item = new List<Node>();
+                for (int k = 3; k <= from; k++)
+                {
+                    if (k < from && !IsOp(sub[k].Tok, ",")) { item.Add(sub[k]); continue; }
+                    int last = item.Count - 1;
+                    if (last >= 0 && IsName(item[last].Tok))
+                        columns[item[last].Tok.Text] = last >= 1 && IsWord(item[last - 1].Tok, "AS") ? item.GetRange(0, last - 1) : item;
+                    item = new List<Node>();
+                }
+                string alias = nodes[end].Tok.Text;
+                nodes.RemoveRange(i, end + 1 - i);
+                ReplaceApplied(nodes, alias, columns, sub.GetRange(0, 3), sub.GetRange(from, sub.Count - from));
+                i--;
+            }
+        }
+
+        private static void ReplaceApplied(List<Node> nodes, string alias, Dictionary<string, List<Node>> columns, List<Node> top, List<Node> from)
+        {
+            for (int i = 0; i < nodes.Count; i++)
+            {
+                if (nodes[i].Kids != null) { ReplaceApplied(nodes[i].Kids, alias, columns, top, from); continue; }
+                if (i + 2 >= nodes.Count || !IsName(nodes[i].Tok) || !string.Equals(nodes[i].Tok.Text, alias, StringComparison.OrdinalIgnoreCase)
+                    || !IsOp(nodes[i + 1].Tok, ".") || nodes[i + 2].Tok == null || !columns.TryGetValue(nodes[i + 2].Tok.Text, out List<Node> expr)) continue;
+                string name = nodes[i + 2].Tok.Text;
+                var query = new List<Node>();
+                query.AddRange(Clone(top));
+                query.AddRange(Clone(expr));
+                query.AddRange(Clone(from));
+                nodes.RemoveRange(i, 3);
+                nodes.Insert(i, new Node { Kids = query });
+                // a whole item of a select list keeps its column name
+                Tok next = i + 1 < nodes.Count ? nodes[i + 1].Tok : null;
+                int clause = nodes.FindLastIndex(i, n => n.Tok != null && n.Tok.Kind == K.Word
+                    && new[] { "SELECT", "FROM", "WHERE", "ORDER", "GROUP", "HAVING", "ON" }.Contains(n.Tok.Upper));
+                if (clause >= 0 && nodes[clause].Tok.Upper == "SELECT" && (next == null || IsOp(next, ",") || IsWord(next, "FROM")))
+                {
+                    nodes.Insert(i + 1, new Node { Tok = new Tok { Kind = K.Word, Text = "AS" } });
+                    nodes.Insert(i + 2, new Node { Tok = new Tok { Kind = K.Ident, Text = name } });
+                }
+            }
+        }
+
+        private static List<Node> Clone(List<Node> nodes) =>
+            nodes.Select(n => n.Kids != null ? new Node { Kids = Clone(n.Kids) } : new Node { Tok = new Tok { Kind = n.Tok.Kind, Text = n.Tok.Text, Pos = n.Tok.Pos } }).ToList();
 
         /// <summary>Writes table names and aliases in one case: the stored case of the table, the case
         /// in which the statement defines the alias ("FROM tblProject P ... WHERE p.fldProjectID").</summary>
@@ -569,6 +631,13 @@ namespace SqlServerStandIn
                                 if ((u == "ON" || u == "TEXTIMAGE_ON") && IsIdentOrWord(next?.Tok, "PRIMARY")) { i++; continue; }
                                 if (u == "IDENTITY") { pieces.Add(new Piece { Type = P.Sep, Text = "AUTO_INCREMENT" }); if (next?.Kids != null) i++; continue; }
                                 if (u == "ALTER" && IsWord(next?.Tok, "COLUMN") && i > 0) { pieces.Add(new Piece { Type = P.Sep, Text = "MODIFY" }); continue; }
+                                if (u == "DEFAULT" && next?.Tok?.Kind == K.Num && IsBinaryColumn(nodes, i))
+                                {
+                                    // SQL Server keeps an integer default of a binary column as its 4 bytes (0 -> 0x00000000)
+                                    pieces.Add(new Piece { Type = P.Sep, Text = "DEFAULT 0x" + unchecked((int)long.Parse(next.Tok.Text)).ToString("X8") });
+                                    i++;
+                                    continue;
+                                }
                                 string column = ColumnType(nodes, i);
                                 if (column != null)
                                 {
@@ -970,6 +1039,14 @@ namespace SqlServerStandIn
                     case "UNIQUEIDENTIFIER": return "CHAR(36)";
                 }
                 throw new FormatException("Type " + name + " is not supported by the stand-in in CAST/CONVERT.");
+            }
+
+            /// <summary>In CREATE/ALTER TABLE: whether the column defined before nodes[i] has a binary type.</summary>
+            private static bool IsBinaryColumn(List<Node> nodes, int i)
+            {
+                for (int k = i - 1; k >= 0 && !IsOp(nodes[k].Tok, ","); k--)
+                    if (IsWord(nodes[k].Tok, "VARBINARY") || IsWord(nodes[k].Tok, "BINARY") || IsWord(nodes[k].Tok, "IMAGE")) return true;
+                return false;
             }
 
             /// <summary>In CREATE/ALTER TABLE: the MariaDB column type for the T-SQL type at nodes[i], or null.</summary>

@@ -110,6 +110,18 @@ namespace SqlServerStandIn
                     if (type == 0x22) return bytes;
                     return type == 0x63 ? Encoding.Unicode.GetString(bytes) : Ansi.GetString(bytes);
                 }
+                case 0xF1: // xml: schema flag (+ database, owner, collection names), then UTF-16 text as PLP
+                {
+                    if (m[pos++] != 0)
+                    {
+                        pos += 1 + 2 * m[pos];
+                        pos += 1 + 2 * m[pos];
+                        pos += 2 + 2 * BitConverter.ToUInt16(m, pos);
+                    }
+                    byte[] bytes = ReadPlp(m, ref pos);
+                    if (bytes == null) return DBNull.Value;
+                    return Encoding.Unicode.GetString(bytes).TrimStart('\uFEFF');
+                }
                 default:
                     throw new NotSupportedException("TDS parameter type 0x" + type.ToString("X2") + " is not supported by the stand-in.");
             }

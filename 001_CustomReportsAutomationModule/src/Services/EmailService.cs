@@ -1,22 +1,23 @@
 using Common.Logging;
-using AbacusNext.Services.MessengerAPI;
 using System;
 using System.IO;
 using System.Net;
 using System.Net.Mail;
 using LinqLayer;
+using Microsoft.Win32;
 
 namespace CustomReportsAutomation.Module.Services
 {
     public class EmailService : IEmailService
     {
-        private readonly MessengerManager messengerManager;
         private const string applicationID = @"<APPLICATION_ID>";
-        private const string smtpServer = @"smtp.sendgrid.net";
+        // The mail relay and its login: the values SmtpServer, SmtpPort, SmtpUser and SmtpPassword
+        // under Software\Dormetro\SecAttr (current user, then local machine) where set.
+        private readonly string smtpServer = MailSetting("SmtpServer", @"smtp.sendgrid.net");
         private const string senderAddress = @"No-Reply@pelrinor.com";
-        private const int smptPort = 587;
-        private const string userName = @"apikey";
-        private const string password = "<SENDGRID_API_KEY>";
+        private readonly int smptPort = int.Parse(MailSetting("SmtpPort", "587"));
+        private readonly string userName = MailSetting("SmtpUser", @"apikey");
+        private readonly string password = MailSetting("SmtpPassword", "<SENDGRID_API_KEY>");
         private readonly ILog _logger;
         private ITemplate template;
         private string customerIdentifier = string.Empty;
@@ -33,7 +34,7 @@ namespace CustomReportsAutomation.Module.Services
             customerIdentifier = ReportUtility.GetCustomerIdentifier();
             var replaceData = new TemplateData();
             replaceData.Add("company_id", ReportUtility.GetMainCompanyOfficeID());
-            template = TemplateGeneratorManager.CreateEmail(-1, string.Empty, TemplateTypes.CustomReporting, replaceData, false);
+            template = TemplateGeneratorManager.CreateEmail(-1, string.Empty, TemplateTypes.ReportAutomation, replaceData, false);
             // Path of the module log file attached to error emails when it exists.
             logsLocation = Path.Combine(Path.GetTempPath(), "PelriNor\\OTX_Logs\\CustomReportsAutomation.Module.txt");
         }
@@ -125,6 +126,20 @@ namespace CustomReportsAutomation.Module.Services
             catch (Exception error)
             {
                 _logger.Debug("[Email Service] Error when creating or sending error email.", error);
+            }
+        }
+
+        private static string MailSetting(string name, string defaultValue)
+        {
+            // One reader at a time: Mono's registry loses values read while another thread opens
+            // and closes the same key.
+            lock (typeof(Registry))
+            {
+                using (var user = Registry.CurrentUser.OpenSubKey(@"Software\Dormetro\SecAttr"))
+                using (var machine = Registry.LocalMachine.OpenSubKey(@"Software\Dormetro\SecAttr"))
+                {
+                    return (user?.GetValue(name) ?? machine?.GetValue(name)) as string ?? defaultValue;
+                }
             }
         }
     }

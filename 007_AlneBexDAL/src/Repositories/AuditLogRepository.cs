@@ -1,4 +1,5 @@
 using LinqLayer;
+using LinqLayer.AuditCore;
 using System;
 using System.Collections.Generic;
 
@@ -21,7 +22,7 @@ namespace AlneBex.DAL.Repositories {
         /// <summary>
         /// Dates are passed through as strings, so their format and parsing are left to AuditCore.
         /// </summary>
-        public List<AuditCore.AuditHistory.AuditEntry> GetObjectDeletedItemsByAuditDate(string objectName, string beginDate, string endDate) {
+        public List<AuditHistory.AuditEntry> GetObjectDeletedItemsByAuditDate(string objectName, string beginDate, string endDate) {
             return AuditCore.GetObjectDeletedItemsByAuditDate(objectName, beginDate, endDate).AuditItems;
         }
     }

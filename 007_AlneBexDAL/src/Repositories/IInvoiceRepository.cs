@@ -10,7 +10,7 @@ namespace AlneBex.DAL.Repositories
 	/// </summary>
 	public interface IInvoiceRepository : IRepository<Invoice, LinqLayer.tblInvoice>
 	{
-		(int InvoiceID, int OutStandingCount) PayNowCreatePayment(Invoice item, APXPayNowStatusResponse payNowStatus, int contactID);
-		(int InvoiceID, int OutStandingCount) OldPayNowCreatePayment(Invoice item, OldPaymentStatusItemResponse payNowPayment, OldAPXPayNowHistoryResponse payNowHistory);	
+		(int invoicePaymentID, int paymentID) PayNowCreatePayment(Invoice item, APXPayNowStatusResponse payNowStatus, int contactID);
+		(int invoicePaymentID, int paymentID) OldPayNowCreatePayment(Invoice item, OldPaymentStatusItemResponse payNowPayment, OldAPXPayNowHistoryResponse payNowHistory);	
 	}
 }

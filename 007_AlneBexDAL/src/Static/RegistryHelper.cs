@@ -6,7 +6,7 @@ using Microsoft.Win32;
 using System.Data.SqlClient;
 using cytelor.ManagementContract;
 
-namespace AlneBex.DAL.Static
+namespace ServiceRegistryHelper
 {
     public static class RegistryHelper
     {
@@ -181,6 +181,38 @@ namespace AlneBex.DAL.Static
             }
 
             return (string)pathCU.GetValue("PortalEndpoint", null);
+        }
+
+        /// <summary>
+        /// The portal endpoint of the folder, read as CheckPortalEndpoingFromRegistry reads it.
+        /// </summary>
+        public static string GetPortal2EndPoint(string regFolderName)
+        {
+            return CheckPortalEndpoingFromRegistry(regFolderName);
+        }
+
+        /// <summary>
+        /// The folder's "GetAllAPXRecurringPaymentSchedules" flag (True/False text or a DWORD);
+        /// false when it is not set.
+        /// </summary>
+        public static bool GetAllAPXRecurringPaymentSchedules(string regFolderName)
+        {
+            return Convert.ToBoolean(OpenKeys(regFolderName)?.GetValue("GetAllAPXRecurringPaymentSchedules", false) ?? false);
+        }
+
+        /// <summary>
+        /// Every value of the folder as "Name = value", one a line, for the log; the SQL password
+        /// is not shown.
+        /// </summary>
+        public static string GetConfigValues(string regFolderName)
+        {
+            RegistryKey pathCU = OpenKeys(regFolderName);
+            if (pathCU == null)
+            {
+                return string.Empty;
+            }
+            return string.Join(Environment.NewLine, pathCU.GetValueNames()
+                .Select(name => $"{name} = {(name == "SQLPass" ? "********" : pathCU.GetValue(name))}"));
         }
 
         /// <summary>

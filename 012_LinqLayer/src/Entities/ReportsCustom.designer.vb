@@ -20,6 +20,8 @@ Partial Public Class ReportsCustom
     
     Private _AutomationSettings As String
     
+    Private _ReportID As System.Nullable(Of Integer)
+    
     Public Sub New()
         MyBase.New
     End Sub
@@ -49,6 +51,20 @@ Partial Public Class ReportsCustom
                 Me.SendPropertyChanging
                 Me._ReportType = value
                 Me.SendPropertyChanged("ReportType")
+            End If
+        End Set
+    End Property
+    
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_ReportID", DbType:="Int", UpdateCheck:=Global.System.Data.Linq.Mapping.UpdateCheck.Never)>  _
+    Public Property ReportID() As System.Nullable(Of Integer)
+        Get
+            Return Me._ReportID
+        End Get
+        Set
+            If (Me._ReportID.Equals(value) = false) Then
+                Me.SendPropertyChanging
+                Me._ReportID = value
+                Me.SendPropertyChanged("ReportID")
             End If
         End Set
     End Property

@@ -30,8 +30,6 @@ Partial Public Class tblPaymentInvoice
     
     Private _fldPIPaymentID As System.Nullable(Of Integer)
     
-    Private _fldPortal2ID As System.Nullable(Of Integer)
-    
     Private _tblInvoice As System.Data.Linq.EntityRef(Of tblInvoice)
     
     Private _tblPayment As System.Data.Linq.EntityRef(Of tblPayment)
@@ -185,20 +183,6 @@ Partial Public Class tblPaymentInvoice
                 Me.SendPropertyChanging
                 Me._fldPIPaymentID = value
                 Me.SendPropertyChanged("fldPIPaymentID")
-            End If
-        End Set
-    End Property
-    
-    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_fldPortal2ID", DbType:="Int", UpdateCheck:=Global.System.Data.Linq.Mapping.UpdateCheck.Never)>  _
-    Public Property fldPortal2ID() As System.Nullable(Of Integer)
-        Get
-            Return Me._fldPortal2ID
-        End Get
-        Set
-            If (Me._fldPortal2ID.Equals(value) = false) Then
-                Me.SendPropertyChanging
-                Me._fldPortal2ID = value
-                Me.SendPropertyChanged("fldPortal2ID")
             End If
         End Set
     End Property

@@ -92,6 +92,8 @@ Partial Public Class tblTimeCard
     
     Private _qbTxnNumber As System.Nullable(Of Integer)
     
+    Private _tblInvoice As System.Data.Linq.EntityRef(Of tblInvoice)
+    
     Public Sub New()
         MyBase.New
     End Sub
@@ -669,6 +671,13 @@ Partial Public Class tblTimeCard
                 Me.SendPropertyChanged("qbTxnNumber")
             End If
         End Set
+    End Property
+    
+    <Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="tblInvoice_tblTimeCard", Storage:="_tblInvoice", ThisKey:="fldTimeCardInvoiceID", OtherKey:="fldInvoiceID", IsForeignKey:=true)>  _
+    Public ReadOnly Property tblInvoice() As tblInvoice
+        Get
+            Return Me._tblInvoice.Entity
+        End Get
     End Property
     
     Public Event PropertyChanging As System.ComponentModel.PropertyChangingEventHandler Implements System.ComponentModel.INotifyPropertyChanging.PropertyChanging

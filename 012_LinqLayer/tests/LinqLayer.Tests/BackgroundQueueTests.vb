@@ -7,19 +7,26 @@ Imports Xunit
 ''' </summary>
 Public Class BackgroundQueueTests
 
+    ' Add hands each job to the list from a thread-pool task (TaskQueue._Add), so two Adds in a row
+    ' may enter the list in either order: the queue promises one job at a time, not the order.
     <Fact>
-    Public Sub QueuedWorkRunsInOrderOnTheQueueThread()
-        Dim ran As New List(Of Integer)
-        Dim done As New ManualResetEventSlim(False)
+    Public Sub QueuedWorkRunsOneJobAtATime()
+        Dim running As Integer = 0
+        Dim overlapped As Boolean = False
+        Dim finished As New CountdownEvent(3)
+        Dim job As Action = Sub()
+                                If Interlocked.Increment(running) > 1 Then overlapped = True
+                                Thread.Sleep(50)
+                                Interlocked.Decrement(running)
+                                finished.Signal()
+                            End Sub
 
-        Utility.Queue.Add(Sub() ran.Add(1))
-        Utility.Queue.Add(Sub()
-                              ran.Add(2)
-                              done.Set()
-                          End Sub)
+        For i As Integer = 1 To 3
+            Utility.Queue.Add(job)
+        Next
 
-        Assert.True(done.Wait(5000))
-        Assert.Equal({1, 2}, ran)
+        Assert.True(finished.Wait(5000))
+        Assert.False(overlapped)
     End Sub
 
 End Class

@@ -13,15 +13,9 @@ Imports Xunit
 ''' </summary>
 Public Class DatabaseInstallTests
 
-    Private Shared Sub UseStandIn()
-        Dim port As String = If(Environment.GetEnvironmentVariable("STANDIN_PORT"), "14330")
-        Utility.ForceOverrideSQLConnectionString("Data Source=127.0.0.1," & port & ";Initial Catalog=PelriNorPro;User ID=sa;Password=stand-in")
-        SilentDatabaseUpdate.DoUpdates()
-    End Sub
-
     <Fact>
     Public Sub NewDatabaseIsInstalledAndStamped()
-        UseStandIn()
+        StandIn.Use()
         Try
             Using update As New DatabaseUpdate(True, True)
                 Dim listed As Double = update.GetUpdateVersion(update.GetTableUpdates())
@@ -38,7 +32,7 @@ Public Class DatabaseInstallTests
 
     <Fact>
     Public Sub CallerIndexFollowsAContactsNumbers()
-        UseStandIn()
+        StandIn.Use()
         Try
             Dim name As String = "Caller " & Guid.NewGuid.ToString("N")
             Dim digits As String = (Math.Abs(name.GetHashCode) Mod 9000000 + 1000000).ToString

@@ -10,14 +10,12 @@ Public Class TimeCardBillingTests
 
     <Fact>
     Public Sub UninvoicedCardsOfTheBilledContactsWithoutPaidTimeOff()
-        Dim connectionString As String = "Data Source=127.0.0.1," & If(Environment.GetEnvironmentVariable("STANDIN_PORT"), "14330") & ";Initial Catalog=PelriNorPro;User ID=sa;Password=stand-in"
-        Utility.ForceOverrideSQLConnectionString(connectionString)
-        SilentDatabaseUpdate.DoUpdates()
+        StandIn.Use()
         Dim billTo As New tblContact With {.fldCompanyName = "Billing office", .fldCurrent = True}
         Dim client As New tblContact With {.fldCompanyName = "Client", .fldCurrent = True}
         Dim work As New valTblWorkCode With {.fldWorkCodeDesc = "Preparation", .fldPaidTimeOff = False}
         Dim vacation As New valTblWorkCode With {.fldWorkCodeDesc = "Vacation", .fldPaidTimeOff = True}
-        Using db As New PelriNorDataContext(connectionString)
+        Using db As New PelriNorDataContext(StandIn.ConnectionString)
             db.tblContacts.InsertAllOnSubmit({billTo, client})
             db.valTblWorkCodes.InsertAllOnSubmit({work, vacation})
             db.SubmitChanges()

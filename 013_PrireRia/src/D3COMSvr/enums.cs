@@ -3,7 +3,7 @@ namespace D3COMSvr
     using System;
     using System.Runtime.InteropServices;
 
-    [Guid("D23F8E30-2EB4-47C9-B1B8-D4C02EE51BD1"), TypeIdentifier("8d3e5ddb-4be0-4f06-b3dd-5567cb3c606f", "D3COMSvr.DFEnums_DebugLevel")]
+    [Guid("D23F8E30-2EB4-47C9-B1B8-D4C02EE51BD1")]
     public enum DFEnums_DebugLevel
     {
         /// <summary>
@@ -12,7 +12,7 @@ namespace D3COMSvr
         NONE, LOW, MEDIUM, HIGH
     }
 
-    [Guid("24BEA107-110F-402C-B320-F6887DF507D5"), TypeIdentifier("8d3e5ddb-4be0-4f06-b3dd-5567cb3c606f", "D3COMSvr.DFEnums_PostToServer")]
+    [Guid("24BEA107-110F-402C-B320-F6887DF507D5")]
     public enum DFEnums_PostToServer
     {
         /// <summary>

@@ -461,28 +461,27 @@ namespace PrireRia
         /// <returns>String indicating the category of an invoices line item</returns>
         private static String GetCategory(InvoiceManager.InvoiceType invType, InvLineItem li)
         {
-            // Dated invoice types use the line item's service date. The others describe the line
+            // Date invoices use the line item's service date. The others describe the line
             // item's group, and unknown types fall back to a fixed text.
             String retVal = "";
             switch (invType)
             {
-                case InvoiceManager.InvoiceType.Appointment:
-                case InvoiceManager.InvoiceType.Laboratory:
+                case InvoiceManager.InvoiceType.Date_Invoice:
                     retVal = String.Format("Services provided on {0}", li.ServiceDate.ToShortDateString());
                     break;
-                case InvoiceManager.InvoiceType.WorkCodeDepartment:
+                case InvoiceManager.InvoiceType.Department_Invoice:
                     retVal = DataStoreRepository.GetWorkCodeDeptDescription(li.GroupID);
                     break;
-                case InvoiceManager.InvoiceType.WorkCodeGroup:
+                case InvoiceManager.InvoiceType.Group_Invoice:
                     retVal = DataStoreRepository.GetWorkCodeGroupDescription(li.GroupID);
                     break;
-                case InvoiceManager.InvoiceType.Project:
+                case InvoiceManager.InvoiceType.Project_Invoice:
                     retVal = String.Format("Services provided on the project '{0}'", DataStoreRepository.GetProjectDescription(li.GroupID));
                     break;
-                case InvoiceManager.InvoiceType.Employee:
+                case InvoiceManager.InvoiceType.Staff_Invoice:
                     retVal = String.Format("Services provided by {0}", DataStoreRepository.GetEmployeeName(li.GroupID));
                     break;
-                case InvoiceManager.InvoiceType.WorkCode:
+                case InvoiceManager.InvoiceType.WorkCode_Invoice:
                     retVal = DataStoreRepository.GetWorkCodeDescription(li.GroupID);
                     break;
                 default:
@@ -496,22 +495,22 @@ namespace PrireRia
             String retVal = "";
             switch (status)
             {
-                case InvoiceManager.InvoiceStatus.InFinal:
+                case InvoiceManager.InvoiceStatus.Final:
                     retVal = "Final";
                     break;
-                case InvoiceManager.InvoiceStatus.InProcess:
+                case InvoiceManager.InvoiceStatus.In_Process:
                     retVal = "In Process";
                     break;
-                case InvoiceManager.InvoiceStatus.InReview:
+                case InvoiceManager.InvoiceStatus.Review:
                     retVal = "In Review";
                     break;
-                case InvoiceManager.InvoiceStatus.PaidInFull:
+                case InvoiceManager.InvoiceStatus.Paid_In_Full:
                     retVal = "Paid In Full";
                     break;
-                case InvoiceManager.InvoiceStatus.PartiallyPaid:
+                case InvoiceManager.InvoiceStatus.Partial_Paid:
                     retVal = "Partially Paid";
                     break;
-                case InvoiceManager.InvoiceStatus.WrittenOff:
+                case InvoiceManager.InvoiceStatus.Written_Off:
                 // Any status not listed is reported as "Written Off".
                 default:
                     retVal = "Written Off";
@@ -581,7 +580,7 @@ namespace PrireRia
         }
         private static String ParseStringReverse(String vsString, char vsDelimiter, Int32 viNumber)
         {
-            return vsString.Split(vsDelimiter).Reverse().ToArray<String>()[viNumber - 1];
+            return Enumerable.Reverse(vsString.Split(vsDelimiter)).ToArray<String>()[viNumber - 1];
         }
         /// <summary>
         /// Keeps the digits only, then the last 10 of them. For example, "+1 (555) 010-0199" gives
@@ -943,9 +942,9 @@ namespace PrireRia
                     {
                         switch (i.InvoiceStatus)
                         {
-                            case InvoiceManager.InvoiceStatus.InFinal:
-                            case InvoiceManager.InvoiceStatus.PartiallyPaid:
-                            case InvoiceManager.InvoiceStatus.PaidInFull:
+                            case InvoiceManager.InvoiceStatus.Final:
+                            case InvoiceManager.InvoiceStatus.Partial_Paid:
+                            case InvoiceManager.InvoiceStatus.Paid_In_Full:
                                 break;
                             default:
                                 bad = true;

@@ -13,22 +13,34 @@ namespace PrireRia
     {
         public static EndpointAddress GetEndpoint()
         {
-            return new EndpointAddress("http://license.vendor.example/advRegSvc.asmx");
+            return GetSettingEndpoint("RegistrationEndpoint", "http://license.vendor.example/advRegSvc.asmx");
         }
 
         public static EndpointAddress GetSkuEndpoint()
         {
-            return new EndpointAddress("http://license.vendor.example/License.asmx");
+            return GetSettingEndpoint("LicenseEndpoint", "http://license.vendor.example/License.asmx");
         }
 
         public static EndpointAddress GetProxyEndpoint()
         {
-            return new EndpointAddress("http://license.vendor.example/UpdateService/MessageProxy.asmx");
+            return GetSettingEndpoint("MessageProxyEndpoint", "http://license.vendor.example/UpdateService/MessageProxy.asmx");
         }
 
         public static EndpointAddress GetUpdateEndpoint()
         {
-            return new EndpointAddress("http://license.vendor.example/UpdateService/UpdateInfoAsp.asmx");
+            return GetSettingEndpoint("UpdateEndpoint", "http://license.vendor.example/UpdateService/UpdateInfoAsp.asmx");
+        }
+
+        /// <summary>
+        /// The service address from the named value under Software\Dormetro\SecAttr, or the default
+        /// when it is not set.
+        /// </summary>
+        private static EndpointAddress GetSettingEndpoint(string valueName, string defaultAddress)
+        {
+            using (var reg = Registry.CurrentUser.OpenSubKey(@"Software\Dormetro\SecAttr"))
+            {
+                return new EndpointAddress(reg == null ? defaultAddress : (string)reg.GetValue(valueName, defaultAddress));
+            }
         }
 
         public static BasicHttpBinding GetBinding()

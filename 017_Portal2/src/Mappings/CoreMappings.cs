@@ -19,12 +19,13 @@ namespace Portal2.Mappings
         /// </summary>
         public CoreMappings()
         {
+            Configure();
         }
 
         /// <summary>
         /// Configure core mappings
         /// </summary>
-        protected override void Configure()
+        protected void Configure()
         {
             // Maps the firm record to the portal's create-firm object. AccountNumber and Email are
             // left unmapped. Address is ignored here and built in AfterMap, and MyCompany1 must be
@@ -56,7 +57,7 @@ namespace Portal2.Mappings
             // input, so every phone field must be non-null. ContactTable must also be loaded for
             // APXSurchargeClient.
             CreateMap<Contact, CreateTaxEntityDTO>()
-                .ForMember(dest => dest.FileAs, opt => opt.MapFrom(src => src.CompanyName))
+                .ForMember(dest => dest.FileAs, opt => opt.MapFrom(src => src.FullName))
                 .ForMember(dest => dest.PrintAs, opt => opt.MapFrom(src => src.PrintAs))
                 .ForMember(dest => dest.Firm_AccountNumber, opt => opt.Ignore())
                 .ForMember(dest => dest.APXPayerID, opt => opt.MapFrom(src => src.APXPayerID))
@@ -80,7 +81,7 @@ namespace Portal2.Mappings
             // change in the other.
             CreateMap<Contact, UpdateTaxEntityDTO>()
                 .ForMember(dest => dest.ID, opt => opt.MapFrom(src => src.TaxEntityID))
-                .ForMember(dest => dest.FileAs, opt => opt.MapFrom(src => src.CompanyName))
+                .ForMember(dest => dest.FileAs, opt => opt.MapFrom(src => src.FullName))
                 .ForMember(dest => dest.PrintAs, opt => opt.MapFrom(src => src.PrintAs))
                 .ForMember(dest => dest.APXPayerID, opt => opt.MapFrom(src => src.APXPayerID))
                 .ForMember(dest => dest.ContactAccountNumber, opt => opt.MapFrom(src => src.AccountNumber))
@@ -165,8 +166,8 @@ namespace Portal2.Mappings
                 .ForMember(dest => dest.Amount, opt => opt.MapFrom(src => src.PaymentAmount))
                 .ForMember(dest => dest.Info, opt => opt.MapFrom(src => src.APXPaymentInfo))
                 .ForMember(dest => dest.CreatedAt, opt => opt.MapFrom(src => src.AppliedDate))
-                .ForMember(dest => dest.Source, opt => opt.UseValue("APX"))
-                .ForMember(dest => dest.IsPortal2Payment, opt => opt.UseValue(true))
+                .ForMember(dest => dest.Source, opt => opt.MapFrom(src => "APX"))
+                .ForMember(dest => dest.IsPortal2Payment, opt => opt.MapFrom(src => true))
                 .AfterMap((src, dest) =>
                 {
                     // The payment is tied to a local invoice through the portal invoice ID. If no

@@ -5,7 +5,7 @@ using System.Net;
 using AutoMapper;
 using Common.Logging;
 using LinqLayer;
-using LinqLayer.PortalPaymentUtility;
+using static LinqLayer.PortalPaymentUtility;
 using Newtonsoft.Json;
 using PortalServiceModel.ViewModels;
 using RestSharp;
@@ -21,7 +21,7 @@ namespace Portal2.Services
         #region Member Variables
 
         private readonly ILog logger = null;
-        private readonly IMappingEngine mapper;
+        private readonly IMapper mapper;
         private readonly IRestClientService restClientService;
         private const string apxURLPrefix = "/apxpaymentmethod";
 
@@ -32,7 +32,7 @@ namespace Portal2.Services
         /// <summary>
         /// The tax entity service parameter is accepted but not kept by this class.
         /// </summary>
-        public APXPaymentMethodService(ILoggerFactoryAdapter loggerFactory, IMappingEngine mapper, IRestClientService restClientService, ITaxEntityService taxEntityService)
+        public APXPaymentMethodService(ILoggerFactoryAdapter loggerFactory, IMapper mapper, IRestClientService restClientService, ITaxEntityService taxEntityService)
         {
             this.logger = loggerFactory.GetLogger(GetType().Name);
             this.mapper = mapper;

@@ -6,7 +6,7 @@ using System.Net;
 using AutoMapper;
 using Common.Logging;
 using LinqLayer;
-using LinqLayer.PortalPaymentUtility;
+using static LinqLayer.PortalPaymentUtility;
 using Newtonsoft.Json;
 using PortalServiceModel.ViewModels;
 using RestSharp;
@@ -23,7 +23,7 @@ namespace Portal2.Services
         #region Member Variables
 
         private readonly ILog logger = null;
-        private readonly IMappingEngine mapper;
+        private readonly IMapper mapper;
         private readonly IRestClientService restClientService;
         private readonly ITaxEntityService taxEntityService;
         private const string billingURLPrefix = "/billing";
@@ -32,7 +32,7 @@ namespace Portal2.Services
 
         #region Constructors
 
-        public BillingService(ILoggerFactoryAdapter loggerFactory, IMappingEngine mapper, IRestClientService restClientService, ITaxEntityService taxEntityService)
+        public BillingService(ILoggerFactoryAdapter loggerFactory, IMapper mapper, IRestClientService restClientService, ITaxEntityService taxEntityService)
         {
             this.logger = loggerFactory.GetLogger(GetType().Name);
             this.mapper = mapper;
@@ -341,10 +341,10 @@ namespace Portal2.Services
             {
                 // This manager is not disposed here, because its records are changed by the loop
                 // and saved after it.
-                PaymentInvoiceManager paymentInvoiceManager = new PaymentInvoiceManager(payment.PaymentID);
+                PaymentInvoiceManager paymentInvoiceManager = new PaymentInvoiceManager(payment.PaymentID, PaymentInvoiceManager.IDType.PaymentID);
                 foreach (PaymentInvoice paymentInvoice in paymentInvoiceManager)
                 {
-                    using (ContactManager contactManager = new ContactManager(payment.ContactID))
+                    using (ContactManager contactManager = new ContactManager(payment.ContactID, ContactManager.ID_Type.ContactID, -1))
                     {
                         // The contact is reloaded and synced once per payment invoice, so a
                         // payment applied to three invoices updates the same contact three times.

@@ -57,7 +57,7 @@ namespace Portal2.Services
         public IList<QuestionnaireLinkDetails> GetQuestionnaireLinks(int parentQuestionnaireID)
         {
             List<QuestionnaireLinkDetails> retVal = new List<QuestionnaireLinkDetails>();
-            using (QuestionnaireLinkManager qlm = new QuestionnaireLinkManager(parentQuestionnaireID, QuestionnaireLinkManager.IDTypes.ParentQuestionnaireID))
+            using (QuestionnaireLinkManager qlm = new QuestionnaireLinkManager(parentQuestionnaireID, QuestionnaireLinkManager.IDTypes.QuestionnaireID))
             {
                 foreach (QuestionnaireLink ql in qlm)
                     retVal.Add(new QuestionnaireLinkDetails(ql.OnQuestionID, ql.OnAnswerID, ql.LinkedQuestionnaireID));

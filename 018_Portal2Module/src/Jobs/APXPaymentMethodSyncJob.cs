@@ -1,6 +1,5 @@
 using Common.Logging;
 using AlneBex;
-using AlneBex.Common;
 using AlneBex.Client.Transport;
 using AlneBex.DAL;
 using AlneBex.Jobs;
@@ -180,7 +179,7 @@ namespace Portal2.Module.Jobs
             // call and the job shows as faulted.
             List<Contact> contacts = GetContactsWithAPX();
             List<APXPaymentInfo> ddBitems = GetOTPaymentMethods();
-            string merchantID = MyCompany.Cache.MyCompany2.APXMerchantID;
+            string merchantID = MyCompany.get_Cache(-1).MyCompany2.APXMerchantID;
 
             using (APXProPay apxEntrypoint = new APXProPay())
             {
@@ -194,7 +193,7 @@ namespace Portal2.Module.Jobs
                     {
                         // Deletes run before the existing-method fetch, so a token reported both
                         // deleted and existing is removed and then added again in the same pass.
-                        APXPaymentMethodsResponse deletedApxPaymentMethodsResponse = apxEntrypoint.GetDeletedAPXPaymentMethods(contact.APXPayerID, merchantID);
+                        APXPaymentMethodsResponse deletedApxPaymentMethodsResponse = (APXPaymentMethodsResponse)apxEntrypoint.GetDeletedAPXPaymentMethods(contact.APXPayerID, merchantID);
 
                         if (deletedApxPaymentMethodsResponse.paymentMethods.Any())
                         {
@@ -223,7 +222,7 @@ namespace Portal2.Module.Jobs
 
                     try
                     {
-                        APXPaymentMethodsResponse existingApxPaymentMethodsResponse = apxEntrypoint.GetExistingAPXPaymentMethods(contact.APXPayerID, merchantID);
+                        APXPaymentMethodsResponse existingApxPaymentMethodsResponse = (APXPaymentMethodsResponse)apxEntrypoint.GetExistingAPXPaymentMethods(contact.APXPayerID, merchantID);
 
                         // Contacts with this payer ID never get new methods added here, though
                         // their deleted methods are still removed above.

@@ -344,7 +344,7 @@ namespace Portal2.Module.Jobs
             // _nextJobRunTime starts at Portal2Utility.nullDate, so the first check after Start is
             // not held back by the ten-minute wait.
             bool jobValid = DateTime.Now >= _nextJobRunTime;
-            jobValid = jobValid && MyCompany.Cache.MyCompany2.Portal2AutoDownloadEnabled;
+            jobValid = jobValid && MyCompany.get_Cache(-1).MyCompany2.Portal2AutoDownloadEnabled;
 			// The sign-in check runs only when the time and auto-download checks pass, and it
 			// blocks until the async result is ready.
 			jobValid = jobValid && Manager.Instance.IsPortal2Authenticated().GetAwaiter().GetResult();

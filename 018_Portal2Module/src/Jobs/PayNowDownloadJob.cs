@@ -166,14 +166,14 @@ namespace Portal2.Module.Jobs
                             _logger.Trace(string.Format("[Portal 2] [{0}] Checking PayNow status for invoice with ID = {1}", _syncJobName, invoice.InvoiceID));
 
                             var apxPayNow = new APXPayNow();
-                            if (apxPayNow.IsPaid(invoice.PayNowToken))
+                            if (apxPayNow.OldIsPaid(invoice.PayNowToken))
                             {
-                                var statusResponse = apxPayNow.GetPaymentStatus(invoice.PayNowToken);
-                                var paymentHistory = apxPayNow.GetPaymentHistory(invoice.PayNowToken);
+                                var statusResponse = apxPayNow.OldGetPaymentStatus(invoice.PayNowToken);
+                                var paymentHistory = apxPayNow.OldGetPaymentHistory(invoice.PayNowToken);
                                 int newPaymentInvoiceID;
                                 int newPaymentID;
 
-                                (newPaymentInvoiceID, newPaymentID) = invoiceRepository.PayNowCreatePayment(invoice, ((IEnumerable<LinqLayer.PaymentStatusItemResponse>)statusResponse.Item).FirstOrDefault(), paymentHistory);
+                                (newPaymentInvoiceID, newPaymentID) = invoiceRepository.OldPayNowCreatePayment(invoice, ((IEnumerable<LinqLayer.OldPaymentStatusItemResponse>)statusResponse.Item).FirstOrDefault(), paymentHistory);
 
                                 _logger.Trace(string.Format("[Portal 2] [{0}] PayNow payment created for invoice with ID = {1}", _syncJobName, invoice.InvoiceID));
 

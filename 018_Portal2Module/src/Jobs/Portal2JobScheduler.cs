@@ -8,12 +8,7 @@ using AlneBex.Client.Transport.Transporters;
 using AlneBex.DAL.Optimizations;
 using AlneBex.DAL.Repositories;
 using AlneBex.DMS;
-using AlneBex.JobRecord.Extensions;
 using AlneBex.Jobs;
-using AlneBex.LegacyAPX.ServiceModel.DataContracts;
-using AlneBex.Logging;
-using AlneBex.Logging.Extensions;
-using AlneBex.Logging.Formatters;
 
 namespace Portal2.Module.Jobs
 {

@@ -1,5 +1,4 @@
 using LinqLayer;
-using LinqLayer.Context;
 using AlneBex.Client.Transport;
 using AlneBex.DAL.Repositories;
 using AlneBex.ServiceModel;
@@ -242,7 +241,7 @@ namespace Portal2.Module.Jobs
                                 _logger.Trace(string.Format("Found {0} linked payment(s)", payments.Count()));
 
                                 // Request successful recurring payments from APX
-                                var successfulPayments = apxRecurringPaymentsManager.GetSuccessfulPayments(paymentSchedule.APXScheduleIdentifier);
+                                var successfulPayments = apxRecurringPaymentsManager.OldGetSuccessfulPayments(paymentSchedule.APXScheduleIdentifier);
                                 // A non-zero return code aborts this schedule before any payment
                                 // is written or the schedule is saved.
                                 if (successfulPayments.ReturnCode != 0)
@@ -320,7 +319,7 @@ namespace Portal2.Module.Jobs
                                 _logger.Trace(string.Format("Updating payment schedule's number of successful payments to the linked payment count = {0}.", payments.Count()));
 
                                 // Request payment schedule status from APX
-                                var scheduleStatus = apxRecurringPaymentsManager.RequestScheduleStatus(paymentSchedule.APXScheduleIdentifier);
+                                var scheduleStatus = apxRecurringPaymentsManager.OldRequestScheduleStatus(paymentSchedule.APXScheduleIdentifier);
                                 if (scheduleStatus.ReturnCode != 0)
                                     throw new Exception("Error getting schedule status: " + scheduleStatus.DisplayMessage);
                                 _logger.Trace("Obtained schedule status from APX");
@@ -452,7 +451,7 @@ namespace Portal2.Module.Jobs
                 // We need to check Failing first because if the schedule is failing, it still returns the last failed payment
 
                 // Get Failing payments
-                var failingPaymentsResponse = recurringPayment.GetFailingPayments(paymentSchedule.SelectedMerchantProfileID, paymentSchedule.APXScheduleIdentifier);
+                var failingPaymentsResponse = recurringPayment.OldGetFailingPayments(paymentSchedule.SelectedMerchantProfileID, paymentSchedule.APXScheduleIdentifier);
                 if (failingPaymentsResponse.ReturnCode != 0)
                     throw new Exception("Error getting schedule status: " + failingPaymentsResponse.DisplayMessage);
 
@@ -480,7 +479,7 @@ namespace Portal2.Module.Jobs
                 else
                 {
                     // Get failed payments
-                    var failedPaymentResponse = recurringPayment.GetFailedPayments(paymentSchedule.SelectedMerchantProfileID, paymentSchedule.APXScheduleIdentifier);
+                    var failedPaymentResponse = recurringPayment.OldGetFailedPayments(paymentSchedule.SelectedMerchantProfileID, paymentSchedule.APXScheduleIdentifier);
                     if (failedPaymentResponse.ReturnCode != 0)
                         throw new Exception("Error getting schedule status: " + failedPaymentResponse.DisplayMessage);
 

@@ -4,7 +4,6 @@ using LinqLayer;
 using net.openstack.Core.Domain;
 using net.openstack.Core.Providers;
 using AlneBex.DAL.Optimizations;
-using AlneBex.DAL.Repositories.Ex;
 
 namespace QueueHandler.Module.Services
 {

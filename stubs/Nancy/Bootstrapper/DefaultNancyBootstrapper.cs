@@ -1,4 +1,4 @@
-// Stand-in for Nancy 1.x (not served here): finds the module classes of the loaded assemblies and
+// Stand-in for Nancy 1.x (not served here): finds the module classes of the loaded assemblies that reference Nancy and
 // makes them per request through a factory (a container's resolve, or a plain constructor call).
 using System;
 using System.Collections.Generic;
@@ -33,7 +33,11 @@ namespace Nancy.Bootstrapper
 
         private static Type[] FindModuleTypes()
         {
+            // Like Nancy, only assemblies that reference Nancy are scanned: under Mono a type of another
+            // assembly can fail to load even when GetTypes hands it back (LinqLayer's WPF screens).
+            var nancy = typeof(NancyModule).Assembly.GetName().Name;
             return AppDomain.CurrentDomain.GetAssemblies()
+                .Where(assembly => assembly.GetReferencedAssemblies().Any(name => name.Name == nancy))
                 .SelectMany(assembly =>
                 {
                     try

@@ -20,7 +20,7 @@ namespace AlneBex.DAL.Repositories.DbContext
 	public class DbContext : IDbContext
 	{
 		private readonly PelriNorDataContext db;
-		private readonly IMappingEngine mapper;
+		private readonly IMapper mapper;
 
 		private bool optimized = false;
 		private bool save = false;
@@ -28,7 +28,7 @@ namespace AlneBex.DAL.Repositories.DbContext
 		private readonly List<object> saved = new List<object>();
 		private readonly object sync = new object();
 
-		public DbContext(IMappingEngine mapper, PelriNorDataContext db)
+		public DbContext(IMapper mapper, PelriNorDataContext db)
 		{
 			this.db = db;
 			this.mapper = mapper;

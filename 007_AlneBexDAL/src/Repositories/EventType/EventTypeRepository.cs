@@ -5,8 +5,6 @@ using System.Data.Linq;
 
 using LinqLayer;
 using AlneBex.DAL.Optimizations;
-using LinqLayer.StaticValuesManagers;
-using LinqLayer.Filters;
 
 using System.Linq;
 using System.Collections.Concurrent;

@@ -558,6 +558,7 @@ GO
 CREATE TABLE [dbo].[ReportsCustom] (
     [CustomReportID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [ReportType] int NULL,
+    [ReportID] int NULL,
     [AutomationEnabled] bit NULL,
     [SerializedString] nvarchar(max) NULL,
     [AutomationSettings] nvarchar(max) NULL
@@ -2580,8 +2581,7 @@ CREATE TABLE [dbo].[tblPaymentInvoice] (
     [fldPIDate] datetime NULL,
     [fldPIInclude] bit NULL,
     [fldPIInvoiceID] int NULL,
-    [fldPIPaymentID] int NULL,
-    [fldPortal2ID] int NULL
+    [fldPIPaymentID] int NULL
 )
 GO
 
@@ -3678,4 +3678,6 @@ CREATE FUNCTION dbo.QuickFillFiltered(@EmployeeID int, @OrderBy int, @View int, 
   (SELECT e.fldEventID FROM dbo.tblCurrentEvents e
    WHERE e.fldEmployeeID = @EmployeeID
      AND (ISNULL(@ShowCompleted, 0) = 1 OR ISNULL(e.fldDone, 0) = 0))
+GO
+CREATE VIEW dbo.tblScheduleMultipleStaffs AS SELECT * FROM dbo.tblScheduleMultipleStaff
 GO

@@ -10,6 +10,7 @@ using AlneBex.Client.Extensions;
 using AlneBex.Client.Transport;
 using AlneBex.DAL.Repositories;
 using AlneBex.Jobs;
+using PortalServiceModel.ViewModels;
 using QueueHandler.Module.Classes;
 using QueueHandler.Module.Enums;
 using QueueHandler.Module.Modules.Queue_Jobs_Module;

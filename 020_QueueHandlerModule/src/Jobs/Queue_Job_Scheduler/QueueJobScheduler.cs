@@ -2,7 +2,6 @@ using System;
 using Common.Logging;
 using AlneBex.Client.Transport;
 using AlneBex.DAL.Repositories;
-using AlneBex.DAL.Repositories.Ex;
 using AlneBex.DMS;
 using AlneBex.Jobs;
 using QueueHandler.Module.Jobs.Queue_Job_Processors;

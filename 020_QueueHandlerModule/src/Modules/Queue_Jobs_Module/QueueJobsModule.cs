@@ -5,11 +5,10 @@ using System.Linq;
 using System.Runtime.CompilerServices;
 using Common.Logging;
 using LinqLayer;
-using LinqLayer.MyCompany;
+using static LinqLayer.MyCompany;
 using Newtonsoft.Json;
 #region Injected using statements
 using AlneBex.DAL.Optimizations;
-using AlneBex.DAL.Repositories.Ex;
 using AlneBex.DAL.Repositories.MyCompany;
 using QueueHandler.Module.Classes;
 using QueueHandler.Module.Enums;

@@ -7,7 +7,7 @@ namespace AlneBex.ServiceModel.Transport.Portal_2_Transport.ToService
     /// The label string is matched by the transport to route this message, so changing it breaks
     /// delivery to the service.
     /// </summary>
-    [Serializable, MessageLabelAttribute("StartPayNowDownload")]
+    [Serializable, MessageLabelAttribute("StartOldPayNowDownload")]
     public class StartPayNowDownload
     {
         public StartPayNowDownload()

@@ -3,7 +3,7 @@ using System;
 namespace AlneBex.ServiceModel.Transport.Portal_2_Transport.ToService
 {
     #region StartRecurringPaymentDownload
-    [Serializable, MessageLabelAttribute("StartRecurringPaymentDownload")]
+    [Serializable, MessageLabelAttribute("StartOldRecurringPaymentDownload")]
     public class StartRecurringPaymentDownload
     {
         /// <summary>

@@ -5,7 +5,6 @@ using LinqLayer;
 using Newtonsoft.Json;
 using AlneBex.Client.Queue;
 using AlneBex.DAL.Optimizations;
-using AlneBex.DAL.Repositories.Ex;
 using AlneBex.Jobs;
 using QueueHandler.Module.Classes;
 using QueueHandler.Module.Enums;

@@ -1,0 +1,11 @@
+using LinqLayer;
+
+namespace AlneBex.DAL.Repositories
+{
+	/// <summary>
+	/// Online payment methods from tblAPXPayment.
+	/// </summary>
+	public interface IAPXPaymentMethodRepository : IRepository<APXPaymentInfo, tblAPXPayment>
+	{
+	}
+}

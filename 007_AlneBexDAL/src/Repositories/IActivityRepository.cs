@@ -1,0 +1,11 @@
+using LinqLayer;
+
+namespace AlneBex.DAL.Repositories
+{
+	/// <summary>
+	/// Activities stored as tblCurrentEvent rows.
+	/// </summary>
+	public interface IActivityRepository : IRepository<Activity, tblCurrentEvent>
+	{
+	}
+}

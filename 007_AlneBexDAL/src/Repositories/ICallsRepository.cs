@@ -1,0 +1,11 @@
+using LinqLayer;
+
+namespace AlneBex.DAL.Repositories
+{
+	/// <summary>
+	/// Calls stored as tblCall rows.
+	/// </summary>
+	public interface ICallsRepository : IRepository<Calls, tblCall>
+	{
+	}
+}

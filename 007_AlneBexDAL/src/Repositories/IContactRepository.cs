@@ -1,0 +1,11 @@
+using LinqLayer;
+
+namespace AlneBex.DAL.Repositories
+{
+	/// <summary>
+	/// Contacts stored as tblContact rows.
+	/// </summary>
+	public interface IContactRepository : IRepository<Contact, tblContact>
+	{
+	}
+}

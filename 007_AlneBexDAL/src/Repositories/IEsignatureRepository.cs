@@ -1,0 +1,11 @@
+using LinqLayer;
+
+namespace AlneBex.DAL.Repositories
+{
+	/// <summary>
+	/// E-signature requests from ESignatureInfo.
+	/// </summary>
+	public interface IEsignatureRepository : IRepository<ESignInformation, ESignatureInfo>
+	{
+	}
+}

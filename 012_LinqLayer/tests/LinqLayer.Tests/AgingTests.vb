@@ -1,0 +1,37 @@
+Imports Xunit
+
+''' <summary>
+''' Aging: a contact's open balance by invoice age (0-30, 31-60, 61-90, over 90 days), less the payments
+''' applied to each invoice; invoices print it as the previous balance.
+''' </summary>
+Public Class AgingTests
+
+    <Fact>
+    Public Sub OpenInvoicesFallIntoBucketsByAge()
+        StandIn.Use()
+        Try
+            Dim client As New tblContact With {.fldCompanyName = "Aged client", .fldCompanyID = 0}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(client)
+                db.SubmitChanges()
+                Dim invoice = Function(daysOld As Integer, amount As Double) New tblInvoice With {
+                    .fldInvoiceContactID = client.fldContactID, .fldInvoiceDate = Date.Today.AddDays(-daysOld),
+                    .fldInvoiceAmount = amount, .fldInvoiceStatusID = InvoiceManager.InvoiceStatus.Final}
+                Dim old = invoice(45, 50)
+                db.tblInvoices.InsertAllOnSubmit({invoice(3, 100), old, invoice(120, 10)})
+                Dim payment As New tblPayment With {.fldPaymentContactID = client.fldContactID, .fldPaymentAmount = 20, .fldPaymentDate = Date.Today}
+                db.tblPayments.InsertOnSubmit(payment)
+                db.SubmitChanges()
+                db.tblPaymentInvoices.InsertOnSubmit(New tblPaymentInvoice With {.fldPIInvoiceID = old.fldInvoiceID, .fldPIPaymentID = payment.fldPaymentID, .fldPIAmount = 20, .fldPIDate = Date.Today})
+                db.SubmitChanges()
+            End Using
+
+            Using aging As New Aging(client.fldContactID)
+                Assert.Equal({100.0, 30.0, 0.0, 10.0}, {aging.Aging0to30, aging.Aging31to60, aging.Aging61to90, aging.AgingOver90})
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,57 @@
+Imports Xunit
+
+''' <summary>
+''' Loading contacts (a company's current clients; the service's contact repository loads through the
+''' same manager) and saving a changed one.
+''' </summary>
+Public Class ContactManagerTests
+
+    <Fact>
+    Public Sub ACompanysCurrentContactsLoad()
+        StandIn.Use()
+        Try
+            Dim companyID As Integer = StandIn.NewID()
+            Dim clients = {New tblContact With {.fldCompanyName = "Client", .fldCurrent = True, .fldCompanyID = companyID},
+                           New tblContact With {.fldCompanyName = "Second client", .fldCurrent = True, .fldCompanyID = companyID}}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertAllOnSubmit(clients)
+                db.tblContacts.InsertAllOnSubmit({
+                    New tblContact With {.fldCompanyName = "Former client", .fldCurrent = False, .fldCompanyID = companyID},
+                    New tblContact With {.fldCompanyName = "Other office", .fldCurrent = True, .fldCompanyID = companyID + 1}})
+                db.SubmitChanges()
+            End Using
+
+            Using contacts As New ContactManager(True, companyID)
+                Assert.Equal(clients.Select(Function(c) c.fldContactID).OrderBy(Function(id) id), contacts.Select(Function(c) c.ContactID).OrderBy(Function(id) id))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AContactsChangeIsSaved()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Portal client", .fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            For Each taxEntityID In {4711, 4712}
+                Using contacts As New ContactManager(row.fldContactID, ContactManager.ID_Type.ContactID, -1)
+                    Dim c As Contact = Assert.Single(contacts)
+                    c.TaxEntityID = taxEntityID
+                    contacts.Save(c)
+                End Using
+            Next
+            Assert.Equal(4712, CInt(Utility.DLookup("TaxEntityID", "tblContacts", "fldContactID = " & row.fldContactID)))
+            ' the first save gives the contact its ContactInformation row, the second finds it
+            Assert.Equal(1, Utility.DCount("*", "ContactInformation", "ContactID = " & row.fldContactID))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,29 @@
+Imports Xunit
+
+''' <summary>
+''' E-mail templates: an office's standard templates are made from the built-in wording the first time
+''' they are asked for (the reminder engine and the billing e-mails read them) and saved.
+''' </summary>
+Public Class EmailTemplateTests
+
+    <Fact>
+    Public Sub AnOfficeGetsEveryStandardTemplateOnce()
+        StandIn.Use()
+        Try
+            Dim officeID As Integer = StandIn.NewID()
+            Dim kinds As Integer = [Enum].GetValues(GetType(TemplateTypes)).Length
+            Using templates As New EmailTemplateManager(officeID, EmailTemplateManager.TemplateType.Standard)
+                Assert.Equal(kinds, templates.Count)
+                Dim payNow = templates.Single(Function(t) t.StandardTemplateID = TemplateTypes.BillingAPXEmailInvoice)
+                Assert.Contains(EmailTemplateManager.PAYNOWLINKKEY, payNow.EmailBodyHTML)
+            End Using
+            Using again As New EmailTemplateManager(officeID, EmailTemplateManager.TemplateType.Standard)
+                Assert.Equal(kinds, again.Count)
+            End Using
+            Assert.Equal(kinds, Utility.DCount("*", "tblEmailTemplates", "fldOfficeID = " & officeID))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,40 @@
+Imports Xunit
+
+''' <summary>
+''' Finding projects: by description (whole or in part) and contact, and the projects a contact's portal
+''' shows (their own and those their appointments name). Both go through stored procedures.
+''' </summary>
+Public Class ProjectSearchTests
+
+    <Fact>
+    Public Sub ProjectsFoundByDescriptionAndForTheContactsPortal()
+        StandIn.Use()
+        Try
+            Dim owner As New tblContact With {.fldCompanyName = "Owner", .fldCurrent = True}
+            Dim other As New tblContact With {.fldCompanyName = "Other", .fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertAllOnSubmit({owner, other})
+                db.SubmitChanges()
+            End Using
+            Dim own As New tblProject With {.fldProjDesc = "Annual return 2023", .fldProjectContactID = owner.fldContactID}
+            Dim visited As New tblProject With {.fldProjDesc = "Payroll", .fldProjectContactID = other.fldContactID}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblProjects.InsertAllOnSubmit({own, visited, New tblProject With {.fldProjDesc = "Annual return 2024", .fldProjectContactID = other.fldContactID}})
+                db.SubmitChanges()
+                db.tblSchedules.InsertOnSubmit(New tblSchedule With {.fldScheduleContactID = owner.fldContactID, .fldScheduleProjectID = visited.fldProjectID})
+                db.SubmitChanges()
+            End Using
+
+            Using found As New ProjectManager("Annual", "", 0, owner.fldContactID, True),
+                  exact As New ProjectManager("Annual", "", 0, owner.fldContactID, False),
+                  portal As New ProjectManager(True, owner.fldContactID)
+                Assert.Equal(own.fldProjectID, Assert.Single(found).ProjectID)
+                Assert.Empty(exact)
+                Assert.Equal({own.fldProjectID, visited.fldProjectID}, portal.Select(Function(p) p.ProjectID).OrderBy(Function(id) id))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,16 @@
+namespace PortalServiceModel.ViewModels
+{
+    /// <summary>
+    /// A new version of a portal document (ID is its portal id); sent with the file.
+    /// </summary>
+    public class UpdateDocumentDTO
+    {
+        public int ID { get; set; }
+        public int TaxEntity_ID { get; set; }
+        public int? DocumentCategory_ID { get; set; }
+        public string FileName { get; set; }
+        public string MediaType { get; set; }
+        public int? Year { get; set; }
+        public int? Project_ID { get; set; }
+    }
+}
