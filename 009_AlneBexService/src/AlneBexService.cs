@@ -196,7 +196,7 @@ namespace AlneBex.Service
         {
             // Only assemblies already loaded are scanned, and the base class is excluded. A type
             // that fails to load makes GetTypes throw, which sends startup into the retry path.
-            Type[] typelist = AppDomain.CurrentDomain.GetAssemblies().SelectMany(assembly => assembly.GetTypes()).Where(type => type.IsClass && type != typeof(object) && type != typeof(OTXModuleInitializer) && typeof(OTXModuleInitializer).IsAssignableFrom(type)).ToArray();
+            Type[] typelist = ClientTypes().Where(type => type.IsClass && type != typeof(object) && type != typeof(OTXModuleInitializer) && typeof(OTXModuleInitializer).IsAssignableFrom(type)).ToArray();
             // Types are resolved through the kernel so their constructor dependencies are
             // injected. They are kept so they can be uninitialized on stop.
             initializers.AddRange(typelist.Select(x => kernel.Get(x) as OTXModuleInitializer));
@@ -208,9 +208,22 @@ namespace AlneBex.Service
             );
         }
 
+        /// <summary>
+        /// The types of the loaded assemblies that can hold handlers and modules: AlneBex.Client's
+        /// and those of the assemblies referencing it. Others, such as LinqLayer with its WPF
+        /// screens that Mono cannot load, are not scanned.
+        /// </summary>
+        private static IEnumerable<Type> ClientTypes()
+        {
+            var client = typeof(OTXModuleInitializer).Assembly;
+            return AppDomain.CurrentDomain.GetAssemblies()
+                .Where(assembly => assembly == client || assembly.GetReferencedAssemblies().Any(name => name.Name == client.GetName().Name))
+                .SelectMany(assembly => assembly.GetTypes());
+        }
+
         private void RegisterQueueHandlers()
         {
-            Type[] typelist = AppDomain.CurrentDomain.GetAssemblies().SelectMany(assembly => assembly.GetTypes()).Where(type => type.IsClass && type != typeof(object) && typeof(IBrokeredMessageHandler).IsAssignableFrom(type)).ToArray();
+            Type[] typelist = ClientTypes().Where(type => type.IsClass && type != typeof(object) && typeof(IBrokeredMessageHandler).IsAssignableFrom(type)).ToArray();
             foreach (Type type in typelist)
             {
                 queue.Register(kernel.Get(type) as IBrokeredMessageHandler);
@@ -218,7 +231,7 @@ namespace AlneBex.Service
         }
         private void RegisterTransportMessageHandlers()
         {
-            Type[] typelist = AppDomain.CurrentDomain.GetAssemblies().SelectMany(assembly => assembly.GetTypes()).Where(type => type.IsClass && type != typeof(object) && typeof(ITransportMessageHandler).IsAssignableFrom(type)).ToArray();
+            Type[] typelist = ClientTypes().Where(type => type.IsClass && type != typeof(object) && typeof(ITransportMessageHandler).IsAssignableFrom(type)).ToArray();
             foreach (Type type in typelist)
             {
                 transportListener.Register(kernel.Get(type) as ITransportMessageHandler);

@@ -8,7 +8,7 @@ namespace AlroLor.Module
     /// The numbered placeholders {0} to {2} below are company, first name and last name, in that
     /// order.
     /// </summary>
-    public static class Constants
+    public static partial class OMXUtility
     {
         public enum SyncMode
         {
@@ -47,7 +47,18 @@ namespace AlroLor.Module
             OAuthTokenExpired,
             AppPasswordNeeded,
             ExchangeURLTestFailed,
-            CredentialAssemblyFailed
+            CredentialAssemblyFailed,
+            NoExchangeConnection,
+            FolderRetrievalFailure,
+
+            // The names the connection test and the transport handler use for the same states.
+            Success = AuthenticationSuccessful,
+            ExchangeAuthenticationSuccess = AuthenticationSuccessful,
+            Failed_At_AutoDiscovery = AutoDiscoverFailure,
+            Wrong_Exchange_Credentials = IncorrectCredentials,
+            ExchangeAuthenticationFailure = IncorrectCredentials,
+            Failed_Refresh_Of_OAuth = OAuthTokenExpired,
+            Failed = ExchangeURLTestFailed
         }
 
         public static readonly String authority = "https://login.microsoftonline.com/common";

@@ -1,5 +1,5 @@
-using LinqLayer.MyCompany;
-using LinqLayer.Utility;
+using static LinqLayer.MyCompany;
+using static LinqLayer.Utility;
 using Common.Logging;
 using Microsoft.Exchange.WebServices.Autodiscover;
 using Microsoft.Exchange.WebServices.Data;

@@ -34,7 +34,7 @@ namespace AlroLor.Module
 
         ExchangeCredentials RefreshExchangeOAuthTokenSilently(Employee employee);
 
-        List<Folder> GetAllDesiredFolders(ExchangeService exchangeService, Constants.FolderType typeOfFoldersToObtain);
+        List<Folder> GetAllDesiredFolders(ExchangeService exchangeService, OMXUtility.FolderType typeOfFoldersToObtain);
 
         EmployeeEWSLoginCredentials AssembleEmployeeLoginCredentials(Employee employee);
 

@@ -1989,6 +1989,8 @@ Partial Public Class Contact
             Return nz(ContactTable.ContactInformations(0).IncludeInFormLetters, False)
         End Get
         Set(ByVal value As Boolean)
+            ' A new contact gets its ContactInformation row on its first save, which sets this then.
+            If ContactTable.ContactInformations.Count = 0 Then Return
             If IncludeInFormLetters <> value Then
                 ContactTable.ContactInformations(0).IncludeInFormLetters = value
                 HasChanged = True

@@ -11,10 +11,14 @@ namespace Microsoft.ServiceBus
 {
     public class WebHttpRelayBinding : WebHttpBinding
     {
-        /// <summary>Every request body reaches the service as a raw stream, whatever its type.</summary>
+        /// <summary>
+        /// Every request body reaches the service as a raw stream, whatever its type; the listener
+        /// binds to the address's own host (127.0.0.1 here), not to every interface.
+        /// </summary>
         public WebHttpRelayBinding()
         {
             ContentTypeMapper = new RawContentTypeMapper();
+            HostNameComparisonMode = HostNameComparisonMode.Exact;
         }
 
         private class RawContentTypeMapper : WebContentTypeMapper

@@ -503,7 +503,27 @@ namespace SqlServerStandIn
 
         private void Run(Statement statement, byte done)
         {
-            using (var cmd = new MySqlCommand(statement.Sql, db))
+            // SQL Server refuses a string or binary value longer than its column (8152) where
+            // MariaDB's lenient mode cuts it: INSERT and UPDATE run strict first, and a refusal
+            // only strict mode makes (e.g. '' for an int, which SQL Server reads as 0) runs again
+            // as written. The refused statement has changed nothing.
+            if (statement.CurCmd == 0xC3 || statement.CurCmd == 0xC5)
+            {
+                try
+                {
+                    Run(statement, done, "SET STATEMENT sql_mode = 'MSSQL,STRICT_ALL_TABLES' FOR ");
+                    return;
+                }
+                catch (MySqlException e) when (e.Number != 1406)
+                {
+                }
+            }
+            Run(statement, done, "");
+        }
+
+        private void Run(Statement statement, byte done, string prefix)
+        {
+            using (var cmd = new MySqlCommand(prefix + statement.Sql, db))
             {
                 cmd.CommandTimeout = 0;
                 foreach (object value in statement.Values) cmd.Parameters.Add(new MySqlParameter { Value = value ?? DBNull.Value });

@@ -158,7 +158,7 @@ namespace CustomReportsAutomation.Module.Jobs
         {
             _logger.Trace($"[Report Automation] [{_syncJobName}] Cancel Requested.");
 
-            _reportAutomationJob.Cancel();
+            _reportAutomationJob?.Cancel();
         }
 
         public void JobTask()

@@ -15,11 +15,11 @@ namespace cytelor.Server.Tests
     /// The parent's classes run in the test process with a registry of their own (Mono keeps the
     /// registry in files: the store moves to a temp folder before its first use) and start real
     /// cytelor.serverchild.exe children from the output folder. Companies that start use the SQL
-    /// Server stand-in on 127.0.0.1,14330 (stubs/SqlServer/start.sh).
+    /// Server stand-in on 127.0.0.1 at STANDIN_PORT, default 14330 (stubs/SqlServer/start.sh).
     /// </summary>
     public class ServerEnvironment : IDisposable
     {
-        public const string SqlStandIn = "TalsaLin,14330";
+        public static readonly string SqlStandIn = "TalsaLin," + (Environment.GetEnvironmentVariable("STANDIN_PORT") ?? "14330");
         public readonly string Root = Path.Combine(Path.GetTempPath(), "cytelorTests", Guid.NewGuid().ToString("N"));
         public readonly List<string> Log = new List<string>();
 

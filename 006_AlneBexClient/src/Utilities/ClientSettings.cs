@@ -10,6 +10,8 @@ namespace AlneBex.Client.Utilities
     public static class ClientSettings
     {
         private const string SettingsKey = @"Software\Dormetro\SecAttr";
+        // Mono's file-backed registry loses values when threads open the same key at once.
+        private static readonly object registryLock = new object();
 
         /// <summary>The cloud sign-in service's address (value SignInEndpoint).</summary>
         public static Uri SignInEndpoint
@@ -27,10 +29,13 @@ namespace AlneBex.Client.Utilities
 
         private static string Read(string name)
         {
-            using (var user = Registry.CurrentUser.OpenSubKey(SettingsKey))
-            using (var machine = Registry.LocalMachine.OpenSubKey(SettingsKey))
+            lock (registryLock)
             {
-                return (user?.GetValue(name) ?? machine?.GetValue(name)) as string;
+                using (var user = Registry.CurrentUser.OpenSubKey(SettingsKey))
+                using (var machine = Registry.LocalMachine.OpenSubKey(SettingsKey))
+                {
+                    return (user?.GetValue(name) ?? machine?.GetValue(name)) as string;
+                }
             }
         }
     }

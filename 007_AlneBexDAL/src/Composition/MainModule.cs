@@ -47,7 +47,7 @@ namespace AlneBex.DAL.Composition
 			Kernel.Bind <ProjectAssignmentManager>().ToMethod(ctx => new ProjectAssignmentManager(Load_Type.Quick));
 			Kernel.Bind <ProjectManager>().ToMethod(ctx => new ProjectManager(Load_Type.Quick));
 			Kernel.Bind <ActivityManager>().ToMethod(ctx => new ActivityManager(Load_Type.Quick));
-			Kernel.Bind <ScheduleManager>().ToMethod(ctx => new ScheduleManager(Load_Type.Quick));
+			Kernel.Bind <ScheduleManager>().ToMethod(ctx => new ScheduleManager(0, ScheduleManager.ID_Type.ScheduleID));
 			Kernel.Bind<TimeCardManager>().ToMethod(ctx => new TimeCardManager(Load_Type.Quick));
 			Kernel.Bind<ToDoManager>().ToMethod(ctx => new ToDoManager());
 			Kernel.Bind<PaymentManager>().ToMethod(ctx => new PaymentManager(Load_Type.Quick));

@@ -11,7 +11,7 @@ using AlroLor.Module.Utilities;
 
 namespace AlroLor.Module.EWS_Modules {
     public class ExchangeCalendarModule : IExchangeCalendarModule {
-        private readonly IMappingEngine _mapper;
+        private readonly IMapper _mapper;
         private readonly ILog _logger;
         private readonly IAppointmentService _appointmentService;
         private readonly IEWSService _ewsService;
@@ -19,7 +19,7 @@ namespace AlroLor.Module.EWS_Modules {
         private Dictionary<int, RepeatingGroup> _repeatingGroups = new Dictionary<int, RepeatingGroup>();
         private List<RepeatingGroup> _processed = new List<RepeatingGroup>();
 
-        public ExchangeCalendarModule(IMappingEngine mapper, ILoggerFactoryAdapter loggerFactory,
+        public ExchangeCalendarModule(IMapper mapper, ILoggerFactoryAdapter loggerFactory,
             IAppointmentService appointmenttService, IEWSService ewsService, IRecurrenceEngine recurrenceEngine) {
             _mapper = mapper;
             _logger = loggerFactory.GetLogger(GetType());

@@ -16,11 +16,11 @@ namespace AlroLor.Module.Services
     public class AppointmentService : IAppointmentService
     {
         private readonly ILog _logger;
-        private readonly IMappingEngine _mapper;
+        private readonly IMapper _mapper;
         private readonly Func<IScheduleRepository> _appointmentFactory;
         private IOptimizationProfile _optimization { get; set; }
 
-        public AppointmentService(ILoggerFactoryAdapter loggerFactory, IMappingEngine mapper, Func<IScheduleRepository> appointmentFactory, IOptimizationProfile optimization)
+        public AppointmentService(ILoggerFactoryAdapter loggerFactory, IMapper mapper, Func<IScheduleRepository> appointmentFactory, IOptimizationProfile optimization)
         {
             _logger = loggerFactory.GetLogger(GetType());
             _mapper = mapper;

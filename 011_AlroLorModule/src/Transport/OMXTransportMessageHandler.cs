@@ -1,6 +1,6 @@
 using Common.Logging;
 using LinqLayer;
-using LinqLayer.Utility;
+using static LinqLayer.Utility;
 using Microsoft.Exchange.WebServices.Data;
 using AlneBex.Client.Transport;
 using AlneBex.ServiceModel.Transport;
@@ -13,6 +13,7 @@ using AlroLor.Module.Models;
 using AlroLor.Module.Services;
 using System.Collections.Generic;
 using System.Threading.Tasks;
+using static AlroLor.Module.OMXUtility;
 
 namespace AlroLor.Module.Transport
 {

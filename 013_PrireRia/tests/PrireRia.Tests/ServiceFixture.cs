@@ -13,7 +13,7 @@ using Xunit;
 namespace PrireRia.Tests
 {
     /// <summary>
-    /// The company settings pointing at this machine: the SQL Server stand-in (port from SQL_STANDIN_PORT,
+    /// The company settings pointing at this machine: the SQL Server stand-in (port from STANDIN_PORT,
     /// default 14330) holding LinqLayer's schema, and the licence/update/error-report stand-in on a free
     /// port. Event log entries are files in a folder of the fixture's own.
     /// </summary>
@@ -35,7 +35,7 @@ namespace PrireRia.Tests
             Vendor.Start();
 
             Set("SQLServer", "127.0.0.1");
-            Set("Instance", "TalsaLin," + (Environment.GetEnvironmentVariable("SQL_STANDIN_PORT") ?? "14330"));
+            Set("Instance", "TalsaLin," + (Environment.GetEnvironmentVariable("STANDIN_PORT") ?? "14330"));
             Set("Database", "PelriNorPro");
             Set("SQLUser", "sa");
             Set("SQLPass", "stand-in");

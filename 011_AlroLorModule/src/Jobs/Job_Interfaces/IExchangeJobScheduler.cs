@@ -1,4 +1,4 @@
-namespace AlroLor.Module.Jobs.Job_Interfaces
+namespace AlroLor.Module.Jobs
 {
     public interface IExchangeJobScheduler
     {
@@ -15,5 +15,27 @@ namespace AlroLor.Module.Jobs.Job_Interfaces
         bool IsCheckEmployeesExchangeAuthenticationJobRunning();       
         
         bool HasCheckEmployeesExchangeAuthenticationJobStarted();
+
+        /// <summary>
+        /// The per-employee sync jobs: starting one replaces the employee's job of that kind, stopping
+        /// one that is not running does nothing.
+        /// </summary>
+        void StartNewContactSyncJob(int employeeID);
+
+        void StopContactSyncJob(int employeeID);
+
+        void StartNewCalendarSyncJob(int employeeID);
+
+        void StopCalendarSyncJob(int employeeID);
+
+        void StartNewMailSyncJob(int employeeID);
+
+        void StopMailSyncJob(int employeeID);
+
+        void StartNewTaskSyncJob(int employeeID);
+
+        void StopTaskSyncJob(int employeeID);
+
+        void StopAllJobs(int employeeID);
     }
 }

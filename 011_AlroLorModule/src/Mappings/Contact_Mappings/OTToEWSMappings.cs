@@ -2,6 +2,7 @@ using System;
 using AutoMapper;
 using LinqLayer;
 using Microsoft.Exchange.WebServices.Data;
+using Contact = LinqLayer.Contact;
 
 namespace AlroLor.Module.Mappings.Contact_Mappings
 {
@@ -12,7 +13,7 @@ namespace AlroLor.Module.Mappings.Contact_Mappings
   /// </summary>
   public class OTToEWSMappings : Profile
   {
-    protected override void Configure()
+    public OTToEWSMappings()
     {
       // Address, phone and e-mail collections are ignored by AutoMapper and filled in AfterMap,
       // because they are keyed dictionaries on the mail-server contact and are written entry by

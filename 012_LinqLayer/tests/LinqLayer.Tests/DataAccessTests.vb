@@ -1,0 +1,81 @@
+Imports System.Data.SqlClient
+Imports Xunit
+
+''' <summary>
+''' The data access the programs share, on the server the program is set to: a value looked up
+''' through ScalarConnection, a new row's identity handed back to the manager that saved it,
+''' appointments saved together in one transaction, and a SQL error handed back as SqlException.
+''' </summary>
+Public Class DataAccessTests
+
+    <Fact>
+    Public Sub DLookupReadsOneValue()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Looked up"}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Assert.Equal("Looked up", ScalarConnection.DLookup("fldCompanyName", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", row.fldContactID)))
+            Assert.Null(ScalarConnection.DLookup("fldCompanyName", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", -row.fldContactID)))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ANewContactGetsItsIdentity()
+        StandIn.Use()
+        Try
+            Using contacts As New ContactManager(StandIn.NewID(), ContactManager.ID_Type.ContactID, -1)
+                Dim c As Contact = contacts.AddNew()
+                c.FullName = "New client"
+                contacts.Save(c)
+
+                Assert.True(c.ContactID > 0)
+                ' the save bills the contact to itself and gives it its ContactInformation row
+                Assert.Equal(c.ContactID, CInt(Utility.DLookup("fldBillingContactID", "tblContacts", "fldContactID = " & c.ContactID)))
+                Assert.Equal(1, Utility.DCount("*", "ContactInformation", "ContactID = " & c.ContactID))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AppointmentsSavedTogetherAreRolledBackTogether()
+        StandIn.Use()
+        Try
+            Dim contactID As Integer = StandIn.NewID()
+            Using appointments As New ScheduleManager(contactID, False)
+                For Each subject In {"Review", New String("x"c, 300)}
+                    Dim appointment As Schedule = appointments.AddNew()
+                    appointment.ContactID = contactID
+                    appointment.BeginTime = Date.Today.AddHours(9)
+                    appointment.DisplayAs = subject
+                Next
+                ' the subject column holds 255 characters: SQL Server refuses the second row
+                Assert.Throws(Of SqlException)(Sub() appointments.Save())
+            End Using
+            Assert.Equal(0, Utility.DCount("*", "tblSchedule", "fldScheduleContactID = " & contactID))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFailedStatementHandsBackTheSqlError()
+        StandIn.Use()
+        Try
+            Dim sqlError As Exception = Nothing
+            ' company 0 is installed with the database
+            Assert.False(ScalarConnection.TryRunSql("INSERT INTO tblMyCompanyInfo (fldCompanyID) VALUES (@p0)", sqlError, New SqlParameter("@p0", 0)))
+            Assert.Equal(2627, Assert.IsType(Of SqlException)(sqlError).Number)
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+End Class
