@@ -32,7 +32,7 @@ namespace cytelor.Server.Host
             cytelorStartUp.PerformUpdate += PerformUpdate;
 
             var host = new ServiceHost(typeof(ManagementService), new Uri(WCFUris.ManagementServiceURI()));
-            host.AddServiceEndpoint(typeof(IManagementService), new NetTcpBinding(SecurityMode.None), "");
+            host.AddServiceEndpoint(typeof(ISyncManagementService), new NetTcpBinding(SecurityMode.None), "");
             host.Open();
             Console.WriteLine("Management service on " + WCFUris.ManagementServiceURI() + "; Ctrl+C stops.");
             Console.CancelKeyPress += (sender, e) =>

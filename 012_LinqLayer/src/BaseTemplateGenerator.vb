@@ -427,7 +427,7 @@ Public MustInherit Class BaseTemplateGenerator
                    If projID = Nothing Then
                        Throw New InvalidCastException("ProjectID Or ID's passed in were not of an expected type")
                    End If
-                   Using mgr As New ProjectManager(projID, 1)
+                   Using mgr As New ProjectManager(projID, CByte(1))
                        s = s.Replace(EmailTemplateManager.PROJECTDETAILSKEY, mgr(0).Description)
                        s = s.Replace(EmailTemplateManager.PROJECTCURRENTSTATUSKEY, mgr(0).StatusDescription)
                        s = s.Replace(EmailTemplateManager.PROJECTMISSINGITEMSKEY, GetProjectMissingItemsString(projID, forHTML))

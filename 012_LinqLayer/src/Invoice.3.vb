@@ -130,7 +130,7 @@ Partial Public Class Invoice
                 InvoiceTable.fldInvoiceProjectID = value
                 ' Changing the project also replaces Note with the project's DisplayAs. Any
                 ' hand-edited note is overwritten.
-                Dim pm As New ProjectManager(value, 1)
+                Dim pm As New ProjectManager(value, CByte(1))
                 If pm IsNot Nothing AndAlso pm.Count > 0 Then
                     Note = pm(0).DisplayAs
                 End If
@@ -529,7 +529,7 @@ Partial Public Class Invoice
         Get
             ' Returns 0 both when no project is set and when the project is not found.
             If Me.ProjectID = 0 Then Return 0
-            Dim pMngr As New ProjectManager(Me.ProjectID, 1)
+            Dim pMngr As New ProjectManager(Me.ProjectID, CByte(1))
             If pMngr Is Nothing OrElse pMngr.Count = 0 Then Return 0
             Return pMngr(0).DescriptionID
         End Get

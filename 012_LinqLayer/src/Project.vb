@@ -3009,7 +3009,7 @@ Partial Public Class Project
   ''' </summary>
   Public Shared Function EvaluateAlerts(projectID As Integer) As Boolean
     Dim evald As Boolean = False
-    Using pm As New ProjectManager(projectID, 1)
+    Using pm As New ProjectManager(projectID, CByte(1))
       If pm.Count > 0 Then
         Project.EvaluateAlerts(pm.FirstOrDefault())
         evald = True
@@ -3369,7 +3369,7 @@ Partial Public Class Project
   End Sub
 
   Public Shared Sub SetCurrentStatus(ProjectID As Integer, CreatedByID As Integer)
-    Using pm As New ProjectManager(ProjectID, 1)
+    Using pm As New ProjectManager(ProjectID, CByte(1))
       If pm.Count = 0 Then Exit Sub
       Project.SetCurrentStatus(pm.First, CreatedByID)
       pm.Save()
@@ -3423,7 +3423,7 @@ Partial Public Class Project
   ''' </summary>
   Public Shared Function GetNextUnassignedStatusDescriptionID(ProjectID As Integer) As Integer
     Dim currentStatusIndex As Integer = 0
-    Using pm As New ProjectManager(ProjectID, 1)
+    Using pm As New ProjectManager(ProjectID, CByte(1))
       If pm.Count = 0 Then Return 0
       Using adm As New AssignmentDescManager(Utility.GetProjectDescriptionID(ProjectID))
         If adm.Count = 0 Then Return 0
@@ -3453,7 +3453,7 @@ Partial Public Class Project
   ''' </summary>
   Public Shared Function GetNextUnassignedStatusDescriptionID(ProjectID As Integer, CurrentStatusDescID As Integer) As Integer
     Dim currentStatusIndex As Integer = 0
-    Using pm As New ProjectManager(ProjectID, 1)
+    Using pm As New ProjectManager(ProjectID, CByte(1))
       If pm.Count = 0 Then Return 0
       Using adm As New AssignmentDescManager(pm(0).DescriptionID)
         If adm.Count = 0 Then Return 0
@@ -3477,7 +3477,7 @@ Partial Public Class Project
   ''' This assumes the project exists, because pm(0) is read without a count check.
   ''' </summary>
   Public Shared Function GetNextAvailableProjectStatusDescriptionID(ProjectID As Integer) As Integer
-    Using pm As New ProjectManager(ProjectID, 1)
+    Using pm As New ProjectManager(ProjectID, CByte(1))
       Dim pso As New ProjectStatusOptions(pm(0).DescriptionID)
       Return pm.GetNextProjectStatusID(pm(0).DescriptionID, pm(0).CurrentStatusID(), pso.UseStatusGroups)
     End Using
@@ -3489,7 +3489,7 @@ Partial Public Class Project
   Public Shared Function GetNextProjectStatusID(ProjectID As Integer) As Integer
     Dim currentStatusIndex As Integer
     Dim currentProjectStatusDescID As Integer
-    Using pm As New ProjectManager(ProjectID, 1)
+    Using pm As New ProjectManager(ProjectID, CByte(1))
       If pm.Count = 0 Then Return 0
       currentProjectStatusDescID = pm(0).CurrentStatusID()
       Using adm As New AssignmentDescManager(pm(0).DescriptionID)

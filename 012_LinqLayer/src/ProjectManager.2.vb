@@ -369,7 +369,7 @@ Partial Public Class ProjectManager
     End Sub
 
     Public Sub RolloverWorkList(ProjectSourceID As Integer, ProjectDestinationID As Integer, Optional UserCreated As ProjectAssignment = Nothing)
-        Dim ip As New ProjectManager(ProjectDestinationID, 1)
+        Dim ip As New ProjectManager(ProjectDestinationID, CByte(1))
 
 
         Dim newP As Project = ip.Item(0)

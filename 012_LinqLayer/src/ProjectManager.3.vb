@@ -16,7 +16,7 @@ Partial Public Class ProjectManager
         'project is saved so that the project status is updated as soon as somebody completes the project
 
         If ProjectID = 0 Then Exit Sub
-        Dim pjts = New ProjectManager(ProjectID, 1)
+        Dim pjts = New ProjectManager(ProjectID, CByte(1))
 
 
         If pjts.Count = 0 Then
@@ -82,7 +82,7 @@ Partial Public Class ProjectManager
         'we are in tha Schedule and by passing the locationID, we'll know who the next
         'project started. We'll mark the project accordingly. 
 
-        Dim pjts = New ProjectManager(ProjectID, 1)
+        Dim pjts = New ProjectManager(ProjectID, CByte(1))
         If pjts.Count = 0 Then
             Return Nothing
         End If

@@ -683,7 +683,7 @@ Partial Public Module Utility
 
             ' If the project is not found, the company, contact and description locals keep their
             ' defaults (Nothing and 0), and the activity is saved with those.
-            Using m As New ProjectManager(n.ProjectID, 1)
+            Using m As New ProjectManager(n.ProjectID, CByte(1))
 
                 If Not m Is Nothing Then
                     If m.Count > 0 Then

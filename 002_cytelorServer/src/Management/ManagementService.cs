@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.ServiceModel;
-using System.Threading.Tasks;
 using cytelor.ManagementContract;
 
 namespace cytelor.Server.Management
@@ -10,23 +9,18 @@ namespace cytelor.Server.Management
     /// <summary>
     /// Server side of the management contract, hosted by the parent on WCFUris.ManagementServiceURI():
     /// company configurations in the registry, starting and stopping their children, and log lines
-    /// and status changes pushed to subscribed clients.
+    /// and status changes pushed to subscribed clients. It serves IManagementService's wire form
+    /// (ISyncManagementService), whose Task-returning operations Mono's WCF cannot serve.
     /// </summary>
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession, ConcurrencyMode = ConcurrencyMode.Multiple)]
-    public class ManagementService : IManagementService
+    public class ManagementService : ISyncManagementService
     {
         private static readonly List<IManagementCallback> subscribers = new List<IManagementCallback>();
 
         static ManagementService()
         {
             // A client whose callback fails is dropped.
-            ManagementExtensions.onError = callback =>
-            {
-                lock (subscribers)
-                {
-                    subscribers.Remove(callback);
-                }
-            };
+            ManagementExtensions.onError = callback => Remove(callback);
         }
 
         public static void StatusChanged(string name, ConfigStatus status)
@@ -53,12 +47,26 @@ namespace cytelor.Server.Management
             }
         }
 
-        public bool Subscribe()
+        // Callbacks are matched by reference: Mono's callback proxies are not Equal even to
+        // themselves.
+        private static bool Remove(IManagementCallback callback)
         {
-            var callback = OperationContext.Current.GetCallbackChannel<IManagementCallback>();
             lock (subscribers)
             {
-                if (!subscribers.Contains(callback))
+                return subscribers.RemoveAll(x => ReferenceEquals(x, callback)) > 0;
+            }
+        }
+
+        // This session's callback channel, kept for Unsubscribe: Mono hands out a new proxy on each
+        // GetCallbackChannel.
+        private IManagementCallback callback;
+
+        public bool Subscribe()
+        {
+            callback = callback ?? OperationContext.Current.GetCallbackChannel<IManagementCallback>();
+            lock (subscribers)
+            {
+                if (!subscribers.Any(x => ReferenceEquals(x, callback)))
                     subscribers.Add(callback);
             }
             return true;
@@ -66,21 +74,17 @@ namespace cytelor.Server.Management
 
         public bool Unsubscribe()
         {
-            var callback = OperationContext.Current.GetCallbackChannel<IManagementCallback>();
-            lock (subscribers)
-            {
-                return subscribers.Remove(callback);
-            }
+            return Remove(callback);
         }
 
-        public Task<List<SQLConfig>> GetSqlConfigurations()
+        public List<SQLConfig> GetSqlConfigurations()
         {
             var configs = RegistryHelper.CompanyRegistryFolders().Select(x => RegistryHelper.CreateSQLConfigFromRegistry(x, true)).ToList();
             foreach (var config in configs)
             {
                 config.Status = cytelorStartUp.GetConfigStatus(config.Display);
             }
-            return Task.FromResult(configs);
+            return configs;
         }
 
         public void SetSqlConfigurations(List<SQLConfig> configs)
@@ -88,18 +92,15 @@ namespace cytelor.Server.Management
             RegistryHelper.OverwriteConfigurations(configs);
         }
 
-        public Task UpdateOrAddSqlConfig(SQLConfig sql)
+        public void UpdateOrAddSqlConfig(SQLConfig sql)
         {
-            return Task.Run(() => RegistryHelper.UpdateOrAddConfig(sql));
+            RegistryHelper.UpdateOrAddConfig(sql);
         }
 
-        public Task DeleteConfig(string FolderName)
+        public void DeleteConfig(string FolderName)
         {
-            return Task.Run(() =>
-            {
-                RegistryHelper.RemoveConfig(FolderName);
-                cytelorStartUp.RemoveConfigStatus(FolderName);
-            });
+            RegistryHelper.RemoveConfig(FolderName);
+            cytelorStartUp.RemoveConfigStatus(FolderName);
         }
 
         public void StartService()
@@ -127,14 +128,14 @@ namespace cytelor.Server.Management
             return cytelorStartUp.FindRegFolderFor(server, instance, database)?.Display;
         }
 
-        public Task StartSpecificServiceName(string configName)
+        public void StartSpecificServiceName(string configName)
         {
-            return Task.Run(() => cytelorStartUp.StartSpecificServer(configName));
+            cytelorStartUp.StartSpecificServer(configName);
         }
 
-        public Task StopSpecificServiceName(string configName)
+        public void StopSpecificServiceName(string configName)
         {
-            return Task.Run(() => cytelorStartUp.StopSpecificServer(configName));
+            cytelorStartUp.StopSpecificServer(configName);
         }
     }
 }

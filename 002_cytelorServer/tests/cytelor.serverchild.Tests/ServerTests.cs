@@ -41,33 +41,37 @@ namespace cytelor.Server.Tests
             }
         }
 
-        // Mono's WCF serves the contract's plain operations and delivers the callbacks over NetTcp,
-        // but it takes each callback's reply for a new request ("DispatchOperation '*' ... requires
-        // Invoker"), after which the client's next call times out; its Task-returning operations
-        // never complete. So this client calls plain operations only, all before the first status
-        // change, and the parent starts and stops the child as its host does.
+        // The parent's management service on a free loopback port, and a client of it as the
+        // manager window (016) makes one.
+        private static ManagementServiceClient Connect(Callback callback, out ServiceHost host)
+        {
+            var address = $"net.tcp://localhost:{ServerEnvironment.FreePort()}/ManagementService";
+            host = new ServiceHost(typeof(ManagementService), new Uri(address));
+            host.AddServiceEndpoint(typeof(ISyncManagementService), new NetTcpBinding(SecurityMode.None), "");
+            host.Open();
+            return new ManagementServiceClient(new InstanceContext(callback), new NetTcpBinding(SecurityMode.None), new EndpointAddress(address));
+        }
+
         [Fact]
         public void ParentStartsAndStopsTheChildOfAConfigSetOverLoopbackAndTheManagerSeesItsStatus()
         {
-            var address = $"net.tcp://localhost:{ServerEnvironment.FreePort()}/ManagementService";
-            var host = new ServiceHost(typeof(ManagementService), new Uri(address));
-            host.AddServiceEndpoint(typeof(IManagementService), new NetTcpBinding(SecurityMode.None), "");
-            host.Open();
             var callback = new Callback();
-            var client = new ManagementServiceClient(new InstanceContext(callback), new NetTcpBinding(SecurityMode.None), new EndpointAddress(address));
+            var client = Connect(callback, out var host);
             try
             {
                 Assert.True(client.Subscribe());
                 client.SetSqlConfigurations(new List<SQLConfig> { ServerEnvironment.Company("loopbackco", ServerEnvironment.SqlStandIn) });
                 Assert.Equal("loopbackco", client.GetConfigName("127.0.0.1", ServerEnvironment.SqlStandIn, "PelriNorPro"));
 
-                cytelorStartUp.StartAllServices();
+                client.StartService();
                 environment.WaitUntil(() => callback.Saw("loopbackco", ConfigStatus.Connected), "Connected");
-                Assert.Equal(ConfigStatus.Connected, cytelorStartUp.GetConfigStatus("loopbackco"));
+                // Calls after a callback still get their replies.
+                Assert.Equal(ConfigStatus.Connected, client.GetConfigStatus("loopbackco"));
 
-                cytelorStartUp.StopAllServices();
+                client.StopService();
                 environment.WaitUntil(() => callback.Saw("loopbackco", ConfigStatus.Stopped), "Stopped");
                 Assert.True(callback.Saw("loopbackco", ConfigStatus.Disconnected));
+                Assert.True(client.Unsubscribe());
             }
             finally
             {
@@ -77,27 +81,40 @@ namespace cytelor.Server.Tests
         }
 
         [Fact]
-        public async System.Threading.Tasks.Task SqlConfigurationsRoundTripThroughTheRegistry()
+        public async System.Threading.Tasks.Task SqlConfigurationsRoundTripOverLoopback()
         {
-            var service = new ManagementService();
-            var full = ServerEnvironment.Company("roundtripfull", "DORMETROSYSTEMS");
-            var blank = new SQLConfig { Display = "roundtripblank", Server = "sqlhost" };
+            var client = Connect(new Callback(), out var host);
+            try
+            {
+                var full = ServerEnvironment.Company("roundtripfull", "DORMETROSYSTEMS");
+                var blank = new SQLConfig { Display = "roundtripblank", Server = "sqlhost" };
 
-            service.SetSqlConfigurations(new List<SQLConfig> { full, blank });
-            var configs = await service.GetSqlConfigurations();
+                client.SetSqlConfigurations(new List<SQLConfig> { full, blank });
+                var configs = await client.GetSqlConfigurations();
 
-            Assert.Equal(new[] { "roundtripblank", "roundtripfull" }, configs.Select(x => x.Display).OrderBy(x => x));
-            var read = configs.Single(x => x.Display == "roundtripfull");
-            Assert.Equal(new[] { full.Server, full.Instance, full.Database, full.User, full.Password, full.Endpoint },
-                new[] { read.Server, read.Instance, read.Database, read.User, read.Password, read.Endpoint });
-            Assert.Equal(ConfigStatus.None, read.Status);
-            // Values left empty are not stored and come back as the defaults.
-            var defaults = configs.Single(x => x.Display == "roundtripblank");
-            Assert.Equal("sqlhost", defaults.Server);
-            Assert.Equal("PelriNorPro", defaults.Database);
+                Assert.Equal(new[] { "roundtripblank", "roundtripfull" }, configs.Select(x => x.Display).OrderBy(x => x));
+                var read = configs.Single(x => x.Display == "roundtripfull");
+                Assert.Equal(new[] { full.Server, full.Instance, full.Database, full.User, full.Password, full.Endpoint },
+                    new[] { read.Server, read.Instance, read.Database, read.User, read.Password, read.Endpoint });
+                Assert.Equal(ConfigStatus.None, read.Status);
+                // Values left empty are not stored and come back as the defaults.
+                var defaults = configs.Single(x => x.Display == "roundtripblank");
+                Assert.Equal("sqlhost", defaults.Server);
+                Assert.Equal("PelriNorPro", defaults.Database);
 
-            service.SetSqlConfigurations(new List<SQLConfig> { blank });
-            Assert.Equal(new[] { "roundtripblank" }, (await service.GetSqlConfigurations()).Select(x => x.Display));
+                full.Database = "OtherDb";
+                await client.UpdateOrAddSqlConfig(full);
+                await client.DeleteConfig("roundtripblank");
+                Assert.Equal("OtherDb", (await client.GetSqlConfigurations()).Single().Database);
+
+                client.SetSqlConfigurations(new List<SQLConfig> { blank });
+                Assert.Equal(new[] { "roundtripblank" }, (await client.GetSqlConfigurations()).Select(x => x.Display));
+            }
+            finally
+            {
+                client.Abort();
+                host.Abort();
+            }
         }
 
         [Fact]

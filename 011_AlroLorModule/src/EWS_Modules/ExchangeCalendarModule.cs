@@ -435,7 +435,7 @@ namespace AlroLor.Module.EWS_Modules {
             var appointmentID = OMXUtility.GetOTIDFromLinkID(ewsAppointment.OTLinkID);
             // The link prefix decides whether the ID is looked up as a repeat ID or as a schedule
             // ID.
-            var otAppointment = _appointmentService.GetAppointments(db => ewsAppointment.OTLinkID.Contains("OTRpeatApt-") ? db.tblSchedules.Where(x => x.fldScheduleRepeatID == appointmentID) : db.tblSchedules.Where(x => x.fldScheduleID == appointmentID)).FirstOrDefault();
+            var otAppointment = (ewsAppointment.OTLinkID.Contains("OTRpeatApt-") ? _appointmentService.GetAppointments(db => db.tblSchedules.Where(x => x.fldScheduleRepeatID == appointmentID)) : _appointmentService.GetAppointments(db => db.tblSchedules.Where(x => x.fldScheduleID == appointmentID))).FirstOrDefault();
 
             if (otAppointment != null) {
                 if (IsOTAppointmentRepeating(otAppointment) && IsRepeatingOTAppointmentProcessed(otAppointment)) {

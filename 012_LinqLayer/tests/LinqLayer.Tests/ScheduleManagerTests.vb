@@ -2,7 +2,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Loading appointments: the completed ones (Load_Type.LoadAll), read through the data context the
-''' manager opens itself, on the server the program is set to.
+''' manager opens itself, on the server the program is set to; deleting one with its activity-list event.
 ''' </summary>
 Public Class ScheduleManagerTests
 
@@ -21,6 +21,32 @@ Public Class ScheduleManagerTests
                 Dim ids = appointments.Select(Function(s) s.ScheduleID).ToList
                 Assert.Contains(done.fldScheduleID, ids)
                 Assert.DoesNotContain(open.fldScheduleID, ids)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeletingAnAppointmentRemovesItAndItsActivityListEvent()
+        StandIn.Use()
+        Try
+            Using appointments As New ScheduleManager(0, ScheduleManager.ID_Type.ScheduleID)
+                Dim appointment = appointments.AddNew()
+                appointment.EmployeeID = StandIn.NewID()
+                appointment.BeginTime = Date.Today.AddHours(9)
+                appointment.EndTime = Date.Today.AddHours(10)
+                appointment.Popup = True
+                appointments.Save(appointment)
+                Dim id = appointment.AppointmentID
+                Assert.NotEqual(0, GetEventID(id, 3))
+
+                appointments.Delete(appointment)
+
+                Assert.Equal(0, GetEventID(id, 3))
+                Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                    Assert.False(db.tblSchedules.Any(Function(s) s.fldScheduleID = id))
+                End Using
             End Using
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)

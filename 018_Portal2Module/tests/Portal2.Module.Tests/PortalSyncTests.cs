@@ -123,7 +123,8 @@ namespace Portal2.Module.Tests
             {
                 Assert.True(WaitFor(() => Scalar("SELECT fldPaymentID FROM tblPayment WHERE APXTransactionHistoryID = @p0", paid.transactionId) != null));
                 int paymentID = Convert.ToInt32(Scalar("SELECT fldPaymentID FROM tblPayment WHERE APXTransactionHistoryID = @p0", paid.transactionId));
-                Assert.Equal(true, Scalar("SELECT fldPayNowIsPaid FROM tblInvoice WHERE fldInvoiceID = @p0", invoiceID));
+                // The payment is saved before the invoice is marked paid.
+                Assert.True(WaitFor(() => true.Equals(Scalar("SELECT fldPayNowIsPaid FROM tblInvoice WHERE fldInvoiceID = @p0", invoiceID))));
                 Assert.True(WaitFor(() => Firm.PaymentApplications.Any(x => x.InvoiceID == portalInvoiceID && x.PaymentAmount == 250m)));
                 Assert.True(paid.isPmSynced);
                 Assert.True(WaitFor(() => Desktop.Sent<RefreshOTInvoicesAndPaymentsMessage>().Any(x => x.Message.PaymentIDs.Contains(paymentID) && x.To == TransportClientType.PortalWebService)));

@@ -8,7 +8,7 @@ namespace cytelor.ManagementContract
     /// <summary>
     /// Client for connecting to management service
     /// </summary>
-    public class ManagementServiceClient : DuplexClientBase<IManagementService>, IManagementService
+    public class ManagementServiceClient : DuplexClientBase<ISyncManagementService>, IManagementService
     {
         /// <summary>
         /// The callback instance receives Log and StatusChanged calls, so it must implement
@@ -20,9 +20,10 @@ namespace cytelor.ManagementContract
 
         public Task DeleteConfig(string FolderName)
         {
-            // Every member forwards unchanged to the proxy channel. Faults and timeouts surface as
-            // WCF communication exceptions, either from the call or from the returned task.
-            return Channel.DeleteConfig(FolderName);
+            // Every member forwards to the proxy channel, the Task-returning ones on a pool thread.
+            // Faults and timeouts surface as WCF communication exceptions, either from the call or
+            // from the returned task.
+            return Task.Run(() => Channel.DeleteConfig(FolderName));
         }
 
         public string GetConfigName(string server, string instance, string database)
@@ -37,7 +38,7 @@ namespace cytelor.ManagementContract
 
         public Task<List<SQLConfig>> GetSqlConfigurations()
         {
-            return Channel.GetSqlConfigurations();
+            return Task.Run(() => Channel.GetSqlConfigurations());
         }
 
         public void RestartService()
@@ -48,7 +49,7 @@ namespace cytelor.ManagementContract
         }
         public Task StartSpecificServiceName(string configName)
         {
-            return Channel.StartSpecificServiceName(configName);
+            return Task.Run(() => Channel.StartSpecificServiceName(configName));
         }
 
         public void StartService()
@@ -58,7 +59,7 @@ namespace cytelor.ManagementContract
 
         public Task StopSpecificServiceName(string configName)
         {
-            return Channel.StopSpecificServiceName(configName);
+            return Task.Run(() => Channel.StopSpecificServiceName(configName));
         }
 
         public void StopService()
@@ -87,7 +88,7 @@ namespace cytelor.ManagementContract
 
         public Task UpdateOrAddSqlConfig(SQLConfig sql)
         {
-            return Channel.UpdateOrAddSqlConfig(sql);
+            return Task.Run(() => Channel.UpdateOrAddSqlConfig(sql));
         }
 
     }

@@ -101,7 +101,7 @@ namespace cytelor.ManagementContract
         /// </summary>
         /// <param name="message">message</param>
         /// <param name="error">error</param>
-        [OperationContract]
+        [OperationContract(IsOneWay = true)]
         void Log(string message, string error);
 
         /// <summary>
@@ -109,7 +109,7 @@ namespace cytelor.ManagementContract
         /// </summary>
         /// <param name="ConfigName">the configuration name that changed</param>
         /// <param name="status">the new status</param>
-        [OperationContract]
+        [OperationContract(IsOneWay = true)]
         void StatusChanged(string ConfigName, ConfigStatus status);
     }
 
@@ -189,5 +189,41 @@ namespace cytelor.ManagementContract
 
         [OperationContract]
         Task StopSpecificServiceName(string configName);
+    }
+
+    /// <summary>
+    /// IManagementService as it goes over the wire: the same contract name, namespace and actions,
+    /// with the replies of its Task-returning operations as plain results. The service is hosted and
+    /// the client calls through this one, as Mono's WCF has no Task-based operations.
+    /// </summary>
+    [ServiceContract(Name = nameof(IManagementService), CallbackContract = typeof(IManagementCallback))]
+    public interface ISyncManagementService
+    {
+        [OperationContract]
+        bool Subscribe();
+        [OperationContract]
+        bool Unsubscribe();
+        [OperationContract]
+        List<SQLConfig> GetSqlConfigurations();
+        [OperationContract]
+        void SetSqlConfigurations(List<SQLConfig> configs);
+        [OperationContract]
+        void UpdateOrAddSqlConfig(SQLConfig sql);
+        [OperationContract]
+        void DeleteConfig(string FolderName);
+        [OperationContract]
+        void StartService();
+        [OperationContract]
+        void StopService();
+        [OperationContract]
+        void RestartService();
+        [OperationContract]
+        ConfigStatus GetConfigStatus(string Name);
+        [OperationContract]
+        string GetConfigName(string server, string instance, string database);
+        [OperationContract]
+        void StartSpecificServiceName(string configName);
+        [OperationContract]
+        void StopSpecificServiceName(string configName);
     }
 }

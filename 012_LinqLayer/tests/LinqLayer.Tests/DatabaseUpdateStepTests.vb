@@ -1,0 +1,43 @@
+Imports System.Data.SqlClient
+Imports Xunit
+
+''' <summary>
+''' An update step run by name (DatabaseUpdate.RunCustomQueries) on the installed database. Needs the
+''' SQL Server stand-in, as DatabaseInstallTests.
+''' </summary>
+Public Class DatabaseUpdateStepTests
+
+    <Fact>
+    Public Sub CrossLinkedCardLosesOnlyTheOtherContactsProject()
+        StandIn.Use()
+        Try
+            Dim own As New tblContact With {.fldCompanyName = "Project owner", .fldCurrent = True}
+            Dim other As New tblContact With {.fldCompanyName = "Other client", .fldCurrent = True}
+            Dim kept, crossed As tblTimeCard
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertAllOnSubmit({own, other})
+                db.SubmitChanges()
+                Dim project As New tblProject With {.fldProjectContactID = own.fldContactID}
+                db.tblProjects.InsertOnSubmit(project)
+                db.SubmitChanges()
+                kept = New tblTimeCard With {.fldTimeCardContactID = own.fldContactID, .fldTimeCardProjectID = project.fldProjectID, .fldStatusID = 7}
+                crossed = New tblTimeCard With {.fldTimeCardContactID = other.fldContactID, .fldTimeCardProjectID = project.fldProjectID, .fldStatusID = 7}
+                db.tblTimeCards.InsertAllOnSubmit({kept, crossed})
+                db.SubmitChanges()
+            End Using
+
+            Using update As New DatabaseUpdate(True, True)
+                update.RunCustomQueries("{FixCrossLinkedTimeCardProjects}")
+            End Using
+
+            Dim card = Function(c As tblTimeCard, field As String) CInt(Utility.DLookup(field, "tblTimeCard", "fldTimeCardID = @p0", New SqlParameter("@p0", c.fldTimeCardID)))
+            Assert.Equal(kept.fldTimeCardProjectID, card(kept, "fldTimeCardProjectID"))
+            Assert.Equal(7, card(kept, "fldStatusID"))
+            Assert.Equal(0, card(crossed, "fldTimeCardProjectID"))
+            Assert.Equal(0, card(crossed, "fldStatusID"))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+End Class
