@@ -71,7 +71,7 @@ namespace AlneBex.Service.Tests
         {
             var from = fixture.EventCount;
             var service = fixture.StartService();
-            var stopped = false;
+            var killed = false;
             try
             {
                 var initiator = Guid.NewGuid();
@@ -92,14 +92,15 @@ namespace AlneBex.Service.Tests
                     }
                 }
 
-                Assert.NotNull(fixture.WaitForLog(e => e.Level == LogLevel.Error && e.RenderedMessage.Contains(initiator.ToString()), from));
-                // The kill stops the service on the relay's own request thread: slow on a busy machine.
-                stopped = fixture.WaitForLog(e => e.RenderedMessage == "[SERVICE] Stopped.", from, seconds: 120) != null;
-                Assert.True(stopped);
+                killed = fixture.WaitForLog(e => e.Level == LogLevel.Error && e.RenderedMessage.Contains(initiator.ToString()), from) != null;
+                Assert.True(killed);
+                // The kill stops the service on the relay's own request thread; the stop waits up to 30 s for the modules.
+                Assert.NotNull(fixture.WaitForLog(e => e.RenderedMessage == "[SERVICE] Stopped.", from, seconds: 60));
             }
             finally
             {
-                if (!stopped) service.Stop();
+                // Once the kill has reached the service its own stop is under way: a second Stop would uninitialize the modules twice.
+                if (!killed) service.Stop();
             }
         }
 
@@ -178,21 +179,16 @@ namespace AlneBex.Service.Tests
         public void UnhandledExceptionsAreLoggedFatalWhenTheyEndTheProcess()
         {
             var from = fixture.EventCount;
-            var service = fixture.StartService();
-            try
-            {
-                Assert.NotNull(fixture.WaitForLog(e => e.RenderedMessage == "[SERVICE] Starting OTX...", from));
-                var ending = new InvalidOperationException("ending");
-                service.UnhandledException(ending, true);
-                service.UnhandledException(new InvalidOperationException("not ending"), false);
+            // Only the service's setup (kernel, logger), no start: a Stop during startup would leave the
+            // startup running on, a second service beside the next test's.
+            var service = new AlneBexService();
+            service.InitOnce();
+            var ending = new InvalidOperationException("ending");
+            service.UnhandledException(ending, true);
+            service.UnhandledException(new InvalidOperationException("not ending"), false);
 
-                Assert.Equal(LogLevel.Fatal, fixture.WaitForLog(e => e.Exception == ending, from).Level);
-                Assert.Equal(LogLevel.Error, fixture.WaitForLog(e => e.Exception?.Message == "not ending", from).Level);
-            }
-            finally
-            {
-                service.Stop();
-            }
+            Assert.Equal(LogLevel.Fatal, fixture.WaitForLog(e => e.Exception == ending, from).Level);
+            Assert.Equal(LogLevel.Error, fixture.WaitForLog(e => e.Exception?.Message == "not ending", from).Level);
         }
 
         /// <summary>The plug-in modules beside the service.</summary>
