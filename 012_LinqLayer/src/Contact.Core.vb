@@ -249,6 +249,16 @@ Partial Public Class Contact
             NotifyPropertyChanged(elementName)
         End If
     End Sub
+
+    Private Function SensitiveDate(elementName As String) As Date?
+        Dim text As String = SensitiveValue(elementName)
+        If text = "" Then Return Nothing
+        Return Date.Parse(text, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    Private Sub SetSensitiveDate(elementName As String, value As Date?)
+        SetSensitiveValue(elementName, If(value.HasValue, value.Value.ToString("s", Globalization.CultureInfo.InvariantCulture), ""))
+    End Sub
 #End Region
 
 #Region "Properties (tblContacts)"
@@ -2530,67 +2540,55 @@ Partial Public Class Contact
 
     Public Property DriverLicenseExpDate As Date?
         Get
-            Dim text As String = SensitiveValue("DriverLicenseExpDate")
-            If text = "" Then Return Nothing
-            Return Date.Parse(text, Globalization.CultureInfo.InvariantCulture)
+            Return SensitiveDate("DriverLicenseExpDate")
         End Get
         Set(ByVal value As Date?)
-            SetSensitiveValue("DriverLicenseExpDate", If(value.HasValue, value.Value.ToString("s", Globalization.CultureInfo.InvariantCulture), ""))
+            SetSensitiveDate("DriverLicenseExpDate", value)
         End Set
     End Property
 
     Public Property DriverLicenseIssueDate As Date?
         Get
-            Dim text As String = SensitiveValue("DriverLicenseIssueDate")
-            If text = "" Then Return Nothing
-            Return Date.Parse(text, Globalization.CultureInfo.InvariantCulture)
+            Return SensitiveDate("DriverLicenseIssueDate")
         End Get
         Set(ByVal value As Date?)
-            SetSensitiveValue("DriverLicenseIssueDate", If(value.HasValue, value.Value.ToString("s", Globalization.CultureInfo.InvariantCulture), ""))
+            SetSensitiveDate("DriverLicenseIssueDate", value)
         End Set
     End Property
 
     Public Property GreenCardExpDate As Date?
         Get
-            Dim text As String = SensitiveValue("GreenCardExpDate")
-            If text = "" Then Return Nothing
-            Return Date.Parse(text, Globalization.CultureInfo.InvariantCulture)
+            Return SensitiveDate("GreenCardExpDate")
         End Get
         Set(ByVal value As Date?)
-            SetSensitiveValue("GreenCardExpDate", If(value.HasValue, value.Value.ToString("s", Globalization.CultureInfo.InvariantCulture), ""))
+            SetSensitiveDate("GreenCardExpDate", value)
         End Set
     End Property
 
     Public Property GreenCardIssueDate As Date?
         Get
-            Dim text As String = SensitiveValue("GreenCardIssueDate")
-            If text = "" Then Return Nothing
-            Return Date.Parse(text, Globalization.CultureInfo.InvariantCulture)
+            Return SensitiveDate("GreenCardIssueDate")
         End Get
         Set(ByVal value As Date?)
-            SetSensitiveValue("GreenCardIssueDate", If(value.HasValue, value.Value.ToString("s", Globalization.CultureInfo.InvariantCulture), ""))
+            SetSensitiveDate("GreenCardIssueDate", value)
         End Set
     End Property
 
     Public Property PassportExpDate As Date?
         Get
-            Dim text As String = SensitiveValue("PassportExpDate")
-            If text = "" Then Return Nothing
-            Return Date.Parse(text, Globalization.CultureInfo.InvariantCulture)
+            Return SensitiveDate("PassportExpDate")
         End Get
         Set(ByVal value As Date?)
-            SetSensitiveValue("PassportExpDate", If(value.HasValue, value.Value.ToString("s", Globalization.CultureInfo.InvariantCulture), ""))
+            SetSensitiveDate("PassportExpDate", value)
         End Set
     End Property
 
     Public Property PassportIssueDate As Date?
         Get
-            Dim text As String = SensitiveValue("PassportIssueDate")
-            If text = "" Then Return Nothing
-            Return Date.Parse(text, Globalization.CultureInfo.InvariantCulture)
+            Return SensitiveDate("PassportIssueDate")
         End Get
         Set(ByVal value As Date?)
-            SetSensitiveValue("PassportIssueDate", If(value.HasValue, value.Value.ToString("s", Globalization.CultureInfo.InvariantCulture), ""))
+            SetSensitiveDate("PassportIssueDate", value)
         End Set
     End Property
 
