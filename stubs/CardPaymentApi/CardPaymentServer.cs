@@ -10,7 +10,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Text;
-using System.Threading;
+using Loopback;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 
@@ -82,48 +82,24 @@ namespace CardPaymentApi
         public DateTime PaidAt = DateTime.UtcNow;
     }
 
-    public class CardPaymentServer : IDisposable
+    public class CardPaymentServer : LoopbackHttpServer
     {
         /// <summary>The status the legacy API gives a paid pay-now link.</summary>
         public const string LegacyPaidStatus = "PAIDSUCCESSFULLY";
 
-        private readonly HttpListener listener = new HttpListener();
         private readonly object sync = new object();
         private readonly HashSet<string> tokens = new HashSet<string>();
 
-        public CardPaymentServer(int port)
+        public CardPaymentServer(int port) : base(port)
         {
-            Address = "http://127.0.0.1:" + port;
-            listener.Prefixes.Add(Address + "/");
         }
-
-        public string Address { get; }
 
         public List<Transaction> Transactions { get; } = new List<Transaction>();
         public List<PaymentMethod> PaymentMethods { get; } = new List<PaymentMethod>();
         public List<Schedule> Schedules { get; } = new List<Schedule>();
         public Dictionary<string, PaidPayNow> PaidPayNows { get; } = new Dictionary<string, PaidPayNow>();
 
-        public void Start()
-        {
-            listener.Start();
-            new Thread(() =>
-            {
-                while (listener.IsListening)
-                {
-                    HttpListenerContext context;
-                    try { context = listener.GetContext(); } catch (Exception) { return; }
-                    ThreadPool.QueueUserWorkItem(_ => Serve(context));
-                }
-            }) { IsBackground = true }.Start();
-        }
-
-        public void Dispose()
-        {
-            listener.Close();
-        }
-
-        private void Serve(HttpListenerContext context)
+        protected override void Serve(HttpListenerContext context)
         {
             HttpStatusCode status = HttpStatusCode.OK;
             object body;

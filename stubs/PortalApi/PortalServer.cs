@@ -11,7 +11,7 @@ using System.Linq;
 using System.Net;
 using System.Text;
 using System.Text.RegularExpressions;
-using System.Threading;
+using Loopback;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using PortalServiceModel.ViewModels;
@@ -41,9 +41,8 @@ namespace PortalApi
         public byte[] PDF;
     }
 
-    public class PortalServer : IDisposable
+    public class PortalServer : LoopbackHttpServer
     {
-        private readonly HttpListener listener = new HttpListener();
         private readonly object sync = new object();
         private readonly Dictionary<string, Tuple<Firm, DateTime>> tokens = new Dictionary<string, Tuple<Firm, DateTime>>();
         private readonly Dictionary<string, byte[]> files = new Dictionary<string, byte[]>();
@@ -51,36 +50,13 @@ namespace PortalApi
         // not meet the IDs of this one.
         private int lastID = Math.Abs(Guid.NewGuid().GetHashCode() % 1000000) * 1000;
 
-        public PortalServer(int port)
+        public PortalServer(int port) : base(port)
         {
-            Address = "http://127.0.0.1:" + port;
-            listener.Prefixes.Add(Address + "/");
         }
-
-        public string Address { get; }
 
         public TimeSpan TokenLifetime { get; set; } = TimeSpan.FromHours(1);
 
         public List<Firm> Firms { get; } = new List<Firm>();
-
-        public void Start()
-        {
-            listener.Start();
-            new Thread(() =>
-            {
-                while (listener.IsListening)
-                {
-                    HttpListenerContext context;
-                    try { context = listener.GetContext(); } catch (Exception) { return; }
-                    ThreadPool.QueueUserWorkItem(_ => Serve(context));
-                }
-            }) { IsBackground = true }.Start();
-        }
-
-        public void Dispose()
-        {
-            listener.Close();
-        }
 
         private class Reply
         {
@@ -107,7 +83,7 @@ namespace PortalApi
             public int QueryID(string name) => int.Parse(Http.QueryString[name]);
         }
 
-        private void Serve(HttpListenerContext context)
+        protected override void Serve(HttpListenerContext context)
         {
             Reply reply;
             try

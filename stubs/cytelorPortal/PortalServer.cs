@@ -23,15 +23,14 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Text;
-using System.Threading;
+using Loopback;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 
 namespace cytelorPortal
 {
-    public class PortalServer : IDisposable
+    public class PortalServer : LoopbackHttpServer
     {
-        private readonly HttpListener listener = new HttpListener();
         private readonly object sync = new object();
         private readonly Dictionary<string, List<JObject>> collections = new Dictionary<string, List<JObject>>(StringComparer.OrdinalIgnoreCase);
         private readonly Dictionary<string, byte[]> contents = new Dictionary<string, byte[]>();
@@ -40,36 +39,13 @@ namespace cytelorPortal
         private static readonly JsonMergeSettings Replace = new JsonMergeSettings { MergeArrayHandling = MergeArrayHandling.Replace };
         private int lastID;
 
-        public PortalServer(int port)
+        public PortalServer(int port) : base(port)
         {
-            Address = "http://127.0.0.1:" + port;
-            listener.Prefixes.Add(Address + "/");
         }
-
-        public string Address { get; }
 
         public string ApiKey { get; } = Guid.NewGuid().ToString("N");
 
         public JObject Firm { get; } = new JObject();
-
-        public void Start()
-        {
-            listener.Start();
-            new Thread(() =>
-            {
-                while (listener.IsListening)
-                {
-                    HttpListenerContext context;
-                    try { context = listener.GetContext(); } catch (Exception) { return; }
-                    ThreadPool.QueueUserWorkItem(_ => Serve(context));
-                }
-            }) { IsBackground = true }.Start();
-        }
-
-        public void Dispose()
-        {
-            listener.Close();
-        }
 
         /// <summary>A portal account of the firm's staff (its employees record); returns its portal user id.</summary>
         public int AddAccount(string email, string password)
@@ -118,7 +94,7 @@ namespace cytelorPortal
             public HttpStatusCode Status { get; }
         }
 
-        private void Serve(HttpListenerContext context)
+        protected override void Serve(HttpListenerContext context)
         {
             var status = HttpStatusCode.OK;
             string type = "application/json";
