@@ -5,7 +5,6 @@ Imports System.Linq.Expressions
 Partial Public Class NoteManager
    Inherits IRefreshableList(Of Note)
 
-   Private db As PelriNorDataContext
    Private _iseditable As Boolean = False 'editable property Note per Employee in Advance Search Viewer aka Filter Options
    Private initialLoad As Boolean = True
    Private loadFunc As Func(Of List(Of Note))
