@@ -12,6 +12,7 @@ namespace cytelor.Server.Host
 {
     public static class ServerHost
     {
+        // The service name start.sh registers this program under with the service-control stand-in.
         private const string ServiceName = "cytelorServer";
         private static readonly ManualResetEvent stop = new ManualResetEvent(false);
 
@@ -49,12 +50,12 @@ namespace cytelor.Server.Host
 
         /// <summary>
         /// A child reports its database updated to a newer version: mibeTec (005) waits for this
-        /// program to stop, copies Updates\&lt;version&gt; over the program folder and starts it again.
+        /// program to stop, copies Updates\&lt;version&gt; beside the program folder over it and starts it again.
         /// </summary>
         private static void PerformUpdate(string version)
         {
             var programFolder = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar);
-            var updateFolder = Path.Combine(programFolder, "Updates", version);
+            var updateFolder = Path.Combine(Path.GetDirectoryName(programFolder), "Updates", version);
             Process.Start(Path.Combine(programFolder, "mibeTec.exe"), $"\"{updateFolder}\" \"{programFolder}\" {ServiceName}");
             stop.Set();
         }

@@ -39,6 +39,22 @@ namespace mibeTec.Tests
         }
 
         [Fact]
+        public void MainReplacesTheTargetWithTheNewFilesWhenNoServiceIsRegistered()
+        {
+            File("from/app.exe", "new");
+            File("from/bin/new.dll", "new");
+            File("to/app.exe", "old");
+            File("to/dropped.dll", "old");
+
+            Call("Main", (object)new[] { Path.Combine(root, "from"), Path.Combine(root, "to"), "mibeTecTests" + Guid.NewGuid().ToString("N") });
+
+            Assert.Equal("new", System.IO.File.ReadAllText(Path.Combine(root, "to/app.exe")));
+            Assert.Equal("new", System.IO.File.ReadAllText(Path.Combine(root, "to/bin/new.dll")));
+            Assert.False(System.IO.File.Exists(Path.Combine(root, "to/dropped.dll")));
+            Assert.False(Directory.Exists(Path.Combine(root, "from")));
+        }
+
+        [Fact]
         public void CopyMergesTheTreeAndRecursiveDeleteRemovesIt()
         {
             File("from/bin/new.dll", "new");
