@@ -292,27 +292,32 @@ namespace Portal2.Module.Jobs
                 {
                     _logger.Trace(string.Format("[Portal 2] [" + _syncJobName + "] Creating new OT doc."));
 
-                    LinqLayer.Document newDoc = _docManager.AddNew();
-                    FileInfo fileInfo = new FileInfo(path);
-
-                    // A category of null or zero leaves FileTypeID unset; otherwise the file type
-                    // is looked up by the portal category.
-                    if (portal2Doc.DocumentCategory_ID != null && portal2Doc.DocumentCategory_ID != 0)
+                    // One save at a time: the company's one DocManager holds one data context.
+                    LinqLayer.Document newDoc;
+                    lock (_docManager)
                     {
-                        newDoc.FileTypeID = (int?)LinqLayer.Utility.DLookup("fldFileTypeID", "valtblFileType", string.Format("PortalID = {0}", portal2Doc.DocumentCategory_ID.Value));
-                    }
-                    newDoc.FileName = fileInfo.Name;
-                    // The extension is cut to 16 characters, the dot included.
-                    newDoc.FileExtension = (fileInfo.Extension.Length > 16) ? fileInfo.Extension.Substring(0, 16) : fileInfo.Extension;
-                    newDoc.DocumentPath = path;
-                    newDoc.ContactID = contactID;
-                    // Zero marks the document as not created by an employee.
-                    newDoc.EmployeeID = 0;
-                    newDoc.Portal2ID = portal2Doc.ID;
-                    newDoc.Year = portal2Doc.Year;
-                    newDoc.ProjectID = portal2Doc.Project_ID;
+                        newDoc = _docManager.AddNew();
+                        FileInfo fileInfo = new FileInfo(path);
 
-                    _docManager.Save(newDoc);
+                        // A category of null or zero leaves FileTypeID unset; otherwise the file type
+                        // is looked up by the portal category.
+                        if (portal2Doc.DocumentCategory_ID != null && portal2Doc.DocumentCategory_ID != 0)
+                        {
+                            newDoc.FileTypeID = (int?)LinqLayer.Utility.DLookup("fldFileTypeID", "valtblFileType", string.Format("PortalID = {0}", portal2Doc.DocumentCategory_ID.Value));
+                        }
+                        newDoc.FileName = fileInfo.Name;
+                        // The extension is cut to 16 characters, the dot included.
+                        newDoc.FileExtension = (fileInfo.Extension.Length > 16) ? fileInfo.Extension.Substring(0, 16) : fileInfo.Extension;
+                        newDoc.DocumentPath = path;
+                        newDoc.ContactID = contactID;
+                        // Zero marks the document as not created by an employee.
+                        newDoc.EmployeeID = 0;
+                        newDoc.Portal2ID = portal2Doc.ID;
+                        newDoc.Year = portal2Doc.Year;
+                        newDoc.ProjectID = portal2Doc.Project_ID;
+
+                        _docManager.Save(newDoc);
+                    }
 
                     // The portal is told the stored file name, which may carry the "(n)" suffix
                     // added above, and only after the local record is saved.

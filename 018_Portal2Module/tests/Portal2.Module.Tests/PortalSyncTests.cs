@@ -23,24 +23,32 @@ namespace Portal2.Module.Tests
     public class PortalSyncTests
     {
         [Fact]
-        public void DocumentAClientPutOnThePortalIsFiledAndTheDesktopIsTold()
+        public void DocumentsAClientPutOnThePortalAreFiledAndTheDesktopIsTold()
         {
             var (contactID, taxEntityID) = NewClient();
-            string file = Path.Combine(Root, Unique("return") + ".pdf");
-            File.WriteAllText(file, "%PDF-1.4 tax return");
-            DocumentDTO uploaded = Manager.Instance.CreateDocument(new FileInfo(file), taxEntityID, 0, Path.GetFileName(file), ".pdf", true, 2023, null);
-            // Uploaded by the client: waiting for the firm to fetch it.
-            Firm.Documents.Single(x => x.ID == uploaded.ID).Autodownload = true;
+            // Two at once: the job downloads them side by side and saves both through the one DocManager.
+            var uploaded = new[] { "return", "receipts" }.Select(name =>
+            {
+                string file = Path.Combine(Root, Unique(name) + ".pdf");
+                File.WriteAllText(file, "%PDF-1.4 " + name);
+                DocumentDTO document = Manager.Instance.CreateDocument(new FileInfo(file), taxEntityID, 0, Path.GetFileName(file), ".pdf", true, 2023, null);
+                // Uploaded by the client: waiting for the firm to fetch it.
+                Firm.Documents.Single(x => x.ID == document.ID).Autodownload = true;
+                return (document.ID, name);
+            }).ToList();
 
             using (var module = Start())
             {
-                Assert.True(WaitFor(() => Scalar("SELECT fldDocumentID FROM tblDocuments WHERE Portal2ID = @p0", uploaded.ID) != null));
-                int documentID = Convert.ToInt32(Scalar("SELECT fldDocumentID FROM tblDocuments WHERE Portal2ID = @p0", uploaded.ID));
-                var document = module.Kernel.Get<IDocManager>().Get(documentID);
-                Assert.Equal(contactID, document.ContactID);
-                Assert.Equal("%PDF-1.4 tax return", File.ReadAllText(document.PhysicalLocation));
-                Assert.False(Firm.Documents.Single(x => x.ID == uploaded.ID).Autodownload);
-                Assert.True(WaitFor(() => Desktop.Sent<RefreshOTDocumentsMessagePortal2>().Any(x => x.Message.DocumentIDs.Contains(documentID) && x.To == TransportClientType.Flex)));
+                foreach (var (portalID, name) in uploaded)
+                {
+                    Assert.True(WaitFor(() => Scalar("SELECT fldDocumentID FROM tblDocuments WHERE Portal2ID = @p0", portalID) != null));
+                    int documentID = Convert.ToInt32(Scalar("SELECT fldDocumentID FROM tblDocuments WHERE Portal2ID = @p0", portalID));
+                    var document = module.Kernel.Get<IDocManager>().Get(documentID);
+                    Assert.Equal(contactID, document.ContactID);
+                    Assert.Equal("%PDF-1.4 " + name, File.ReadAllText(document.PhysicalLocation));
+                    Assert.False(Firm.Documents.Single(x => x.ID == portalID).Autodownload);
+                    Assert.True(WaitFor(() => Desktop.Sent<RefreshOTDocumentsMessagePortal2>().Any(x => x.Message.DocumentIDs.Contains(documentID) && x.To == TransportClientType.Flex)));
+                }
             }
         }
 
