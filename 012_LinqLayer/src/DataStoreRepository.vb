@@ -1743,20 +1743,22 @@ Friend NotInheritable Class cEventHelper
         ''' </summary>
         Private Shared Function GetTypeEventFields(ByVal t As Type) As List(Of Reflection.FieldInfo)
 
-            'if t already exists then just return stored fields
-            If dicEventFieldInfos.ContainsKey(t) Then
-                Return CType(dicEventFieldInfos(t), List(Of Reflection.FieldInfo))
-            Else
-                Dim lFI As New List(Of Reflection.FieldInfo)
+            SyncLock dicEventFieldInfos
+                'if t already exists then just return stored fields
+                If dicEventFieldInfos.ContainsKey(t) Then
+                    Return CType(dicEventFieldInfos(t), List(Of Reflection.FieldInfo))
+                Else
+                    Dim lFI As New List(Of Reflection.FieldInfo)
 
-                'build list of event fields
-                BuildEventFields(t, lFI)
+                    'build list of event fields
+                    BuildEventFields(t, lFI)
 
-                'save list to dictionary
-                dicEventFieldInfos.Add(t, lFI)
+                    'save list to dictionary
+                    dicEventFieldInfos.Add(t, lFI)
 
-                Return lFI
-            End If
+                    Return lFI
+                End If
+            End SyncLock
 
         End Function
 
