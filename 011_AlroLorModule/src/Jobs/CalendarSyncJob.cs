@@ -17,8 +17,8 @@ namespace AlroLor.Module.Jobs
     /// Keeps the employee's appointments and the mailbox calendar in step through
     /// ExchangeCalendarModule. A pass takes the mailbox's changes since the last watermark first,
     /// then pushes the database's changes (linked mailbox appointments whose appointment is gone
-    /// are handled as orphans), then saves the watermark and the sync time; the desktops refresh
-    /// the employee's appointments when anything came in.
+    /// are handled as orphans), takes the events of its own pushes, then saves the watermark and
+    /// the sync time; the desktops refresh the employee's appointments when anything came in.
     /// </summary>
     public class CalendarSyncJob : EmployeeSyncJob
     {
@@ -56,6 +56,9 @@ namespace AlroLor.Module.Jobs
             _calendarModule.UpdateSyncedEWSAppointments(exchangeService, folder, syncedEWSAppointments, syncedOTAppointments);
             var before = _calendarModule.GetAppointmentIDsToUpdate(employee, syncFrom);
             _calendarModule.SyncOTAppointmentsToEWS(exchangeService, employee, folder, orphanEWSAppointments.Concat(syncedEWSAppointments).ToList(), unsyncedOTAppointments);
+            // The pushes come back as mailbox events: taken now, while the database still matches them,
+            // and not again from the watermark saved after them.
+            _calendarModule.ProcessCalendarSubscriptionEvents(subscription, employee, exchangeService, folder, ref processed, ref deleted);
 
             employee.ExchangeCalendarSyncWaterMark = subscription.Watermark;
             employee.ExchangeAppointmentLastSyncDate = started;

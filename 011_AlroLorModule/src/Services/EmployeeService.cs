@@ -46,12 +46,20 @@ namespace AlroLor.Module.Services
                 record.ExchangeUserOAuthExpirationDate = employee.ExchangeUserOAuthExpirationDate;
                 record.ExchangeUserUniqueID = employee.ExchangeUserUniqueID;
                 record.ExchangeAuthenticationStatus = employee.ExchangeAuthenticationStatus;
-                record.ExchangeContactSyncWatermark = employee.ExchangeContactSyncWatermark;
-                record.ExchangeContactLastSyncDate = employee.ExchangeContactLastSyncDate;
-                record.ExchangeCalendarSyncWaterMark = employee.ExchangeCalendarSyncWaterMark;
-                record.ExchangeAppointmentLastSyncDate = employee.ExchangeAppointmentLastSyncDate;
-                record.ExchangeMailLastSyncDate = employee.ExchangeMailLastSyncDate;
-                record.ExchangeTaskLastSyncDate = employee.ExchangeTaskLastSyncDate;
+                // The caller's copy may predate another job's save: a sync date (with its watermark)
+                // is written only when it is later than the saved one.
+                if (employee.ExchangeContactLastSyncDate > record.ExchangeContactLastSyncDate)
+                {
+                    record.ExchangeContactSyncWatermark = employee.ExchangeContactSyncWatermark;
+                    record.ExchangeContactLastSyncDate = employee.ExchangeContactLastSyncDate;
+                }
+                if (employee.ExchangeAppointmentLastSyncDate > record.ExchangeAppointmentLastSyncDate)
+                {
+                    record.ExchangeCalendarSyncWaterMark = employee.ExchangeCalendarSyncWaterMark;
+                    record.ExchangeAppointmentLastSyncDate = employee.ExchangeAppointmentLastSyncDate;
+                }
+                if (employee.ExchangeMailLastSyncDate > record.ExchangeMailLastSyncDate) record.ExchangeMailLastSyncDate = employee.ExchangeMailLastSyncDate;
+                if (employee.ExchangeTaskLastSyncDate > record.ExchangeTaskLastSyncDate) record.ExchangeTaskLastSyncDate = employee.ExchangeTaskLastSyncDate;
                 employees.Save(record);
                 _logger.Trace($"[OMX] [Employee Service] Saved the Exchange state of employee with ID = {employee.EmployeeID}.");
             }

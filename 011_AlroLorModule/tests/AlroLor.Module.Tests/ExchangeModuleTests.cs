@@ -125,6 +125,53 @@ namespace AlroLor.Module.Tests
         }
 
         [Fact]
+        public void MailIsFiledOnceThoughAnotherJobSavesItsEarlierCopyBetweenPasses()
+        {
+            var mailbox = NewMailbox(out var email);
+            Scalar("INSERT INTO tblMyCompanyInfo (fldCompanyID, fldCompanyName, fldDocumentManageFoldersPath) VALUES (@p0, @p1, @p2)", CompanyID, "Mail Tests", Root + "/documents/");
+            Scalar("INSERT INTO tblMyCompanyInfo2 (fldCompanyID) VALUES (@p0)", CompanyID);
+            NewContact("Mailer Ltd", "Mia", "Mailer", "mia@mailer.example");
+            new EmailMessage(mailbox) { Subject = "Signed letter", From = new EmailAddress("mia@mailer.example"), IsRead = true }.Save(WellKnownFolderName.Inbox);
+            int employeeID = NewEmployee(email, Password, Mailbox.EwsUrl);
+            Scalar("UPDATE tblEmployees SET fldExchangeMailSettings = @p0 WHERE fldEmployeeID = @p1",
+                "{\"MailSyncEnabled\":true,\"InboxFolders\":[\"" + Folder.Bind(mailbox, WellKnownFolderName.Inbox).Id.UniqueId + "\"]}", employeeID);
+            var employees = Get<Services.IEmployeeService>();
+            var calendarCopy = employees.GetEmployee(x => x.EmployeeID == employeeID);
+
+            var mailSync = new ToggleMailSyncMessage { EmployeeID = employeeID, MailSyncEnabled = true };
+            var firstPass = Pass(employeeID, mailSync, x => x.ExchangeMailLastSyncDate, OMXUtility.nullDate);
+            // The calendar job ends a pass begun before the mail pass.
+            calendarCopy.ExchangeAppointmentLastSyncDate = DateTime.Now;
+            employees.UpdateEmployee(calendarCopy);
+            Pass(employeeID, mailSync, x => x.ExchangeMailLastSyncDate, firstPass);
+            Tell(new StopAllJobsForCertainEmployeeMessage { EmployeeID = employeeID });
+
+            Assert.Equal(1, Scalar("SELECT COUNT(*) FROM tblDocuments WHERE fldDocumentStaffID = @p0", employeeID));
+        }
+
+        [Fact]
+        public void AppointmentEditedBetweenCalendarPassesStaysOneRowAndOneMailboxItem()
+        {
+            var mailbox = NewMailbox(out var email);
+            int contactID = NewContact("Pushed Co " + Guid.NewGuid().ToString("N").Substring(0, 6), "Pia", "Planner", null);
+            int employeeID = NewEmployee(email, Password, Mailbox.EwsUrl, null,
+                "{\"CalendarSyncEnabled\":true,\"AddAppointments\":true,\"UpdateAppointments\":true,\"ExchangeSyncAppointmentsFromDate\":\"" + DateTime.Today.ToString("yyyy-MM-dd") + "\"}");
+            var start = DateTime.Today.AddDays(3).AddHours(9);
+            int scheduleID = Insert(@"INSERT INTO tblSchedule (fldScheduleEmployeeID, fldScheduleContactID, fldScheduleTypeID, fldScheduleBegin, fldScheduleEnd, fldScheduleDurationHr,
+                fldScheduleDurationMin, fldDisplayAs, fldModifiedDate) VALUES (@p0, @p1, @p2, @p3, @p4, 1, 0, @p5, @p6)", employeeID, contactID, EventTypeID, start, start.AddHours(1), "Planning", DateTime.Now.AddMinutes(-5));
+
+            var calendarSync = new ToggleCalendarSyncMessage { EmployeeID = employeeID, CalendarSyncEnabled = true };
+            var firstPass = Pass(employeeID, calendarSync, x => x.ExchangeAppointmentLastSyncDate, OMXUtility.nullDate);
+            Scalar("UPDATE tblSchedule SET fldDisplayAs = @p0, fldModifiedDate = @p1 WHERE fldScheduleID = @p2", "Planning, revised", DateTime.Now, scheduleID);
+            Pass(employeeID, calendarSync, x => x.ExchangeAppointmentLastSyncDate, firstPass);
+            Tell(new StopAllJobsForCertainEmployeeMessage { EmployeeID = employeeID });
+
+            Assert.Equal(1, Scalar("SELECT COUNT(*) FROM tblSchedule WHERE fldScheduleEmployeeID = @p0", employeeID));
+            var company = (string)Scalar("SELECT fldCompanyName FROM tblContacts WHERE fldContactID = @p0", contactID);
+            Assert.Equal(new[] { company + " ~ Planning, revised" }, mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(10)).Select(x => x.Subject));
+        }
+
+        [Fact]
         public void StopAllForOneEmployeeStopsOnlyThatEmployeesJobs()
         {
             NewMailbox(out var email);
@@ -174,6 +221,15 @@ namespace AlroLor.Module.Tests
             Assert.Equal(new[] { DayOfWeek.Monday, DayOfWeek.Wednesday }, model.DaysOfWeek.ToArray());
             Assert.Equal(new[] { 4, 1 }, new[] { model.Occurrences, model.DeletedOccurrences });
             Assert.Equal(monday.AddDays(14), model.GetNext().Time(model.TimeOfDay));
+        }
+
+        /// <summary>Toggles a sync on, which runs a pass at once, and returns the sync date the pass saved.</summary>
+        private static DateTime Pass(int employeeID, object toggle, Func<EmployeeModel, DateTime> syncDate, DateTime after)
+        {
+            var saved = after;
+            Tell(toggle);
+            WaitFor(() => (saved = syncDate(Get<Services.IEmployeeService>().GetEmployee(x => x.EmployeeID == employeeID))) > after);
+            return saved;
         }
 
         private static Dictionary<string, Contact> LinkedContacts(ExchangeService mailbox)
