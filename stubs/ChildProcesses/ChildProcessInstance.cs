@@ -77,10 +77,13 @@ namespace ChildProcesses
                 var serviceType = GetParentChildIpcType();
                 // The most derived contract the service implements.
                 var contract = serviceType.GetInterfaces().Where(i => typeof(IParentChildIpc).IsAssignableFrom(i)).OrderByDescending(i => i.GetInterfaces().Length).First();
-                address = Ipc.Address("ParentChildIpc");
-                host = new ServiceHost(serviceType, new Uri(address));
-                host.AddServiceEndpoint(contract, Ipc.Binding(), "");
-                host.Open();
+                host = Ipc.OpenHost("ParentChildIpc", uri =>
+                {
+                    var service = new ServiceHost(serviceType, uri);
+                    service.AddServiceEndpoint(contract, Ipc.Binding(), "");
+                    return service;
+                });
+                address = host.BaseAddresses[0].ToString();
 
                 channel = Ipc.OpenChannel(GetIChildParentIpcType(), Environment.GetEnvironmentVariable(Ipc.ParentAddressVariable));
                 IpcChannelAvailable = true;

@@ -3,6 +3,9 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.ServiceModel;
+using System.ServiceModel.Channels;
+using System.ServiceModel.Description;
+using System.ServiceModel.Dispatcher;
 
 namespace ChildProcesses
 {
@@ -23,10 +26,18 @@ namespace ChildProcesses
         public ChildProcessManager()
         {
             Current = this;
-            address = Ipc.Address("ChildParentIpc");
-            host = new ServiceHost(GetChildParentIpcType(), new Uri(address));
-            host.AddServiceEndpoint(GetIChildParentIpcType(), Ipc.Binding(), "");
-            host.Open();
+            host = Ipc.OpenHost("ChildParentIpc", uri =>
+            {
+                var service = new ServiceHost(GetChildParentIpcType(), uri);
+                // Mono's dispatcher fills two tables unlocked: the session instances (one session
+                // per child) and each operation's serializers on its first call, so the children's
+                // first calls at once could lose one, a RegisterChild among them. Hence an
+                // instance per call and each operation's requests read one at a time.
+                service.Description.Behaviors.Find<ServiceBehaviorAttribute>().InstanceContextMode = InstanceContextMode.PerCall;
+                service.AddServiceEndpoint(GetIChildParentIpcType(), Ipc.Binding(), "").Behaviors.Add(new OneRequestAtATime());
+                return service;
+            });
+            address = host.BaseAddresses[0].ToString();
         }
 
         protected virtual Type GetChildParentIpcType()
@@ -79,6 +90,37 @@ namespace ChildProcesses
         private void Raise(ProcessStateChangedEnum action, ChildProcess childProcess, string data)
         {
             ProcessStateChanged?.Invoke(this, new ProcessStateChangedEventArgs { Action = action, ChildProcess = childProcess, Data = data });
+        }
+
+        /// <summary>Wraps each operation's formatter so that its requests are read one at a time.</summary>
+        private class OneRequestAtATime : IEndpointBehavior, IDispatchMessageFormatter
+        {
+            private readonly IDispatchMessageFormatter formatter;
+
+            public OneRequestAtATime(IDispatchMessageFormatter formatter = null)
+            {
+                this.formatter = formatter;
+            }
+
+            public void ApplyDispatchBehavior(ServiceEndpoint endpoint, EndpointDispatcher endpointDispatcher)
+            {
+                foreach (var operation in endpointDispatcher.DispatchRuntime.Operations)
+                    operation.Formatter = new OneRequestAtATime(operation.Formatter);
+            }
+
+            public void DeserializeRequest(Message message, object[] parameters)
+            {
+                lock (this) formatter.DeserializeRequest(message, parameters);
+            }
+
+            public Message SerializeReply(MessageVersion messageVersion, object[] parameters, object result)
+            {
+                return formatter.SerializeReply(messageVersion, parameters, result);
+            }
+
+            public void AddBindingParameters(ServiceEndpoint endpoint, BindingParameterCollection bindingParameters) { }
+            public void ApplyClientBehavior(ServiceEndpoint endpoint, ClientRuntime clientRuntime) { }
+            public void Validate(ServiceEndpoint endpoint) { }
         }
     }
 }

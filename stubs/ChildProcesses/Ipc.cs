@@ -81,6 +81,27 @@ namespace ChildProcesses
             return $"net.tcp://127.0.0.1:{port}/ChildProcesses/{Process.GetCurrentProcess().Id}/{role}";
         }
 
+        /// <summary>
+        /// Opens the host made for an address of Address(role): a port found free can be taken by
+        /// another socket before the host binds it, and another is tried then.
+        /// </summary>
+        internal static ServiceHost OpenHost(string role, Func<Uri, ServiceHost> create)
+        {
+            for (int attempt = 1; ; attempt++)
+            {
+                var host = create(new Uri(Address(role)));
+                try
+                {
+                    host.Open();
+                    return host;
+                }
+                catch (SocketException) when (attempt < 10)
+                {
+                    host.Abort();
+                }
+            }
+        }
+
         internal static object OpenChannel(Type contract, string address)
         {
             var factory = Activator.CreateInstance(typeof(ChannelFactory<>).MakeGenericType(contract), Binding(), new EndpointAddress(address));
