@@ -13,6 +13,8 @@
 //     GET | PUT /firm                   the firm's settings
 //   A new project gets its root folder. Records made through the API are the firm's ("is_new"
 //   false); what a firm's clients do on the portal site (upload a file, pay) is added with Add.
+// - PUT /client/files/<name>: a client's upload on the portal site, signed in as its portal user
+//   (e-mail address and password in Basic authentication): the body is the file, new to the firm.
 // - POST /questionnaires/preview and /questionnaires/requests keep the questionnaire sent and answer
 //   its address (one per recipient with an e-mail address); GET /q/<id> shows it without a token.
 // Nothing is forwarded anywhere.
@@ -56,6 +58,13 @@ namespace cytelorPortal
                 accounts[email] = Tuple.Create(password, id);
                 return id;
             }
+        }
+
+        /// <summary>One of the firm's clients with a portal user that signs in with this e-mail address and password.</summary>
+        public void AddClient(string email, string password)
+        {
+            lock (sync)
+                Create("users", new JObject { ["contact_id"] = Create("contacts", new JObject { ["name"] = email, ["email"] = email })["id"], ["email"] = email, ["password"] = password });
         }
 
         /// <summary>A record made on the portal site by one of the firm's clients (new to the firm).</summary>
@@ -164,6 +173,13 @@ namespace cytelorPortal
             }
             if (method == "GET" && path[0] == "q" && path.Length == 2)
                 return Find("questionnaires", path[1])["questionnaire"];
+            if (method == "PUT" && path.Length == 3 && path[0] == "client" && path[1] == "files")
+            {
+                string[] login = Encoding.UTF8.GetString(Convert.FromBase64String((request.Headers["Authorization"] ?? "").Replace("Basic ", ""))).Split(new[] { ':' }, 2);
+                JObject user = Collection("users").FirstOrDefault(x => login.Length == 2 && string.Equals((string)x["email"], login[0], StringComparison.OrdinalIgnoreCase) && (string)x["password"] == login[1])
+                    ?? throw new PortalError(HttpStatusCode.Unauthorized, "Unknown e-mail address or wrong password.");
+                return Add("files", new { name = Uri.UnescapeDataString(request.Url.Segments.Last()), contact_id = user["contact_id"], folder_id = 0, user_id = user["id"] }, input);
+            }
 
             string bearer = (request.Headers["Authorization"] ?? "").Replace("Bearer ", "");
             if (!tokens.Contains(bearer))
