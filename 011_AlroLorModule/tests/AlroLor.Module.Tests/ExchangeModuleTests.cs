@@ -162,6 +162,7 @@ namespace AlroLor.Module.Tests
 
             var calendarSync = new ToggleCalendarSyncMessage { EmployeeID = employeeID, CalendarSyncEnabled = true };
             var firstPass = Pass(employeeID, calendarSync, x => x.ExchangeAppointmentLastSyncDate, OMXUtility.nullDate);
+            System.Threading.Thread.Sleep(1000); // the sync compares to the second: a user's edit comes after the push's second
             Scalar("UPDATE tblSchedule SET fldDisplayAs = @p0, fldModifiedDate = @p1 WHERE fldScheduleID = @p2", "Planning, revised", DateTime.Now, scheduleID);
             Pass(employeeID, calendarSync, x => x.ExchangeAppointmentLastSyncDate, firstPass);
             Tell(new StopAllJobsForCertainEmployeeMessage { EmployeeID = employeeID });
