@@ -60,6 +60,10 @@ namespace CustomReportsAutomation.Module.Jobs
 
         int _customReportID = 0;
 
+        private bool _holdsPause;
+
+        private static readonly object _pauseLock = new object();
+
         #endregion
 
         #endregion
@@ -126,7 +130,11 @@ namespace CustomReportsAutomation.Module.Jobs
                                        IsJobCurrentlyRunning = false;
                                        // Undoes the pause set in JobTask on every outcome, so a
                                        // failed run does not leave other jobs paused.
-                                       ProcessorBase.SetPauseStatus(false);
+                                       if (_holdsPause)
+                                       {
+                                           _holdsPause = false;
+                                           ProcessorBase.SetPauseStatus(false);
+                                       }
                                        // When not canceled, the same job is put back on the queue,
                                        // so a faulted run is retried at the next due time.
                                        if (_reportAutomationJob.Canceled)
@@ -164,12 +172,16 @@ namespace CustomReportsAutomation.Module.Jobs
         public void JobTask()
         {
             // Waits while another job holds the pause before taking it for this run.
-            if (ProcessorBase.IsProcessingPaused)
+            lock (_pauseLock)
             {
-                ProcessorBase.PauseProcessingWhereRequired();
+                if (ProcessorBase.IsProcessingPaused)
+                {
+                    ProcessorBase.PauseProcessingWhereRequired();
+                }
+                // Must come before any database work and is only released in OnAnyResult.
+                ProcessorBase.SetPauseStatus(true); //So other jobs can't update the database whilst we're running this job.
+                _holdsPause = true;
             }
-            // Must come before any database work and is only released in OnAnyResult.
-            ProcessorBase.SetPauseStatus(true); //So other jobs can't update the database whilst we're running this job.
 
             _logger.Trace($"[Report Automation] [{_syncJobName}] Starting report automation job.");
             this.IsJobCurrentlyRunning = true;
@@ -181,7 +193,7 @@ namespace CustomReportsAutomation.Module.Jobs
             var customReport = _customReportsService.GetCustomReports(db => db.ReportsCustoms.Where(x => x.CustomReportID == _customReportID)).FirstOrDefault();
             // The flag is read again from the database, so a report disabled since the last run is
             // skipped. A deleted report gives null here.
-            if (customReport.AutomationEnabled)
+            if (customReport != null && customReport.AutomationEnabled)
             {
                 _logger.Trace($"[Report Automation] [{_syncJobName}] Generating report.");
                 var exportedFile = _customReportAutomationModule.GenerateReport(customReport);

@@ -148,6 +148,21 @@ namespace CustomReportsAutomation.Module.Tests
         }
 
         [Fact]
+        public void JobOfADeletedReportEnds()
+        {
+            int reportID = NewReport(WIPSummary, ReportManager.Group.WIP, true, new CustomReports(), DailyAt(DateTime.Now.AddMinutes(-1)));
+            Scalar("DELETE FROM ReportsCustom WHERE CustomReportID = @p0", reportID);
+            var job = new ReportAutomationJob(Get<ILoggerFactoryAdapter>(), Get<Func<AlneBex.Jobs.IJob>>(), Get<ICustomReportsService>(),
+                                              Get<Modules.ICustomReportAutomationModule>(), Get<IEmailService>(), reportID, DateTime.Now.AddMinutes(-1));
+            job.Start();
+
+            for (var end = DateTime.Now.AddSeconds(30); job.HasJobStarted && DateTime.Now < end; Thread.Sleep(250))
+            {
+            }
+            Assert.False(job.HasJobStarted);
+        }
+
+        [Fact]
         public void FailedReportSendsTheErrorMailWithTheModuleLog()
         {
             var staff = Unique("first") + "@firm.test";
