@@ -27,9 +27,8 @@ namespace CustomReportsAutomation.Module
         }
 
         /// <summary>
-        /// Pulses only on a real change, so repeating the current state wakes no waiter. Pulse
-        /// wakes a single waiter, so a second thread blocked here stays asleep until another
-        /// change.
+        /// Pulses only on a real change, so repeating the current state wakes no waiter. PulseAll
+        /// wakes every waiter, so each blocked thread re-checks the pause state.
         /// </summary>
         internal static void SetPauseStatus(bool pauseProcessing)
         {
@@ -38,7 +37,7 @@ namespace CustomReportsAutomation.Module
                 if (isProcessingPaused != pauseProcessing)
                 {
                     isProcessingPaused = pauseProcessing;
-                    Monitor.Pulse(processingLockObj);
+                    Monitor.PulseAll(processingLockObj);
                 }
             }
         }
