@@ -113,7 +113,7 @@ namespace cytelor.Server
                     Task.Factory.StartNew(() =>
                     {
                         LogStuff("info", "Child Channel became available");
-                        if (ServiceStatuses[config.Display] == cytelor.ManagementContract.ConfigStatus.StartingProcess)
+                        if (GetConfigStatus(config.Display) == cytelor.ManagementContract.ConfigStatus.StartingProcess)
                         {
                             UpdateServiceStatus(config.Display, cytelor.ManagementContract.ConfigStatus.StartingConfig);
                             ((IExtendedParentToChildIpc)e.ChildProcess.ParentChildIpc).StartServer(config.Display, RegistryHelper.SqlConnectionStringFromConfig(config).ToString(), RegistryHelper.CheckPortalEndpoingFromRegistry(config.Display));
@@ -191,7 +191,7 @@ namespace cytelor.Server
                 // Polls once a second with no timeout until every known status is Stopped or
                 // Faulted; an empty status table passes at once. Other start and stop calls wait
                 // meanwhile.
-                while (!ServiceStatuses.All(x => x.Value == cytelor.ManagementContract.ConfigStatus.Stopped || x.Value == cytelor.ManagementContract.ConfigStatus.Faulted))
+                while (!AllStoppedOrFaulted())
                 {
                     Thread.Sleep(1000);
                 }
@@ -332,13 +332,9 @@ namespace cytelor.Server
         //LogEvents
         internal static void UpdateServiceStatus(string name, cytelor.ManagementContract.ConfigStatus status)
         {
-            if (ServiceStatuses.ContainsKey(name))
+            lock (ServiceStatuses)
             {
                 ServiceStatuses[name] = status;
-            }
-            else
-            {
-                ServiceStatuses.Add(name, status);
             }
 
 
@@ -348,11 +344,16 @@ namespace cytelor.Server
             Management.ManagementService.StatusChanged(name, status);
 
             // These summaries cover every company ever seen, not only those currently running.
-            if (ServiceStatuses.All(x => x.Value == cytelor.ManagementContract.ConfigStatus.Stopped || x.Value == cytelor.ManagementContract.ConfigStatus.Faulted))
+            bool allStarted;
+            lock (ServiceStatuses)
+            {
+                allStarted = ServiceStatuses.All(x => x.Value == cytelor.ManagementContract.ConfigStatus.Started);
+            }
+            if (AllStoppedOrFaulted())
             {
                 LogStuff("info", "All cytelor services stopped");
             }
-            else if (ServiceStatuses.All(x => x.Value == cytelor.ManagementContract.ConfigStatus.Started))
+            else if (allStarted)
             {
                 LogStuff("info", "All cytelor services started");
             }
@@ -360,24 +361,32 @@ namespace cytelor.Server
 
         public static void RemoveConfigStatus(string name)
         {
-            if (ServiceStatuses.ContainsKey(name))
+            lock (ServiceStatuses)
             {
                 ServiceStatuses.Remove(name);
-
             }
 
+        }
+
+        private static bool AllStoppedOrFaulted()
+        {
+            lock (ServiceStatuses)
+            {
+                return ServiceStatuses.All(x => x.Value == cytelor.ManagementContract.ConfigStatus.Stopped || x.Value == cytelor.ManagementContract.ConfigStatus.Faulted);
+            }
         }
         /// <summary>
         /// Unknown names report None, which StartSpecificServer treats as startable.
         /// </summary>
         public static ManagementContract.ConfigStatus GetConfigStatus(string name)
         {
-            if (ServiceStatuses.ContainsKey(name))
+            lock (ServiceStatuses)
             {
-                return ServiceStatuses[name];
-            }
-            else
-            {
+                ManagementContract.ConfigStatus status;
+                if (ServiceStatuses.TryGetValue(name, out status))
+                {
+                    return status;
+                }
                 return cytelor.ManagementContract.ConfigStatus.None;
             }
         }
