@@ -33,10 +33,10 @@ namespace AutoReminderEngine.Classes
         private string[] folderStore = new string[] { "" };
         private bool TimeSynced = false;
         /// <summary>
-        /// The event is reset or set from the value held before the assignment, so Start only waits
-        /// on it after a second change of StopRequest.
+        /// The event is reset or set from the value being assigned, so Start waits on it while
+        /// StopRequest is true.
         /// </summary>
-        public bool StopRequest { get { return _stopRequest; } set { if (_stopRequest) { mre.Reset(); } else { mre.Set(); } _stopRequest = value; } }
+        public bool StopRequest { get { return _stopRequest; } set { if (value) { mre.Reset(); } else { mre.Set(); } _stopRequest = value; } }
         public bool StopSignal { get { return _stopSignal; } set { _stopSignal = value; } }
         /// <summary>
         /// Created lazily on first use so every template conversion shares one set of options:
