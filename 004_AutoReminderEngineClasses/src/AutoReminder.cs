@@ -85,8 +85,9 @@ namespace AutoReminderEngine.Classes
             }
         }
         /// <summary>
-        /// Builds the window of events due for one reminder. Day, week and month intervals cover
-        /// the whole target day at the current quarter hour. Hour intervals cover today, with the
+        /// Builds the window of events due for one reminder. Day and week intervals cover the
+        /// whole target day, and month intervals the target days falling to the current day, at
+        /// the current quarter hour. Hour intervals cover the day the moved time falls on, with the
         /// time moved forward. Example: at 10:30 with 2 Hour(s), the window is 12:30:00 to
         /// 12:44:59.
         /// </summary>
@@ -102,12 +103,15 @@ namespace AutoReminderEngine.Classes
             if (intervalType != "Hour(s)")
             {
                 currentDay = futureDay;
-                futureDay = futureDay.AddDays(1).AddSeconds(-1);
+                futureDay = MaxDate(currentDate.Date.AddDays(1), intervalType, intervalAmount).AddSeconds(-1);
             }
             else
             {
                 currentTime = currentTime.AddHours(intervalAmount);
-
+                int dayShift = (currentTime.Date - new DateTime(1899, 12, 30)).Days;
+                currentDay = currentDay.AddDays(dayShift);
+                futureDay = futureDay.AddDays(dayShift);
+                currentTime = currentTime.AddDays(-dayShift);
             }
             DateTime futureTime = currentTime.AddMinutes(15).AddSeconds(-1);
 
@@ -143,6 +147,7 @@ namespace AutoReminderEngine.Classes
                     break;
                 case "Month(s)":
                     futureDay = currentDate.AddMonths(intervalAmount);
+                    if (futureDay.Day != currentDate.Day) futureDay = futureDay.AddDays(1);
                     break;
                 case "Hour(s)":
                     //Do not Use;

@@ -13,10 +13,10 @@ namespace AutoReminderEngine.Tests
     {
         private static readonly DateTime Slot = new DateTime(2031, 3, 4, 10, 30, 0);
 
-        private static int[] Due(int eventType, string intervalType, int amount, bool isEmail = true)
+        private static int[] Due(int eventType, string intervalType, int amount, bool isEmail = true, DateTime? slot = null)
         {
             var reminder = new AutoReminder { sqlCon = Connection };
-            return reminder.GetFilteredSchedule(0, eventType, intervalType, amount, Slot, 1, isEmail).Select(x => x.ScheduleID).OrderBy(x => x).ToArray();
+            return reminder.GetFilteredSchedule(0, eventType, intervalType, amount, slot ?? Slot, 1, isEmail).Select(x => x.ScheduleID).OrderBy(x => x).ToArray();
         }
 
         [Fact]
@@ -36,6 +36,29 @@ namespace AutoReminderEngine.Tests
             Assert.Equal(new[] { first, last }, Due(eventType, "Day(s)", 1));
             Assert.Equal(new[] { inTwoHours }, Due(eventType, "Hour(s)", 2));
             Assert.Equal(new[] { inAWeek }, Due(eventType, "Week(s)", 1));
+        }
+
+        [Fact]
+        public void AnHourWindowPastMidnightFindsTheNextDaysEvent()
+        {
+            int eventType = NewEventType();
+            int contactID = AddContact("Gus", "Late" + eventType, "gus@example.com", "", true, "0");
+            DateTime lateSlot = new DateTime(2031, 3, 4, 23, 30, 0);
+            int afterMidnight = AddAppointment(contactID, eventType, lateSlot.AddHours(1), lateSlot.AddHours(1), "Gus Late");
+
+            Assert.Equal(new[] { afterMidnight }, Due(eventType, "Hour(s)", 1, slot: lateSlot));
+        }
+
+        [Fact]
+        public void MonthWindowsNearMonthEndFindEachEventOnce()
+        {
+            int eventType = NewEventType();
+            int contactID = AddContact("Hal", "Month" + eventType, "hal@example.com", "", true, "0");
+            var days = new[] { new DateTime(2031, 2, 28), new DateTime(2031, 3, 29), new DateTime(2031, 3, 30), new DateTime(2031, 3, 31) };
+            int[] events = days.Select(day => AddAppointment(contactID, eventType, day, Slot, "Hal Month")).ToArray();
+
+            var runs = new[] { 28, 29, 30, 31 }.Select(day => new DateTime(2031, 1, day, 10, 30, 0)).Concat(new[] { new DateTime(2031, 2, 28, 10, 30, 0) });
+            Assert.Equal(events, runs.SelectMany(run => Due(eventType, "Month(s)", 1, slot: run)).OrderBy(x => x));
         }
 
         [Fact]
