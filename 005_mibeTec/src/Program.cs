@@ -54,9 +54,9 @@ namespace mibeTec
                 catch (System.Exception ex)
                 {
                     WriteToLog("Could not finish update: " + ex.ToString());
-                    // Restores the backup over whatever partial copy is left; errors thrown here
-                    // are not caught and end the program before the service is restarted.
-                    Copy(tempPath, copyTo);
+                    // Restores the backup over whatever partial copy is left; a file that fails is
+                    // logged and skipped, so the rest is still restored and the service restarted.
+                    CopyAll(new DirectoryInfo(tempPath), new DirectoryInfo(copyTo), true);
                 }
                 finally
                 {
@@ -92,7 +92,7 @@ namespace mibeTec
             CopyAll(diSource, diTarget);
         }
 
-        public static void CopyAll(DirectoryInfo source, DirectoryInfo target)
+        public static void CopyAll(DirectoryInfo source, DirectoryInfo target, bool restoring = false)
         {
             try
             {
@@ -106,13 +106,14 @@ namespace mibeTec
                 {
                     try
                     {
-                        // Overwrites existing files; a file that fails is logged and skipped, so a
-                        // copy can finish with files missing.
+                        // Overwrites existing files; a file that fails is logged and the error is
+                        // passed on to the caller, except while restoring a backup.
                         fi.CopyTo(Path.Combine(target.FullName, fi.Name), true);
                     }
                     catch (System.Exception ex)
                     {
                         WriteToLog(ex.ToString());
+                        if (!restoring) throw;
                     }
 
                 }
@@ -122,12 +123,13 @@ namespace mibeTec
                 {
                     DirectoryInfo nextTargetSubDir =
                         target.CreateSubdirectory(diSourceSubDir.Name);
-                    CopyAll(diSourceSubDir, nextTargetSubDir);
+                    CopyAll(diSourceSubDir, nextTargetSubDir, restoring);
                 }
             }
             catch (System.Exception ex)
             {
                 WriteToLog(ex.ToString());
+                if (!restoring) throw;
             }
         }
 

@@ -55,6 +55,20 @@ namespace mibeTec.Tests
         }
 
         [Fact]
+        public void MainKeepsTheTargetWhenAFileIsLockedDuringTheBackup()
+        {
+            File("from/app.exe", "new");
+            File("to/app.exe", "old");
+            var locked = File("to/data/user.dat", "mine");
+
+            using (new FileStream(locked, FileMode.Open, FileAccess.Read, FileShare.None))
+                Call("Main", (object)new[] { Path.Combine(root, "from"), Path.Combine(root, "to"), "mibeTecTests" + Guid.NewGuid().ToString("N") });
+
+            Assert.Equal("old", System.IO.File.ReadAllText(Path.Combine(root, "to/app.exe")));
+            Assert.Equal("mine", System.IO.File.ReadAllText(locked));
+        }
+
+        [Fact]
         public void CopyMergesTheTreeAndRecursiveDeleteRemovesIt()
         {
             File("from/bin/new.dll", "new");
