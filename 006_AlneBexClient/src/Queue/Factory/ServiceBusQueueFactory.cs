@@ -13,8 +13,8 @@ namespace AlneBex.Client.Queue.Factory
         private readonly Func<IServiceBusQueue> queueFactory;
         private readonly Func<IAzureResources> resourceFactory;
         /// <summary>
-        /// Static and unlocked, shared per company name and CId; concurrent first calls for one key
-        /// can race on Add.
+        /// Static, shared per company name and CId; reads and writes are locked on the dictionary,
+        /// and the first queue added for a key is kept.
         /// </summary>
         private static Dictionary<string, IServiceBusQueue> cache = new Dictionary<string, IServiceBusQueue>();
 
@@ -31,7 +31,13 @@ namespace AlneBex.Client.Queue.Factory
         public async Task<IServiceBusQueue> CreateQueueAsync(ICompanyConfiguration config)
         {
             var key = $"{config.CompanyName}~{config.CId}";
-            if (!cache.ContainsKey(key))
+            bool cached;
+            lock (cache)
+            {
+                cached = cache.ContainsKey(key);
+            }
+
+            if (!cached)
             {
                 var client = await authCache.GetClientAsync(config);
                 var resources = resourceFactory();
@@ -40,10 +46,19 @@ namespace AlneBex.Client.Queue.Factory
 
                 var queue = queueFactory();
                 queue.Initialize(resources);
-                cache.Add(key, queue);
+                lock (cache)
+                {
+                    if (!cache.ContainsKey(key))
+                    {
+                        cache.Add(key, queue);
+                    }
+                }
             }
 
-            return cache[key];
+            lock (cache)
+            {
+                return cache[key];
+            }
         }
     }
 }
