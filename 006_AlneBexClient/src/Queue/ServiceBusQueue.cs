@@ -38,6 +38,7 @@ namespace AlneBex.Client.Queue
         private DateTime? lastStartDate = null;
         private Thread messagePump;
         private QueueClient queueClient;
+        private MessagingFactory messagingFactory;
 
         public ServiceBusQueue(
             Func<ICancellationTokenSource> cancellationTokenSourceFactory,
@@ -159,8 +160,8 @@ namespace AlneBex.Client.Queue
         }
 
         /// <summary>
-        /// Only UnauthorizedAccessException from Close is suppressed; anything else escapes the
-        /// finally block.
+        /// Errors from Close are suppressed so they cannot escape the finally block; on an
+        /// unexpected error the factory is aborted.
         /// </summary>
         private void CloseQueueClient()
         {
@@ -170,8 +171,17 @@ namespace AlneBex.Client.Queue
                 {
                     this.queueClient?.Close();
                 }
+                if (!this.messagingFactory?.IsClosed ?? false)
+                {
+                    this.messagingFactory?.Close();
+                }
             }
             catch (UnauthorizedAccessException) { }
+            catch (Exception ex)
+            {
+                logger.Debug($"ServiceBus Queue - Error: Close Failed", ex);
+                this.messagingFactory?.Abort();
+            }
         }
 
         private void BeginRestart()
@@ -217,6 +227,8 @@ namespace AlneBex.Client.Queue
             var factory = MessagingFactory.Create(
                 ServiceBusEnvironment.CreateServiceUri("sb", azureResources.ServiceBusNamespace, string.Empty),
                 TokenProvider.CreateSharedAccessSignatureTokenProvider(resource.Token.TokenString));
+            CloseQueueClient();
+            messagingFactory = factory;
             queueClient = factory.CreateQueueClient(resource.ResourceName);
         }
 

@@ -28,6 +28,18 @@ namespace Microsoft.ServiceBus.Messaging
             return new MessagingFactory(Path.Combine(Path.GetTempPath(), "ServiceBus", address.Authority.Replace(':', '_')));
         }
 
+        public bool IsClosed { get; private set; }
+
+        public void Close()
+        {
+            IsClosed = true;
+        }
+
+        public void Abort()
+        {
+            IsClosed = true;
+        }
+
         public QueueClient CreateQueueClient(string path)
         {
             var queueFolder = Path.Combine(folder, path);
