@@ -13,9 +13,9 @@ namespace AlneBex.Client.Relay.Factory
         private readonly Func<IHttpRelayClient> clientFactory;
         private readonly Func<IAzureResources> resourceFactory;
         /// <summary>
-        /// Static, so clients are shared across factory instances per company name and CId; the
-        /// dictionary is not locked, and two concurrent first calls for one key can both build a
-        /// client and the second Add then throws.
+        /// Static, so clients are shared across factory instances per company name and CId; every
+        /// access to the dictionary is locked, and when two concurrent first calls for one key both
+        /// build a client, the first one stored is kept.
         /// </summary>
         private static Dictionary<string, IHttpRelayClient> cache = new Dictionary<string, IHttpRelayClient>();
 
@@ -34,7 +34,12 @@ namespace AlneBex.Client.Relay.Factory
             // The same company name and CId always map to the same cached client for the life of
             // the process.
             var key = $"{config.CompanyName}~{config.CId}";
-            if (!cache.ContainsKey(key))
+            bool cached;
+            lock (cache)
+            {
+                cached = cache.ContainsKey(key);
+            }
+            if (!cached)
             {
                 var client = await authCache.GetClientAsync(config);
                 var resources = resourceFactory();
@@ -43,10 +48,19 @@ namespace AlneBex.Client.Relay.Factory
 
                 var httpClient = clientFactory();
                 httpClient.Initialize(resources);
-                cache.Add(key, httpClient);
+                lock (cache)
+                {
+                    if (!cache.ContainsKey(key))
+                    {
+                        cache.Add(key, httpClient);
+                    }
+                }
             }
 
-            return cache[key];
+            lock (cache)
+            {
+                return cache[key];
+            }
         }
     }
 }
