@@ -86,21 +86,26 @@ namespace AlneBex.Client.Transport
         {
             lock (sync)
             {
-                var acknowledged = transportConnections.Where(x => x.Connected && x.Acknowledged);
-
-                // Queue the message to the acknowledgment type requested...
-                foreach (var conn in acknowledged.ToList())
-                    if (message.To == TransportClientType.None)
-                    {
-                        conn.Enqueue(message);
-                    }
-                    else if ((message.To & conn.Acknowledgement.ClientType) == conn.Acknowledgement.ClientType)
-                    {
-                        if (message.RespondBackTo == conn.Acknowledgement.ClientIdentifier ||
-                            message.RespondBackTo == Guid.Empty)
-                            conn.Enqueue(message);
-                    }
+                EnqueueMessageToConnections(message);
             }
+        }
+
+        private void EnqueueMessageToConnections(TransportMessage message)
+        {
+            var acknowledged = transportConnections.Where(x => x.Connected && x.Acknowledged);
+
+            // Queue the message to the acknowledgment type requested...
+            foreach (var conn in acknowledged.ToList())
+                if (message.To == TransportClientType.None)
+                {
+                    conn.Enqueue(message);
+                }
+                else if ((message.To & conn.Acknowledgement.ClientType) == conn.Acknowledgement.ClientType)
+                {
+                    if (message.RespondBackTo == conn.Acknowledgement.ClientIdentifier ||
+                        message.RespondBackTo == Guid.Empty)
+                        conn.Enqueue(message);
+                }
         }
 
         /// <summary>
@@ -148,6 +153,7 @@ namespace AlneBex.Client.Transport
                     EnforceRetryTimeout();
 
                     var listeners = default(HybridConnectionListener[]);
+                    var lockTaken = false;
 
                     try
                     {
@@ -155,6 +161,8 @@ namespace AlneBex.Client.Transport
                         {
                             return;
                         }
+
+                        lockTaken = true;
 
                         // Connect the listener...
                         listeners = InitializeListeners();
@@ -178,7 +186,8 @@ namespace AlneBex.Client.Transport
                             }
                         }
 
-                        listenerLock.ReleaseMutex();
+                        if (lockTaken)
+                            listenerLock.ReleaseMutex();
                     }
                 });
 
@@ -320,7 +329,7 @@ namespace AlneBex.Client.Transport
                 conn.Read();
 
                 // Handled on this thread, which holds sync: a packet routed on to other clients
-                // takes sync again in EnqueueMessage, which a pool thread waited on here could not.
+                // is queued under it, which a pool thread waited on here could not take.
                 while (conn.HasUnreadPackets)
                 {
                     HandlePacket(conn, conn.Dequeue());
@@ -387,7 +396,7 @@ namespace AlneBex.Client.Transport
                     }
                     else
                     {
-                        EnqueueMessage(transportMessage);
+                        EnqueueMessageToConnections(transportMessage);
                     }
                 }
                 else
