@@ -53,6 +53,8 @@ namespace AlneBex.DAL.Repositories.DbContext
 				db.SubmitChanges(ConflictMode.ContinueOnConflict);
 				// The flag is cleared only when SubmitChanges returns without throwing.
 				save = false;
+				saved.Clear();
+				deleted.Clear();
 			}
 		}
 
@@ -96,7 +98,7 @@ namespace AlneBex.DAL.Repositories.DbContext
 			foreach (var both in deleted.GroupBy(x => x.GetType()))
 			{
 				var type = both.First().GetType();
-				var table = GetTableProperty(type);
+				var table = GetTableProperty(both.First());
 				var typeTable = table.PropertyType;
 				typeTable.InvokeMember("DeleteAllOnSubmit", BindingFlags.Instance | BindingFlags.Public, Type.DefaultBinder, table.GetValue(db), new[] { both });
 			}
@@ -108,7 +110,7 @@ namespace AlneBex.DAL.Repositories.DbContext
 			{
 				if (prop.PropertyType.IsPublic)
 				{
-					if (prop.PropertyType.GetCustomAttribute<ColumnAttribute>()?.IsPrimaryKey ?? false)
+					if (prop.GetCustomAttribute<ColumnAttribute>()?.IsPrimaryKey ?? false)
 					{
 						return prop;
 					}
@@ -137,10 +139,8 @@ namespace AlneBex.DAL.Repositories.DbContext
 			foreach (var both in saved.GroupBy(x => x.GetType()))
 			{
 				var insert = new List<object>();
-				var type = both.First().GetType();
-				var table = GetTableProperty(type);
-				var typeTable = table.PropertyType;
-				var pk = GetPrimaryKey(type);
+				var table = GetTableProperty(both.First());
+				var pk = GetPrimaryKey(both.First());
 
 				if (pk.PropertyType != typeof(int))
 				{
@@ -157,7 +157,7 @@ namespace AlneBex.DAL.Repositories.DbContext
 					}
 				}
 
-				typeTable.InvokeMember("InsertAllOnSubmit", BindingFlags.Instance | BindingFlags.Public, Type.DefaultBinder, table.GetValue(db), new List<object>[] { insert });
+				((ITable)table.GetValue(db)).InsertAllOnSubmit(insert);
 			}
 		}
 
