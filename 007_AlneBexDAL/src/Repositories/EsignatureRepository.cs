@@ -8,7 +8,7 @@ using System.Linq.Expressions;
 namespace AlneBex.DAL.Repositories
 {
     /// <summary>
-    /// Supports queries and saves only; Create, Delete and Dispose all throw
+    /// Supports queries and saves only; Create and Delete throw
     /// NotImplementedException.
     /// </summary>
     public class EsignatureRepository : IEsignatureRepository
@@ -30,13 +30,10 @@ namespace AlneBex.DAL.Repositories
             throw new NotImplementedException();
         }
 
-        /// <summary>
-        /// Because Dispose throws, a using block or container disposal of this repository raises
-        /// NotImplementedException, and the manager is never released.
-        /// </summary>
         public void Dispose()
         {
-            throw new NotImplementedException();
+            esignInformationManager.Dispose();
+            esignInformationManager = null;
         }
 
         /// <summary>

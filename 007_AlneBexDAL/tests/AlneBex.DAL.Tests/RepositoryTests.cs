@@ -93,11 +93,13 @@ namespace AlneBex.DAL.Tests
             int companyID = new Random().Next(1000, 100000);
             Insert("INSERT INTO ESignatureSettings (CompanyID, Download, TemplateDownload) VALUES (@p0, 1, 0)", companyID);
 
-            var signatures = Get<Func<IEsignatureRepository>>()();
-            var esig = signatures.Get(x => x.ESignatureInfos.Where(y => y.ID == esignID)).Single();
-            Assert.Equal("Engagement.pdf", esig.DocumentName);
-            esig.SignedDocumentID = 42;
-            signatures.Save(esig);
+            using (var signatures = Get<Func<IEsignatureRepository>>()())
+            {
+                var esig = signatures.Get(x => x.ESignatureInfos.Where(y => y.ID == esignID)).Single();
+                Assert.Equal("Engagement.pdf", esig.DocumentName);
+                esig.SignedDocumentID = 42;
+                signatures.Save(esig);
+            }
             Assert.Equal(42, Scalar("SELECT SignedDocumentID FROM ESignatureInfo WHERE ID = @p0", esignID));
 
             var settings = Get<Func<int, IEsignatureSettingsRepository>>()(companyID).Get(x => x.ESignatureSettings);
