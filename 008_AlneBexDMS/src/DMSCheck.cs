@@ -116,7 +116,7 @@ namespace AlneBex.DMS
                 // The empty string marks "not yet computed", so a root that resolves to empty is
                 // looked up again on every call.
                 if (driveLabel[companyID] == string.Empty)
-                    driveLabel[companyID] = Path.GetPathRoot(RootPath(companyID)).ToUpper();
+                    driveLabel[companyID] = (Path.GetPathRoot(RootPath(companyID)) ?? string.Empty).ToUpper();
                 return driveLabel[companyID];
             }
         } // DriveLabel
