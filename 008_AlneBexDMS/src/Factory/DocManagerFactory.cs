@@ -11,8 +11,8 @@ namespace AlneBex.DMS.Factory
         #region Members
 
         /// <summary>
-        /// The cache is static, so it is shared across all factory instances. It is not locked,
-        /// which means concurrent first calls for a company can race on Add.
+        /// The cache is static, so it is shared across all factory instances. Access is locked,
+        /// so concurrent first calls for a company create only one instance.
         /// </summary>
         private static readonly Dictionary<int, IDocManager> cache = new Dictionary<int, IDocManager>();
         private readonly Func<IDocManager> docManagerFactory;
@@ -26,15 +26,18 @@ namespace AlneBex.DMS.Factory
 
         public IDocManager GetOrCreate(int companyId)
         {
-            if (!cache.ContainsKey(companyId))
+            lock (cache)
             {
-                // The injected delegate makes a new instance. The cache owns it, and nothing here
-                // disposes it.
-                IDocManager docManager = docManagerFactory.Invoke();
-                cache.Add(companyId, docManager);
-            }
+                if (!cache.ContainsKey(companyId))
+                {
+                    // The injected delegate makes a new instance. The cache owns it, and nothing here
+                    // disposes it.
+                    IDocManager docManager = docManagerFactory.Invoke();
+                    cache.Add(companyId, docManager);
+                }
 
-            return cache[companyId];
+                return cache[companyId];
+            }
         }
     }
 }
