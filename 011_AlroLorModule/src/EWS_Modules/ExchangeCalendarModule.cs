@@ -42,10 +42,10 @@ namespace AlroLor.Module.EWS_Modules {
                 calendarSyncSubscription = _ewsService.CreatePullSubscription(exchangeService,
                     new List<FolderId> { calendarFolderToSync }, employee.ExchangeCalendarSyncWaterMark, eventTypes);
             } catch (Exception ex) {
-                // This clears the contact watermark, not the calendar watermark passed above, and
-                // the log line reports the contact sync date.
-                employee.ExchangeContactSyncWatermark = string.Empty;
-                _logger.Debug($"[OMX] [Calendar Module] Failed to create pull subscription with current watermark for employee with id = {employee.EmployeeID}. Watermark has been reset. Getting appointments since {employee.ExchangeContactLastSyncDate}.", ex);
+                // This clears the calendar watermark passed above, and the log line reports the
+                // calendar sync date.
+                employee.ExchangeCalendarSyncWaterMark = string.Empty;
+                _logger.Debug($"[OMX] [Calendar Module] Failed to create pull subscription with current watermark for employee with id = {employee.EmployeeID}. Watermark has been reset. Getting appointments since {employee.ExchangeAppointmentLastSyncDate}.", ex);
                 ImportAppointmentsSinceLastSync(employee, syncAppointmentsFrom, exchangeService, calendarFolderToSync, ref processedEWSAppointmentUniqueIDs, ref deletedIDs);
             }
 
@@ -648,7 +648,7 @@ namespace AlroLor.Module.EWS_Modules {
 
         private AppointmentModel FindOTAppointmentMatchWithExternalID(string otLinkID) {
             var scheduleID = OMXUtility.GetOTIDFromLinkID(otLinkID);
-            return _appointmentService.GetAppointments(x => x.tblSchedules.Where(y => y.fldScheduleID == scheduleID)).FirstOrDefault();
+            return _appointmentService.GetAppointments(x => otLinkID != null && otLinkID.Contains("OTRpeatApt-") ? x.tblSchedules.Where(y => y.fldScheduleRepeatID == scheduleID) : x.tblSchedules.Where(y => y.fldScheduleID == scheduleID)).FirstOrDefault();
         }
 
         private AppointmentDetails GetAppointmentDetailsBySubject(string subject) {

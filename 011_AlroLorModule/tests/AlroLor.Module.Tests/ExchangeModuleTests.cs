@@ -173,6 +173,38 @@ namespace AlroLor.Module.Tests
         }
 
         [Fact]
+        public void SeriesRenamedInTheMailboxAfterItsWatermarkLapsedIsUpdatedNotImportedAgain()
+        {
+            var mailbox = NewMailbox(out var email);
+            int contactID = NewContact("Series Co " + Guid.NewGuid().ToString("N").Substring(0, 6), "Rita", "Repeat", null);
+            int employeeID = NewEmployee(email, Password, Mailbox.EwsUrl, null,
+                "{\"CalendarSyncEnabled\":true,\"AddAppointments\":true,\"UpdateAppointments\":true,\"ExchangeSyncAppointmentsFromDate\":\"" + DateTime.Today.ToString("yyyy-MM-dd") + "\"}");
+            // A repeat ID that is no appointment's schedule ID.
+            int repeatID = Math.Max(Convert.ToInt32(Scalar("SELECT MAX(fldScheduleID) FROM tblSchedule")), Convert.ToInt32(Scalar("SELECT MAX(fldScheduleRepeatID) FROM tblScheduleRepeat") ?? 0)) + 100000;
+            Scalar("INSERT INTO tblScheduleRepeat (fldScheduleRepeatID, fldDisplayAs) VALUES (@p0, @p1)", repeatID, "Weekly review");
+            var start = DateTime.Today.AddDays(1).AddHours(9);
+            foreach (var week in new[] { 0, 7, 14 })
+                Insert(@"INSERT INTO tblSchedule (fldScheduleEmployeeID, fldScheduleContactID, fldScheduleTypeID, fldScheduleBegin, fldScheduleEnd, fldScheduleDurationHr,
+                    fldScheduleDurationMin, fldDisplayAs, fldModifiedDate, fldScheduleRepeatID) VALUES (@p0, @p1, @p2, @p3, @p4, 1, 0, @p5, @p6, @p7)",
+                    employeeID, contactID, EventTypeID, start.AddDays(week), start.AddDays(week).AddHours(1), "Weekly review", DateTime.Now.AddMinutes(-5), repeatID);
+
+            var calendarSync = new ToggleCalendarSyncMessage { EmployeeID = employeeID, CalendarSyncEnabled = true };
+            var firstPass = Pass(employeeID, calendarSync, x => x.ExchangeAppointmentLastSyncDate, OMXUtility.nullDate);
+            System.Threading.Thread.Sleep(1000); // the sync compares to the second
+            var series = mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(10)).OfType<Appointment>().Single();
+            series.Subject = series.Subject.Replace("Weekly review", "Weekly review, moved");
+            series.Update(ConflictResolutionMode.AlwaysOverwrite, SendInvitationsOrCancellationsMode.SendToNone);
+            var settings = Newtonsoft.Json.Linq.JObject.Parse((string)Scalar("SELECT fldExchangeCalendarSettings FROM tblEmployees WHERE fldEmployeeID = @p0", employeeID));
+            settings["CalendarSyncWatermark"] = "lapsed";
+            Scalar("UPDATE tblEmployees SET fldExchangeCalendarSettings = @p0 WHERE fldEmployeeID = @p1", settings.ToString(), employeeID);
+            Pass(employeeID, calendarSync, x => x.ExchangeAppointmentLastSyncDate, firstPass);
+            Tell(new StopAllJobsForCertainEmployeeMessage { EmployeeID = employeeID });
+
+            Assert.Equal(3, Scalar("SELECT COUNT(*) FROM tblSchedule WHERE fldScheduleEmployeeID = @p0", employeeID));
+            Assert.Single(mailbox.FindItems(WellKnownFolderName.Calendar, new ItemView(10)));
+        }
+
+        [Fact]
         public void StopAllForOneEmployeeStopsOnlyThatEmployeesJobs()
         {
             NewMailbox(out var email);
