@@ -89,8 +89,9 @@ namespace AlroLor.Module
                 if (exchangeServices[employeeID].EmployeeExchangeService != null)
                 {
 					_logger.Trace("[OMX] [Exchange Service Management] Exchange service already created. Updating exchange credentials if necessary.");
-                    //If the Exchange service is present, the only thing that may have been updated/changed is the Exchange user credentials.
+                    //If the Exchange service is present, the Exchange user credentials and the Exchange URL may have been updated/changed.
                     exchangeServices[employeeID].EmployeeExchangeService.Credentials = employeeCredentials.ExchangeCredentials;
+                    exchangeServices[employeeID].EmployeeExchangeService.Url = new Uri(exchangeServices[employeeID].EmployeeExchangeServerURL);
 
                     return authStatus;
                 }
