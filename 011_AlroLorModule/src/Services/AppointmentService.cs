@@ -346,10 +346,9 @@ namespace AlroLor.Module.Services
                             List<AppointmentModel> existingOTOccurrences = otRepeatGroup.Events.ToList();
                             otRecurrenceModel.UpdateDefinition(OMXUtility.GetOTRecurrenceModel(ewsMasterAppointment));
                             TimeSpan newOccurrenceStartTime = ewsMasterAppointment.FirstOccurrence.OriginalStart.TimeOfDay;
-                            // A time-of-day duration of exactly 1440 minutes is stored as 0. The
-                            // value is taken from the first occurrence's start time of day, not
-                            // from the Exchange duration.
-                            int newOccurrenceDuration = ((int)newOccurrenceStartTime.Duration().TotalMinutes) != 1440 ? (int)newOccurrenceStartTime.Duration().TotalMinutes : 0;
+                            // A duration of exactly 1440 minutes is stored as 0. The value is
+                            // taken from the Exchange duration.
+                            int newOccurrenceDuration = ((int)ewsMasterAppointment.Duration.TotalMinutes) != 1440 ? (int)ewsMasterAppointment.Duration.TotalMinutes : 0;
                             // Existing OT occurrences are passed in so the rebuilt model can take
                             // over the rows already stored instead of starting from an empty set.
                             otRecurrenceModel.Initialize(ewsMasterAppointment.Recurrence.StartDate.Time(newOccurrenceStartTime), newOccurrenceDuration, existingOTOccurrences);
@@ -374,6 +373,7 @@ namespace AlroLor.Module.Services
                             UpdateAppointment(newOTID, otRepeatGroup.Master, OMXUtility.AppointmentType.RepeatAppointmentModel);
                             AppointmentModel newOTOccurenceDetails = GetAppointments(db => db.tblSchedules.Where(x => x.fldScheduleID == newOTID)).FirstOrDefault();
                             newOTOccurenceDetails.ScheduleBegin = otRecurrenceModel.AddOccurrence(newOTOccurenceDetails);
+                            newOTOccurenceDetails.ScheduleEnd = newOTOccurenceDetails.ScheduleBegin.AddMinutes(newOTOccurenceDetails.Duration);
                             UpdateAppointment(newOTID, newOTOccurenceDetails, OMXUtility.AppointmentType.OTAppointmentModel);
                         }
                     }
