@@ -30,9 +30,9 @@ namespace AlroLor.Module
         {
             lock (lockObject)
             {
-                // Uses greater-than, so the collection can hold MaxItems + 1 entries; further adds
-                // are silently dropped, including replacements of existing keys.
-                if (this.Count > MaxItems)
+                // Holds at most MaxItems entries; further adds of new keys are silently dropped,
+                // while replacements of existing keys still apply.
+                if (this.Count >= MaxItems && !base.ContainsKey(key))
                 {
                     return;
                 }
@@ -78,8 +78,11 @@ namespace AlroLor.Module
 
         public List<V> ListCollection<V>()
         {
-            // Reads Values without the lock; Cast throws if Value cannot be cast to V.
-            return base.Values.Cast<V>().Select(value => value).ToList<V>();
+            // Reads Values under the lock; Cast throws if Value cannot be cast to V.
+            lock (this.lockObject)
+            {
+                return base.Values.Cast<V>().Select(value => value).ToList<V>();
+            }
         }
 
     }
