@@ -131,7 +131,16 @@ namespace PrireRia
             Ticker.Interval = (10L * 1000L) * 1L;
             Ticker.Stop();
 
-            var syncResult = Storage.GetSettings().SyncCheck();
+            SyncSettings.SyncResult syncResult;
+            try
+            {
+                syncResult = Storage.GetSettings().SyncCheck();
+            }
+            catch
+            {
+                Ticker.Start();
+                throw;
+            }
 
             if (HasLicense() &&
                 (syncResult == SyncSettings.SyncResult.FullScan || (DateTime.Now.Subtract(this.lastScan).TotalMinutes > 1)) 

@@ -62,6 +62,21 @@ namespace PrireRia.Tests
         }
 
         [Fact]
+        public void ATickWhoseSettingsReadFailsLeavesTheTickerRunning()
+        {
+            fixture.SetCompany("Unsettled Company", new SyncSettings());
+            fixture.Run("UPDATE tblMyCompanyInfo2 SET DemandForceSettings = NULL WHERE fldCompanyID = 0");
+
+            using (var service = new DemandForceSync())
+            {
+                Assert.ThrowsAny<Exception>(() => ServiceFixture.Call(service, "RunCheck"));
+
+                Assert.True(((Timer)typeof(DemandForceSync).GetField("Ticker", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(service)).Enabled);
+                ServiceFixture.Call(service, "OnStop");
+            }
+        }
+
+        [Fact]
         public void ConfigXmlBesideTheProgramIsDecryptedIntoTheRegistry()
         {
             fixture.SetCompany("Config Company", new SyncSettings());
