@@ -36,7 +36,8 @@ namespace PrireRia
 
             using (var sc = new ServiceController(serviceInstaller1.ServiceName, Environment.MachineName))
             {
-                sc.Start();
+                if (sc.Status == ServiceControllerStatus.Stopped)
+                    sc.Start();
             }
         }
 
