@@ -1405,7 +1405,7 @@ namespace PrireRia
 
         /// <summary>
         /// Returns false on an exception, or on any message other than the "file written as" note.
-        /// errormsg keeps whatever PostToServer wrote to it.
+        /// errormsg keeps whatever PostToServer wrote to it, or takes the exception's message.
         /// </summary>
         private Boolean AttemptUpload(DFBusinessLocation busLoc, ref String errormsg)
         {
@@ -1421,8 +1421,9 @@ namespace PrireRia
                     retVal = false;
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                errormsg = ex.Message;
                 retVal = false;
             }
             return retVal;
