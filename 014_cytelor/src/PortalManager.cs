@@ -170,6 +170,7 @@ namespace cytelor
 		{
 			return Task.Factory.StartNew(() =>
 			{
+				bool historyWritten = false;
 				// The callback reports cumulative bytes against the file length read when each
 				// progress report fires.
 				return fileHandler.Upload(file, contactID, projectID, (long bytesUloaded) =>
@@ -177,10 +178,11 @@ namespace cytelor
 						if(progressCallback != null)
 						{
 							progressCallback(new FileTransferProgress { BytesTransferred = bytesUloaded, TotalBytes = file.Length });
-							// A history row is written on every progress report, and only when a
+							// A history row is written on the first progress report, and only when a
 							// callback was supplied and documentID is nonzero.
-							if(documentID != 0)
+							if(documentID != 0 && !historyWritten)
 							{
+								historyWritten = true;
 								Utility.RunSQL("INSERT INTO tblDocumentHistory (fldDocumentID, fldEmployeeID, fldDateTime, fldType) VALUES (" + documentID + ", " + Utility.GetEmployeeID() + ", '" + DateTime.Now + "', 14)");
 							}
 						}

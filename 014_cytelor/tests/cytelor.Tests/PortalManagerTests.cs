@@ -147,7 +147,7 @@ namespace cytelor.Tests
 		}
 
 		[Fact]
-		public void UploadWritesADocumentHistoryRowPerProgressReport()
+		public void UploadWritesOneDocumentHistoryRow()
 		{
 			int contactID = NewClient();
 			int documentID = Insert("INSERT INTO tblDocuments (fldDocumentProjectID) VALUES (NULL)");
@@ -158,12 +158,12 @@ namespace cytelor.Tests
 			int id = manager.UploadAsync(new FileInfo(path), contactID, 0, reports.Add, documentID).Result;
 			Assert.Equal(new long[] { 81920, 163840, 200000 }, reports.Select(x => x.BytesTransferred));
 			Assert.All(reports, x => Assert.Equal(200000, x.TotalBytes));
-			Assert.Equal(3, Scalar("SELECT COUNT(*) FROM tblDocumentHistory WHERE fldDocumentID = @p0 AND fldEmployeeID = @p1 AND fldType = 14", documentID, employeeID));
+			Assert.Equal(1, Scalar("SELECT COUNT(*) FROM tblDocumentHistory WHERE fldDocumentID = @p0 AND fldEmployeeID = @p1 AND fldType = 14", documentID, employeeID));
 			Assert.Equal(content, portal.Content("files", id));
 			Assert.Equal("return.pdf", manager.GetFiles(Contact(contactID)).Single().Name);
 
 			manager.UploadAsync(new FileInfo(path), contactID, 0, null, documentID).Wait();
-			Assert.Equal(3, Scalar("SELECT COUNT(*) FROM tblDocumentHistory WHERE fldDocumentID = @p0", documentID));
+			Assert.Equal(1, Scalar("SELECT COUNT(*) FROM tblDocumentHistory WHERE fldDocumentID = @p0", documentID));
 		}
 
 		[Fact]
