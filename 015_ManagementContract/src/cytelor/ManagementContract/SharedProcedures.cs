@@ -29,7 +29,7 @@ namespace cytelor.ManagementContract
             NTAccount userAccount = new NTAccount(System.Environment.UserName);
             List<SecurityIdentifier> ids = new List<SecurityIdentifier>();
             SecurityIdentifier LocalSystemSID = new SecurityIdentifier("S-1-5-18");
-            SecurityIdentifier LocalAdministratorsSID = new SecurityIdentifier("S-1-5-32-545");
+            SecurityIdentifier LocalAdministratorsSID = new SecurityIdentifier("S-1-5-32-544");
             SecurityIdentifier UserSID = (SecurityIdentifier)userAccount.Translate(typeof(SecurityIdentifier));
             ids.Add(LocalSystemSID);
             ids.Add(LocalAdministratorsSID);
