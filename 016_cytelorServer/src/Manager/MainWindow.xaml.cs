@@ -377,7 +377,7 @@ namespace cytelor.Server.Manager
 
         private void btnReload_Click(object sender, RoutedEventArgs e)
         {
-            LoadConfigurations();
+            Task.Factory.StartNew(() => LoadConfigurations());
         }
 
         private void cmdClear_Click(object sender, RoutedEventArgs e)
