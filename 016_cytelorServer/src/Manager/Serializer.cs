@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Text;
 using System.Xml;
@@ -20,7 +21,7 @@ namespace cytelor.Server.Manager
                         if (Types == null)
                             Serializer = new XmlSerializer(obj.GetType());
                         else
-                            Serializer = new XmlSerializer(obj.GetType(), Types);
+                            Serializer = GetSerializer(obj.GetType(), Types);
 
                         Serializer.Serialize(output, obj);
                     }
@@ -29,6 +30,21 @@ namespace cytelor.Server.Manager
         }
 
         private static object IOLock = new object();
+        private static Dictionary<string, XmlSerializer> SerializerCache = new Dictionary<string, XmlSerializer>();
+
+        private static XmlSerializer GetSerializer(Type type, Type[] Types)
+        {
+            var key = new StringBuilder(type.AssemblyQualifiedName);
+            foreach (var t in Types)
+                key.Append('|').Append(t == null ? "" : t.AssemblyQualifiedName);
+            XmlSerializer s;
+            if (!SerializerCache.TryGetValue(key.ToString(), out s))
+            {
+                s = new XmlSerializer(type, Types);
+                SerializerCache[key.ToString()] = s;
+            }
+            return s;
+        }
         public static T LoadXML<T>(string path, Type[] Types = null)
         {
             lock (IOLock)
@@ -41,7 +57,7 @@ namespace cytelor.Server.Manager
                         if (Types == null)
                             Serializer = new XmlSerializer(typeof(T));
                         else
-                            Serializer = new XmlSerializer(typeof(T), Types);
+                            Serializer = GetSerializer(typeof(T), Types);
 
                         return (T)Serializer.Deserialize(input);
                     }
