@@ -53,8 +53,8 @@ namespace Portal2.Mappings
                 });
 
             // Maps a contact to the portal's create-client object. Each phone keeps only digits
-            // and '+', so "(555) 123-4567" becomes "5551234567". Regex.Replace throws on a null
-            // input, so every phone field must be non-null. ContactTable must also be loaded for
+            // and '+', so "(555) 123-4567" becomes "5551234567". A null phone field maps to an
+            // empty string. ContactTable must also be loaded for
             // APXSurchargeClient.
             CreateMap<Contact, CreateTaxEntityDTO>()
                 .ForMember(dest => dest.FileAs, opt => opt.MapFrom(src => src.FullName))
@@ -68,12 +68,12 @@ namespace Portal2.Mappings
                 .ForMember(dest => dest.Facebook, opt => opt.MapFrom(src => src.FacebookPage))
                 .ForMember(dest => dest.LinkedIn, opt => opt.MapFrom(src => src.LinkedInPage))
                 .ForMember(dest => dest.Twitter, opt => opt.MapFrom(src => src.TwitterPage))
-                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1, @"[^0-9+]", "")))
-                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone, @"[^0-9+]", "")))
+                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1 ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone ?? "", @"[^0-9+]", "")))
                 .ForMember(dest => dest.APXSurchargeClient, opt => opt.MapFrom(src => src.ContactTable.APXSurchargeClient));
 
             // Maps a contact to the portal's update-client object. It follows the same field rules
@@ -91,12 +91,12 @@ namespace Portal2.Mappings
                 .ForMember(dest => dest.Facebook, opt => opt.MapFrom(src => src.FacebookPage))
                 .ForMember(dest => dest.LinkedIn, opt => opt.MapFrom(src => src.LinkedInPage))
                 .ForMember(dest => dest.Twitter, opt => opt.MapFrom(src => src.TwitterPage))
-                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone, @"[^0-9+]", "")))
-                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1, @"[^0-9+]", "")))
-                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone, @"[^0-9+]", "")))
+                .ForMember(dest => dest.WorkPhone, opt => opt.MapFrom(src => Regex.Replace(src.WorkPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.HomePhone, opt => opt.MapFrom(src => Regex.Replace(src.HomePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.Fax, opt => opt.MapFrom(src => Regex.Replace(src.FaxPhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.MobilePhone, opt => opt.MapFrom(src => Regex.Replace(src.MobilePhone ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.AltPhone, opt => opt.MapFrom(src => Regex.Replace(src.ExtraPhone1 ?? "", @"[^0-9+]", "")))
+                .ForMember(dest => dest.InternationalPhone, opt => opt.MapFrom(src => Regex.Replace(src.IntPhone ?? "", @"[^0-9+]", "")))
                 .ForMember(dest => dest.APXSurchargeClient, opt => opt.MapFrom(src => src.ContactTable.APXSurchargeClient));
 
             // Sends the file extension as the media type and the local file-type ID as the portal
