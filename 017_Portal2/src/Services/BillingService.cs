@@ -157,7 +157,10 @@ namespace Portal2.Services
                 
                 // If the invoice doesn't exist in Portal, then create the invoice.
                 if (updateResponse.StatusCode == HttpStatusCode.NotFound)
-                    return this.CreateInvoice(invoice, funcInvoicePDFStream.Invoke());
+                {
+                    using (Stream pdfStream = funcInvoicePDFStream.Invoke())
+                        return this.CreateInvoice(invoice, pdfStream);
+                }
                 else if (updateResponse.StatusCode != HttpStatusCode.OK &&
                     updateResponse.StatusCode != HttpStatusCode.NoContent)
                     throw new Exception($"UpdateInvoice request failed with status {updateResponse.StatusCode}: {updateResponse.StatusDescription}");
@@ -368,11 +371,11 @@ namespace Portal2.Services
                         retVal = this.UploadPaymentApplication(paymentInvoice, invoice.Portal2ID);
                         if (!retVal)
                             throw new Exception("Failed to update or create payment application.");
+                        paymentInvoiceManager.Save();
                     }
                 }
-                // Saving only after every application succeeds stores the new Portal2IDs together;
-                // the first failure throws before the save, so IDs from applications already
-                // created in this call are not stored.
+                // Each application's Portal2ID is saved as soon as it succeeds, so a later failure
+                // does not lose IDs from applications already created in this call.
                 paymentInvoiceManager.Save();
                 return true;
             }
@@ -577,7 +580,8 @@ namespace Portal2.Services
             }
             else
             {
-                retVal = this.CreateInvoice(invoice, funcInvoicePDFStream(invoice));
+                using (Stream pdfStream = funcInvoicePDFStream(invoice))
+                    retVal = this.CreateInvoice(invoice, pdfStream);
             }
             return retVal;
         }

@@ -163,6 +163,28 @@ namespace Portal2.Tests
         }
 
         [Fact]
+        public void PaymentUploadRetriedAfterAFailedInvoiceCreatesNoApplicationTwice()
+        {
+            int contactID = NewClient();
+            int sentInvoiceID = NewInvoice(contactID);
+            UploadInvoice(contactID, sentInvoiceID, NewFile("invoice.pdf", "%PDF-1.4"));
+            int newInvoiceID = NewInvoice(contactID);
+            int paymentID = Insert("INSERT INTO tblPayment (fldPaymentContactID, fldPaymentAmount, fldPaymentDate) VALUES (@p0, 300, @p1)", contactID, new DateTime(2024, 3, 6));
+            foreach (int invoiceID in new[] { sentInvoiceID, newInvoiceID })
+                Insert("INSERT INTO tblPaymentInvoice (fldPIInvoiceID, fldPIPaymentID, fldPIAmount, fldPIDate) VALUES (@p0, @p1, 150, @p2)", invoiceID, paymentID, new DateTime(2024, 3, 6));
+            // The second invoice's PDF is not written yet at the first try.
+            string pdf = Path.Combine(Path.GetDirectoryName(NewFile("a.txt", "")), "invoice2.pdf");
+
+            using (var payments = new PaymentManager(contactID, paymentID))
+            {
+                Assert.False(manager.UploadPayment(payments.First(), invoice => File.OpenRead(pdf), contact => { }, invoice => { }));
+                File.WriteAllText(pdf, "%PDF-1.4");
+                Assert.True(manager.UploadPayment(payments.First(), invoice => File.OpenRead(pdf), contact => { }, invoice => { }));
+            }
+            Assert.Equal(2, portal.Firms.Single().PaymentApplications.Count);
+        }
+
+        [Fact]
         public void RemoteQuestionnaireIsSentAndDownloaded()
         {
             int choiceID = Insert("INSERT INTO PortalQuestionnaireChoices (Xml) VALUES (@p0)", OtpXMLSerializer.ToXMLString(new ChoiceObject { Display = "Yes" }));
