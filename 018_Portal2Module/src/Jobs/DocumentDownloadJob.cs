@@ -231,6 +231,7 @@ namespace Portal2.Module.Jobs
                 {
                     // The counter goes before the last dot only, so "a.tar.gz" becomes
                     // "a.tar(1).gz"; a name with no dot gets the counter at the end.
+                    fileName = fileName.Replace("{", "{{").Replace("}", "}}");
                     int fIndex = fileName.LastIndexOf(".");
                     if (fIndex == -1)
                         fileName += "({0})";
@@ -259,9 +260,9 @@ namespace Portal2.Module.Jobs
                 _logger.Trace(string.Format("[Portal 2] [{0}] Starting download for ID:{1} TaxEntityID:{2}: {3}, isUploading:{4}, size:{5} ", _syncJobName, portal2Doc.ID, portal2Doc.TaxEntity_ID, portal2Doc.FileName, portal2Doc.IsUploading, portal2Doc.FileSize));
                 using (var stream = Manager.Instance.DownloadDocument(portal2Doc.DownloadURL))
                 {
-                    // FileMode.OpenOrCreate does not truncate, but the rename step above picks a
-                    // path that did not exist when checked, so a new file is normally written.
-                    using (var fileStream = new FileStream(path, FileMode.OpenOrCreate))
+                    // FileMode.CreateNew fails if the path has been created since it was checked,
+                    // so an existing file is never written into.
+                    using (var fileStream = new FileStream(path, FileMode.CreateNew))
                     {
                         int bytesRead = 0;
                         // The loop stops at FileSize bytes even if the stream has more, so a file

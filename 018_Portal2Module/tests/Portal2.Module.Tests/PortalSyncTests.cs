@@ -53,6 +53,27 @@ namespace Portal2.Module.Tests
         }
 
         [Fact]
+        public void DocumentNamedLikeAFileAlreadyInTheContactsFolderIsFiledUnderANumberedName()
+        {
+            var (contactID, taxEntityID) = NewClient();
+            string name = Unique("scan {2023} ") + ".pdf", file = Path.Combine(Root, name);
+            File.WriteAllText(file, "%PDF-1.4 new");
+            string folder = LinqLayer.Utility.GetDocumentFolderPath(contactID, 0, 0, 0, 0, false);
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(folder + name, "kept");
+            DocumentDTO document = Manager.Instance.CreateDocument(new FileInfo(file), taxEntityID, 0, name, ".pdf", true, 2023, null);
+            Firm.Documents.Single(x => x.ID == document.ID).Autodownload = true;
+
+            using (var module = Start())
+            {
+                Assert.True(WaitFor(() => Scalar("SELECT fldDocumentID FROM tblDocuments WHERE Portal2ID = @p0", document.ID) != null));
+                var filed = module.Kernel.Get<IDocManager>().Get(Convert.ToInt32(Scalar("SELECT fldDocumentID FROM tblDocuments WHERE Portal2ID = @p0", document.ID)));
+                Assert.Equal("%PDF-1.4 new", File.ReadAllText(filed.PhysicalLocation));
+                Assert.Equal("kept", File.ReadAllText(folder + name));
+            }
+        }
+
+        [Fact]
         public void PaymentAppliedOnThePortalBecomesALocalPaymentAndTheInvoiceIsSentAgain()
         {
             var (contactID, _) = NewClient();
