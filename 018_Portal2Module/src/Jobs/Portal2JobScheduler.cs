@@ -200,36 +200,32 @@ namespace Portal2.Module.Jobs
         public void StopAllJobs()
         {
             _logger.Trace("[Job Scheduler] Canceling all portal 2 and APX payment download jobs.");
-            // The portal jobs and the payment method sync job are stopped only when the portal is
-            // now disabled. If it is still enabled they keep running and their references are
-            // kept.
-            if (!Manager.Instance.IsPortal2Enabled())
+            // The portal jobs and the payment method sync job are stopped whatever the portal
+            // setting, and their references are cleared.
+            if (_documentDownloadJob != null)
             {
-                if (_documentDownloadJob != null)
-                {
-                    _documentDownloadJob.Stop();
-                    // Cleared after stopping so that a later StartAllJobs creates a fresh
-                    // instance.
-                    _documentDownloadJob = null;
-                }
+                _documentDownloadJob.Stop();
+                // Cleared after stopping so that a later StartAllJobs creates a fresh
+                // instance.
+                _documentDownloadJob = null;
+            }
 
-                if (_paymentDownloadJob != null)
-                {
-                    _paymentDownloadJob.Stop();
-                    _paymentDownloadJob = null;
-                }
+            if (_paymentDownloadJob != null)
+            {
+                _paymentDownloadJob.Stop();
+                _paymentDownloadJob = null;
+            }
 
-                if (_paymentMethodDownloadJob != null)
-                {
-                    _paymentMethodDownloadJob.Stop();
-                    _paymentMethodDownloadJob = null;
-                }
+            if (_paymentMethodDownloadJob != null)
+            {
+                _paymentMethodDownloadJob.Stop();
+                _paymentMethodDownloadJob = null;
+            }
 
-                if (_apxPaymentMethodSyncJob != null)
-                {
-                    _apxPaymentMethodSyncJob.Stop();
-                    _apxPaymentMethodSyncJob = null;
-                }
+            if (_apxPaymentMethodSyncJob != null)
+            {
+                _apxPaymentMethodSyncJob.Stop();
+                _apxPaymentMethodSyncJob = null;
             }
             // The unsynced payment job is stopped whatever the portal setting. Clearing it makes
             // RunUnsyncedPaymentDownloadJob only log until StartAllJobs runs again with APX
@@ -238,6 +234,18 @@ namespace Portal2.Module.Jobs
             {
                 _unsyncedPaymentDownload.Stop();
                 _unsyncedPaymentDownload = null;
+            }
+
+            if (_oldRecurringPaymentDownloadJob != null)
+            {
+                _oldRecurringPaymentDownloadJob.Stop();
+                _oldRecurringPaymentDownloadJob = null;
+            }
+
+            if (_oldPayNowDownloadJob != null)
+            {
+                _oldPayNowDownloadJob.Stop();
+                _oldPayNowDownloadJob = null;
             }
         }
     }
