@@ -42,5 +42,27 @@ namespace QueueHandler.Module.Tests
                 module.Uninitialize();
             }
         }
+
+        [Fact]
+        public void AQueueFileThatCannotBeReadIsNotOverwritten()
+        {
+            string file = QueueFile(), unreadable = "[{\"ID\":45000.5,\"JobType\":2,\"JSONParams\":\"{\\\"tax_entity_dto\\\":";
+            Directory.CreateDirectory(Path.GetDirectoryName(file));
+            string before = File.Exists(file) ? File.ReadAllText(file) : "[]";
+            // Left cut short, as by a write that did not finish.
+            File.WriteAllText(file, unreadable);
+            try
+            {
+                bool handled = false;
+                try { handled = Send(NewKernel(), "contact_updated", new Dictionary<string, string> { ["tax_entity_dto"] = "{}" }); } catch (JsonException) { }
+
+                Assert.False(handled);
+                Assert.Equal(unreadable, File.ReadAllText(file));
+            }
+            finally
+            {
+                File.WriteAllText(file, before);
+            }
+        }
     }
 }

@@ -52,12 +52,15 @@ namespace QueueHandler.Module.Modules.Queue_Jobs_Module
                 {
                     try
                     {
-                        // A missing, unreadable or corrupt file gives an empty list. The next
-                        // write then replaces that file, and any jobs that could not be read are
-                        // lost.
+                        // A missing file gives an empty list. An unreadable or corrupt file
+                        // throws, so the next write cannot replace jobs that could not be read.
                         return JsonConvert.DeserializeObject<List<QueueJob>>(File.ReadAllText(JobFileLocation));
                     }
-                    catch
+                    catch (FileNotFoundException)
+                    {
+                        return new List<QueueJob>();
+                    }
+                    catch (DirectoryNotFoundException)
                     {
                         return new List<QueueJob>();
                     }
@@ -124,8 +127,11 @@ namespace QueueHandler.Module.Modules.Queue_Jobs_Module
             {
                 List<QueueJob> jobs = JobsFromQueueFile;
                 // The ID is the current local time as an OLE Automation date, a fractional day
-                // count. Two jobs added within the clock's resolution can receive the same ID.
+                // count. An ID already in the queue is moved to the next larger value so IDs
+                // stay unique.
                 queueJob.ID = DateTime.Now.ToOADate();
+                while (jobs.Any(x => x.ID == queueJob.ID))
+                    queueJob.ID = BitConverter.Int64BitsToDouble(BitConverter.DoubleToInt64Bits(queueJob.ID) + 1);
                 jobs.Add(queueJob);
 
                 JobsFromQueueFile = jobs;
