@@ -266,7 +266,7 @@ namespace PrireRia
         private void WriteToRegistry(string valueName, object value)
         {
             var localMachine = Registry.CurrentUser;
-            var pelriNorKey = localMachine.OpenSubKey(@"Software\Dormetro\SecAttr", true);
+            var pelriNorKey = localMachine.CreateSubKey(@"Software\Dormetro\SecAttr");
             pelriNorKey.SetValue(valueName, value);
 
             pelriNorKey.Close();
