@@ -41,6 +41,7 @@ namespace Portal2.Module.Jobs
         private string _syncJobName = string.Empty;
 
         private DateTime _nextJobRunTime;
+        private bool _holdsPause;
 
         #endregion Fields 
 
@@ -106,7 +107,11 @@ namespace Portal2.Module.Jobs
                                      // flag set in JobTask is always released here even when the
                                      // work threw.
                                      IsJobCurrentlyRunning = false;
-                                     ProcessorBase.SetPauseStatus(false);
+                                     if (_holdsPause)
+                                     {
+                                         _holdsPause = false;
+                                         ProcessorBase.SetPauseStatus(false);
+                                     }
 
                                      // A canceled job drops its reference and is not requeued;
                                      // Start must be called again to resume.
@@ -168,6 +173,7 @@ namespace Portal2.Module.Jobs
             }
 
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
 
             _logger.Trace(m => m("[{0}] Starting APX Payment Method sync job.", _syncJobName));
 
