@@ -34,6 +34,7 @@ namespace Portal2.Module.Jobs
         IJob _recurringPaymentDownloadJob = null;
         readonly Stopwatch _runtimeTimer = null;
         DateTime _nextJobRunTime;
+        bool _holdsPause;
         string _syncJobName = string.Empty;
 
         /// <summary>
@@ -99,7 +100,11 @@ namespace Portal2.Module.Jobs
                     IsJobCurrentlyRunning = false;
                     // The shared pause status set in JobTask is released here, whether the run
                     // succeeded, faulted or was canceled.
-                    ProcessorBase.SetPauseStatus(false);
+                    if (_holdsPause)
+                    {
+                        _holdsPause = false;
+                        ProcessorBase.SetPauseStatus(false);
+                    }
 
                     // After a cancel the job is dropped and not re-enqueued. Start must be called
                     // again to resume.
@@ -160,6 +165,7 @@ namespace Portal2.Module.Jobs
             }
 
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
 
             _logger.Trace(string.Format(
                         "[APX 1.0 Recurring Payments] [{0}] Starting recurring payment download job.", _syncJobName));
