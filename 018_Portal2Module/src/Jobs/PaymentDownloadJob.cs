@@ -27,6 +27,7 @@ namespace Portal2.Module.Jobs
 
         private readonly Stopwatch _runtimeTimer;
         private DateTime _nextJobRunTime;
+        private bool _holdsPause;
 
         public bool IsJobCurrentlyRunning { get; set; }
         public bool HasJobStarted { get; set; }
@@ -70,7 +71,11 @@ namespace Portal2.Module.Jobs
                 // Runs on every outcome, so the running flag and the processing pause are cleared
                 // even when the work throws.
                 IsJobCurrentlyRunning = false;
-                ProcessorBase.SetPauseStatus(false);
+                if (_holdsPause)
+                {
+                    _holdsPause = false;
+                    ProcessorBase.SetPauseStatus(false);
+                }
 
                 // A canceled job is dropped and not re-enqueued, so Start must be called again to
                 // resume.
@@ -121,6 +126,7 @@ namespace Portal2.Module.Jobs
 
             // Sets the shared pause flag for the length of the run; OnAnyResult clears it.
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
 
             _logger.Trace($"[Portal 2] [{_syncJobName}] Starting portal 2 payment download job.");
 
