@@ -40,6 +40,7 @@ namespace Portal2.Module.Jobs
         private string _syncJobName = string.Empty;
 
         private DateTime _nextJobRunTime;
+        private bool _holdsPause;
 
         #endregion Fields 
 
@@ -102,7 +103,11 @@ namespace Portal2.Module.Jobs
                                      IsJobCurrentlyRunning = false;
                                      // Runs on every outcome, so the pause taken in JobTask is
                                      // released even after a fault.
-                                     ProcessorBase.SetPauseStatus(false);
+                                     if (_holdsPause)
+                                     {
+                                         _holdsPause = false;
+                                         ProcessorBase.SetPauseStatus(false);
+                                     }
 
                                      // Canceling clears the job reference; Stop called again
                                      // afterwards throws until Start runs again.
@@ -154,6 +159,7 @@ namespace Portal2.Module.Jobs
             }
 
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
 
             _logger.Trace(m => m("[Portal 2] [{0}] Starting portal 2 payment method download job.", _syncJobName));
 
