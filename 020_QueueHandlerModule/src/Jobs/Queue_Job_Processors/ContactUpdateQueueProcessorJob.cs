@@ -30,6 +30,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
         private IJob _queueProcessorJob;
         private readonly Stopwatch _runtimeTimer;
         private DateTime _nextJobRunTime;
+        private bool _holdsPause;
         private string _jobName = string.Empty;
 
         public bool IsJobCurrentlyRunning { get; set; }
@@ -93,7 +94,11 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                              // Clears the running flag and the shared pause flag on every outcome,
                              // so a fault inside JobTask cannot leave other processors paused.
                              IsJobCurrentlyRunning = false;
-                             ProcessorBase.SetPauseStatus(false);
+                             if (_holdsPause)
+                             {
+                                 _holdsPause = false;
+                                 ProcessorBase.SetPauseStatus(false);
+                             }
                              // After a cancel the job is dropped and Start must be called again;
                              // any other outcome re-enqueues it so the condition is checked again.
                              if (_queueProcessorJob.Canceled)
@@ -154,6 +159,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
             }
 
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
 
             _logger.Trace($"[{_jobName}] Starting contact update queue processor job.");
 
