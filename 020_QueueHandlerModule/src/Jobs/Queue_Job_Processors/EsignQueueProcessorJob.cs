@@ -38,6 +38,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
         private IJob _queueProcessorJob;
         private readonly Stopwatch _runtimeTimer;
         private DateTime _nextJobRunTime;
+        private bool _holdsPause;
         private string _jobName = string.Empty;
 
         public bool IsJobCurrentlyRunning { get; set; }
@@ -95,7 +96,11 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                          .OnAnyResult(task =>
                          {
                              IsJobCurrentlyRunning = false;
-                             ProcessorBase.SetPauseStatus(false);
+                             if (_holdsPause)
+                             {
+                                 _holdsPause = false;
+                                 ProcessorBase.SetPauseStatus(false);
+                             }
                              if (_queueProcessorJob.Canceled)
                              {
                                  _logger.Trace($"[{_jobName}] Esign queue processor job canceled.");
@@ -144,6 +149,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
             }
 
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
 
             _logger.Trace($"[{_jobName}] Starting esign queue processor job.");
 
