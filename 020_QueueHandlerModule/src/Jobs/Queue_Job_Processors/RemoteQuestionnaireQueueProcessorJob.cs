@@ -35,6 +35,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
         /// at once.
         /// </summary>
         private DateTime _nextJobRunTime;
+        private bool _holdsPause;
 
         private bool _isJobCurrentlyRunning;
         public bool IsJobCurrentlyRunning
@@ -100,7 +101,11 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                     IsJobCurrentlyRunning = false;
                     // Clears the shared pause flag set at the start of JobTask, waking any
                     // processor blocked in PauseProcessingWhereRequired.
-                    ProcessorBase.SetPauseStatus(false);
+                    if (_holdsPause)
+                    {
+                        _holdsPause = false;
+                        ProcessorBase.SetPauseStatus(false);
+                    }
 
                     // Only cancellation ends the cycle; every other result re-enqueues the same
                     // job so it keeps polling the condition.
@@ -154,6 +159,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                 ProcessorBase.PauseProcessingWhereRequired();
             }
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
 
             _logger.Trace($"[{_jobName}] Starting remote questionnaire queue processor job.");
 
