@@ -37,6 +37,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
         private IJob _queueProcessorJob;
         private readonly Stopwatch _runtimeTimer;
         private DateTime _nextJobRunTime;
+        private bool _holdsPause;
         
         private bool _isJobCurrentlyRunning;
         public bool IsJobCurrentlyRunning
@@ -116,7 +117,11 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                     IsJobCurrentlyRunning = false;
                     // This releases the global pause that JobTask takes, even when the task
                     // faulted, so other processors are not blocked.
-                    ProcessorBase.SetPauseStatus(false);
+                    if (_holdsPause)
+                    {
+                        _holdsPause = false;
+                        ProcessorBase.SetPauseStatus(false);
+                    }
 
                     if (_queueProcessorJob.Canceled)
                     {
@@ -176,6 +181,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
             // The shared pause flag is set before any database work and cleared again in
             // OnAnyResult.
             ProcessorBase.SetPauseStatus(true);
+            _holdsPause = true;
             
             _logger.Trace(string.Format("[{0}] Starting the Update APX PayerID queue processor job.", _jobName));
 
