@@ -97,10 +97,8 @@ namespace AlneBex.DAL.Repositories.DbContext
 		{
 			foreach (var both in deleted.GroupBy(x => x.GetType()))
 			{
-				var type = both.First().GetType();
 				var table = GetTableProperty(both.First());
-				var typeTable = table.PropertyType;
-				typeTable.InvokeMember("DeleteAllOnSubmit", BindingFlags.Instance | BindingFlags.Public, Type.DefaultBinder, table.GetValue(db), new[] { both });
+				((ITable)table.GetValue(db)).DeleteAllOnSubmit(both);
 			}
 		}
 
