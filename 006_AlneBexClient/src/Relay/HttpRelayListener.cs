@@ -97,6 +97,7 @@ namespace AlneBex.Client.Relay
                 {
                     WebServiceHost host = null;
                     ConnectionStatusBehavior connectionStatusBehavior = null;
+                    var lockTaken = false;
 
                     // Runs before the mutex wait so a rapid restart loop is throttled even when
                     // this thread then gives up.
@@ -111,6 +112,7 @@ namespace AlneBex.Client.Relay
                             return;
                         }
 
+                        lockTaken = true;
                         InitializeListener(out host, out connectionStatusBehavior);
                         ListenerThread_KeepAlive();
                     }
@@ -124,9 +126,8 @@ namespace AlneBex.Client.Relay
                         // this one failed during initialization.
                         isStarted = false;
                         ListenerThread_Cleanup(host, connectionStatusBehavior);
-                        // Reached even when WaitOne returned false above, because that return also
-                        // runs the finally block.
-                        listenerLock.ReleaseMutex();
+                        if (lockTaken)
+                            listenerLock.ReleaseMutex();
                     }
                 }));
 
