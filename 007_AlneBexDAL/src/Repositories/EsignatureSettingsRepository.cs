@@ -30,13 +30,10 @@ namespace AlneBex.DAL.Repositories
             throw new NotImplementedException();
         }
 
-        /// <summary>
-        /// Because Dispose throws, a using block or container disposal of this repository raises
-        /// NotImplementedException, and the manager is never released.
-        /// </summary>
         public void Dispose()
         {
-            throw new NotImplementedException();
+            esignSettingsManager.Dispose();
+            esignSettingsManager = null;
         }
 
         /// <summary>
