@@ -308,7 +308,7 @@ namespace ServiceRegistryHelper
 
         /// <summary>
         /// All existing folders are cleared first, so any company absent from configs loses its
-        /// settings; the base key's values are cleared too via the empty folder name.
+        /// settings; only with no company folders does the empty folder name clear the base key.
         /// </summary>
         public static void OverwriteConfigurations(List<SQLConfig> configs)
         {
