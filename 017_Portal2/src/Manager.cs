@@ -131,20 +131,17 @@ namespace Portal2
 
         public string GetFirmSubDomain()
         {
-            var subDomain = firmService.GetSubDomain();
-            return subDomain;
+            return firmService.GetSubDomain();
         }
 
         public string GetLogoExt()
         {
-            var subDomain = firmService.GetLogoExt();
-            return subDomain;
+            return firmService.GetLogoExt();
         }
 
         public string GetFirmSettingsURL()
         {
-            var subDomain = firmService.GetSettingsURL();
-            return subDomain;
+            return firmService.GetSettingsURL();
         }
 
         /// <summary>

@@ -57,8 +57,7 @@ namespace cytelor.Server.Management
         {
             // CreateSubKey opens an existing folder or makes a new one, so repeated saves reuse
             // the same folder.
-            RegistryKey key = string.IsNullOrEmpty(regFolderName) ? BaseKeys(true) : BaseKeys(true).CreateSubKey(regFolderName, RegistryKeyPermissionCheck.ReadWriteSubTree);
-            return key;
+            return string.IsNullOrEmpty(regFolderName) ? BaseKeys(true) : BaseKeys(true).CreateSubKey(regFolderName, RegistryKeyPermissionCheck.ReadWriteSubTree);
         }
 
 
@@ -161,8 +160,7 @@ namespace cytelor.Server.Management
         {
             RegistryKey key = OpenKeys(regFolderName);
             if (key == null) return null;
-            var result = (string)key.GetValue("PortalEndpoint");
-            return result;
+            return (string)key.GetValue("PortalEndpoint");
         }
 
         /// <summary>

@@ -401,8 +401,7 @@ namespace Portal2.Module.Jobs
 				var contactID = Convert.ToInt32(LinqLayer.Utility.nz(LinqLayer.Utility.DLookup("fldContactID", "tblContacts", "APXPayerID = '" + EscapeSqlLiteral(transaction.payerId) + "'"), 0));
 				if (contactID == 0) throw new Exception("Cannot find Contact for APXPayerID: " + transaction.payerId);
 				// The value returned here is added to the payment refresh list by the caller.
-				var retainerRequestlID = retainerRequestRepository.RetainerRequestCreatePayment(response, contactID);
-				return retainerRequestlID;
+				return retainerRequestRepository.RetainerRequestCreatePayment(response, contactID);
 			}
 		}
 
