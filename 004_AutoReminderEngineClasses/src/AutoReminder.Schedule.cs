@@ -34,8 +34,8 @@ namespace AutoReminderEngine.Classes
             using (PelriNorDataContext myContext = new PelriNorDataContext(string.IsNullOrEmpty(conOverride) ? sqlCon : conOverride))
             {
                 var due = (from s in myContext.tblSchedules
-                           join c in myContext.tblContacts on s.fldScheduleContactID equals (int?)c.fldContactID
-                           join ci in myContext.ContactInformations on (int?)c.fldContactID equals ci.ContactID into infos
+                           join c in myContext.tblContacts on s.fldScheduleContactID equals c.fldContactID
+                           join ci in myContext.ContactInformations on c.fldContactID equals ci.ContactID into infos
                            from ci in infos.DefaultIfEmpty()
                            where s.fldScheduleTypeID == eventType && c.fldCompanyID == companyID
                               && s.fldScheduleDate >= currentDay && s.fldScheduleDate <= futureDay

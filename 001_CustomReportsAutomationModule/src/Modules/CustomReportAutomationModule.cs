@@ -34,15 +34,15 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			// IDs are cast to int and joined with commas despite the "Dashed" names, e.g. IDs 3, 7
+			// IDs are joined with commas despite the "Dashed" names, e.g. IDs 3, 7
 			// and 12 become "3,7,12". An empty selection yields an empty string rather than null.
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var OfficeCommaSeparatedList = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs.Select(x => (int)x).ToList()) : string.Empty;
+			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var OfficeCommaSeparatedList = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs) : string.Empty;
 			// Only the first selected office company names the report header. With no selection
 			// the ID is 0, and that value is what GetMyCompanyNameByID receives.
-			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? (int)customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
+			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
 			try
 			{
@@ -108,12 +108,12 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var OfficeCommaSeparatedList = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs.Select(x => (int)x).ToList()) : string.Empty;
+			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var OfficeCommaSeparatedList = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs) : string.Empty;
 			// The header office is the first selected office company, or 0 when none is selected.
-			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? (int)customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
+			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
 			try
 			{
@@ -169,20 +169,20 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
+			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
 			// Work codes, departments, staff and project types use the same comma-joined int
 			// format, with an empty string when nothing is selected.
-			var WorkCodeDashedNames = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues.Select(x => (int)x).ToList()) : string.Empty;
-			var DepartmentDashedNames = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues.Select(x => (int)x).ToList()) : string.Empty;
-			var StaffDashedNames = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var ProjectTypeDashedNames = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs.Select(x => (int)x).ToList()) : string.Empty;
+			var WorkCodeDashedNames = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues) : string.Empty;
+			var DepartmentDashedNames = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues) : string.Empty;
+			var StaffDashedNames = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs) : string.Empty;
+			var ProjectTypeDashedNames = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs) : string.Empty;
+			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
 
 			// The company-name lookup uses OfficeCompanyIDs, while the office count passed below
 			// comes from OfficeIDs and billing offices go through BillingOfficeCompanyIDs
 			// unchanged.
-			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? (int)customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
+			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
 			try
 			{
@@ -226,16 +226,16 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var ProjectTypeDashedNames = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var StaffDashedNames = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var WorkCodeDashedNames = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues.Select(x => (int)x).ToList()) : string.Empty;
-			var DepartmentDashedNames = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues.Select(x => (int)x).ToList()) : string.Empty;
+			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var ProjectTypeDashedNames = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs) : string.Empty;
+			var StaffDashedNames = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs) : string.Empty;
+			var WorkCodeDashedNames = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues) : string.Empty;
+			var DepartmentDashedNames = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues) : string.Empty;
 			// Billing entity types follow the same comma-joined int format as the other ID lists.
-			var BillingEntityTypesCommaSeparatedString = (customReport.BillingEntityTypesIDs.Any()) ? string.Join(",", customReport.BillingEntityTypesIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? (int)customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
+			var BillingEntityTypesCommaSeparatedString = (customReport.BillingEntityTypesIDs.Any()) ? string.Join(",", customReport.BillingEntityTypesIDs) : string.Empty;
+			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
 			try
 			{
@@ -284,13 +284,13 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs.Select(x => (int)x).ToList()) : string.Empty;
+			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
 			// Billing offices here are taken from OfficeCompanyIDs, the same collection that
 			// supplies the header company below.
-			var BillingOfficeCommaSeparatedString = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs.Select(x => (int)x).ToList()) : string.Empty;
-			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? (int)customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
+			var BillingOfficeCommaSeparatedString = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs) : string.Empty;
+			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
 
 			try

@@ -173,7 +173,7 @@ namespace Portal2.Module.Jobs
                                 int newPaymentInvoiceID;
                                 int newPaymentID;
 
-                                (newPaymentInvoiceID, newPaymentID) = invoiceRepository.OldPayNowCreatePayment(invoice, ((IEnumerable<LinqLayer.OldPaymentStatusItemResponse>)statusResponse.Item).FirstOrDefault(), paymentHistory);
+                                (newPaymentInvoiceID, newPaymentID) = invoiceRepository.OldPayNowCreatePayment(invoice, statusResponse.Item.FirstOrDefault(), paymentHistory);
 
                                 _logger.Trace(string.Format("[Portal 2] [{0}] PayNow payment created for invoice with ID = {1}", _syncJobName, invoice.InvoiceID));
 
