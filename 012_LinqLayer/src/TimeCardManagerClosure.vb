@@ -1,15 +1,15 @@
 Partial Public Class TimeCardManager
 
     ''' <summary>
-    ''' The state chk() runs on: the manager whose data context it queries (chj), the invoiced
-    ''' filter (chf), the billing contact (chg) and the first and last day of the period (chh, chi).
+    ''' The state GetTimeCards() runs on: the manager whose data context it queries, the invoiced
+    ''' filter, the billing contact and the first and last day of the period.
     ''' </summary>
-    Partial Friend NotInheritable Class pm
-        Friend chj As TimeCardManager
-        Friend chf As InvoicedType
-        Friend chg As Integer
-        Friend chh As Date
-        Friend chi As Date
+    Partial Friend NotInheritable Class BillingContactTimeCardsQuery
+        Friend manager As TimeCardManager
+        Friend invoiceType As InvoicedType
+        Friend billingContactID As Integer
+        Friend startDate As Date
+        Friend endDate As Date
     End Class
 
 End Class
