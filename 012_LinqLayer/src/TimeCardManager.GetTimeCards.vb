@@ -20,19 +20,19 @@ Partial Public Class TimeCardManager
         Dim retval As List(Of TimeCard)
 
         ' List for all contacts that have this client as a Billing Contact.
-        Dim chc = (From c In db.tblContacts
+        Dim billedContactIDs = (From c In db.tblContacts
                   Where c.fldBillingContactID = client.tblContact.fldContactID
                   Select c.fldContactID).ToList()
 
         ' Sort time cards by date and filter on the invoiced state.
         Select Case invoiceType
             Case InvoicedType.Dont_Care
-                ' A card matches when its contact's billing contact is in chc, so an empty chc
+                ' A card matches when its contact's billing contact is in billedContactIDs, so an empty list
                 ' returns no cards. Results are newest first, with start time ordering cards on
                 ' the same date.
                 retval = (From x In db.tblTimeCards
                         Join c In db.tblContacts On x.fldTimeCardContactID Equals c.fldContactID
-                        Where (chc.Contains(c.fldBillingContactID) And _
+                        Where (billedContactIDs.Contains(c.fldBillingContactID) And _
                                x.fldTimeCardBillable = True) And _
                               ((x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.NEVER) And _
                                (x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.RETAINER))
@@ -44,7 +44,7 @@ Partial Public Class TimeCardManager
                 retval = (From x In db.tblTimeCards
                         Join c In db.tblContacts On x.fldTimeCardContactID Equals c.fldContactID
                         Where (x.fldTimeCardInvoiced = True And _
-                               chc.Contains(c.fldBillingContactID) And _
+                               billedContactIDs.Contains(c.fldBillingContactID) And _
                                x.fldTimeCardBillable = True) And _
                               ((x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.NEVER) And _
                                (x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.RETAINER))
@@ -57,7 +57,7 @@ Partial Public Class TimeCardManager
                 retval = (From x In db.tblTimeCards
                         Join c In db.tblContacts On x.fldTimeCardContactID Equals c.fldContactID
                         Where ((x.fldTimeCardInvoiced Is Nothing Or x.fldTimeCardInvoiced = False) And _
-                               chc.Contains(c.fldBillingContactID) And _
+                               billedContactIDs.Contains(c.fldBillingContactID) And _
                                x.fldTimeCardBillable = True) And _
                               ((x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.NEVER) And _
                                (x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.RETAINER))
@@ -69,7 +69,7 @@ Partial Public Class TimeCardManager
             Case InvoicedType.Include_Non_Billable 'Used for the client Detail Report
                 retval = (From x In db.tblTimeCards
                          Join c In db.tblContacts On x.fldTimeCardContactID Equals c.fldContactID
-                         Where chc.Contains(c.fldBillingContactID)
+                         Where billedContactIDs.Contains(c.fldBillingContactID)
                          Order By x.fldTimeCardDate Descending, x.fldTimeCardStartTime Descending
                          Select New TimeCard(x)).ToList()
 
@@ -77,7 +77,7 @@ Partial Public Class TimeCardManager
             Case Else
                 retval = (From x In db.tblTimeCards
                         Join c In db.tblContacts On x.fldTimeCardContactID Equals c.fldContactID
-                        Where (chc.Contains(c.fldBillingContactID) And _
+                        Where (billedContactIDs.Contains(c.fldBillingContactID) And _
                                x.fldTimeCardBillable = True) And _
                               ((x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.NEVER) And _
                                (x.fldTimeCardInvoiceCodeID <> TimeCard.InvoiceCode.RETAINER))
