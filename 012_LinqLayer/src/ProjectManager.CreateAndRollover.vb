@@ -375,8 +375,8 @@ Partial Public Class ProjectManager
         Dim newP As Project = ip.Item(0)
         Dim info As New ProjectInfo(newP)
 
-        Dim CopyFields = New dv(Of ProjectAssignment, ProjectAssignment)(AddressOf CopyAssignmentFields)
-        Dim jumpMap As New dw(Of Integer, Integer)(Sub(sID As Integer, dID As Integer)
+        Dim CopyFields = New CopySub(Of ProjectAssignment, ProjectAssignment)(AddressOf CopyAssignmentFields)
+        Dim jumpMap As New MappedIDSub(Of Integer, Integer)(Sub(sID As Integer, dID As Integer)
                                                         Using dm As New CheckListManager(dID, TaskType.Assignment),
                                                               sm As New CheckListManager(sID, TaskType.Assignment)
                                                             For Each msg As CheckList In sm

@@ -26,9 +26,9 @@ Public Delegate Sub EachSub(Of T)(ByVal item As T)
 ''' <summary>
 ''' Copies from a source item to a destination item.
 ''' </summary>
-Public Delegate Sub dv(Of TSource, TDestination)(ByVal source As TSource, ByVal destination As TDestination)
+Public Delegate Sub CopySub(Of TSource, TDestination)(ByVal source As TSource, ByVal destination As TDestination)
 
 ''' <summary>
 ''' Acts on a source id and the destination id it maps to.
 ''' </summary>
-Public Delegate Sub dw(Of TSource, TDestination)(ByVal sourceID As TSource, ByVal destinationID As TDestination)
+Public Delegate Sub MappedIDSub(Of TSource, TDestination)(ByVal sourceID As TSource, ByVal destinationID As TDestination)
