@@ -80,9 +80,9 @@ Partial Public Class ProductLine
         End Set
     End Property
 
-    Public Property flx As String
+    Public Property Description As String
         Get
-            ' flx maps to fldProductLine. It returns an empty string when no row is attached
+            ' Maps to fldProductLine. It returns an empty string when no row is attached
             ' or the value is null.
             If (_valTblProductLinesTable Is Nothing) Then
                 Return String.Empty
