@@ -86,26 +86,21 @@ namespace AlneBex.Client.Transport
         {
             lock (sync)
             {
-                EnqueueMessageToConnections(message);
-            }
-        }
+                var acknowledged = transportConnections.Where(x => x.Connected && x.Acknowledged);
 
-        private void EnqueueMessageToConnections(TransportMessage message)
-        {
-            var acknowledged = transportConnections.Where(x => x.Connected && x.Acknowledged);
-
-            // Queue the message to the acknowledgment type requested...
-            foreach (var conn in acknowledged.ToList())
-                if (message.To == TransportClientType.None)
-                {
-                    conn.Enqueue(message);
-                }
-                else if ((message.To & conn.Acknowledgement.ClientType) == conn.Acknowledgement.ClientType)
-                {
-                    if (message.RespondBackTo == conn.Acknowledgement.ClientIdentifier ||
-                        message.RespondBackTo == Guid.Empty)
+                // Queue the message to the acknowledgment type requested...
+                foreach (var conn in acknowledged.ToList())
+                    if (message.To == TransportClientType.None)
+                    {
                         conn.Enqueue(message);
-                }
+                    }
+                    else if ((message.To & conn.Acknowledgement.ClientType) == conn.Acknowledgement.ClientType)
+                    {
+                        if (message.RespondBackTo == conn.Acknowledgement.ClientIdentifier ||
+                            message.RespondBackTo == Guid.Empty)
+                            conn.Enqueue(message);
+                    }
+            }
         }
 
         /// <summary>
@@ -329,7 +324,7 @@ namespace AlneBex.Client.Transport
                 conn.Read();
 
                 // Handled on this thread, which holds sync: a packet routed on to other clients
-                // is queued under it, which a pool thread waited on here could not take.
+                // takes sync again in EnqueueMessage, which a pool thread waited on here could not.
                 while (conn.HasUnreadPackets)
                 {
                     HandlePacket(conn, conn.Dequeue());
@@ -396,7 +391,7 @@ namespace AlneBex.Client.Transport
                     }
                     else
                     {
-                        EnqueueMessageToConnections(transportMessage);
+                        EnqueueMessage(transportMessage);
                     }
                 }
                 else
