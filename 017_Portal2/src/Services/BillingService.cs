@@ -343,7 +343,7 @@ namespace Portal2.Services
             try
             {
                 // This manager is not disposed here, because its records are changed by the loop
-                // and saved after it.
+                // and saved in it.
                 PaymentInvoiceManager paymentInvoiceManager = new PaymentInvoiceManager(payment.PaymentID, PaymentInvoiceManager.IDType.PaymentID);
                 foreach (PaymentInvoice paymentInvoice in paymentInvoiceManager)
                 {
@@ -371,12 +371,11 @@ namespace Portal2.Services
                         retVal = this.UploadPaymentApplication(paymentInvoice, invoice.Portal2ID);
                         if (!retVal)
                             throw new Exception("Failed to update or create payment application.");
+                        // Each application's Portal2ID is saved as soon as it succeeds, so a later
+                        // failure does not lose IDs from applications already created in this call.
                         paymentInvoiceManager.Save();
                     }
                 }
-                // Each application's Portal2ID is saved as soon as it succeeds, so a later failure
-                // does not lose IDs from applications already created in this call.
-                paymentInvoiceManager.Save();
                 return true;
             }
             catch (Exception ex)
