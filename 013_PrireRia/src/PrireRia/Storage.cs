@@ -225,11 +225,11 @@ namespace PrireRia
         public static string GetSqlConnectionString()
         {
             var reg = Registry.CurrentUser.OpenSubKey(@"Software\Dormetro\SecAttr");
-            string strUser = reg == null ? "sa" : (string)reg.GetValue("SQLUser", "sa"),
-                strPass = reg == null ? "<SQL_PASSWORD>" : (string)reg.GetValue("SQLPass", "<SQL_PASSWORD>"),
-                strServer = reg == null ? "LocalHost" : (string)reg.GetValue("SQLServer", "LocalHost"),
-                strInstance = reg == null ? "DormetroSystems" : (string)reg.GetValue("Instance", "DormetroSystems"),
-                strCatalog = reg == null ? "PelriNorPro" : (string)reg.GetValue("Database", "PelriNorPro"); 
+            string strUser = (string)(reg?.GetValue("SQLUser") ?? "sa"),
+                strPass = (string)(reg?.GetValue("SQLPass") ?? "<SQL_PASSWORD>"),
+                strServer = (string)(reg?.GetValue("SQLServer") ?? "LocalHost"),
+                strInstance = (string)(reg?.GetValue("Instance") ?? "DormetroSystems"),
+                strCatalog = (string)(reg?.GetValue("Database") ?? "PelriNorPro"); 
 
             if (!string.IsNullOrEmpty(strInstance))
                 strServer = strServer + "\\" + strInstance;
