@@ -11,8 +11,8 @@ Imports RestSharp
 Public Class APXAuthentication
     Implements IDisposable
 
-    Private _oldClient
-    Private _Client
+    Private _oldClient As RestClient
+    Private _Client As RestClient
     Private disposedValue As Boolean
 
     Public Sub New()
@@ -109,8 +109,9 @@ Public Class APXAuthentication
         Dim request As New RestRequest("/authentication/ping", Method.Get)
         Dim response As RestResponse(Of APXResponseModel) = _Client.Execute(Of APXResponseModel)(request)
 
-        ' This is the HttpStatus field from the response body, not the HTTP status code of the
-        ' reply.
+        ' When the body parses, this is the HttpStatus field from the response body, not the HTTP
+        ' status code of the reply; otherwise the status code of the reply is returned.
+        If response.Data Is Nothing Then Return CInt(response.StatusCode)
         Return response.Data.HttpStatus
 
     End Function
@@ -229,9 +230,9 @@ Public Class APXAuthentication
 
         ' Success is judged by the code field in the body, not by the HTTP status.
         If responseData.code <> 200 Then
+            Dim responseObj As APXErrorResponseModel = Nothing
             Try
-                Dim responseObj = JsonConvert.DeserializeObject(Of APXErrorResponseModel)(response.Content)
-                Throw New Exception("There was an error: " & responseObj.error)
+                responseObj = JsonConvert.DeserializeObject(Of APXErrorResponseModel)(response.Content)
             Catch ex As JsonException
                 ' A body that cannot be read as an error model falls back to the HTTP status
                 ' description.
@@ -239,6 +240,7 @@ Public Class APXAuthentication
             Catch ex As Exception
                 Throw New Exception($"{ex}")
             End Try
+            Throw New Exception("There was an error: " & responseObj.error)
         End If
 
         APXToken = responseData.token
