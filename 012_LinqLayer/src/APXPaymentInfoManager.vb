@@ -71,7 +71,8 @@ Public Class APXPaymentInfoManager
     Public Sub Delete(itm As APXPaymentInfo) Implements IManagerObject(Of APXPaymentInfo).Delete
         ' In Visual Basic, Nothing = "" is True, so items with no PaymentMethodID skip the
         ' database delete. The item still leaves the list.
-        If Not itm.PaymentMethodID = "" Then
+        ' Items never inserted (ID 0) also skip it.
+        If Not itm.PaymentMethodID = "" AndAlso itm.ID <> 0 Then
             db.tblAPXPayments.DeleteOnSubmit(itm.APXPaymentInfoTable)
             SubmitChanges(db)
         End If
@@ -134,6 +135,7 @@ Public Class APXPaymentInfoManager
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                db.Dispose()
             End If
         End If
         Me.disposedValue = True
