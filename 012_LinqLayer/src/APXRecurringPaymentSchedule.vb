@@ -424,10 +424,12 @@ Partial Public Class APXRecurringPaymentScheduleManager : Inherits IRefreshableL
     End Function
 
     Public Overrides Sub Delete(ByVal itm As APXRecurringPaymentSchedule)
-        db.tblAPXRecurringPaymentSchedules.DeleteOnSubmit(itm.APXRecurringPaymentScheduleTable)
-        ' The item leaves the list only after the delete has been submitted. If the submit throws,
-        ' it stays in the list.
-        SubmitChanges(db)
+        If itm.ID <> 0 Then
+            db.tblAPXRecurringPaymentSchedules.DeleteOnSubmit(itm.APXRecurringPaymentScheduleTable)
+            ' A saved item leaves the list only after the delete has been submitted. If the submit throws,
+            ' it stays in the list.
+            SubmitChanges(db)
+        End If
         DirectCast(Me, IRefreshableList(Of APXRecurringPaymentSchedule)).Remove(itm)
     End Sub
 
