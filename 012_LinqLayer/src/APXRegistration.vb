@@ -73,10 +73,10 @@ Public Class APXRegistration
                 Utility.LogTrace(Me, "There was an authorization error connecting to APX.")
                 Throw New Exception("There was an authorization error connecting to APX.")
             Case Is <> HttpStatusCode.OK
+                Dim errorResponse As APXErrorResponseModel = Nothing
                 Try
-                    Dim errorResponse = JsonConvert.DeserializeObject(Of APXErrorResponseModel)(response.Content)
+                    errorResponse = JsonConvert.DeserializeObject(Of APXErrorResponseModel)(response.Content)
                     Utility.LogTrace(Me, $"There was an error: {errorResponse.error}")
-                    Throw New Exception($"There was an error getting the the APX registration status. {errorResponse.error} {vbNewLine} {response.ErrorMessage}")
                 Catch ex As JsonException
                     Utility.LogException($"There was an error connecting to APX: {response.StatusDescription}", ex)
                     Throw New Exception($"There was an error connecting to APX: {response.StatusDescription}")
@@ -84,6 +84,7 @@ Public Class APXRegistration
                     Utility.LogException("Unkown error trying to get APX error.", ex)
                     Throw New Exception($"{ex}")
                 End Try
+                Throw New Exception($"There was an error getting the the APX registration status. {errorResponse.error} {vbNewLine} {response.ErrorMessage}")
         End Select
 
         Dim registrationStatusResponse = JsonConvert.DeserializeObject(Of APXRegistrationStatusResponse)(response.Content)
