@@ -128,7 +128,6 @@ Public Class APXRestApiBase
             Dim apxResponse As APXResponseModel = JsonConvert.DeserializeObject(Of APXResponseModel)(response.Content)
             If response.StatusCode = HttpStatusCode.Unauthorized Then
                 If secondAttempt Then
-                    ' Only this branch guards against a null parse result.
                     Throw New Exception($"There was an error connecting to APX. {apxResponse?.Message}")
                 Else
                     Using auth As New APXAuthentication()
@@ -137,8 +136,8 @@ Public Class APXRestApiBase
                     End Using
                 End If
             Else
-                LogTrace(Me, $"There was an error: {apxResponse.Message}", 117)
-                Throw New Exception($"There was an error: {apxResponse.Message}")
+                LogTrace(Me, $"There was an error: {apxResponse?.Message}", 117)
+                Throw New Exception($"There was an error: {apxResponse?.Message}")
             End If
         End If
 
@@ -182,7 +181,7 @@ Public Class APXRestApiBase
                 Dim apxResponse As APXErrorResponseModel = JsonConvert.DeserializeObject(Of APXErrorResponseModel)(response.Content)
                 If response.StatusCode = HttpStatusCode.Unauthorized Then
                     If secondAttempt Then
-                        Throw New Exception($"There was an error connecting to APX. {apxResponse.error}")
+                        Throw New Exception($"There was an error connecting to APX. {apxResponse?.error}")
                     Else
                         Using auth As New APXAuthentication()
                             _token = auth.CreateToken()
@@ -190,15 +189,15 @@ Public Class APXRestApiBase
                         End Using
                     End If
                 Else
-                    LogTrace(Me, $"There was an error: {apxResponse.error}", 164)
-                    Throw New Exception($"There was an error: {apxResponse.error}")
+                    LogTrace(Me, $"There was an error: {apxResponse?.error}", 164)
+                    Throw New Exception($"There was an error: {apxResponse?.error}")
                 End If
             Catch ex As JsonException
                 LogException($"There was an error connecting to APX: {response.StatusDescription}", ex)
                 Throw New Exception($"There was an error connecting to APX: {response.StatusDescription}")
             Catch ex As Exception
                 LogException($"Unkown error trying to get APX error.", ex)
-                Throw New Exception($"{ex}")
+                Throw New Exception(ex.Message, ex)
             End Try
         End If
 
