@@ -26,22 +26,22 @@ Partial Public Class ActivityManager
                         ' in-memory re-sort at the end keeps the same direction.
                         query = From a In db.tblCurrentEvents Order By a.fldCompanyName Descending
                     Else
-                        ' fldDone = False gives a nullable result, and If(..., False) turns
-                        ' Nothing into False. So rows with a null fldDone are left out, and only
-                        ' rows explicitly marked not done are kept.
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldCompanyName)
+                        ' fldDone = False gives a nullable result, and If(..., True) turns
+                        ' Nothing into True. So rows with a null fldDone are kept along with
+                        ' rows explicitly marked not done.
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldCompanyName)
                     End If
                 Case OrderBy.Contact
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldEventFrom Descending
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldEventFrom)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldEventFrom)
                     End If
                 Case OrderBy.Description
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldDesc Descending
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldDesc)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldDesc)
                     End If
                 Case OrderBy.EventDate
                     If showDone Then
@@ -49,37 +49,37 @@ Partial Public Class ActivityManager
                         ' below sorts both descending.
                         query = (From a In db.tblCurrentEvents Order By a.fldDate Descending, a.fldTime)
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldDate).ThenBy(Function(a) a.fldTime)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldDate).ThenBy(Function(a) a.fldTime)
                     End If
                 Case OrderBy.EventTime
                     If showDone Then
                         query = (From a In db.tblCurrentEvents Order By a.fldDate Descending, a.fldTime Descending)
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldDate).ThenByDescending(Function(a) a.fldTime)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldDate).ThenByDescending(Function(a) a.fldTime)
                     End If
                 Case OrderBy.EventType
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldEventTypeID Descending
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldEventTypeID)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldEventTypeID)
                     End If
                 Case OrderBy.Hours
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldBudgetHours Descending
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldBudgetHours)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldBudgetHours)
                     End If
                 Case OrderBy.Priority
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldPriority Descending
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldPriority)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldPriority)
                     End If
                 Case OrderBy.Unread
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldUnread Descending
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.fldUnread)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.fldUnread)
                     End If
                 Case OrderBy.Staff
                     If showDone Then
@@ -87,7 +87,7 @@ Partial Public Class ActivityManager
                         ' database query.
                         query = (From a In db.tblCurrentEvents Order By a.tblEmployee.fldInitials Descending)
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderByDescending(Function(a) a.tblEmployee.fldInitials)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderByDescending(Function(a) a.tblEmployee.fldInitials)
                     End If
             End Select
         Else
@@ -96,19 +96,19 @@ Partial Public Class ActivityManager
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldCompanyName
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldCompanyName)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldCompanyName)
                     End If
                 Case OrderBy.Contact
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldEventFrom
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldEventFrom)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldEventFrom)
                     End If
                 Case OrderBy.Description
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldDesc
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldDesc)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldDesc)
                     End If
                 Case OrderBy.EventDate
                     If showDone Then
@@ -116,43 +116,43 @@ Partial Public Class ActivityManager
                     Else
                         ' In this block EventDate and EventTime build the same query. The only
                         ' difference between the two fields is in the descending block.
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldDate).ThenBy(Function(a) a.fldTime)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldDate).ThenBy(Function(a) a.fldTime)
                     End If
                 Case OrderBy.EventTime
                     If showDone Then
                         query = (From a In db.tblCurrentEvents Order By a.fldDate, a.fldTime)
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldDate).ThenBy(Function(a) a.fldTime)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldDate).ThenBy(Function(a) a.fldTime)
                     End If
                 Case OrderBy.EventType
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldEventTypeID
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldEventTypeID)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldEventTypeID)
                     End If
                 Case OrderBy.Hours
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldBudgetHours
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldBudgetHours)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldBudgetHours)
                     End If
                 Case OrderBy.Priority
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldPriority
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldPriority)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldPriority)
                     End If
                 Case OrderBy.Unread
                     If showDone Then
                         query = From a In db.tblCurrentEvents Order By a.fldUnread
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.fldUnread)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.fldUnread)
                     End If
                 Case OrderBy.Staff
                     If showDone Then
                         query = (From a In db.tblCurrentEvents Order By a.tblEmployee.fldInitials)
                     Else
-                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, False))).OrderBy(Function(a) a.tblEmployee.fldInitials)
+                        query = (From a In db.tblCurrentEvents Where (If(a.fldDone = False, True))).OrderBy(Function(a) a.tblEmployee.fldInitials)
                     End If
             End Select
         End If
