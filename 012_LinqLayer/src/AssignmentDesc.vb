@@ -79,6 +79,7 @@ Partial Public Class AssignmentDesc
         End Get
         Set(value As Boolean)
             Me._table.AllowViewOnPortal = value
+            HasChanged = True
         End Set
     End Property
 
