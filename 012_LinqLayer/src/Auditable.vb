@@ -49,12 +49,14 @@ Public MustInherit Class Auditable
 
             ' The cache is shared by all subclasses and filled on first use. If the query
             ' returns no rows, it stays empty and the query runs again on the next access.
-            If IdentityCache.Count = 0 Then PopulateIdentityCache()
-            If IdentityCache.ContainsKey(Table) Then
-                Return IdentityCache(Table)
-            Else
-                Return String.Empty
-            End If
+            SyncLock IdentityCacheLock
+                If IdentityCache.Count = 0 Then PopulateIdentityCache()
+                If IdentityCache.ContainsKey(Table) Then
+                    Return IdentityCache(Table)
+                Else
+                    Return String.Empty
+                End If
+            End SyncLock
         End Get
     End Property
 
