@@ -186,6 +186,9 @@ Public Class BankInfoManager
     ' IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing AndAlso db IsNot Nothing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
