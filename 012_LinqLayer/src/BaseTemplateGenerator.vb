@@ -607,7 +607,7 @@ Public MustInherit Class BaseTemplateGenerator
                                     If cont.City <> "" Then addressBlock &= If(forHTML, HtmlNewLine, PlainNewLine) & EncodeForBody(cont.City, forHTML)
                                     If GetStateName(cont.State) <> "" Then addressBlock &= If(forHTML, HtmlNewLine, PlainNewLine) & EncodeForBody(GetStateName(cont.State), forHTML)
                                 End If
-                                If cont.ZipCode <> "" Then addressBlock &= EncodeForBody(cont.ZipCode, forHTML)
+                                If cont.ZipCode <> "" Then addressBlock &= " " & EncodeForBody(cont.ZipCode, forHTML)
                                 s = s.Replace(mergeField.Key, addressBlock)
                             Case "<<Custom1>>"
                                 s = s.Replace(mergeField.Key, EncodeForBody(cont.Custom1, forHTML))
@@ -702,7 +702,7 @@ Public MustInherit Class BaseTemplateGenerator
                 End If
                 If ary.Count <= 0 Then Return s
 
-                Dim IM As InvoiceManager = New InvoiceManager(ContactID, ary, False)
+                Using IM As InvoiceManager = New InvoiceManager(ContactID, ary, False)
 
                 Dim balanceList As String = ""
                 For Each inv In IM
@@ -713,11 +713,12 @@ Public MustInherit Class BaseTemplateGenerator
                 Next
 
                 Return s.Replace(key, balanceList)
+                End Using
             ' This ignores invoice_ids and totals every invoice of the contact dated now or
             ' earlier with a balance over 0.009. Balances of 40 and 0.005 plus a future-dated 60
             ' give 40.00. A total of 0.009 or less prints "(No Balance Due)".
             Case "<<InvoiceBalanceTotal>>"
-                Dim IM As New InvoiceManager(ContactID)
+                Using IM As New InvoiceManager(ContactID)
 
                 Dim total As Double = 0
                 For Each itm In IM
@@ -730,8 +731,9 @@ Public MustInherit Class BaseTemplateGenerator
                 Else
                     Return s.Replace(key, "(No Balance Due)")
                 End If
+                End Using
             Case "<<InvoiceDaysPastDue>>"
-                Dim IM As New InvoiceManager(ContactID)
+                Using IM As New InvoiceManager(ContactID)
 
                 Dim res = IM.Where(Function(x) x.Balance > 0.009 AndAlso x.InvoiceDate <= Date.Now)
                 Dim newList As String = ""
@@ -743,6 +745,7 @@ Public MustInherit Class BaseTemplateGenerator
                 Next
 
                 Return s.Replace(key, newList)
+                End Using
             Case Else
                 Dim missingField As New MissingFieldException("Could not find MergeField for key " & key)
         End Select
