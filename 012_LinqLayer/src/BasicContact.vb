@@ -184,9 +184,10 @@ Public Class BasicContact
         Me.State = nz(source.fldFamilyState, 0)
         Me.Email = nz(source.fldEmail, "")
 
+        Me._sInfo = ContactDependant.GetEncryptedData(source.fldFamilyInfoID)
         Dim ssnText As String = String.Empty
-        If Not Me.SensitiveData.Element("SocialSecurityNum") Is Nothing Then
-            ssnText = Me.SensitiveData.Element("SocialSecurityNum").Value.Decrypt
+        If Not Me.SensitiveData.Element("SSN") Is Nothing Then
+            ssnText = Me.SensitiveData.Element("SSN").Value.Decrypt
         End If
 
         ' check for canada 
