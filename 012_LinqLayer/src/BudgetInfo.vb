@@ -232,7 +232,7 @@ Public Class BudgetInfo
                 Return AssignmentBeginDate
             ElseIf ProjectFirstAssignmentDate <> NullDate Then
                 Return ProjectFirstAssignmentDate
-            ElseIf ProjectReceivedDate IsNot Nothing Then
+            ElseIf ProjectReceivedDate <> NullDate Then
                 Return ProjectReceivedDate
             ElseIf AssignmentBeginDate <> NullDate Then
                 Return AssignmentBeginDate
