@@ -268,7 +268,7 @@ Partial Public Class ActivityManager
     Public Sub Load(ActivityIds As List(Of Integer))
         client = Function()
                              Dim activities As New List(Of Activity)
-                             Dim eventList As IQueryable(Of tblCurrentEvent) = (From eventID As Integer In ActivityIds Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
+                             Dim eventList As IEnumerable(Of tblCurrentEvent) = (From eventID As Integer In ActivityIds Order By eventID Ascending Select db.tblCurrentEvents.FirstOrDefault(Function(x) x.fldEventID = eventID))
                              For Each ev In eventList
                                  activities.Add(New Activity(ev))
                              Next
@@ -359,7 +359,7 @@ Partial Public Class ActivityManager
         If act.Deleted Then db.tblCurrentEvents.DeleteOnSubmit(act.ActivityTable)
         ' SQL Server datetime cannot store years before 1753. A list date at or before that
         ' year is replaced with the event date before submitting.
-        If act.ActivityTable.fldActivityListDate.Value.Year <= 1753 Then act.ActivityTable.fldActivityListDate = act.ActivityTable.fldDate
+        If act.ActivityTable.fldActivityListDate.HasValue AndAlso act.ActivityTable.fldActivityListDate.Value.Year <= 1753 Then act.ActivityTable.fldActivityListDate = act.ActivityTable.fldDate
         SubmitChanges(db)
     End Sub
 
@@ -410,15 +410,17 @@ Partial Public Class ActivityManager
     ''' </summary>
     Dim resetWh As New System.Threading.ManualResetEvent(True)
 
+    Private ReadOnly rebuildLock As New Object
+
     ''' <summary>
     ''' Rebuilds the selected event types for one employee: purge first, then refill each
     ''' category.
     ''' </summary>
     Public Sub RebuildList(ByVal args As RebuildEventArgs)
 
-        ' If another rebuild holds the handle for more than 10 ms, this call does nothing. It
+        ' If another rebuild holds the lock for more than 10 ms, this call does nothing. It
         ' does not queue.
-        If (resetWh.WaitOne(TimeSpan.FromMilliseconds(10))) Then
+        If (System.Threading.Monitor.TryEnter(rebuildLock, TimeSpan.FromMilliseconds(10))) Then
             resetWh.Reset()
             Try
                 PurgeList(args)
@@ -436,6 +438,7 @@ Partial Public Class ActivityManager
                 ' Releasing in Finally keeps Load calls from blocking forever when a fill step
                 ' throws.
                 resetWh.Set()
+                System.Threading.Monitor.Exit(rebuildLock)
             End Try
 
             ' Reached only when this call performed the rebuild.
