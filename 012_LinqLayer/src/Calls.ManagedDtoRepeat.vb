@@ -13,7 +13,7 @@ Public Class Calls
        ''' </summary>
        Private Shared _ico As Image = My.Resources.ico_call
        Private Shared _doc As Image = My.Resources.Icon_Folder
-       Private Shared _recid As Integer
+       Private _recid As Integer
 
        ''' <summary>
        ''' Raised only by setters that affect calendar rendering: subject, begin/end, budget hours,
@@ -369,8 +369,8 @@ Public Class Calls
                Return CType(Utility.nz(CallsTable.fldCallOutGoing, False), Boolean)
            End Get
            Set(ByVal value As Boolean)
-               ' Writes whenever the value differs or the stored flag is currently True.
-               If value <> OutGoing OrElse CallsTable.fldCallOutGoing Then
+               ' Writes whenever the value differs or the stored flag is currently null.
+               If value <> OutGoing OrElse Not CallsTable.fldCallOutGoing.HasValue Then
                    CallsTable.fldCallOutGoing = value
                    HasChanged = True
                End If
