@@ -120,6 +120,7 @@ Public Class Calls
             Return nz(CallsTable.fldCallDate, NullDate)
         End Get
         Set(ByVal value As Date)
+            value = value.Date
             If value <> CallDate OrElse CallsTable.fldCallDate Is Nothing Then
                 RaiseAuditableValueChanged(Me, "CallDate", value, CallDate)
                 ' Only the date part is written. BeginTime's setter passes one full date-time
