@@ -123,7 +123,7 @@ Partial Public Class Calls
             Return Utility.nz(CallsTable.fldCallDate, Utility.NullDate)
         End Get
         Set(ByVal Value As Date)
-            If Value <> CallDate OrElse CallsTable.fldCallDate Is Nothing Then
+            If Value.Date <> CallDate OrElse CallsTable.fldCallDate Is Nothing Then
                 RaiseAuditableValueChanged(Me, "CallDate", Value, CallDate)
                 ' Only the date part is stored. The time of day is kept separately in CallTime.
                 CallsTable.fldCallDate = Value.Date
@@ -1040,7 +1040,7 @@ Partial Public Class Calls
         End Get
     End Property
 
-    Public Shared disposedValue As Boolean = False        ' To detect redundant calls
+    Public disposedValue As Boolean = False        ' To detect redundant calls
 
     ReadOnly Property CallEmployeeString() As String
 
