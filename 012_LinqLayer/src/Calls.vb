@@ -406,7 +406,7 @@ Partial Public Class Calls
             Return nz(CallsTable.fldCallOutGoing, False)
         End Get
         Set(ByVal Value As Boolean)
-            If Value <> Me.OutGoing OrElse CallsTable.fldCallOutGoing = True Then
+            If Value <> Me.OutGoing OrElse CallsTable.fldCallOutGoing Is Nothing Then
                 CallsTable.fldCallOutGoing = Value
                 Me.HasChanged = True
             End If
