@@ -244,20 +244,21 @@ Partial Public Class CallsManager
     End Sub
 
     ''' <summary>
-    ''' This overload refreshes before building awd, so running awd again does not refresh the
-    ''' context. Because filter is a Func and not an Expression, the Where runs in memory over every
+    ''' Like the other overloads, awd refreshes the context on later runs and sorts by BeginTime.
+    ''' Because filter is a Func and not an Expression, the Where runs in memory over every
     ''' tblCalls row, and the BeginTime sort is done locally.
     ''' </summary>
     Public Sub Load(filter As System.Func(Of tblCall, Boolean))
         Clear()
-        If initialLoad = False Then
-            RefreshDataContext()
-        End If
-        initialLoad = False
 
 
         awd = Function()
-                  Return (From x In db.tblCalls.Where(filter) Select New Calls(x)).ToList
+                  If initialLoad = False Then
+                      RefreshDataContext()
+                  End If
+                  initialLoad = False
+                  Dim rows As List(Of Calls) = (From x In db.tblCalls.Where(filter) Select New Calls(x)).ToList
+                  Return (From x In rows Order By x.BeginTime Select x).ToList
               End Function
         Dim ss As List(Of Calls) = awd.Invoke.ToList
         AddRange((From x In ss Order By x.BeginTime Select x).ToList)
@@ -383,9 +384,8 @@ Partial Public Class CallsManager
                                    a.CallTime.Minute, a.CallTime.Second)
             Dim bd As New DateTime(b.CallDate.Year, b.CallDate.Month, b.CallDate.Day, b.CallTime.Hour, _
                                    b.CallTime.Minute, b.CallTime.Second)
-            ' In VB, CInt(True) is -1 and CInt(False) is 0. So this returns -1 when a is later
-            ' than b, and 0 otherwise.
-            Compare = CInt(ad > bd)
+            ' Returns -1 when a is later than b, 1 when a is earlier, and 0 when they are equal.
+            Compare = bd.CompareTo(ad)
         End Function
     End Class
 
@@ -403,7 +403,6 @@ Partial Public Class CallsManager
     End Sub
 
     Public Sub ValidateActivityListSettings()
-        Clear()
         For Each x In Me.Where(Function(c) Not c.Completed)
             x.TaskList = True
             x.ReminderDateTime = x.CallDate.Date.AddHours(1)
