@@ -205,12 +205,12 @@ Partial Public Class CallsManager
 				  initialLoad = False
 
 				  ' A null fldFor matches employee 0, and a null call date is compared as
-				  ' Utility.NullDate. Rows are ordered by time only, not by date.
+				  ' Utility.NullDate. Rows are ordered by date, then time, newest first.
 				  Dim query As IQueryable(Of tblCall) = From x In db.tblCalls
 														Where x.fldFor.GetValueOrDefault = employeeID _
 																  And x.fldCallDate.GetValueOrDefault(Utility.NullDate) >= startDate _
 																  And x.fldCallDate.GetValueOrDefault(Utility.NullDate) <= endDate
-														Order By x.fldCallTime Descending
+														Order By x.fldCallDate Descending, x.fldCallTime Descending
 
 				  Return query.Select(Function(x) New Calls(x)).ToList
 			  End Function
@@ -228,7 +228,7 @@ Partial Public Class CallsManager
 														Where EmployeeIDs.Contains(x.fldFor.GetValueOrDefault) _
 																  And x.fldCallDate.GetValueOrDefault(Utility.NullDate) >= startDate _
 																  And x.fldCallDate.GetValueOrDefault(Utility.NullDate) <= endDate
-														Order By x.fldCallTime Descending
+														Order By x.fldCallDate Descending, x.fldCallTime Descending
 
 				  Return query.Select(Function(x) New Calls(x)).ToList
 			  End Function
@@ -308,15 +308,6 @@ Partial Public Class CallsManager
 			ElseIf c.Completed Then
 				CompleteActivityListEvent(c, False, Nothing)
 			End If
-			If c.ScheduleSourceID > 0 Then
-				If (c.Popup Or c.ReminderDateTime <> NullDate Or c.TaskList) _
-						And c.HasChanged _
-						And c.Completed = False Then
-					CreateActivityListEvent(c, False, Nothing)
-				ElseIf c.Completed Then
-					CompleteActivityListEvent(c, False, Nothing)
-				End If
-			End If
 
 			' IsNew decides whether Added or Modified is raised.
 			If c.IsNew Then
@@ -365,7 +356,6 @@ Partial Public Class CallsManager
 		RaiseEvent CallUnCompleted(c)
 	End Sub
 	Public Sub ValidateActivityListSettings()
-		Clear()
 		Dim calls = From c In Me Where c.Completed = False
 		For Each c In calls
 			c.TaskList = True
