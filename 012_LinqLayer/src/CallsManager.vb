@@ -565,7 +565,6 @@ Partial Public Class CallsManager
     End Sub
 
     Public Sub ValidateActivityListSettings()
-        Clear()
         For Each c As Calls In Me.Where(Function(itm) itm.Completed = False)
             c.TaskList = True
             c.ReminderDateTime = c.CallDate.Date.AddHours(1)
