@@ -81,6 +81,8 @@ Public Class InvoiceLateChargeManager
         Next
 
         Clear()
+        Me.FlatFeeAmount = 0
+        Me.IsFlatFeeCalculated = False
 
         ' A missing contact row reads as source 1, which enables late charges with no further
         ' check. Source 2 defers to the contact's flag, and a null flag counts as enabled.
