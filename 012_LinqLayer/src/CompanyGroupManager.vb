@@ -16,7 +16,7 @@ Public Class CompanyGroupManager
 
     Public Overrides Sub Delete(itm As OTCompanyGroup)
         ' Only queued; the delete is applied by the next Save.
-        db.CompanyGroups.DeleteOnSubmit(itm.DataSource)
+        If itm.Identity <> 0 Then db.CompanyGroups.DeleteOnSubmit(itm.DataSource)
         Remove(itm)
     End Sub
 
@@ -36,15 +36,15 @@ Public Class CompanyGroupManager
     Public Overrides Sub Save()
         ForEach(Sub(x)
                     If x.Identity = 0 Then db.CompanyGroups.InsertOnSubmit(x.DataSource)
-                    ' The flag is cleared before the submit runs, not after it succeeds.
-                    x.HasChanged = False
                 End Sub)
         Utility.SubmitChanges(db)
+        ' The flag is cleared only after the submit succeeds.
+        ForEach(Sub(x) x.HasChanged = False)
     End Sub
 
     Public Overrides Sub Save(itm As OTCompanyGroup)
         If itm.Identity = 0 Then db.CompanyGroups.InsertOnSubmit(itm.DataSource)
-        itm.HasChanged = False
         Utility.SubmitChanges(db)
+        itm.HasChanged = False
     End Sub
 End Class
