@@ -41,7 +41,7 @@ Partial Public Class Contact
                 value.Save(fname, System.Drawing.Imaging.ImageFormat.Png)
                 Dim finfo As New FileInfo(fname)
                 Dim fs As FileStream = finfo.OpenRead()
-                Dim buf(fs.Length) As Byte
+                Dim buf(fs.Length - 1) As Byte
                 fs.Read(buf, 0, fs.Length)
                 fs.Close()
                 MapImage = New Binary(buf)
