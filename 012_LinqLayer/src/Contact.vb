@@ -649,10 +649,10 @@ Partial Public Class Contact
                 ' The split is on the last "x", either case. Everything after it is the extension,
                 ' which WorkExtension cuts to 5 characters.
                 xp = Value.Substring(Value.ToLower.LastIndexOf("x") + 1)
-                ' The length is the index of "x" minus one, so one character before the "x" is
-                ' dropped. That matches the " x" the getter writes: "555-1234 x12" has "x" at 9,
+                ' Everything before the "x" is the phone number, with surrounding spaces trimmed.
+                ' That matches the " x" the getter writes: "555-1234 x12" has "x" at 9,
                 ' giving "555-1234" and "12".
-                wp = FormatPhoneNumber(Value.Substring(0, Value.ToLower.LastIndexOf("x") - 1))
+                wp = FormatPhoneNumber(Value.Substring(0, Value.ToLower.LastIndexOf("x")).Trim)
 
             Else
                 xp = ""
@@ -910,13 +910,13 @@ Partial Public Class Contact
                 fs.Read(buffer, 0, fs.Length)
                 fs.Close()
 
-                ' Any failure above is swallowed, so ContactImage and HasChanged are left as they
-                ' were.
+                ' Any failure above is passed on to the caller, and ContactImage and HasChanged are
+                ' left as they were.
                 ContactImage = New Binary(buffer)
                 ' The ContactImage setter raises no flags, so the record is marked changed here.
                 HasChanged = True
             Catch ex As Exception
-
+                Throw
             End Try
         End Set
     End Property
