@@ -115,7 +115,7 @@ Public Class ContactCreate
                         Return String.Format("{0} & {1} {2}", ContactCreateTable.fldFirstName, ContactCreateTable.fldSpouseFirstName, ContactCreateTable.fldLastName)
                     End If
                 Else
-                    Return String.Format("{0}, {1}", ContactCreateTable.fldFirstName, ContactCreateTable.fldLastName)
+                    Return String.Format("{0} {1}", ContactCreateTable.fldFirstName, ContactCreateTable.fldLastName)
                 End If
             Else
                 Return CStr(nz(ContactCreateTable.fldCompanyName, String.Empty))
