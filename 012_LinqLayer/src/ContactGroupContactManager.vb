@@ -43,6 +43,7 @@ Public Class ContactGroupContactManager
                     itm.Dispose()
                 Next
                 Me.Clear()
+                db.Dispose()
             End If
         End If
         ' Set even when disposing is False, so later calls do nothing.
