@@ -142,7 +142,7 @@ Partial Public Class ContactManager
     If c.ContactTable.ContactInformations.Count = 0 Then
       m = New ContactInformation
       m.ContactID = c.ContactID
-      m.TaxRegionID = DLookup("DefaultTaxRegionID", "tblMyCompanyInfo2", "fldCompanyID = " & GetCompanyID())
+      m.TaxRegionID = nz(DLookup("DefaultTaxRegionID", "tblMyCompanyInfo2", "fldCompanyID = " & c.CompanyID), Nothing)
       db.ContactInformations.InsertOnSubmit(m)
       SubmitChanges(db)
 
@@ -258,7 +258,7 @@ Partial Public Class ContactManager
 
     ' sqlWhere is placed right after the table name, so it must be empty or begin with WHERE. It
     ' is reused on the joined query, so its columns must resolve there as well.
-    Integer.TryParse(RunScalar(String.Format("SELECT COUNT(*) FROM tblContacts {0}", sqlWhere)), cnt)
+    Integer.TryParse(RunScalar(String.Format("SELECT COUNT(DISTINCT c.fldContactID) FROM tblContacts c join  ContactInformation as ci on c.fldContactID = ci.ContactID {0}", sqlWhere)), cnt)
     While i < cnt
       ' Rows are read in pages of 1000, offset by the number of contacts added so far. For
       ' example, 2500 contacts give offsets 0, 1000 and 2000. OFFSET/FETCH needs the ORDER BY.
