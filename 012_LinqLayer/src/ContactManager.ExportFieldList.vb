@@ -22,7 +22,7 @@ Partial Public Class ContactManager
                     If fieldList <> "" Then
                         fieldList &= ", "
                     End If
-                    fieldList &= "case when isnull(c.fldEmailAddress, '') = '' then '' else case when charindex('@', c.fldEmailAddress, 0) = 0 then '' when charindex('#', c.fldEmailAddress, 0) = 0 then c.fldEmailAddress else case when substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) like 'mailto:%' then substring(substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)), 7, 0) else substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) end end end as email"
+                    fieldList &= "case when isnull(c.fldEmailAddress, '') = '' then '' else case when charindex('@', c.fldEmailAddress, 0) = 0 then '' when charindex('#', c.fldEmailAddress, 0) = 0 then c.fldEmailAddress else case when substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) like 'mailto:%' then substring(substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)), 8, charindex('#', c.fldemailaddress, 0)) else substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) end end end as email"
                 End If
 
                 If FirstName Then
@@ -199,7 +199,7 @@ Partial Public Class ContactManager
                     ' This is the same email expression as the business-actions branch. A change
                     ' to one should be made to the other so both exports read the address the same
                     ' way.
-                    fieldList &= "case when isnull(c.fldEmailAddress, '') = '' then '' else case when charindex('@', c.fldEmailAddress, 0) = 0 then '' when charindex('#', c.fldEmailAddress, 0) = 0 then c.fldEmailAddress else case when substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) like 'mailto:%' then substring(substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)), 7, 0) else substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) end end end as email"
+                    fieldList &= "case when isnull(c.fldEmailAddress, '') = '' then '' else case when charindex('@', c.fldEmailAddress, 0) = 0 then '' when charindex('#', c.fldEmailAddress, 0) = 0 then c.fldEmailAddress else case when substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) like 'mailto:%' then substring(substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)), 8, charindex('#', c.fldemailaddress, 0)) else substring(c.fldEmailAddress, 0, charindex('#', c.fldemailaddress, 0)) end end end as email"
                 End If
                 If TwitterPage Then
                     If fieldList <> "" Then
