@@ -245,6 +245,7 @@ Partial Public Class ContactManager
 
         Catch ex As Exception
             Utility.HandleExceptionXML(ex)
+            Throw
         End Try
     End Sub
 
@@ -267,6 +268,7 @@ Partial Public Class ContactManager
 
         Catch ex As Exception
             Utility.HandleExceptionXML(ex)
+            Throw
         End Try
     End Sub
 
