@@ -285,7 +285,7 @@ Partial Public Class ContactNameManager
                     ' company only within each chunk, and the chunks are appended in order.
                     For Each ids As List(Of Integer) In ContactIDs.SplitList(2000)
                         Dim params As New List(Of SqlClient.SqlParameter)
-                        For Each tid As Integer In ids
+                        For Each tid As Integer In ids.Distinct()
                             ' The parameter name is built from the ID value itself, so @p42
                             ' carries ID 42.
                             Dim p = New SqlClient.SqlParameter("@p" & tid, tid)
