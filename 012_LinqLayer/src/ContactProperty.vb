@@ -21,8 +21,10 @@ Public Class ContactProperty
     Private disposedValue As Boolean = False        ' To detect redundant calls
 
     Protected Overridable Sub Dispose(disposing As Boolean)
-        ' Disposing an entry also disposes the Contact it points to, on every call.
-        Contact.Dispose()
+        ' Disposing an entry also disposes the Contact it points to, once.
+        If Not disposedValue Then
+            If Contact IsNot Nothing Then Contact.Dispose()
+        End If
         disposedValue = True
     End Sub
 
@@ -68,13 +70,12 @@ Public Class ContactPropertyManager
         For Each p As System.Reflection.PropertyInfo In Cntct.GetType.GetProperties
             ' Only properties with a value get an entry.
             If Cntct.GetValue(p.Name) IsNot Nothing Then
-                ' Each pass replaces the value of the current node, then appends that same value
-                ' as a new node, which becomes current.
-                fLDInfo.Value = New ContactProperty
+                ' Each pass builds a new node for the property, appends it, and makes it current.
+                fLDInfo = New LinkedListNode(Of ContactProperty)(New ContactProperty)
                 fLDInfo.Value.Contact = Cntct
                 fLDInfo.Value.ContactID = Cntct.ContactID
                 fLDInfo.Value.PropertyName = p
-                fLDInfoList.AddLast(fLDInfo.Value)
+                fLDInfoList.AddLast(fLDInfo)
                 fLDInfo = fLDInfoList.Last
             End If
         Next
@@ -97,10 +98,10 @@ Public Class ContactPropertyManager
     End Sub
 
     Public Function AddNew() As ContactProperty Implements IManagerObject(Of ContactProperty).AddNew
-        ' Always returns Nothing, so the new entry is reached through fLDInfo.
+        ' Returns the new entry, which is also the current node in fLDInfo.
+        fLDInfo = New LinkedListNode(Of ContactProperty)(New ContactProperty)
         fLDInfoList.AddLast(fLDInfo)
-        fLDInfo.Value = New ContactProperty
-        Return Nothing
+        Return fLDInfo.Value
     End Function
 
     ''' <summary>
