@@ -187,8 +187,12 @@ Public Class ContactTitleManager
     End Sub
     Public Overrides Sub RefreshItem(itm As ContactTitle)
         ' OverwriteCurrentValues discards any unsaved edits on this title.
-        db.Refresh(Data.Linq.RefreshMode.OverwriteCurrentValues, itm.TitleTable)
-        If itm.TitleTable Is Nothing Then Me.Remove(itm)
+        Dim id As Integer = itm.TitleID
+        If id > 0 AndAlso Not db.valTblTitles.Any(Function(x) x.fldTitleID = id) Then
+            Me.Remove(itm)
+        Else
+            db.Refresh(Data.Linq.RefreshMode.OverwriteCurrentValues, itm.TitleTable)
+        End If
     End Sub
     Public Overloads Function LoadQuery(ByVal query As Expressions.Expression(Of Func(Of PelriNorDataContext, IQueryable(Of valTblTitle))), _
                                          Optional applyAfterCompilation As Func(Of IQueryable(Of valTblTitle), IQueryable(Of valTblTitle)) = Nothing, _
@@ -394,6 +398,7 @@ Public Class Country
     Private _isNew As Boolean = False
     Public Sub New()
         Me.New(New valTblCountry)
+        _isNew = True
     End Sub
     Public Sub New(ByVal ct As valTblCountry)
         Me.CountryTable = ct
