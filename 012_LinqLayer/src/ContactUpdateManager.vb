@@ -178,7 +178,7 @@ Partial Public Class ContactUpdateManager
 
     Public Shared Sub ContactUpdated(contact As Contact)
         Using updates As New ContactUpdateManager
-            Dim update As ContactUpdate = updates.FirstOrDefault(contact.ContactID)
+            Dim update As ContactUpdate = (From u In updates Where u.ContactID = contact.ContactID).FirstOrDefault
             ' Only the first match is updated. Nothing is written when there is no match.
             If update Is Nothing Then Exit Sub
             With update
