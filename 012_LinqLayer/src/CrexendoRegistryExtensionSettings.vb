@@ -192,7 +192,7 @@ Public Class CrexendoRegistryExtensionSettings
             Else
                 ' The value is blanked only when it belongs to this extension, so turning the flag
                 ' off here never clears another extension's choice.
-                If RegistrySettings.CrexendoAlwaysMakeCallsOnExtension() = Extension Then
+                If RegistrySettings.CrexendoAlwaysMakeCallsOnExtension().Trim = Extension.Trim Then
                     RegistrySettings.CrexendoAlwaysMakeCallsOnExtension("")
                 End If
             End If
