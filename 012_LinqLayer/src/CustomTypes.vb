@@ -159,8 +159,10 @@ Partial Public Class NotificationSettingManager
     ''' Deletes in the database first; if SubmitChanges throws, the item stays in the list.
     ''' </summary>
     Public Overrides Sub Delete(itm As NotificationSetting)
-        DB.NotificationSettings.DeleteOnSubmit(CType(itm.DataSource, NotificationSettings))
-        DB.SubmitChanges()
+        If itm.ID <> 0 Then
+            DB.NotificationSettings.DeleteOnSubmit(CType(itm.DataSource, NotificationSettings))
+            DB.SubmitChanges()
+        End If
         Me.Remove(itm)
     End Sub
 
@@ -177,11 +179,13 @@ Partial Public Class NotificationSettingManager
         For Each itm As NotificationSetting In Me
             If itm.HasChanged Then
                 SaveNoSubmit(itm)
-                itm.HasChanged = False
                 changed = True
             End If
         Next
         If changed Then DB.SubmitChanges()
+        For Each itm As NotificationSetting In Me
+            itm.HasChanged = False
+        Next
     End Sub
 
     ''' <summary>
@@ -202,9 +206,13 @@ Partial Public Class NotificationSettingManager
             .EmployeeID = itm.EmployeeID,
             .IsAimiEnabled = itm.IsAimiEnabled,
             .IsEmailEnabled = itm.IsEmailEnabled,
+            .IsPersistent = itm.IsPersistent,
             .NotificationID = itm.NotificationID
         }
-        If itm.ID = 0 Then DB.NotificationSettings.InsertOnSubmit(notificationSettings)
+        If itm.ID = 0 Then
+            itm.DataSource = notificationSettings
+            DB.NotificationSettings.InsertOnSubmit(notificationSettings)
+        End If
     End Sub
 
 End Class
