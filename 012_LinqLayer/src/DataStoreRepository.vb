@@ -166,8 +166,8 @@ Public Class DataStoreRepository
     End Sub
     ''' <summary>
     ''' Resets every binding source and runs every delegate registered for the given manager type.
-    ''' In the first two loops each call is wrapped on its own, so one failing binding or delegate
-    ''' is logged and the rest still run.
+    ''' Each call is wrapped on its own, so one failing binding or delegate is logged and the rest
+    ''' still run.
     ''' </summary>
     Private Shared Sub RefreshPropertyChanged(ByVal objType As Type)
         If DataHandlers.ContainsKey(objType) Then
@@ -196,17 +196,6 @@ Public Class DataStoreRepository
             Next
         End If
 
-        If DataHandlers.ContainsKey(objType) Then
-            For Each bs In DataHandlers(objType)
-                bs.ResetBindings(False)
-            Next
-        End If
-        If DelegateHandlers.ContainsKey(objType) Then
-
-            For Each del In DelegateHandlers(objType)
-                del.DynamicInvoke()
-            Next
-        End If
     End Sub
     ''' <summary>
     ''' Registrations are keyed by the sender's runtime type, not the instance, so a list survives
@@ -274,14 +263,14 @@ Public Class DataStoreRepository
     ''' </summary>
     Public Shared Function GetOfficeName(ByVal officeID As Integer) As String
 
-        If Not offNameCache.ContainsKey(officeID) Then
-            Dim l As String = MyCompany.Cache(officeID).MyCompany1.CompanyName
-            SyncLock OfficeNameCacheSyncRoot
+        SyncLock OfficeNameCacheSyncRoot
+            If Not offNameCache.ContainsKey(officeID) Then
+                Dim l As String = MyCompany.Cache(officeID).MyCompany1.CompanyName
                 offNameCache.Add(officeID, l)
-            End SyncLock
-        End If
+            End If
 
-        Return offNameCache(officeID)
+            Return offNameCache(officeID)
+        End SyncLock
     End Function
 #End Region
 
@@ -395,8 +384,8 @@ Public Class DataStoreRepository
                 ProjectDescriptionIDCache.Add(projID, l)
             End If
 
+            Return ProjectDescriptionIDCache(projID)
         End SyncLock
-        Return ProjectDescriptionIDCache(projID)
     End Function
     ''' <summary>
     ''' An unknown description ID caches an empty string.
@@ -409,8 +398,8 @@ Public Class DataStoreRepository
                 ProjectDescriptionCache2.Add(descID, CStr(p))
             End If
 
+            Return ProjectDescriptionCache2(descID)
         End SyncLock
-        Return ProjectDescriptionCache2(descID)
     End Function
     ''' <summary>
     ''' Project 0 returns an empty string without touching the cache. Otherwise the project's own
@@ -581,9 +570,15 @@ Public Class DataStoreRepository
     ''' </summary>
     Public Shared Sub PrePopulateProjectData()
         System.Threading.Tasks.Task.Factory.StartNew(Sub()
-                                                      If ProjectDescriptionCache2.Any Then ProjectDescriptionCache2.Clear()
-                                                      If ProjectDescriptionIDCache.Any Then ProjectDescriptionIDCache.Clear()
-                                                      If ProjectDueDateCache.Any Then ProjectDueDateCache.Clear()
+                                                      SyncLock ProjectDescriptionCache2SyncRoot
+                                                          If ProjectDescriptionCache2.Any Then ProjectDescriptionCache2.Clear()
+                                                      End SyncLock
+                                                      SyncLock ProjectDescriptionIDCacheSyncRoot
+                                                          If ProjectDescriptionIDCache.Any Then ProjectDescriptionIDCache.Clear()
+                                                      End SyncLock
+                                                      SyncLock ProjectDueDateSyncRoot
+                                                          If ProjectDueDateCache.Any Then ProjectDueDateCache.Clear()
+                                                      End SyncLock
                                                       Using pdc As New ProjectDescriptionManager(False)
                                                           SyncLock ProjectDescriptionCache2SyncRoot
                                                               For Each p In pdc
@@ -620,7 +615,7 @@ Public Class DataStoreRepository
                                                                   ' Rows whose date is not after NullDate are left
                                                                   ' out, so GetProjectDueDate reads those projects
                                                                   ' from the database.
-                                                                  If dueDate > NullDate Then ProjectDueDateCache.Add(pid, dueDate)
+                                                                  If dueDate > NullDate AndAlso Not ProjectDueDateCache.ContainsKey(pid) Then ProjectDueDateCache.Add(pid, dueDate)
                                                               Next dr
                                                           End SyncLock
                                                       End Using
@@ -881,17 +876,18 @@ Public Class DataStoreRepository
         End SyncLock
     End Function
     ''' <summary>
-    ''' This shares EmployeeRightsCache with GetEmployeeRights, so whichever of the two reads a
-    ''' right name first fixes the cached answer for both. Rights outside the list are read from
+    ''' This shares EmployeeRightsCache with GetEmployeeRights but stores its answers under its own
+    ''' key, so each function keeps its own answer for a right name. Rights outside the list are read from
     ''' EmployeeInformation without the fldAdmin check, and here fldBillingInvoicingReadOnly falls
     ''' in that group.
     ''' </summary>
     Public Shared Function GetEmployeeInformationRights(ByVal rights As String) As Boolean
 
+        Dim key As String = "EmployeeInformation:" & rights
         SyncLock EmployeeRightsCacheSyncRoot
 
             'Employee Rights
-            If Not EmployeeRightsCache.ContainsKey(rights) Then
+            If Not EmployeeRightsCache.ContainsKey(key) Then
                 Dim ok As Boolean = False
 
                 Select Case rights
@@ -901,12 +897,12 @@ Public Class DataStoreRepository
                         ok = CBool(Utility.nz(Utility.DLookup(rights, "EmployeeInformation", "EmployeeID = @p0", New SqlClient.SqlParameter("@p0", OTMy.EmployeeID)), False))
                 End Select
 
-                If Not EmployeeRightsCache.ContainsKey(rights) Then
-                    EmployeeRightsCache.Add(rights, ok)
+                If Not EmployeeRightsCache.ContainsKey(key) Then
+                    EmployeeRightsCache.Add(key, ok)
                 End If
             End If
 
-            Return EmployeeRightsCache(rights)
+            Return EmployeeRightsCache(key)
 
         End SyncLock
     End Function
@@ -1002,16 +998,15 @@ Public Class DataStoreRepository
     Public Shared Function GetOfficeID(ByVal CompanyID As Integer) As String
 
         ' An unknown company caches an empty string.
-        If Not officeIDCache.ContainsKey(CompanyID) Then
-
-            SyncLock OfficeIDCacheSyncRoot
+        SyncLock OfficeIDCacheSyncRoot
+            If Not officeIDCache.ContainsKey(CompanyID) Then
                 'do office, set value
                 Dim OC As String = CStr(Utility.nz(Utility.DLookup("fldOffice", "tblMyCompanyInfo", "fldCompanyID = @p0", New SqlClient.SqlParameter("@p0", CompanyID)), ""))
                 officeIDCache.Add(CompanyID, OC)
-            End SyncLock
-        End If
+            End If
 
-        Return officeIDCache(CompanyID)
+            Return officeIDCache(CompanyID)
+        End SyncLock
     End Function
 
     Public Shared Sub ClearOfficeIDCache()
@@ -1067,10 +1062,10 @@ Public Class DataStoreRepository
     End Property
 
     ''' <summary>
-    ''' Locks on the dictionary instance itself; unknown IDs cache an empty string.
+    ''' Locks on WorkCodeDescCacheSyncRoot; unknown IDs cache an empty string.
     ''' </summary>
     Public Shared Function GetWorkCodeDescription(ByVal wcID As Integer) As String
-        SyncLock WorkCodeDescCache
+        SyncLock WorkCodeDescCacheSyncRoot
             If Not WorkCodeDescCache.ContainsKey(wcID) Then
                 Dim wcDesc As Object = Utility.nz(Utility.DLookup("fldWorkCodeDesc", "valtblWorkCodes", "fldWorkCodeID = @p0", New SqlClient.SqlParameter("@p0", wcID)), "")
 
@@ -1231,7 +1226,9 @@ Public Class DataStoreRepository
                     If Not f.Exists Then f.Create.Close()
 
                     Try
-                        d.Add(fType, System.Drawing.Icon.ExtractAssociatedIcon(f.FullName).ToBitmap.GetThumbnailImage(size.Width, size.Height, New Image.GetThumbnailImageAbort(AddressOf ThumbAbort), Nothing))
+                        Using ico = System.Drawing.Icon.ExtractAssociatedIcon(f.FullName), bmp = ico.ToBitmap
+                            d.Add(fType, bmp.GetThumbnailImage(size.Width, size.Height, New Image.GetThumbnailImageAbort(AddressOf ThumbAbort), Nothing))
+                        End Using
                     Catch ex As Exception
                         Try
                             ' This is a second attempt with the same file in the temp folder. If
@@ -1239,7 +1236,9 @@ Public Class DataStoreRepository
                             ' outer catch.
                             f = New IO.FileInfo(My.Computer.FileSystem.CombinePath(IO.Path.GetTempPath, "icon" & fType))
                             If Not f.Exists Then f.Create.Close()
-                            d.Add(fType, System.Drawing.Icon.ExtractAssociatedIcon(f.FullName).ToBitmap.GetThumbnailImage(size.Width, size.Height, New Image.GetThumbnailImageAbort(AddressOf ThumbAbort), Nothing))
+                            Using ico = System.Drawing.Icon.ExtractAssociatedIcon(f.FullName), bmp = ico.ToBitmap
+                                d.Add(fType, bmp.GetThumbnailImage(size.Width, size.Height, New Image.GetThumbnailImageAbort(AddressOf ThumbAbort), Nothing))
+                            End Using
                         Catch err As Exception
                             Throw New AggregateException("Could not retrieve file icons: " & ex.Message & " -=and=- " & err.Message, {ex, err})
                         End Try
@@ -1490,6 +1489,7 @@ Public Class DataStoreRepository
         ' Keeps the portal map and its inverse in step. A newly read pair is also recorded
         ' contact-to-portal unless that contact already has an entry. An unmatched portal ID
         ' caches 0.
+        SyncLock ContactPortalIDCache2SyncRoot
         SyncLock ContactPortalIDCacheSyncRoot
 
             Dim ciID As Integer
@@ -1508,6 +1508,7 @@ Public Class DataStoreRepository
             End If
 
             Return ciID
+        End SyncLock
         End SyncLock
     End Function
     ''' <summary>
@@ -1667,7 +1668,7 @@ Public Class DataStoreRepository
     ''' <summary>
     ''' row(1) is the second column of SELECT *, so this depends on the column order of
     ''' valtblStates. A missing row caches an empty string. If the query throws, nothing is cached
-    ''' and the lookup after the Try throws KeyNotFoundException.
+    ''' and the error is passed on to the caller.
     ''' </summary>
     Public Shared Function GetStateName(stateID As Integer) As String
         Dim ret As String = String.Empty
@@ -1680,7 +1681,7 @@ Public Class DataStoreRepository
                     End If
                     StateCache.Add(stateID, ret)
                 Catch ex As Exception
-
+                    Throw
                 End Try
             End If
 
