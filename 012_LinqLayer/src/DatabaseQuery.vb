@@ -35,10 +35,10 @@ Public Class DatabaseQuery
     Public Sub RunSql(sql As String, ParamArray params As SqlParameter()) Implements IDatabaseQuery.RunSql
         Dim sc As SqlConnection = GetConnection()
         Dim sm As New SqlCommand(sql, sc)
-        For Each item In params
-            sm.Parameters.Add(item)
-        Next
         Try
+            For Each item In params
+                sm.Parameters.Add(item)
+            Next
             sm.ExecuteNonQuery()
         Catch ex As Exception
             Console.WriteLine(ex.ToString)
@@ -209,7 +209,7 @@ Public Class DatabaseQuery
             regEx = New Regex("(?i)( from )[\s*\S+]+")
             If regEx.IsMatch(sql) Then
                 'Just grabbing the table for cases where there is no where clause in the query.
-                Dim table As String = regEx.Match(sql).Value.Substring(5)
+                Dim table As String = regEx.Match(sql).Value.Substring(5).Trim
                 If table.Contains(" ") AndAlso table(0) <> "["c Then table = table.Split(" "c).First
                 dt.TableName = table
             End If
@@ -363,8 +363,9 @@ Public Class DatabaseQuery
         ' be incomplete.
         Dim dt As DataTable = SqlDataSourceEnumerator.Instance.GetDataSources()
         For Each dr In dt.Rows
-            ' A default instance has no InstanceName, which gives "SERVER\".
-            Dim farg As String = String.Format("{0}\{1}", dr("ServerName"), dr("InstanceName"))
+            ' A default instance has no InstanceName, so only the server name is used.
+            Dim farg As String = dr("ServerName").ToString()
+            If Utility.nz(dr("InstanceName"), "").ToString <> "" Then farg = String.Format("{0}\{1}", dr("ServerName"), dr("InstanceName"))
             ' With beltanorOnly set, only instances with that name, ignoring case, are kept.
             If Not beltanorOnly Or (Utility.nz(dr("InstanceName"), "").ToString.ToLower = "dormetrosystems") Then
                 s.Add(farg)
