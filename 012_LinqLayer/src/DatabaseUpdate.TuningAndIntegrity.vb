@@ -126,7 +126,7 @@ Partial Public Class DatabaseUpdate
 
     <CustomFunction(IsCustomFunction:=True, IsVisible:=True, Description:="Installs the DB and Index Maintenance Routines")>
     Private Sub InstallHollingren()
-        Dim conn As New SqlConnection(GetSQLConnectionString(120))
+        Using conn As New SqlConnection(GetSQLConnectionString(120))
         conn.Open()
         Dim cmd As New SqlCommand("SELECT isnull(name, '') as name FROM sys.sysobjects WHERE name = 'DatabaseIntegrityCheck'", conn)
         ' When no row matches, ExecuteScalar returns Nothing, the comparison is False, and the
@@ -140,11 +140,12 @@ Partial Public Class DatabaseUpdate
             cmd.CommandText = s
             cmd.ExecuteNonQuery()
         Next
+        End Using
     End Sub
 
     <CustomFunction(IsCustomFunction:=True, IsVisible:=True, Description:="Sets the Document Category fields to their default values")>
     Private Sub SetDocumentCategoryDefaults()
-        Dim conn As New SqlConnection(GetSQLConnectionString(120))
+        Using conn As New SqlConnection(GetSQLConnectionString(120))
         conn.Open()
         Dim cmd As New SqlCommand("SELECT fldCompanyID, fldNote2DocumentCategory, fldToDo2DocumentCategory, fldCall2DocumentCategory, fldAppt2DocumentCategory FROM tblMyCompanyInfo2", conn)
         Dim dt As New DataTable
@@ -171,6 +172,7 @@ Partial Public Class DatabaseUpdate
             ' Every row is rewritten, including rows where no field changed.
             RunSQL("UPDATE tblMyCompanyInfo2 SET fldNote2DocumentCategory = {0}, fldToDo2DocumentCategory = {1}, fldCall2DocumentCategory = {2}, fldAppt2DocumentCategory = {3} WHERE fldCompanyID = {4}".FormatA(note2, todo2, call2, appt2, ID))
         Next
+        End Using
     End Sub
 
     Private Sub FixPortalAPIKeyField()
@@ -187,6 +189,7 @@ Partial Public Class DatabaseUpdate
         Dim conn As New SqlConnection(GetSQLConnectionString(120))
         Dim cmd As New SqlCommand
         conn.Open()
+        Try
 
         ' Get the list of SPIDs and kill them, except for this one
         KillAllSPIDs(conn, cmd, GetAllConnections(conn, cmd), "PelriNorPro", GetMySPID(conn, cmd))
@@ -196,8 +199,10 @@ Partial Public Class DatabaseUpdate
         ' equals "PelriNorPro" are killed, and this connection's own spid is excluded.
         RunIntegrityCheck(conn, cmd)
 
+        Finally
         conn.Close()
         conn.Dispose()
+        End Try
     End Sub
 
     Private Sub RunIntegrityCheck(conn As SqlClient.SqlConnection, cmd As SqlClient.SqlCommand)
@@ -276,10 +281,10 @@ Partial Public Class DatabaseUpdate
 
         Dim l As New Dictionary(Of Integer, String)
         For Each row As DataRow In dt.Rows
-            ' Dictionary.Add throws if sp_who returns more than one row for the same spid. A null
+            ' If sp_who returns more than one row for the same spid, the last row's value is kept. A null
             ' dbname is stored as "NULL", so it never matches the database name passed to
             ' KillAllSPIDs.
-            l.Add(row("spid"), nz(row("dbname"), "NULL"))
+            l(row("spid")) = nz(row("dbname"), "NULL")
         Next
         Return l
     End Function
