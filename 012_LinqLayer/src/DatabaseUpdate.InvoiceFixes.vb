@@ -153,10 +153,9 @@ Partial Public Class DatabaseUpdate : Implements IDisposable
                 cont.fldinvoiceDefaultZeroAmountDesc = company.MyCompany1.invoiceDefaultZeroAmountDesc
                 cont.fldInvoiceDefaultPrintHours = company.MyCompany1.InvoiceDefaultPrintHours
                 cont.fldInvoiceDefaultPrintRates = company.MyCompany1.InvoiceDefaultPrintRates
-                ' ContactInformations(0) requires at least one related row. A contact without one
-                ' throws here, and because changes are submitted only after the loop, nothing from
-                ' this run is saved.
-                cont.ContactInformations(0).fldInvoiceDefaultPrintStaff = company.MyCompany2.InvoiceDefaultPrintStaff
+                ' The print staff settings are stored on the first related ContactInformations row,
+                ' so they are skipped for a contact that has no such row.
+                If cont.ContactInformations.Count > 0 Then cont.ContactInformations(0).fldInvoiceDefaultPrintStaff = company.MyCompany2.InvoiceDefaultPrintStaff
                 cont.fldInvoicePrintAmounts = company.MyCompany1.InvoicePrintAmounts
                 cont.fldInvoiceDefaultPrintColumns = company.MyCompany1.InvoiceDefaultPrintColumns
                 cont.fldInvoicePrintTimeCardNotes = company.MyCompany1.InvoicePrintTimeCardNotes
@@ -189,7 +188,7 @@ Partial Public Class DatabaseUpdate : Implements IDisposable
                 cont.fldInvoicePrintInvoiceNumberSource = CInt(InvoiceSourceType.FromGlobal)
                 cont.fldInvoicePrintPrevBalancePaymentSource = CInt(InvoiceSourceType.FromGlobal)
                 cont.fldInvoicePrintRatesSource = CInt(InvoiceSourceType.FromGlobal)
-                cont.ContactInformations(0).fldInvoicePrintStaffSource = CInt(InvoiceSourceType.FromGlobal)
+                If cont.ContactInformations.Count > 0 Then cont.ContactInformations(0).fldInvoicePrintStaffSource = CInt(InvoiceSourceType.FromGlobal)
                 cont.fldInvoicePrintTimeCardNotesSource = CInt(InvoiceSourceType.FromGlobal)
                 cont.fldInvoicePrintWorkCodesSource = CInt(InvoiceSourceType.FromGlobal)
                 cont.fldInvoiceShowSubtotalSource = CInt(InvoiceSourceType.FromGlobal)
