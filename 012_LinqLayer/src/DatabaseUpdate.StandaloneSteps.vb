@@ -82,6 +82,8 @@ Partial Public Class DatabaseUpdate
             End While
          End If
 
+         reader.Close()
+
          'get relationships from contacts table
          cmd = New SqlClient.SqlCommand(mySql2, cn)
 
@@ -150,6 +152,7 @@ Partial Public Class DatabaseUpdate
             End While
          End If
 
+         reader.Close()
          cmd = New SqlClient.SqlCommand(mySql2, cn)
          reader = cmd.ExecuteReader()
 
@@ -163,6 +166,7 @@ Partial Public Class DatabaseUpdate
             End While
          End If
 
+         reader.Close()
          cmd = New SqlClient.SqlCommand(mySql3, cn)
          reader = cmd.ExecuteReader()
 
@@ -493,7 +497,7 @@ Partial Public Class DatabaseUpdate
       If Utility.nz(Utility.DCount("fldVersionUpdateID", "tblDBVersion", "fldVersion = " & 2012.085), 0) > 0 Then
          If MyCompany.Cache().MyCompany2.AutoCreateProjectReceivedOnStatus Then
             If Utility.nz(Utility.DCount("fldProjectID", "tblProject", "fldCreatedDate > '7/30/2012'"), 0) > 0 Then
-               Dim recentReceivedDates As Integer = Utility.nz(Utility.DCount("fldProjectID", "tblProject", ""), 0)
+               Dim recentReceivedDates As Integer = Utility.nz(Utility.DCount("fldProjectID", "tblProject", "fldCreatedDate > '7/30/2012'"), 0)
 
                'only run if 90% of projects received dates have not been blanked by them using the change of estimate features and if 90% of projects have been received since the auto received did not work for once they used the change of estimate functionality
                If Utility.nz(Utility.DCount("fldProjectID", "tblProject", " fldProjectReceivedDate > '7/30/2012'"), 0) / recentReceivedDates >= 0.9 Then
