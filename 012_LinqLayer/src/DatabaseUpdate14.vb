@@ -24,10 +24,13 @@ Partial Public Class DatabaseUpdate
                 cm.Save(c)
 
                 Using cm2 As New CountryManager
-                    For Each c2 As Country In cm2
+                    ' A snapshot, because deleting a duplicate takes it out of cm2; a country already
+                    ' deleted as a duplicate is skipped.
+                    For Each c2 As Country In cm2.ToList
+                        If c2.IsDisposed Then Continue For
                         Dim results = From x In cm2.OrderBy(Function(x) x.CountryID)
                                       Where x.Name = c2.Name
-                        For Each duplicate As Country In results
+                        For Each duplicate As Country In results.Skip(1)
                             cm2.Delete(duplicate)
                         Next
                     Next
@@ -108,7 +111,7 @@ Partial Public Class DatabaseUpdate
 
     Public Shared Sub SetStatusOptionDefaults()
         Utility.RunSQL("update tblmycompanyinfo2 set statusoptionssource = 3")
-        Dim c As New MyCompany()
+        Using c As New MyCompany()
         Using PDM As New ProjectDescriptionManager
             For Each PD As ProjectDescription In PDM
                 ' Descriptions with source 1 keep their own assignment settings. All others copy
@@ -132,6 +135,7 @@ Partial Public Class DatabaseUpdate
                 PD.ProjectPopupReminderValue = c.MyCompany1.ProjectPopupValue
                 PDM.Save(PD)
             Next
+        End Using
         End Using
     End Sub
     Public Shared Sub AddBankInfoItems()
@@ -352,7 +356,8 @@ Partial Public Class DatabaseUpdate
                         Dim invoiceID = CInt(dr("fldInvoiceID"))
                         Dim contactID = CInt(dr("fldInvoiceContactID"))
                         ' The invoice is loaded again to get its current portal fields.
-                        Dim _invoice = (New InvoiceManager(contactID, invoiceID)).FirstOrDefault
+                        Using im As New InvoiceManager(contactID, invoiceID)
+                        Dim _invoice = im.FirstOrDefault
                         Dim portal2InvoiceID = _invoice.Portal2ID
                         Dim Balance = _invoice.Balance
                         Dim InvoiceDate = _invoice.InvoiceDate
@@ -383,6 +388,7 @@ Partial Public Class DatabaseUpdate
                                 portalUpdatePayNow.UpdateInvoice(portalInvoice)
                             End If
                         End If
+                        End Using
                     Next
                 End If
             End Using
