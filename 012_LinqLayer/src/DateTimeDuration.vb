@@ -117,7 +117,7 @@ Public Class DateTimeDuration
     ''' </summary>
     Public Function IntersectsWith(ByVal dt As DateTimeDuration) As Boolean
         If DateTime < dt.DateTime Then
-            If EndDateTime > dt.DateTime AndAlso EndDateTime <= dt.EndDateTime Then
+            If EndDateTime > dt.DateTime Then
                 Return True
             Else
                 Return False
