@@ -113,7 +113,7 @@ Public Class DateTimeFormatter
     End Function
     ''' <summary>
     ''' Reports bad compact input with FormatException. An entry containing \, / or - goes straight
-    ''' to TryParse, and when that fails it returns Date.MinValue without throwing.
+    ''' to TryParse, and when that fails it throws FormatException as well.
     ''' </summary>
     Public Shared Function ParseDate(ByVal strDate As String) As Date
 
@@ -122,7 +122,9 @@ Public Class DateTimeFormatter
 
         'Check to see if the original incoming parameter had a / to determine the format
         If varAssign.Contains("/") Then
-            Date.TryParse(varAssign, parsedDate)
+            If Not Date.TryParse(varAssign, parsedDate) Then
+                Throw New FormatException("Invalid Date Format : " & strDate)
+            End If
             Return parsedDate
         Else
             'If there is no / in the string, remove the / and look at the length 
@@ -519,7 +521,7 @@ Public Class DateTimeFormatter
                         Return New Date(year, month, day)
                     End If
 
-                Catch ex As Exception
+                Catch ex As Exception When Not TypeOf ex Is ArgumentOutOfRangeException
                     invData = True
                 End Try
 
