@@ -181,6 +181,9 @@ Public Class DeletedContactsLog
         ' After Dispose the row reference is Nothing and every getter dereferences it, so the
         ' object must not be used again.
         If Not Me.disposedValue Then
+            If disposing Then
+                db.Dispose()
+            End If
             DeletedContactLogTable = Nothing
         End If
         Me.disposedValue = True
