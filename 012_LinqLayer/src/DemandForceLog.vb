@@ -290,7 +290,7 @@ Public Class DemandForceLogManager
     ''' <remarks></remarks>
     Public Sub Delete(df As DemandForceLogEntry) Implements IManagerObject(Of DemandForceLogEntry).Delete
         'ignore IList Interface Properties
-        If df.LogID > -1 Then
+        If df.LogID > 0 Then
             ' Unlike Save, this removes the entry from the list and submits at once.
             db.DemandForceLogs.DeleteOnSubmit(df.DemandForceTable)
         End If
