@@ -194,6 +194,7 @@ Public Class DepositManager
         If itm.DepositID > 0 Then
             ' Link rows are deleted first so that no tblDepositPayment row is left pointing at the
             ' removed deposit.
+            RunSQL("UPDATE tblPayment SET fldPaymentDeposited = 0 WHERE fldPaymentID IN (SELECT fldDPPaymentID FROM tblDepositPayment WHERE fldDPDepositID = @p0)", New SqlClient.SqlParameter("@p0", itm.DepositID))
             RunSQL("DELETE FROM tblDepositPayment WHERE fldDPDepositID = " & itm.DepositID)
             db.tblDeposits.DeleteOnSubmit(itm.DepositTable)
             SubmitChanges(db)
