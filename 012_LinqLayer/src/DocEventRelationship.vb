@@ -129,7 +129,7 @@ Public Class DocEventRelationship
     Public Function RelationshipExists()
         ' True only when the lookup finds an ID above 0 for this document and event type. No match
         ' counts as 0 and gives False.
-        Return CInt(Utility.nz(Utility.DLookup("fldDocEventRelationID", "tblDocumentEventRelationship", "DocumentID = " & DocumentID & " AND EventTypeID = " & EventTypeID), 0)) > 0
+        Return CInt(Utility.nz(Utility.DLookup("fldDocRelationID", "tblDocumentEventRelationship", "fldDocumentID = " & DocumentID & " AND fldEventTypeID = " & EventTypeID), 0)) > 0
     End Function
 End Class
 
