@@ -152,8 +152,7 @@ Public Class DocReviewRelationshipManager
 
     Public Sub Save(ByVal r As DocReviewRelationship) Implements IManagerObject(Of DocReviewRelationship).Save
         ' Unchanged wrappers are skipped entirely, including the activity-list step. HasChanged is
-        ' not cleared afterwards, so saving the same wrapper again submits and repeats the
-        ' activity-list step.
+        ' cleared afterwards, so saving the same wrapper again without a change skips it.
         If r.HasChanged Then
             If r.ID = 0 Then
                 db.DocumentReviewRelationships.InsertOnSubmit(r.DocumentReviewRelationshipsTable) 'collecting phase
@@ -169,6 +168,7 @@ Public Class DocReviewRelationshipManager
             Else
                 CompleteActivityListEvent(rev, False, Nothing)
             End If
+            r.HasChanged = False
 
         End If
 
