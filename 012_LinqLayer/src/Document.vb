@@ -175,6 +175,7 @@ Partial Public Class Document
             If (File.Exists(procVal)) Then
                 retStr = val
             ElseIf (File.Exists(defaultLoc)) Then
+                If DocumentID <> 0 Then DocumentTable.fldDocumentPath = $"{FileName}#{defaultLoc}#"
                 UpdatePath(True)
                 retStr = nz(DocumentTable.fldDocumentPath, "")
             Else
@@ -322,7 +323,7 @@ Partial Public Class Document
     Public Property FileNameNoExt() As String
         Get
             ' This reads the raw, uncleaned field, unlike FileName.
-            If nz(DocumentTable.fldDocumentFileName.Contains("."), "") Then
+            If nz(DocumentTable.fldDocumentFileName, "").Contains(".") Then
                 Return nz(DocumentTable.fldDocumentFileName.Substring(0, DocumentTable.fldDocumentFileName.LastIndexOf(".")), "")
             End If
             Return nz(DocumentTable.fldDocumentFileName, "")
