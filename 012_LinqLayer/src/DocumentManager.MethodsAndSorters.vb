@@ -65,7 +65,7 @@ Partial Public Class DocumentManager
                                                            "fldDocumentFileName, fldDocumentPath, PortalID, Portal2ID From tblDocuments {0} " & _
                                                            "ORDER BY fldDocumentID OFFSET {1} ROWS FETCH NEXT 1000 ROWS ONLY", sqlWhere, index)), Nothing)
 
-            If dt Is Nothing Then Continue While 'should never happen
+            If dt Is Nothing OrElse dt.Rows.Count = 0 Then Exit While 'no more rows to read
             For Each row As DataRow In dt.Rows
 
                 Dim documentID As Integer = Utility.nz(row.Item("fldDocumentID"), 0)
