@@ -43,7 +43,7 @@ Partial Public Class DocumentManager
             ' Each pass sends at most 2000 values as one IN list, which keeps a single command
             ' under SQL Server's limit of 2100 parameters. For example, 4500 IDs take three
             ' queries: 2000, 2000 and 500.
-            Dim docIDs = From x In db.tblDocuments Where projectIds.Skip(skip).Take(take).Contains(x.fldDocumentID)
+            Dim docIDs = From x In db.tblDocuments Where projectIds.Skip(skip).Take(take).Contains(x.fldDocumentProjectID)
                          Select New Document(x)
             If result.IsNull Then
                 result = docIDs.ToList
