@@ -36,7 +36,7 @@ Public Class DynamicClassManager
 
 
     Public Sub Add(ByVal o As Object) Implements System.Collections.Generic.ICollection(Of Object).Add
-        If o.GetType IsNot mType Then Throw New InvalidCastException(String.Format("Cannot cast type '{0}' to type '{1}'", o.GetType.Name, mType.GetType.Name))
+        If o.GetType IsNot mType Then Throw New InvalidCastException(String.Format("Cannot cast type '{0}' to type '{1}'", o.GetType.Name, mType.Name))
         If Me.Contains(o) = True Then Throw New DataException("This object is already in the collection")
 
         Dim newR As DataRow = dt.NewRow
@@ -82,7 +82,10 @@ Public Class DynamicClassManager
     End Property
 
     Public Function Remove(ByVal item As Object) As Boolean Implements System.Collections.Generic.ICollection(Of Object).Remove
-        RemoveAt(IndexOf(item))
+        Dim i As Integer = IndexOf(item)
+        If i < 0 Then Return False
+        RemoveAt(i)
+        Return True
     End Function
 
     Public Function GetEnumerator1() As System.Collections.Generic.IEnumerator(Of Object) Implements System.Collections.Generic.IEnumerable(Of Object).GetEnumerator
@@ -131,7 +134,7 @@ Public Class DynamicClassManager
             Dim dr As DataRow = dt.Rows(index)
             For Each column As DataColumn In dt.Columns
                 Dim newV As Object = mType.GetProperty(column.ColumnName).GetValue(value, Nothing)
-                If dr(column.ColumnName) <> newV Then
+                If Not Object.Equals(dr(column.ColumnName), newV) Then
                     dr(column.ColumnName) = newV
                 End If
 
@@ -306,7 +309,7 @@ Public Class DynamicClassManager
             GetIL.Emit(OpCodes.Ret)
 
             Dim SetPropMthdBldr As MethodBuilder = _
-                tBuilder.DefineMethod(String.Format("get_{0}", kvp.Key), _
+                tBuilder.DefineMethod(String.Format("set_{0}", kvp.Key), _
                   MethodAttributes.SpecialName Or _
                   MethodAttributes.Family Or _
                   MethodAttributes.HideBySig Or _
@@ -339,9 +342,9 @@ Public Class DynamicClassManager
             If AssemblyCache.ContainsKey(key) = False Then
                 AssemblyCache.Add(key, CreateType(fields))
             End If
-        End SyncLock
 
-        Return AssemblyCache(key)
+            Return AssemblyCache(key)
+        End SyncLock
     End Function
 
 
