@@ -294,6 +294,7 @@ Public Class ESignTemplateInfoManager
                     Throw ex
                 End If
                 Dim rec = db.ESignTemplates.FirstOrDefault(Function(x) x.ID = itm.Identity)
+                If rec Is Nothing Then Throw ex
                 rec.Name = itm.Name
                 rec.DocumentPath = itm.DocumentPath
                 rec.Template = itm.Template
