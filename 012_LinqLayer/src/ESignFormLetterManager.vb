@@ -47,6 +47,7 @@ Public Class ESignFormLetterManager
                 If newInfo Then Throw ex
                 dbCert = db.ESignatureFormLetters.FirstOrDefault(Function(x) x.ID = itm.Identity)
                 If dbCert Is Nothing Then Throw ex
+                dbCert.Name = itm.Name
                 itm.DataSource = dbCert
                 Utility.SubmitChanges(db)
             End Try
