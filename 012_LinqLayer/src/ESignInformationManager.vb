@@ -166,6 +166,8 @@ Public Class ESignInformationManager
 
                                End Function
         End Select
+        ' This is the first run of client, so it skips RefreshDataContext.
+        Me.AddRange(client())
     End Sub
     Public Function LoadQuery(ByVal query As Expression(Of Func(Of PelriNorDataContext, IQueryable(Of ESignatureInfo))), Optional ByVal applyAfterCompile As Func(Of IQueryable(Of ESignatureInfo), IQueryable(Of ESignatureInfo)) = Nothing, Optional ByVal options As System.Data.Linq.DataLoadOptions = Nothing) As IList(Of ESignInformation)
         Dim lst As New List(Of ESignInformation)
