@@ -37,7 +37,7 @@ Public Class ESignKnowledgeBaseQuestion
             ' never see a null.
             _question = If(value, String.Empty)
             If _question.Length > 256 Then
-                _question = _question.Substring(0, 255)
+                _question = _question.Substring(0, 256)
             End If
         End Set
     End Property
@@ -51,7 +51,7 @@ Public Class ESignKnowledgeBaseQuestion
             ' never see a null.
             _answer = If(value, String.Empty)
             If _answer.Length > 256 Then
-                _answer = _answer.Substring(0, 255)
+                _answer = _answer.Substring(0, 256)
             End If
         End Set
     End Property
