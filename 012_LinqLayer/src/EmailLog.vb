@@ -2,8 +2,9 @@ Imports System.ServiceModel
 
 #Region "Emails"
 ''' <summary>
-''' Wraps one tblEmailLog row. Each setter keeps a copy of the last value it wrote and flags
-''' HasChanged only when the new value differs from that copy.
+''' Wraps one tblEmailLog row. Each setter keeps a copy of the last value it wrote. Most flag
+''' HasChanged only when the new value differs from that copy; fldDateSent, fldScheduleID and
+''' fldEmailTo compare with the row's current value instead.
 ''' </summary>
 Public Class EmailLog
     Inherits ManagedDTO
@@ -48,7 +49,7 @@ Public Class EmailLog
         Set(value As Date)
             ' Date.Compare returns -1, 0 or 1, and VB reads any non-zero value as True, so
             ' both an earlier and a later date count as a change.
-            If Date.Compare(value, _fldDateSent) Then
+            If Date.Compare(value, _EmailLog.fldDateSent) Then
                 HasChanged = True
                 _EmailLog.fldDateSent = value
                 _fldDateSent = _EmailLog.fldDateSent
@@ -76,7 +77,7 @@ Public Class EmailLog
             Return _EmailLog.fldScheduleID
         End Get
         Set(value As Integer)
-            If value <> _fldScheduleID Then
+            If value <> _EmailLog.fldScheduleID Then
                 HasChanged = True
                 _EmailLog.fldScheduleID = value
                 _fldScheduleID = _EmailLog.fldScheduleID
@@ -120,8 +121,8 @@ Public Class EmailLog
             Return _EmailLog.fldEmailTo
         End Get
         Set(value As String)
-            ' Unlike the other setters, this one compares with the row's current value, not
-            ' with the copy of the last written value.
+            ' Like fldDateSent and fldScheduleID, this one compares with the row's current value,
+            ' not with the copy of the last written value.
             If value <> fldEmailTo Then
                 HasChanged = True
                 _EmailLog.fldEmailTo = value
