@@ -20,8 +20,11 @@ Public Class EmailManager
 
     Public Sub Delete(itm As Email) Implements IManagerObject(Of Email).Delete
         ' SubmitChanges here also writes any other pending changes in this context.
-        db.Emails.DeleteOnSubmit(itm.EmailTable)
-        db.SubmitChanges()
+        If itm.EmailID <> 0 Then
+            db.Emails.DeleteOnSubmit(itm.EmailTable)
+            db.SubmitChanges()
+        End If
+        Me.Remove(itm)
     End Sub
 
     Public Sub Save() Implements IManagerObject(Of Email).Save
