@@ -359,7 +359,7 @@ Public Class EmailTemplateManager
                             "Please log into the following link to view the Project:" & vbCrLf &
                             PORTALPROJECTDETAILSKEY
                     Case TemplateSection.Closing
-                        result = "Please visit " & PORTALWEBLINKKEY & " and log in to view your Payment."
+                        result = "Please visit " & PORTALWEBLINKKEY & " and log in to view your Project."
                 End Select
             Case TemplateTypes.PortalResetPassword
                 Select Case section
