@@ -105,6 +105,7 @@ Public Class EmployeeDeptRelationshipsManager
                     rel.Dispose()
                 Next
                 Me.Clear()
+                db.Dispose()
             End If
         End If
         Me.disposedValue = True
