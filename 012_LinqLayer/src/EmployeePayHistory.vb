@@ -152,6 +152,7 @@ Public Class EmployeePayHistoryManager
                 db.tblEmployeePayHistories.InsertOnSubmit(itm.EmployeePayHistoryTable)
             End If
             SubmitChanges(db)
+            itm.HasChanged = False
         End If
 
     End Sub
