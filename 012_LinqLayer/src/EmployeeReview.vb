@@ -584,6 +584,7 @@ Public Class EmployeeReviewManager
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                db.Dispose()
             End If
 
         End If
