@@ -82,13 +82,19 @@ Public Class ErrorDataItem
 
             ' The file is already deleted before any post, so a report whose post fails is not
             ' sent again.
+            Dim poster = wcfServiceClient
             For Each itm In GetUnhandledExceptions()
                 Try
-                    wcfServiceClient.PostErrorReport(companyName, machinename, userName, itm.ExceptionType, itm.Message, itm.StackTrace, itm.Assembly, itm.Version, itm.ErrorDate)
+                    poster.PostErrorReport(companyName, machinename, userName, itm.ExceptionType, itm.Message, itm.StackTrace, itm.Assembly, itm.Version, itm.ErrorDate)
                 Catch ex As Exception
                     'skip over
+                    If poster.State = System.ServiceModel.CommunicationState.Faulted Then
+                        poster.Abort()
+                        poster = New LinqLayer.MessageProxy.MessageProxySoapClient(GetBinding(), GetEndpoint())
+                    End If
                 End Try
             Next
+            If poster IsNot wcfServiceClient Then poster.Abort()
         End Using
 
     End Sub
@@ -101,7 +107,7 @@ Public Class ErrorDataItem
         'if it was sent, exit sub
         Dim regKey As String = "dbgSnd"
 
-        Dim regValue As String = RegistrySettings.GetRegistryValue(Of Boolean)(regKey, False)
+        Dim regValue As String = RegistrySettings.GetRegistryValue(Of Integer)(regKey, 0)
         Dim lastSent As Integer = 0
         If Not regValue.IsNullOrEmpty Then
             lastSent = Integer.Parse(regValue)
