@@ -34,10 +34,12 @@ Partial Public Class EventLocationManager
     Public Overrides Sub Save(ByVal Loc As EventLocation)
         ' An ID of 0 marks a row not yet in the database, so it is queued for insert before the
         ' submit.
-        If Loc.LocationID = 0 Then db.valTblLocations.InsertOnSubmit(Loc.LocationTable)
+        Dim isInsert As Boolean = (Loc.LocationID = 0)
+        If isInsert Then db.valTblLocations.InsertOnSubmit(Loc.LocationTable)
         SubmitChanges(db)
-        ' Added versus Modified is chosen by IsNew, not by the ID tested above.
-        If Loc.IsNew Then
+        Loc.HasChanged = False
+        ' Added versus Modified follows whether the row was queued for insert above.
+        If isInsert Then
             RaiseAdded(Loc)
         Else
             RaiseModified(Loc)
