@@ -103,6 +103,9 @@ Public Class EventStatusManager
     ' IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not disposedValue Then
+            If disposing Then
+                db.Dispose()
+            End If
         End If
         disposedValue = True
     End Sub
