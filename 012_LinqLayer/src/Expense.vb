@@ -38,13 +38,14 @@ Public Class ExpenseCodeManager
 
     End Sub
     Public Overrides Sub Save(Exp As ExpenseCode)
-        If Exp.ExpenseCodeID = 0 Then
+        Dim wasNew As Boolean = Exp.ExpenseCodeID = 0
+        If wasNew Then
             db.valTblTimeCardExpenseCodes.InsertOnSubmit(Exp.ExpenseCodeTable)
         End If
 
         SubmitChanges(db)
 
-        If (Exp.IsNew) Then
+        If (wasNew) Then
             RaiseAdded(Exp)
         Else
             RaiseModified(Exp)
@@ -90,8 +91,10 @@ Public Class ExpenseCodeManager
             Dim item = (From x In db.valTblTimeCardExpenseCodes
                         Where x.fldTCExpenseCodeID = expensecodeID
                         ).FirstOrDefault
-            result = New ExpenseCode(item)
-            Add(result)
+            If item IsNot Nothing Then
+                result = New ExpenseCode(item)
+                Add(result)
+            End If
         End If
         Return result
     End Function
