@@ -35,6 +35,10 @@ Public Class ExpenseLineItemManager
             Next
 
             Me.Clear()
+
+            If disposing AndAlso db IsNot Nothing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
