@@ -320,6 +320,7 @@ Public Class ProFileFilePathManager ' Collection
         If Not Me.disposedValue Then
             If disposing Then
                 ' free unmanaged resources when explicitly called
+                db.Dispose()
             End If
 
             ' release shared unmanaged resources
@@ -403,6 +404,7 @@ Public Class LacerteFilePathManager ' Collection
         If Not Me.disposedValue Then
             If disposing Then
                 ' free unmanaged resources when explicitly called
+                db.Dispose()
             End If
 
             ' release shared unmanaged resources
