@@ -15,7 +15,7 @@ Public Class FlashWindow
     <StructLayout(LayoutKind.Sequential)> _
     Private Structure FLASHWINFO
         Public cbSize As UInteger
-        Public hwnd As Int32
+        Public hwnd As IntPtr
         Public dwFlags As UInteger
         Public uCount As UInteger
         Public dwTimeOut As UInteger
