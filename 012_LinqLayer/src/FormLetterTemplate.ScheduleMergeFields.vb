@@ -32,7 +32,7 @@ Partial Public Class FormLetterTemplate
                         ' The difference of the two datetimes comes back as a Date, and only its
                         ' Hour and Minute parts are read. A 9:00 start and a 10:30 end give "1
                         ' Hours, 30 Minutes".
-                        Dim length As Date = Utility.nz(Utility.DLookup("fldScheduleEnd - fldScheduleBegin", "tblSchedule", "fldScheduleID = " & scheduleID), "")
+                        Dim length As Date = Utility.nz(Utility.DLookup("fldScheduleEnd - fldScheduleBegin", "tblSchedule", "fldScheduleID = " & scheduleID), Utility.NullDate)
                         newText = newText.Replace(lst.Key, String.Format("{0} Hours, {1} Minutes", length.Hour, length.Minute))
                     End If
                 Case 4
@@ -142,9 +142,9 @@ Partial Public Class FormLetterTemplate
                             ' fallback. The main contact's zip is borrowed only in that case, so a
                             ' city is never paired with another record's zip.
                             Dim isCTY As Boolean = (cty = "")
-                            If ln1 = "" Then ln1 = Utility.nz(Utility.DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
                             If ln2 = "" AndAlso ln1 = "" Then ln2 = Utility.nz(Utility.DLookup("fldAddressLine2", "tblContacts", "fldContactID = " & contactID), "")
                             If ln3 = "" AndAlso ln1 = "" Then ln3 = Utility.nz(Utility.DLookup("fldAddressLine3", "tblContacts", "fldContactID = " & contactID), "")
+                            If ln1 = "" Then ln1 = Utility.nz(Utility.DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
                             If cty = "" Then cty = Utility.nz(Utility.DLookup("fldCity", "tblContacts", "fldContactID = " & contactID), "")
                             ' The alternate table joins on fldStateID, while the main contact
                             ' table joins on fldState.
