@@ -14,6 +14,7 @@ Partial Public Class FormLetterTemplate
         Dim g As Graphics = Graphics.FromImage(staffSig)
 
         g.FillRectangle(Brushes.White, 0, 0, Scene.Width, Scene.Height)
+        g.Dispose()
         Return staffSig
     End Function
     ''' <summary>
@@ -143,7 +144,8 @@ Partial Public Class FormLetterTemplate
         g.DrawString(address, Font2, Brushes.Black, addressLoc.X, addressLoc.Y)
         g.DrawString(cityStateZip, Font2, Brushes.Black, cityStateLoc.X, cityStateLoc.Y)
 
-        ' The fonts are released here, but the returned bitmap belongs to the caller.
+        ' The graphics and fonts are released here, but the returned bitmap belongs to the caller.
+        g.Dispose()
         Font1.Dispose()
         Font2.Dispose()
         Return image1
@@ -181,6 +183,9 @@ Partial Public Class FormLetterTemplate
         g.DrawString(Line1, Font1, Brushes.Black, l1Loc.X, l1Loc.Y)
         g.DrawString(Line2, Font2, Brushes.Black, l2Loc.X, l2Loc.Y)
         g.DrawString(Line3, Font2, Brushes.Black, l3Loc.X, l3Loc.Y)
+        g.Dispose()
+        Font1.Dispose()
+        Font2.Dispose()
         Return staffSig
 
     End Function
