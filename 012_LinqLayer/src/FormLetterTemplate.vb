@@ -106,9 +106,10 @@ Partial Public Class FormLetterTemplate
     ''' </summary>
     ReadOnly Property LetterheadAsBytes As Byte()
         Get
-            ' Each read of LetterheadGraphic repeats the database lookup. This branch reads it
-            ' twice, once here and once in the Else branch.
-            If LetterheadGraphic Is Nothing Then
+            ' Each read of LetterheadGraphic repeats the database lookup, so it is read once
+            ' here and the result is reused in the Else branch.
+            Dim leGraphic As Drawing.Image = LetterheadGraphic
+            If leGraphic Is Nothing Then
                 Dim leImage As Drawing.Image = CreateLetterheadFromText()
                 Dim ms As New MemoryStream
                 leImage.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
@@ -118,7 +119,9 @@ Partial Public Class FormLetterTemplate
                 Return ms.ToArray()
             Else
                 Dim ms As New MemoryStream
-                LetterheadGraphic.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+                leGraphic.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+                leGraphic.Dispose()
+                LetterheadStream.Close()
                 Return ms.ToArray()
             End If
         End Get
@@ -238,8 +241,9 @@ Partial Public Class FormLetterTemplate
     End Property
 
     ''' <summary>
-    ''' Builds the sender address. In two-line mode it gives "12 Main St" + newline + "Suite 4"
-    ''' + newline + "Springfield, IL 62701". Otherwise it gives "12 Main St, Suite 4", with no
+    ''' Builds the sender address. In two-line mode it gives "12 Main St" + newline + "Suite 4",
+    ''' followed by newline + "Springfield, IL 62701" when PrintCityStZipInAddress is set.
+    ''' Otherwise it gives "12 Main St, Suite 4", with no
     ''' city line.
     ''' </summary>
     ReadOnly Property MyAddressString As String
@@ -249,7 +253,7 @@ Partial Public Class FormLetterTemplate
                 ' A Nothing MyAddress2 compares equal to "" in Visual Basic, so it is skipped
                 ' the same as an empty one.
                 If MyAddress2 <> "" Then returnval &= vbNewLine & MyAddress2
-                If PrintAddrLine2OnSecondLine Then returnval &= vbNewLine & MyCityStZipString
+                If PrintCityStZipInAddress Then returnval &= vbNewLine & MyCityStZipString
             Else
                 If MyAddress2 <> "" Then returnval &= ", " & MyAddress2
             End If
@@ -334,7 +338,7 @@ Partial Public Class FormLetterTemplate
             Dim returnval As String = Address1
             If PrintAddrLine2OnSecondLine Then
                 If Address2 <> "" Then returnval &= vbNewLine & Address2
-                If PrintAddrLine2OnSecondLine Then returnval &= vbNewLine & CityStZipString
+                If PrintCityStZipInAddress Then returnval &= vbNewLine & CityStZipString
             Else
                 If Address2 <> "" Then returnval &= ", " & Address2
             End If
@@ -444,7 +448,7 @@ Partial Public Class FormLetterTemplate
     End Function
 
     Private Function InsertFieldData(ByVal Contact As Contact, ByVal currentField As String) As String
-        Return ReplaceMergeField(currentField, 0, 0, True, 0, 0)
+        Return ReplaceMergeField(currentField, Contact.ContactID, 0, True, 0, 0)
     End Function
 
     ''' <summary>
