@@ -137,8 +137,11 @@ Public Class GLAccountManager
 
     ' IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
-        ' This class holds nothing to release. Dispose only records that it ran.
+        ' Releases the data context and its database connection, and records that it ran.
         If Not Me.disposedValue Then
+            If disposing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
