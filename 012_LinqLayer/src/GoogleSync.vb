@@ -71,11 +71,10 @@ Public Class GoogleSync
             Return _GoogleSync.fldEmployeeID
         End Get
         Set(value As System.Int32)
-            ' Compares against the value last set through this property, not the loaded one.
-            ' The backing field starts at its default (0 here), so the first assignment of a
-            ' different value marks the record changed even when it matches the database.
+            ' Compares against the value the wrapped row holds now, so only an assignment of a
+            ' different value marks the record changed.
             ' Every property below follows this pattern.
-            If value <> _fldEmployeeID Then
+            If value <> _GoogleSync.fldEmployeeID Then
                 HasChanged = True
                 _GoogleSync.fldEmployeeID = value
                 _fldEmployeeID = _GoogleSync.fldEmployeeID
@@ -90,7 +89,7 @@ Public Class GoogleSync
             Return _GoogleSync.fldContactSyncDate
         End Get
         Set(value As System.DateTime)
-            If value <> _fldContactSyncDate Then
+            If value <> _GoogleSync.fldContactSyncDate Then
                 HasChanged = True
                 _GoogleSync.fldContactSyncDate = value
                 _fldContactSyncDate = _GoogleSync.fldContactSyncDate
@@ -106,8 +105,8 @@ Public Class GoogleSync
         End Get
         Set(value As System.String)
             ' VB string comparison treats Nothing and "" as equal, so setting "" over a
-            ' never-set field does not mark a change.
-            If value <> _fldContactToken Then
+            ' Nothing value in the row does not mark a change.
+            If value <> _GoogleSync.fldContactToken Then
                 HasChanged = True
                 _GoogleSync.fldContactToken = value
                 _fldContactToken = _GoogleSync.fldContactToken
@@ -122,7 +121,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldContactCredential, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldContactCredential Then
+            If value <> _GoogleSync.fldContactCredential Then
                 HasChanged = True
                 _GoogleSync.fldContactCredential = value
                 _fldContactCredential = _GoogleSync.fldContactCredential
@@ -137,7 +136,7 @@ Public Class GoogleSync
             Return _GoogleSync.fldTaskSyncDate
         End Get
         Set(value As System.DateTime)
-            If value <> _fldTaskSyncDate Then
+            If value <> _GoogleSync.fldTaskSyncDate Then
                 HasChanged = True
                 _GoogleSync.fldTaskSyncDate = value
                 _fldTaskSyncDate = _GoogleSync.fldTaskSyncDate
@@ -152,7 +151,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldTaskToken, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldTaskToken Then
+            If value <> _GoogleSync.fldTaskToken Then
                 HasChanged = True
                 _GoogleSync.fldTaskToken = value
                 _fldTaskToken = _GoogleSync.fldTaskToken
@@ -167,7 +166,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldTaskCredential, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldTaskCredential Then
+            If value <> _GoogleSync.fldTaskCredential Then
                 HasChanged = True
                 _GoogleSync.fldTaskCredential = value
                 _fldTaskCredential = _GoogleSync.fldTaskCredential
@@ -182,7 +181,7 @@ Public Class GoogleSync
             Return _GoogleSync.fldCalendarSyncDate
         End Get
         Set(value As System.DateTime)
-            If value <> _fldCalendarSyncDate Then
+            If value <> _GoogleSync.fldCalendarSyncDate Then
                 HasChanged = True
                 _GoogleSync.fldCalendarSyncDate = value
                 _fldCalendarSyncDate = _GoogleSync.fldCalendarSyncDate
@@ -197,7 +196,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldCalendarToken, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldCalendarToken Then
+            If value <> _GoogleSync.fldCalendarToken Then
                 HasChanged = True
                 _GoogleSync.fldCalendarToken = value
                 _fldCalendarToken = _GoogleSync.fldCalendarToken
@@ -212,7 +211,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldCalendarCredential, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldCalendarCredential Then
+            If value <> _GoogleSync.fldCalendarCredential Then
                 HasChanged = True
                 _GoogleSync.fldCalendarCredential = value
                 _fldCalendarCredential = _GoogleSync.fldCalendarCredential
@@ -227,7 +226,7 @@ Public Class GoogleSync
             Return _GoogleSync.fldMailSyncDate
         End Get
         Set(value As System.DateTime)
-            If value <> _fldMailSyncDate Then
+            If value <> _GoogleSync.fldMailSyncDate Then
                 HasChanged = True
                 _GoogleSync.fldMailSyncDate = value
                 _fldMailSyncDate = _GoogleSync.fldMailSyncDate
@@ -242,7 +241,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldMailToken, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldMailToken Then
+            If value <> _GoogleSync.fldMailToken Then
                 HasChanged = True
                 _GoogleSync.fldMailToken = value
                 _fldMailToken = _GoogleSync.fldMailToken
@@ -257,7 +256,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldMailCredential, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldMailCredential Then
+            If value <> _GoogleSync.fldMailCredential Then
                 HasChanged = True
                 _GoogleSync.fldMailCredential = value
                 _fldMailCredential = _GoogleSync.fldMailCredential
@@ -287,7 +286,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldAccountContact, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldAccountContact Then
+            If value <> _GoogleSync.fldAccountContact Then
                 HasChanged = True
                 _GoogleSync.fldAccountContact = value
                 _fldAccountContact = _GoogleSync.fldAccountContact
@@ -302,7 +301,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldAccountTask, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldAccountTask Then
+            If value <> _GoogleSync.fldAccountTask Then
                 HasChanged = True
                 _GoogleSync.fldAccountTask = value
                 _fldAccountTask = _GoogleSync.fldAccountTask
@@ -317,7 +316,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldAccountCalendar, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldAccountCalendar Then
+            If value <> _GoogleSync.fldAccountCalendar Then
                 HasChanged = True
                 _GoogleSync.fldAccountCalendar = value
                 _fldAccountCalendar = _GoogleSync.fldAccountCalendar
@@ -332,7 +331,7 @@ Public Class GoogleSync
             Return CStr(Utility.nz(_GoogleSync.fldAccountMail, ""))
         End Get
         Set(value As System.String)
-            If value <> _fldAccountMail Then
+            If value <> _GoogleSync.fldAccountMail Then
                 HasChanged = True
                 _GoogleSync.fldAccountMail = value
                 _fldAccountMail = _GoogleSync.fldAccountMail
@@ -503,6 +502,7 @@ Public Class GoogleSyncManager
                 ' the original error is rethrown.
                 Dim existingItem = db.tblGoogleSyncs.FirstOrDefault(Function(x) x.ID = itm.Identity)
                 If existingItem Is Nothing Then Throw ex
+                CopyEdits(itm._GoogleSync, existingItem)
                 itm.DataSource = existingItem
                 Utility.SubmitChanges(db)
             End Try
@@ -519,6 +519,28 @@ Public Class GoogleSyncManager
 
         End If
 
+    End Sub
+
+    Private Shared Sub CopyEdits(source As tblGoogleSync, target As tblGoogleSync)
+        If source Is target Then Return
+        target.fldEmployeeID = source.fldEmployeeID
+        target.fldContactSyncDate = source.fldContactSyncDate
+        target.fldContactToken = source.fldContactToken
+        target.fldContactCredential = source.fldContactCredential
+        target.fldTaskSyncDate = source.fldTaskSyncDate
+        target.fldTaskToken = source.fldTaskToken
+        target.fldTaskCredential = source.fldTaskCredential
+        target.fldCalendarSyncDate = source.fldCalendarSyncDate
+        target.fldCalendarToken = source.fldCalendarToken
+        target.fldCalendarCredential = source.fldCalendarCredential
+        target.fldMailSyncDate = source.fldMailSyncDate
+        target.fldMailToken = source.fldMailToken
+        target.fldMailCredential = source.fldMailCredential
+        target.fldSettings = source.fldSettings
+        target.fldAccountContact = source.fldAccountContact
+        target.fldAccountTask = source.fldAccountTask
+        target.fldAccountCalendar = source.fldAccountCalendar
+        target.fldAccountMail = source.fldAccountMail
     End Sub
 
 #End Region
