@@ -108,9 +108,9 @@ Public Class Holidays
                 If Background Is Nothing Then
                     Return Nothing
                 End If
-                Using ms As New MemoryStream(Background)
-                    _img = Image.FromStream(ms)
-                End Using
+                ' The stream must stay open for as long as the image created from it is used.
+                Dim ms As New MemoryStream(Background)
+                _img = Image.FromStream(ms)
             End If
 
             Return _img
