@@ -147,6 +147,8 @@ Public MustInherit Class IAuditManager(Of T As Auditable)
             Case Else
                 ' Each table is looked up once per manager type. An empty contact column name is
                 ' cached too and never retried.
+                Dim contactCol As String = Nothing
+                Dim identity As String = Nothing
                 SyncLock cacheLock
                     If Not _contactCache.ContainsKey(Table) Then
                         _contactCache.Add(Table, GetContactColumn(Table))
@@ -154,12 +156,12 @@ Public MustInherit Class IAuditManager(Of T As Auditable)
                     If Not _identityCache.ContainsKey(Table) Then
                         _identityCache.Add(Table, GetIdentity(Table))
                     End If
+                    contactCol = _contactCache(Table)
+                    identity = _identityCache(Table)
                 End SyncLock
                 ' Any failure here, including a non-numeric ObjectID, is swallowed, and the record
                 ' is saved without a contact value.
                 Try
-                    Dim contactCol = _contactCache(Table)
-                    Dim identity = _identityCache(Table)
                     If Not contactCol.IsNullOrEmpty AndAlso Not identity.IsNullOrEmpty Then
                         au.CreateXML(contactCol, DLookup(contactCol, QuoteName(Table), String.Format("{0} = {1}", QuoteName(identity), SqlIdLiteral(ObjectID))), 0)
                     End If
