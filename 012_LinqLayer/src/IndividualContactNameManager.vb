@@ -39,7 +39,7 @@ Public Class IndividualContactNameManager
         ' the database.
         If c.ID = 0 Then
             'If the contact record is new, then insert it.
-            If c.Type = IndividualContactName.ContactType.Contact Then
+            If c.Type = IndividualContactName.ContactType.Contact OrElse c.Type = IndividualContactName.ContactType.Alternate Then
                 ' Doubling single quotes lets names with apostrophes form valid SQL string
                 ' literals.
                 Utility.RunSQL("INSERT INTO tblAltContacts (fldContactID,fldFirstName,fldLastName)" &
@@ -54,7 +54,7 @@ Public Class IndividualContactNameManager
                 If QueryCache.ContainsKey(c.ContactID) Then
                     QueryCache(c.ContactID).Add(c)
 
-                    QueryCache(c.ContactID).Sort(Function(a, b) If(a.Name < b.Name, -1, 0))
+                    QueryCache(c.ContactID).Sort(Function(a, b) If(a.Name < b.Name, -1, If(a.Name > b.Name, 1, 0)))
                 End If
             ElseIf c.Type = IndividualContactName.ContactType.Dependent Then
                 Utility.RunSQL("INSERT INTO tblFamilyInfo (fldContactID,fldFirstName,fldLastName,fldMiddleInitial)" &
@@ -65,7 +65,7 @@ Public Class IndividualContactNameManager
                 If QueryCache.ContainsKey(c.ContactID) Then
                     QueryCache(c.ContactID).Add(c)
 
-                    QueryCache(c.ContactID).Sort(Function(a, b) If(a.Name < b.Name, -1, 0))
+                    QueryCache(c.ContactID).Sort(Function(a, b) If(a.Name < b.Name, -1, If(a.Name > b.Name, 1, 0)))
                 End If
             End If
 
@@ -139,6 +139,7 @@ Public Class IndividualContactNameManager
             For Each cnt In contacts
                 Dim tmp As New IndividualContactName
                 tmp.ContactID = cnt.fldContactID
+                tmp.ID = cnt.fldContactID
                 tmp.Type = IndividualContactName.ContactType.Contact
                 ' nz turns null columns into empty strings so Trim and the blank-name check never
                 ' see Nothing.
@@ -173,6 +174,7 @@ Public Class IndividualContactNameManager
                 tmp.FirstName = Trim(CStr(nz(cnt.fldFirstName, "")))
                 tmp.LastName = Trim(CStr(nz(cnt.fldLastName, "")))
                 tmp.ContactID = CInt(cnt.fldContactID)
+                tmp.Initial = Trim(CStr(nz(cnt.fldMiddleInitial, "")))
                 tmp.ID = cnt.fldFamilyInfoID
                 tmp.Type = IndividualContactName.ContactType.Dependent
 
@@ -199,7 +201,7 @@ Public Class IndividualContactNameManager
 
         End If
 
-        Return Nothing
+        Return New IndividualContactNameManager
     End Function
 
     <Obsolete("Do not use this.", True)> Overloads Overrides Sub RefreshItem(itemID As Integer)
