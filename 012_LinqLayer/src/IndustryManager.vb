@@ -39,13 +39,14 @@ Public Class IndustryManager
     End Sub
 
     Public Overloads Overrides Sub Save(ind As Industry)
-        If ind.IndustryID = 0 Then
+        Dim wasInserted As Boolean = (ind.IndustryID = 0)
+        If wasInserted Then
             db.valTblIndustries.InsertOnSubmit(ind.IndustryTable)
         End If
         ' SubmitChanges writes every pending change in the shared context, not just this industry.
         Utility.SubmitChanges(db)
 
-        If ind.IsNew Then
+        If wasInserted Then
             RaiseAdded(ind)
         Else
             RaiseModified(ind)
