@@ -548,7 +548,7 @@ Partial Public Class InvLineItem
 
     Public Sub Delete()
         Using db As New PelriNorDataContext(GetSQLConnectionString(120))
-            Dim tcs = db.tblTimeCards.Where(Function(x) x.LineItemID = Me.LineItemID)
+            Dim tcs = db.tblTimeCards.Where(Function(x) x.LineItemID = Me.LineItemID AndAlso Me.LineItemID <> 0)
             For Each tc In tcs
                 tc.LineItemID = 0
                 ' Cards on a custom line keep their invoice ID and invoiced flag and are only
