@@ -106,6 +106,8 @@ Public Class InvLineItemArchiveManager
 
                 Me.Clear()
 
+                db.Dispose()
+
             End If
 
         End If
