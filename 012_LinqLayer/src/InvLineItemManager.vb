@@ -19,9 +19,9 @@ Public Class InvLineItemManager
 #Region " Constructors "
 
     ''' <summary>
-    ''' Loads the line items of every invoice. InvType stays 0 here, so SortItems does nothing, and
-    ''' PopulateSortOrder numbers the items in the order they were loaded. InvID also stays 0, so
-    ''' AddNew throws on a manager built this way.
+    ''' Loads the line items of every invoice. InvType stays 0 here, so SortItems does nothing. InvID
+    ''' also stays 0, so PopulateSortOrder leaves the stored orders as they are, and AddNew throws
+    ''' on a manager built this way.
     ''' </summary>
     Public Sub New()
         Dim lineItems = (From x As InvoiceLineItem In db.InvoiceLineItems Select x)
@@ -303,26 +303,19 @@ Public Class InvLineItemManager
             If InvType = InvoiceManager.InvoiceType.Date_Invoice Then
                 If InvDetailLevel = InvoiceManager.InvoiceDetailLevel.Summary_Detail Then
                     Sort(Function(x, y)
-                             Dim result As Integer = x.SortOrder.CompareTo(y.SortOrder)
-                             ' Stored orders are compared only when both items have one. A zero on
-                             ' either side makes service date decide, so unnumbered date lines
-                             ' fall in by date.
-                             If x.SortOrder = 0 OrElse y.SortOrder = 0 Then
-                                 result = 0
-                             End If
+                             ' Service date decides first and the stored order only breaks ties
+                             ' within a date, so unnumbered date lines fall in by date.
+                             Dim result As Integer = x.ServiceDate.CompareTo(y.ServiceDate)
                              If result = 0 Then
-                                 result = x.ServiceDate.CompareTo(y.ServiceDate)
+                                 result = x.SortOrder.CompareTo(y.SortOrder)
                              End If
                              Return result
                          End Function)
                 ElseIf InvDetailLevel = InvoiceManager.InvoiceDetailLevel.Full_Detail Then
                     Sort(Function(x, y)
-                             Dim result As Integer = x.SortOrder.CompareTo(y.SortOrder)
-                             If x.SortOrder = 0 OrElse y.SortOrder = 0 Then
-                                 result = 0
-                             End If
+                             Dim result As Integer = x.ServiceDate.CompareTo(y.ServiceDate)
                              If result = 0 Then
-                                 result = x.ServiceDate.CompareTo(y.ServiceDate)
+                                 result = x.SortOrder.CompareTo(y.SortOrder)
                              End If
                              If result = 0 AndAlso bPrintStaff Then
                                  result = empSortFunc(x.EmployeeID).CompareTo(empSortFunc(y.EmployeeID))
@@ -339,12 +332,9 @@ Public Class InvLineItemManager
                          End Function)
                 Else
                     Sort(Function(x, y)
-                             Dim result As Integer = x.SortOrder.CompareTo(y.SortOrder)
-                             If x.SortOrder = 0 OrElse y.SortOrder = 0 Then
-                                 result = 0
-                             End If
+                             Dim result As Integer = x.ServiceDate.CompareTo(y.ServiceDate)
                              If result = 0 Then
-                                 result = x.ServiceDate.CompareTo(y.ServiceDate)
+                                 result = x.SortOrder.CompareTo(y.SortOrder)
                              End If
                              If result = 0 AndAlso bPrintStaff Then
                                  result = empSortFunc(x.EmployeeID).CompareTo(empSortFunc(y.EmployeeID))
@@ -504,13 +494,14 @@ Public Class InvLineItemManager
 #Region " Private Methods "
 
     ''' <summary>
-    ''' Only runs when the list is non-empty and at least one item has a SortOrder of zero or less.
+    ''' Only runs for a manager bound to one invoice, when the list is non-empty and at least one
+    ''' item has a SortOrder of zero or less.
     ''' In that case it sorts the whole list and renumbers every item from 1, then saves them all,
     ''' so building a manager can write to the database. For example, stored orders 0, 2, 5 become
     ''' 1, 2, 3.
     ''' </summary>
     Private Sub PopulateSortOrder()
-        If Me.FirstOrDefault IsNot Nothing Then
+        If InvID <> 0 AndAlso Me.FirstOrDefault IsNot Nothing Then
             If Not Me.All(Function(x) x.SortOrder > 0) Then
                 SortItems()
                 Dim sort = 1
