@@ -11,7 +11,7 @@ Partial Public Class Invoice
         Dim lnm As New InvLineItemManager(InvoiceID)
         Using dc As New PelriNorDataContext(Utility.GetSQLConnectionString(120))
             ' Only billable time cards on this invoice are grouped, one group per employee and
-            ' work code. A group whose employee or work code is null throws at .Value below.
+            ' work code. A group whose employee or work code is null uses 0 for it below.
             Dim promlist = From tc In dc.tblTimeCards Where (tc.fldTimeCardBillable = True And tc.fldTimeCardInvoiceID = Me.InvoiceID) Group tc By empID = tc.fldTimeCardEmployeeID, wcID = tc.fldTimeCardWorkCodeID Into Group Select empID, wcID, wcGroup = Group
             ' This query is deferred, so Count and ToList below run the filter over lnm again. Any
             ' item with an employee, or with no project, is removed.
@@ -26,7 +26,7 @@ Partial Public Class Invoice
                 lnm.Delete(removelist.ToList)
             End If
             For Each grplist In promlist
-                Dim itm As InvLineItem = LineItemExistsForGroup(lnm, Function(li) li.EmployeeID = grplist.empID.Value And li.WorkCodeID = grplist.wcID.Value)
+                Dim itm As InvLineItem = LineItemExistsForGroup(lnm, Function(li) li.EmployeeID = nz(grplist.empID, 0) And li.WorkCodeID = nz(grplist.wcID, 0))
                 If itm IsNot Nothing Then
                     Dim tcm As New TimeCardManager(-1)
                     tcm.AddTimeCardsFromList((From tc In grplist.wcGroup Select tc.fldTimeCardID).ToList)
@@ -34,9 +34,9 @@ Partial Public Class Invoice
                     GetQtyAndAmount(itm, grplist.wcGroup)
                     itm.ServiceDate = Me.InvoiceDate
                     itm.ShowQuantity = True
-                    itm.EmployeeID = grplist.empID.Value
+                    itm.EmployeeID = nz(grplist.empID, 0)
                     itm.InvoiceID = Me.InvoiceID
-                    itm.WorkCodeID = grplist.wcID.Value
+                    itm.WorkCodeID = nz(grplist.wcID, 0)
                     itm.LineItemTypeID = InvoiceType.Date_Invoice
                     lnm.Save(itm)
                     tcm.Save()
@@ -47,11 +47,11 @@ Partial Public Class Invoice
                     GetQtyAndAmount(itm, grplist.wcGroup)
                     itm.ServiceDate = Me.InvoiceDate
                     itm.ShowQuantity = True
-                    itm.EmployeeID = grplist.empID.Value
+                    itm.EmployeeID = nz(grplist.empID, 0)
                     itm.InvoiceID = Me.InvoiceID
-                    itm.WorkCodeID = grplist.wcID.Value
+                    itm.WorkCodeID = nz(grplist.wcID, 0)
                     itm.LineItemTypeID = InvoiceType.Date_Invoice
-                    Dim wcldesc As String = Utility.GetWorkCodeLongDescription(grplist.wcID.Value)
+                    Dim wcldesc As String = Utility.GetWorkCodeLongDescription(nz(grplist.wcID, 0))
                     If DefaultLongWorkCodes Then
                         itm.Description = wcldesc
                     Else
