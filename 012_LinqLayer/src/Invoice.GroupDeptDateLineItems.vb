@@ -112,9 +112,8 @@ Partial Public Class Invoice
 
             For Each tCard As tblTimeCard In q
                 Dim tcEmpID = tCard.fldTimeCardEmployeeID
-                ' Every billable card needs an employee, because .Value fails when
-                ' fldTimeCardEmployeeID is null. The full-detail path uses 0 instead.
-                Dim tcEmpDeptID = Utility.GetEmployeeDepartment(tcEmpID.Value)
+                ' A card with no employee uses employee 0, as the full-detail path does.
+                Dim tcEmpDeptID = Utility.GetEmployeeDepartment(nz(tcEmpID, 0))
 
                 If groups.ContainsKey(tcEmpDeptID) Then
                     groups(tcEmpDeptID).Add(tCard.fldTimeCardID)
