@@ -69,7 +69,7 @@ Partial Public Class Invoice
                         'because there's no demarcation from non-anniversary to anniversary dates where
                         'non-anniversary dates are the result of invoice creation.
 
-                        PreviousBalanceEffectiveDate = PreviousMonth.Month & "/1/" & PreviousMonth.Year
+                        PreviousBalanceEffectiveDate = New Date(PreviousMonth.Year, PreviousMonth.Month, 1)
                 End Select
         End Select
         Return PreviousBalanceEffectiveDate
