@@ -289,9 +289,9 @@ Partial Public Class Invoice
         ' This enables the user to add expenses and mileage and see the new balance before they are saved.
         Dim expenseAmount As Double
         ' Calculate expense amount.
-        If Me.ExpenseOverride = 1 Then
-            ' Here only an ExpenseOverride of 1 sums billable items, and any other value uses
-            ' the override amount.
+        If Me.ExpenseOverride <> 2 Then
+            ' An ExpenseOverride of 2 uses the override amount, and any other value sums
+            ' billable items.
             expenseAmount = e.Where(Function(x) x.Billable).Sum(Function(x) Convert.ToDouble(x.Amount) + x.MarkupAmount) + m.Where(Function(x) x.Billable).Sum(Function(x) x.Amount)
         Else
             expenseAmount = Me.ExpenseOverrideAmount
@@ -370,7 +370,7 @@ Partial Public Class Invoice
                     NeedsValidate = True
                 Else
                     For Each tc In a
-                        If tc.Value <> b(tc.Key) Then NeedsValidate = True
+                        If Not b.ContainsKey(tc.Key) OrElse tc.Value <> b(tc.Key) Then NeedsValidate = True
                         If NeedsValidate Then Exit For
                     Next
                 End If
