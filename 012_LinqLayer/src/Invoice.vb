@@ -127,6 +127,7 @@ Partial Public Class Invoice
 			_mileageItems = Nothing
 			_TimeCards = Nothing
 			_TimeCardsBeforeEdit = Nothing
+			_lateCharges = Nothing
 		End Set
 	End Property
 
