@@ -69,6 +69,9 @@ Public Class InvoiceClosingManager
 
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
