@@ -176,6 +176,7 @@ Public Class InvoiceFlatRateManager
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If db IsNot Nothing Then db.Dispose()
             End If
 
         End If
