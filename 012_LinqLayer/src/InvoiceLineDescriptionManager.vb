@@ -280,6 +280,7 @@ Partial Public Class InvoiceLineDescriptionManager
         ' Repeat calls do nothing once disposedValue is set.
         If Not Me.disposedValue Then
             If disposing Then
+                db.Dispose()
             End If
         End If
         Me.disposedValue = True
