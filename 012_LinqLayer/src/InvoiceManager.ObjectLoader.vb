@@ -73,11 +73,11 @@ Partial Public Class InvoiceManager
                 FixNullDiscounts()
             End If
             InitialLoad = False
-            ' The ID list is matched against each invoice's status ID, and only invoices dated
-            ' strictly before startDate are returned.
+            ' The ID list is matched against each invoice's ID, and only invoices dated
+            ' from startDate to endDate inclusive are returned.
             Return (From x In db.tblInvoices
-                    Where invoiceIDList.Contains(CInt(x.fldInvoiceStatusID)) AndAlso
-                    x.fldInvoiceDate < startDate
+                    Where invoiceIDList.Contains(CInt(x.fldInvoiceID)) AndAlso
+                    x.fldInvoiceDate >= startDate AndAlso x.fldInvoiceDate <= endDate
                     Order By x.fldInvoiceDate
                     Select New Invoice(x, Me)).ToList
         End With
