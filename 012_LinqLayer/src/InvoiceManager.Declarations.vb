@@ -129,10 +129,8 @@ Partial Public Class InvoiceManager
                                    Select New Invoice(x, Me)).ToList
                 End If
             Catch ex As Exception
-                ' Any failure returns Nothing instead of a list, so callers must check for it. The
-                ' message is not kept.
-                Dim msg As String = ex.Message
-                Return Nothing
+                ' Any failure is passed on to the caller with its original stack trace.
+                Throw
             End Try
         End Get
         Set(ByVal value As List(Of Invoice))
