@@ -194,7 +194,7 @@ Partial Public Class InvoiceManager
         tCard.TotalTime = 0
         tCard.ProjectID = projectID
         ' The project's work code is used when it is nonzero, otherwise the description's default.
-        tCard.WorkCodeID = Utility.nz(If(pm(0).WorkCodeID = 0, Nothing, pm(0).WorkCodeID), pdm(0).DefaultWorkCodeID)
+        tCard.WorkCodeID = Utility.nz(If(pm(0).WorkCodeID = 0, Nothing, CObj(pm(0).WorkCodeID)), pdm(0).DefaultWorkCodeID)
         tCard.Billable = True
         tCard.Note = pdm(0).ExpenseTimeCardNote
         ' The card is saved before expense items are built against it, then saved again after they
@@ -288,11 +288,11 @@ Partial Public Class InvoiceManager
         If startDate IsNot Nothing Then
             Dim sDate = CDate(startDate)
             ' Both date bounds are inclusive, mirroring the in-memory filters.
-            defaultWhereSQL = defaultWhereSQL & " AND fldTimeCardDate >= '" & sDate.ToShortDateString & "' "
+            defaultWhereSQL = defaultWhereSQL & " AND fldTimeCardDate >= '" & sDate.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' "
         End If
         If endDate IsNot Nothing Then
             Dim eDate = CDate(endDate)
-            defaultWhereSQL = defaultWhereSQL & " AND fldTimeCardDate <= '" & eDate.ToShortDateString & "' "
+            defaultWhereSQL = defaultWhereSQL & " AND fldTimeCardDate <= '" & eDate.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' "
         End If
 
         Dim sql As String = companySQL & defaultSelectSQL & defaultWhereSQL & defaultGroupBySQL
@@ -442,7 +442,7 @@ Partial Public Class InvoiceManager
 
         ' Invoices with status 3, 4 or 5 dated on or before dtDate count as owed. When none match,
         ' the result is 0.
-        Dim TotalOwed As Double = Utility.nz(Utility.DLookup("SUM(fldInvoiceAmount + fldInvoiceDiscount + fldFinanceChargeAmount)", "tblInvoice", "( fldInvoiceStatusID = 3 OR fldInvoiceStatusID = 4 OR fldInvoiceStatusID = 5 ) AND fldInvoiceDate <= '" & dtDate & "' AND fldInvoiceContactID = " & ContactID), 0)
+        Dim TotalOwed As Double = Utility.nz(Utility.DLookup("SUM(fldInvoiceAmount + fldInvoiceDiscount + fldFinanceChargeAmount)", "tblInvoice", "( fldInvoiceStatusID = 3 OR fldInvoiceStatusID = 4 OR fldInvoiceStatusID = 5 ) AND fldInvoiceDate <= '" & dtDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND fldInvoiceContactID = " & ContactID), 0)
 
         Return TotalOwed
     End Function
@@ -453,7 +453,7 @@ Partial Public Class InvoiceManager
         Return Utility.nz(
             Utility.DLookup("SUM(pi.fldPIAmount)",
                             "tblPayment p join tblPaymentInvoice pi ON p.fldPaymentID = pi.fldPIPaymentID ",
-                            "p.fldPaymentContactID = " & contactID & " AND p.fldPaymentDate <= '" & dtDate & "'"), 0)
+                            "p.fldPaymentContactID = " & contactID & " AND p.fldPaymentDate <= '" & dtDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"), 0)
     End Function
 
 #End Region
