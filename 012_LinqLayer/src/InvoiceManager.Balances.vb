@@ -13,7 +13,7 @@ Partial Public Class InvoiceManager
         If LinqLayer.MyCompany.Cache(Utility.GetContactCompanyID(contactID)).MyCompany1.IncludeCredits = True Then
             ' Each payment counts only its unapplied part, for example a 100 payment with 60
             ' applied to invoices adds 40; payments dated after dtDate are left out.
-            credits = nz(DLookup("SUM(p.fldPaymentAmount - pi.Amount)",
+            credits = nz(DLookup("SUM(p.fldPaymentAmount - COALESCE(pi.Amount, 0))",
                                  "( SELECT fldPIPaymentID, SUM(fldPIAmount) as Amount FROM tblPaymentInvoice GROUP BY fldPIPaymentID ) as PI RIGHT JOIN tblPayment p ON pi.fldPIPaymentID = p.fldPaymentID",
                                 "p.fldPaymentContactID = " & contactID & " AND p.fldPaymentDate <= '" & dtDate & "'"), 0)
         End If
