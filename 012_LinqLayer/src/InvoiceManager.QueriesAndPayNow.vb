@@ -91,15 +91,15 @@ Partial Public Class InvoiceManager
         np.IsPayNow = True
         np.PaymentTypeID = GetPaymentTypeFromTransactionID(payNowPayment.transactionId)
         np.CheckCreditCardNumber = payNowPayment.confirmationNumber
+        ' np.PaymentID is read after this save as the key for the payment link.
+        pmMgr.Save(np)
+
         Using APXPayments As New APXPayments
             ' The synced flag uses the merchant ID from the first cached company record, not
             ' payNowPayment.merchantId.
             Dim MerchantId = MyCompany.Cache(0).MyCompany2.APXMerchantID
             APXPayments.SetTransactionSyncedFlag(payNowPayment.transactionId, MerchantId)
         End Using
-
-        ' np.PaymentID is read after this save as the key for the payment link.
-        pmMgr.Save(np)
         LogObjectTrace(Me, $"Created new payment with the following properties: {JsonConvert.SerializeObject(np)}")
 
         ' The payment itself is always saved. Only the invoice flag and the link are skipped
