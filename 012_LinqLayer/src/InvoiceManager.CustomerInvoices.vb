@@ -32,7 +32,7 @@ Partial Public Class InvoiceManager
         Else
             ' A null invoice type makes the Not-comparison Nothing, so these rows are excluded
             ' too, not kept as non-credit-memos.
-            Return (From x In db.tblInvoices Where If(x.fldInvoiceContactID = contactID And x.fldInvoiceStatusID <= InvoiceStatus.Partial_Paid And Not x.fldInvoiceTypeNewID = InvoiceType.Credit_Memo, False) Order By x.fldInvoiceDate Select New Invoice(x, Me)).ToList
+            Return (From x In db.tblInvoices Where If(x.fldInvoiceContactID = contactID And x.fldInvoiceStatusID = InvoiceStatus.Partial_Paid And Not x.fldInvoiceTypeNewID = InvoiceType.Credit_Memo, False) Order By x.fldInvoiceDate Select New Invoice(x, Me)).ToList
         End If
 
     End Function
@@ -52,9 +52,9 @@ Partial Public Class InvoiceManager
 
         If unpaidIncluded Then
             If creditMemoIncluded Then
-                Return (From x In db.tblInvoices Where If(x.fldInvoiceContactID = contactID And x.fldInvoiceStatusID <= InvoiceStatus.Partial_Paid And Not x.fldInvoiceTypeNewID = InvoiceType.Credit_Memo, False) Order By x.fldInvoiceDate Select New Invoice(x, Me)).ToList
-            Else
                 Return (From x In db.tblInvoices Where If(x.fldInvoiceContactID = contactID And x.fldInvoiceStatusID <= InvoiceStatus.Partial_Paid, False) Order By x.fldInvoiceDate Select New Invoice(x, Me)).ToList
+            Else
+                Return (From x In db.tblInvoices Where If(x.fldInvoiceContactID = contactID And x.fldInvoiceStatusID <= InvoiceStatus.Partial_Paid And Not x.fldInvoiceTypeNewID = InvoiceType.Credit_Memo, False) Order By x.fldInvoiceDate Select New Invoice(x, Me)).ToList
             End If
 
         Else
@@ -77,7 +77,7 @@ Partial Public Class InvoiceManager
         InitialLoad = False
 
 
-        Return (From x In db.tblInvoices Where If(x.fldInvoiceContactID = contactID And x.fldInvoiceStatusID = InvoiceStatus.Partial_Paid, False) Order By x.fldInvoiceDate Select New Invoice(x, Me)).ToList
+        Return (From x In db.tblInvoices Where If(x.fldInvoiceContactID = contactID And x.fldInvoiceStatusID <= InvoiceStatus.Partial_Paid, False) Order By x.fldInvoiceDate Select New Invoice(x, Me)).ToList
 
 
     End Function
