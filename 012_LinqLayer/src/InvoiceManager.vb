@@ -549,10 +549,11 @@ Return LoadInvoices(From x In db.tblInvoices Where x.fldInvoiceContactID = Conta
         ' Checks that the contact exists before any invoice is created. An unknown ContactID
         ' throws here, and nothing is added to the list.
         Dim cm As New ContactManager(ContactID, ContactManager.ID_Type.ContactID, -1)
-        If cm.Count = 0 Then Throw New Exception($"ContactID {ContactID} does not reference an actual contact")
+        Dim contactFound As Boolean = cm.Count > 0
         cm.Dispose()
+        If Not contactFound Then Throw New Exception($"ContactID {ContactID} does not reference an actual contact")
         Dim i As New Invoice(ContactID)
-        Add(i)
+        MyBase.Add(i)
         ' The invoice is saved once straight after Add, before the project expense time card is
         ' created and time cards are attached. It is saved again after every field is set.
         Save(i)
