@@ -171,7 +171,7 @@ Public Class InvoiceNumberRange
                 If invoiceNumber Then
                     Return invoiceNumber + 1 <= EndingNumber
                 Else
-                    Return BeginningNumber + 1 <= EndingNumber
+                    Return BeginningNumber <= EndingNumber
                 End If
             Else
                 Return True
