@@ -49,6 +49,7 @@ Public Class InvoiceNumberRangeManager
             Remove(itm)
             RemoveHandler itm.SelectedChanged, AddressOf CheckSelected
             RemoveHandler itm.RequestValidation, AddressOf ValidateEndRanges
+            If itm.SelectedRange AndAlso Count > 0 Then Me(0).SelectedRange = True
         Else
             If DisableUI = False Then
                 MsgBox("This item cannot be deleted because it contains invoices.", MsgBoxStyle.OkOnly, "Warning")
@@ -89,24 +90,30 @@ Public Class InvoiceNumberRangeManager
     End Function
 
     Public Sub Save()
-        For Each itm As InvoiceNumberRange In Me
+        For Each itm As InvoiceNumberRange In ToList()
             ValidateEndRanges(itm)
             If ItmUnneeded(itm) Then
                 'then it is not needed
-                If itm.RangeID <> 0 Then db.tblInvoiceNumberRanges.DeleteOnSubmit(itm.RangeTable)
+                If itm.RangeID <> 0 Then
+                    db.tblInvoiceNumberRanges.DeleteOnSubmit(itm.RangeTable)
+                    Remove(itm)
+                    If itm.SelectedRange AndAlso Count > 0 Then Me(0).SelectedRange = True
+                End If
             Else
                 If itm.RangeID = 0 Then db.tblInvoiceNumberRanges.InsertOnSubmit(itm.RangeTable)
             End If
         Next
         SubmitChanges(db)
-        OrderBy(Function(x) x.BeginningNumber)
+        Dim sorted As List(Of InvoiceNumberRange) = OrderBy(Function(x) x.BeginningNumber).ToList()
+        Clear()
+        AddRange(sorted)
     End Sub
 
     Public Sub ValidateEndRanges(itm As InvoiceNumberRange)
         'item needs an ending number when other ranges don't start before this one
-        If Where(Function(x) x.BeginningNumber >= itm.BeginningNumber).Count > 1 Then
+        If Where(Function(x) x.BeginningNumber > itm.BeginningNumber).Count > 0 Then
             If itm.EndingNumber Is Nothing Then
-                itm.EndingNumber = (From x In Where(Function(x) x.BeginningNumber >= itm.BeginningNumber) Order By x.BeginningNumber).First.BeginningNumber - 1
+                itm.EndingNumber = (From x In Where(Function(x) x.BeginningNumber > itm.BeginningNumber) Order By x.BeginningNumber).First.BeginningNumber - 1
             End If
         End If
 
