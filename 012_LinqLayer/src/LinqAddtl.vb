@@ -147,6 +147,9 @@ Public Class DeliveryMethodManager
     Private disposedValue As Boolean = False        ' To detect redundant calls
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing AndAlso db IsNot Nothing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
