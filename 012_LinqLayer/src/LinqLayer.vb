@@ -25,8 +25,8 @@ Partial Public Class ContactHistory
             Return Me._ContactHistoryTable
         End Get
         Set(value As ClientHistory)
-            ' Replacing the wrapped row always marks the wrapper changed, including the
-            ' assignment made by either constructor.
+            ' Replacing the wrapped row always marks the wrapper changed. The constructor that
+            ' wraps a loaded row clears the flag again.
             Me._ContactHistoryTable = value
             Me.HasChanged = True
         End Set
@@ -126,6 +126,7 @@ Partial Public Class ContactHistory
 
     Public Sub New(ContactHistory As ClientHistory)
         Me.ContactHistoryTable = ContactHistory
+        Me.HasChanged = False
     End Sub
 
     Public Overrides Property DataSource As Object
@@ -176,9 +177,10 @@ Partial Public Class ContactHistoryManager
     Public Overrides Sub Save(ch As ContactHistory)
         If CH.HasChanged Then
             ' An id of 0 means the row was never stored, so only then is an insert queued.
+            Dim isInsert As Boolean = CH.IsNew AndAlso CH.ClientHistoryID = 0
             If CH.ClientHistoryID = 0 Then db.ClientHistories.InsertOnSubmit(CH.ContactHistoryTable)
             SubmitChanges(db)
-            If CH.IsNew Then RaiseAdded(CH) Else RaiseModified(CH)
+            If isInsert Then RaiseAdded(CH) Else RaiseModified(CH)
         End If
     End Sub
 
@@ -323,12 +325,14 @@ Public Class ContactGroupManager
     End Sub
 
     Public Sub Delete(cg As ContactGroup) Implements IManagerObject(Of ContactGroup).Delete
+        If cg.ContactGroupID > 0 Then
         db.ContactGroups.DeleteOnSubmit(cg.ContactGroupsTable)
         ' The membership rows are deleted by a direct command that runs at once, outside the
         ' pending changes. They are gone before SubmitChanges removes the group row, even if
         ' that submit then fails. The {0} placeholder is sent as a query parameter.
         db.ExecuteCommand("DELETE FROM ContactGroupContact WHERE ContactGroupID = {0}", cg.ContactGroupID)
         SubmitChanges(db)
+        End If
         Remove(cg)
     End Sub
 
@@ -346,6 +350,7 @@ Public Class ContactGroupManager
                     cg.Dispose()
                 Next
                 Clear()
+                db.Dispose()
             End If
         End If
         Me.disposedValue = True
