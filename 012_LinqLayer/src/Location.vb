@@ -42,7 +42,7 @@ Public Class Location
 
     Public Property LocationColor() As Drawing.Color
         Get
-            Return Drawing.Color.FromArgb(nz(_LocationTable.fldScheduleColorNumber, 0), Drawing.Color.White)
+            Return Drawing.Color.FromArgb(nz(_LocationTable.fldScheduleColorNumber, Drawing.Color.White.ToArgb))
         End Get
         Set(ByVal obj As Drawing.Color)
             ' The full ARGB value is stored as one signed integer, so opaque red is stored as
