@@ -73,6 +73,7 @@ Public Class LocationManager
                 lc.Dispose()
             Next
             Me.Clear()
+            db.Dispose()
         End If
         Me.disposedValue = True
     End Sub
