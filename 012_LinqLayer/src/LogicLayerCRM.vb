@@ -122,7 +122,7 @@ Public Class VOIPSettingsManager
 
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
-
+            If disposing AndAlso db IsNot Nothing Then db.Dispose()
         End If
         Me.disposedValue = True
     End Sub
@@ -213,7 +213,7 @@ Public Class SilentDatabaseUpdate
         Catch ex As Exception
             HandleExceptionXML(ex)
         Finally
-            _update.Dispose()
+            If _update IsNot Nothing Then _update.Dispose()
 
         End Try
 
@@ -231,8 +231,8 @@ Public Class SilentDatabaseUpdate
         Dim indexAdds As Integer = _update.AddIndexes(curVer, updates)
 
         Try
-            ' Update queries and the version stamp run only when more than one row is pending.
-            If updatesToRun.Count > 1 Then
+            ' Update queries and the version stamp run only when at least one row is pending.
+            If updatesToRun.Count > 0 Then
                 Try
                     Dim queryUpdates As Integer = RunUpdateQueries(curVer, updates)
                     _update.UpdateVersionNumber(curVer, upVer, tableAdds, fieldAdds, valUpdates, queryUpdates, indexAdds)
@@ -255,7 +255,7 @@ Public Class SilentDatabaseUpdate
         Catch ex As Exception
             'throw exceptions as nececsary.  tableAdds() will throw expections because the table exists already
             'but it happens before any changes to the database, so there is no need to update the version.
-
+            Throw
         End Try
     End Sub
 
