@@ -38,6 +38,7 @@ Public Class MFAOptions
         Dim selOptions As List(Of MFAOptionModel) = StringToList(mfaOptions)
 
         For Each m As MFAOptionModel In selOptions
+            If m Is Nothing Then Continue For
             Dim s As String = GetValueFromProperty(m.PropertyName, contact)
             If s.IsNullOrEmpty = False Then
                 If m.Id = "textMessage" Then
