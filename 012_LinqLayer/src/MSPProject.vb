@@ -260,7 +260,7 @@ Public Class InvoiceFlatRate
 
             Else
                 ' shouldn't ever come here
-                DisplayedNextInvoiceDate = CurrentInvoiceDate.Value.Date
+                DisplayedNextInvoiceDate = CurrentInvoiceDate.GetValueOrDefault().Date
             End If
         End Get
     End Property
