@@ -114,7 +114,6 @@ Imports System.Data.SqlClient
                                     Remove(removedItm)
                                     removedItm.Dispose()
                                 Next
-                                lst.Clear()
                                 SuspendNotifications = False
 
                                 OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, lst))
@@ -256,12 +255,12 @@ Imports System.Data.SqlClient
         If Not reAdd Then
             ' The item stays put when its left neighbour is not greater and its right neighbour
             ' not smaller.
-            If itemIndex > 0 AndAlso SortBy.Compare(Me(itemIndex - 1), item) > 0 Then
+            If itemIndex > 0 AndAlso SortBy IsNot Nothing AndAlso SortBy.Compare(Me(itemIndex - 1), item) > 0 Then
                 reAdd = True
             End If
         End If
         If Not reAdd Then
-            If itemIndex < Me.Count - 1 AndAlso SortBy.Compare(Me(itemIndex + 1), item) < 0 Then
+            If itemIndex < Me.Count - 1 AndAlso SortBy IsNot Nothing AndAlso SortBy.Compare(Me(itemIndex + 1), item) < 0 Then
                 reAdd = True
             End If
         End If
@@ -291,6 +290,11 @@ Imports System.Data.SqlClient
                     index = Not index
                 End If
                 MyBase.Insert(index, item)
+            End If
+
+            ' An item that was not in the list has no Disposed handler yet.
+            If itemIndex = -1 Then
+                item.AddHandler_Disposed(ItemDisposedHandler)
             End If
 
             If raiseListRefreshEvent Then
@@ -442,9 +446,10 @@ Imports System.Data.SqlClient
         End Sub
         Public Overloads Function Equals(x As T, y As T) As Boolean Implements IEqualityComparer(Of T).Equals
             If (x Is Nothing) Xor (y Is Nothing) Then
-                If x IsNot Nothing OrElse y IsNot Nothing Then
-                    Return x.Identity = y.Identity
-                End If
+                Return False
+            End If
+            If x IsNot Nothing Then
+                Return x.Identity = y.Identity
             End If
             Return True
         End Function
