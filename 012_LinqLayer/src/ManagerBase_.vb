@@ -230,6 +230,7 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
       Dim prior As TEntity = MyBase.Item(index)
       MyBase.Item(index) = value
 
+      Me.RemoveHashItem(prior)
       Me.InsertHashItem(value)
 
       ' The item is bound to this manager so that SaveItem, RefreshData and DeleteItem reach it
@@ -260,7 +261,7 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
 
     MyBase.AddRange(collection)
 
-    OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, collection))
+    OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, collection.ToList()))
 
   End Sub
   Public Overridable Overloads Sub Add(ByVal item As TEntity)
@@ -301,13 +302,13 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
     Next
     MyBase.InsertRange(index, collection)
 
-    OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, collection, index))
+    OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Add, collection.ToList(), index))
 
   End Sub
 
   Public Overridable Overloads Sub Remove(ByVal item As TEntity)
 
-    MyBase.Remove(item)
+    If Not MyBase.Remove(item) Then Return
     Me.RemoveHashItem(item)
     OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, item, -1))
 
@@ -327,7 +328,7 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
 
     MyBase.RemoveAll(match)
 
-    OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, hlist.Except(Me)))
+    OnCollectionChanged(New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, hlist.Except(Me).ToList()))
 
     For Each itm As TEntity In hlist.Except(Me).ToList
       RemoveHashItem(itm)
@@ -418,7 +419,7 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
         Throw New ManagedItemOrphanedException(itm)
       Else
         Dim mdtm As ManagerBase(Of TEntity) = CType(wr2.Target, ManagerBase(Of TEntity))
-        If mdtm.disposedValue Then
+        If mdtm Is Nothing OrElse mdtm.disposedValue Then
           Throw New ManagedItemOrphanedException(itm)
         Else
           Return mdtm
@@ -453,7 +454,7 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
   Private Sub PostOrSendCallbackForMod(ByVal itm As TEntity)
 
     Me.RefreshItem(itm)
-    RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, itm))
+    RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Reset))
 
 
   End Sub
@@ -468,7 +469,6 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
   End Sub
   Private Sub PostOrSendCallbackForDelete(ByVal itm As TEntity)
     Me.Remove(itm)
-    RaiseEvent CollectionChanged(Me, New NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Replace, itm))
 
 
   End Sub
