@@ -23,7 +23,7 @@ Public Class MoreContacts
     Private Property _HomePhone As String = ""
     Private Property _MobilePhone As String = ""
     Private Property _Pager As String = ""
-    Private Property _StateID As Integer
+    Private Property _StateID As Integer? = 0
     Private Property _Title As String = ""
     Private Property _WorkPhone As String = ""
     Private Property _Zip As String = ""
@@ -243,18 +243,17 @@ Public Class MoreContacts
     Public Property SSN As String
 
     ''' <summary>
-    ''' The getter always returns a value, since the backing field is a plain Integer that starts at
-    ''' 0.
+    ''' The backing field starts at 0 and holds Nothing once a caller clears the state.
     ''' </summary>
     Public Property StateID As Integer?
         Get
             Return _StateID
         End Get
         Set(value As Integer?)
-            ' Comparing with a Nothing value yields Nothing, which If treats as False, so the
-            ' stored ID and flags stay as they were.
-            If _StateID <> value Then
-                _StateID = value.Value
+            ' Nullable.Equals treats two Nothing values as equal and Nothing against a value as
+            ' different, so clearing the state is recorded.
+            If Not Nullable.Equals(_StateID, value) Then
+                _StateID = value
                 HasChanged = True
                 NeedsSync = True
             End If
