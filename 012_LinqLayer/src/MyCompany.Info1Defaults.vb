@@ -744,7 +744,7 @@ Partial Public Class MyCompany
 
         Public Property InvoiceDefaultTotalLineDescExp As String
             Get
-                Return nz(_MyCompanyInfoTable.fldInvoiceDefaultTotalLineDescExp, 0)
+                Return nz(_MyCompanyInfoTable.fldInvoiceDefaultTotalLineDescExp, "")
             End Get
             Set(value As String)
                 _MyCompanyInfoTable.fldInvoiceDefaultTotalLineDescExp = value
