@@ -692,10 +692,13 @@ Partial Public Class MyCompany
 
 			Dim file As New IO.FileInfo(path)
 			Dim numBytes As Long = file.Length
-			Dim fs As IO.FileStream = New IO.FileStream(file.FullName, IO.FileMode.Open, IO.FileAccess.Read)
-			letterheadGraphic = (New IO.BinaryReader(fs)).ReadBytes(CInt(numBytes))
+			Using fs As IO.FileStream = New IO.FileStream(file.FullName, IO.FileMode.Open, IO.FileAccess.Read)
+				Using reader As New IO.BinaryReader(fs)
+					letterheadGraphic = reader.ReadBytes(CInt(numBytes))
+				End Using
+			End Using
 
-			Dim connection As New SqlConnection(Utility.GetSQLConnectionString(120))
+			Using connection As New SqlConnection(Utility.GetSQLConnectionString(120))
 			Dim sql As String = "UPDATE tblMyCompanyInfo SET fldLetterheadGraphic = @ImageData WHERE fldCompanyID = @CompanyID"
 
 			Dim cmd As New SqlCommand(sql, connection)
@@ -707,6 +710,7 @@ Partial Public Class MyCompany
 			connection.Open()
 			cmd.ExecuteNonQuery()
 			connection.Close()
+			End Using
 		End Sub
 
 
