@@ -594,8 +594,8 @@ Partial Public Class MyCompany
             End Get
             Set(value As Integer)
                 ' The setter writes and flags only when the value differs from what is stored. An
-                ' unset column compares as 0 here.
-                If value <> nz(_MyCompanyInfo2Table.NotUnprocessedPopupDays, 0) Then
+                ' unset column compares as 5 here, matching the getter's fallback.
+                If value <> nz(_MyCompanyInfo2Table.NotUnprocessedPopupDays, 5) Then
                     _MyCompanyInfo2Table.NotUnprocessedPopupDays = value
                     HasChanged = True
                 End If
@@ -633,9 +633,9 @@ Partial Public Class MyCompany
                 Return _MyCompanyInfo2Table.AutoSelectFirstBudgetMatch
             End Get
             Set(value As Boolean)
-                ' The stored side is nullable. The write happens only when both sides have a value
-                ' and differ, which normally holds after the getter has filled the column.
-                If value <> _MyCompanyInfo2Table.AutoSelectFirstBudgetMatch Then
+                ' The stored side is nullable. An unset column compares as False here, matching
+                ' the value the getter fills in.
+                If value <> nz(_MyCompanyInfo2Table.AutoSelectFirstBudgetMatch, False) Then
                     _MyCompanyInfo2Table.AutoSelectFirstBudgetMatch = value
                     HasChanged = True
                 End If
