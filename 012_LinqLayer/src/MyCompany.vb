@@ -64,8 +64,8 @@ Partial Public Class MyCompany
                         _staticObject(CompanyID).CacheDate = Date.Now
                     End If
                 End If
+                Return _staticObject(CompanyID).MyCompany
             End SyncLock
-            Return _staticObject(CompanyID).MyCompany
         End Get
     End Property
     ''' <summary>
@@ -286,8 +286,8 @@ Partial Public Class MyCompany
     Protected Overridable Sub Dispose(disposing As Boolean)
         ' Only the first call releases the wrappers and the data context. Later calls do nothing.
         If Not Me.disposedValue Then
-            MyCompany1.Dispose()
-            MyCompany2.Dispose()
+            If MyCompany1 IsNot Nothing Then MyCompany1.Dispose()
+            If MyCompany2 IsNot Nothing Then MyCompany2.Dispose()
             If db IsNot Nothing Then db.Dispose()
             db = Nothing
         End If
