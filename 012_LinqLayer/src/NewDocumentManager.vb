@@ -101,8 +101,10 @@ Public Class NewDocumentManager
 
                     Catch ex As Exception
 
+                        If db.GetChangeSet().Inserts.Contains(d.DocumentTable) Then db.tblDocuments.DeleteOnSubmit(d.DocumentTable)
                         If Not Utility.DisableUI Then MsgBox(ex.Message)
                         Utility.HandleExceptionXML(ex)
+                        Throw
 
                     End Try
 
@@ -115,8 +117,9 @@ Public Class NewDocumentManager
 
         Catch ex As Exception
 
-            ' Any failure above, including the failed move, still submits pending changes and logs
-            ' DOCUMENT_ADDED for d.DocumentID.
+            ' Pending changes are submitted and DOCUMENT_ADDED logged only while this document's insert
+            ' is still pending; the failure is then passed on to the caller.
+            If db.GetChangeSet().Inserts.Contains(d.DocumentTable) Then
             Try
 
                 Utility.SubmitChanges(db)
@@ -134,9 +137,12 @@ Public Class NewDocumentManager
             Catch ex2 As Exception
 
                 If Not Utility.DisableUI Then MsgBox(ex2.Message)
-                Utility.HandleExceptionXML(ex)
+                Utility.HandleExceptionXML(ex2)
 
             End Try
+            End If
+
+            Throw
 
         End Try
 
