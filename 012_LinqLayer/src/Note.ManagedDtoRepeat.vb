@@ -43,9 +43,9 @@ Partial Public Class Note
         End Get
         Set(value As ILockableManager(Of Note))
             ' Only a NoteManager is accepted, and any other ILockableManager fails the cast.
-            ' Assigning Nothing leaves the earlier binding in place.
+            ' Assigning Nothing removes the binding, so the note is editable again.
             manager = CType(value, NoteManager)
-            If manager IsNot Nothing Then Me.editableBinding = Function() manager.IsEditable
+            If manager IsNot Nothing Then Me.editableBinding = Function() manager.IsEditable Else Me.editableBinding = Nothing
         End Set
     End Property
     Public Overrides Property DataSource As Object
@@ -312,7 +312,7 @@ Partial Public Class Note
         End Get
         Set(ByVal value As Integer?)
             If Not Me.IsEditable Then Exit Property
-            If Me.TypeID <> value Then
+            If (value Is Nothing AndAlso Me._NotesTable.EventTypeID IsNot Nothing) OrElse Me.TypeID <> value Then
                 Me._NotesTable.EventTypeID = value
                 Me.HasChanged = True
                 RaiseEvent DataChanged(Me)
@@ -345,7 +345,7 @@ Partial Public Class Note
         End Get
         Set(ByVal value As Integer?)
             If Not Me.IsEditable Then Exit Property
-            If Me.ActivityListEmployeeID <> value Then
+            If (value Is Nothing AndAlso Me._NotesTable.ActivityListEmployeeID IsNot Nothing) OrElse Me.ActivityListEmployeeID <> value Then
                 Me._NotesTable.ActivityListEmployeeID = value
                 Me.HasChanged = True
             End If
