@@ -77,8 +77,10 @@ Partial Public Class Note : Inherits Auditable : Implements ICalendarEvent, ILoc
             If _HasChanged = value Then Exit Property
             _HasChanged = value
             ' These go through setters that check IsEditable, so a locked note is not stamped.
-            ModifiedBy = My.MyNamespace.EmployeeID
-            ModifiedDate = Date.Now
+            If value Then
+                ModifiedBy = My.MyNamespace.EmployeeID
+                ModifiedDate = Date.Now
+            End If
             If Not value Then
                 ChangeSeverity = SeverityLevel.None
             Else
