@@ -59,7 +59,7 @@ Public Class Note : Inherits LinqLayer.Auditable
             ' Editability follows the manager. Assigning Nothing leaves the previous binding in
             ' place.
             manager = value
-            If manager IsNot Nothing Then editableBinding = Function() manager.IsEditable
+            If manager IsNot Nothing Then editableBinding = Function() manager Is Nothing OrElse manager.IsEditable
         End Set
     End Property
     Public Overrides Property DataSource As Object
