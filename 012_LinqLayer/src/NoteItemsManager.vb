@@ -288,7 +288,7 @@ Public Class NoteItemsManager
 
             Case "Schedule"
 
-                Dim sm As New ScheduleManager(empID, conID)
+                Dim sm As New ScheduleManager(conID, ScheduleManager.ID_Type.ContactID)
 
                 For Each s In sm
                     If itm.ID = s.AppointmentID Then
@@ -327,11 +327,13 @@ Public Class NoteItemsManager
                 For Each p In prm
                     If itm.ID = p.ProjectID Then
                         Dim pnm As New ProjectNotesManager(p.ProjectID)
-                        For Each n In pnm
+                        Dim idx As Integer = Me.FindAll(Function(x) x.Type = "Project" AndAlso x.ID = itm.ID).IndexOf(itm)
+                        If idx >= 0 AndAlso idx < pnm.Count Then
+                            Dim n = pnm(idx)
                             n.Text = itm.Note
                             n.Subject = itm.Subject
                             pnm.Save(n)
-                        Next
+                        End If
                     End If
                 Next
             Case "TimeCard"
@@ -358,6 +360,7 @@ Public Class NoteItemsManager
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If db IsNot Nothing Then db.Dispose()
             End If
         End If
         Me.disposedValue = True
