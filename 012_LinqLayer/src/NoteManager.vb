@@ -131,7 +131,7 @@ Partial Public Class NoteManager
                        Return New List(Of Note)
                    End If
           Select Case idType
-             Case ID_Type.NoteID
+             Case ID_Type.NoteID, ID_Type.AppointmentID
                 ' A completed value of True applies no Completed filter and returns all notes.
                 ' False returns only notes whose Completed is False.
                 if completed then
