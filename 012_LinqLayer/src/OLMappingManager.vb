@@ -62,6 +62,8 @@ Public Class OLMappingManager
 
             db.OLMappings.InsertOnSubmit(map)
 
+            If Not Me.Contains(map) Then Me.Add(map)
+
         End If
 
         Utility.SubmitChanges(db)
@@ -90,6 +92,7 @@ Public Class OLMappingManager
         If Not Me.disposedValue Then
             If disposing Then
 
+                db.Dispose()
 
             End If
 
