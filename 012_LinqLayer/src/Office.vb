@@ -7,7 +7,7 @@ Public Class Offices
     Public Sub New()
         Using dt As DataTable = ScalarConnection.DTable("SELECT fldCompanyID, fldOffice FROM tblMyCompanyInfo")
             For Each dr As DataRow In dt.Rows
-                Me.Add(New Office With {.CompanyID = nz(dr(0), 0), .Name = nz(dr(1), 0)})
+                Me.Add(New Office With {.CompanyID = nz(dr(0), 0), .Name = nz(dr(1), "")})
             Next
         End Using
     End Sub
