@@ -105,17 +105,19 @@ Public Module OtpXMLSerializer
 
                 Dim ObjSerializer As Serialization.XmlSerializer
                 Dim objtype = obj.GetType
-                If XmlSerializerDicitonary.ContainsKey(objtype) Then
-                    ObjSerializer = XmlSerializerDicitonary(objtype)
-                Else
-                    ObjSerializer = New Serialization.XmlSerializer(objtype) 'A new contract is created
-                    XmlSerializerDicitonary.Add(objtype, ObjSerializer)
-                End If
+                SyncLock IOLock
+                    If XmlSerializerDicitonary.ContainsKey(objtype) Then
+                        ObjSerializer = XmlSerializerDicitonary(objtype)
+                    Else
+                        ObjSerializer = New Serialization.XmlSerializer(objtype) 'A new contract is created
+                        XmlSerializerDicitonary.Add(objtype, ObjSerializer)
+                    End If
+                End SyncLock
                 ObjSerializer.Serialize(w, obj, ns)
             End Using
             ' The writer has been disposed by this point, so all XML is flushed and ToArray reads
             ' the full buffer.
-            Return System.Text.Encoding.Default.GetString(mstream.ToArray) 'ascii may encounter the odd special char.
+            Return System.Text.Encoding.UTF8.GetString(mstream.ToArray) 'ascii may encounter the odd special char.
         End Using
 
     End Function
@@ -131,14 +133,16 @@ Public Module OtpXMLSerializer
 
         Dim ObjSerializer As Serialization.XmlSerializer
         Dim objtype = GetType(T)
-        If XmlSerializerDicitonary.ContainsKey(objtype) Then
-            ObjSerializer = XmlSerializerDicitonary(objtype)
-        Else
-            ' Shares the cache with the file methods, so a type first used by SaveXml or LoadXml
-            ' with extra Types keeps them here.
-            ObjSerializer = New Serialization.XmlSerializer(objtype) 'A new contract is created
-            XmlSerializerDicitonary.Add(objtype, ObjSerializer)
-        End If
+        SyncLock IOLock
+            If XmlSerializerDicitonary.ContainsKey(objtype) Then
+                ObjSerializer = XmlSerializerDicitonary(objtype)
+            Else
+                ' Shares the cache with the file methods, so a type first used by SaveXml or LoadXml
+                ' with extra Types keeps them here.
+                ObjSerializer = New Serialization.XmlSerializer(objtype) 'A new contract is created
+                XmlSerializerDicitonary.Add(objtype, ObjSerializer)
+            End If
+        End SyncLock
         Using Reader As New StringReader(xmlString)
             Return ObjSerializer.Deserialize(Reader)
 
