@@ -30,6 +30,7 @@ Public Class PayPeriodManager
                 itm.Dispose()
             Next
             Me.Clear()
+            db.Dispose()
         End If
         Me.disposedValue = True
     End Sub
