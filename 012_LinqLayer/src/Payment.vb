@@ -72,11 +72,13 @@ Public Class Payment
             ' its applications to the old contact's invoices are lost. Setting the same value
             ' leaves them untouched.
             If ContactID <> value Then
-                Dim pmgr As New PaymentInvoiceManager(PaymentID, PaymentInvoiceManager.IDType.PaymentID, False)
-                For Each pi As PaymentInvoice In pmgr.ToList()
-                    pmgr.Delete(pi)
-                Next
+                Using pmgr As New PaymentInvoiceManager(PaymentID, PaymentInvoiceManager.IDType.PaymentID, False)
+                    For Each pi As PaymentInvoice In pmgr.ToList()
+                        pmgr.Delete(pi)
+                    Next
+                End Using
                 PaymentTable.fldPaymentContactID = New Nullable(Of Integer)(value)
+                _contactObject = Nothing
             End If
 
 
@@ -128,7 +130,10 @@ Public Class Payment
             Return CInt(nz(PaymentTable.fldPaymentTypeID, 0))
         End Get
         Set(ByVal value As Integer)
-            If PaymentTypeID <> value Then PaymentTable.fldPaymentTypeID = value
+            If PaymentTypeID <> value Then
+                PaymentTable.fldPaymentTypeID = value
+                _paymentObject = Nothing
+            End If
         End Set
     End Property
 
@@ -431,7 +436,7 @@ Public Class Payment
             ' an invoice are skipped.
             If IsDebitMemo = False Then
                 For Each pi As tblPaymentInvoice In PaymentTable.tblPaymentInvoices
-                    If (pi.fldPIAmount = 0).GetValueOrDefault() = False AndAlso pi.tblInvoice IsNot Nothing AndAlso s.Contains(pi.tblInvoice.fldInvoiceNumber.ToString) = False Then
+                    If (pi.fldPIAmount = 0).GetValueOrDefault() = False AndAlso pi.tblInvoice IsNot Nothing AndAlso s.Split({", "}, StringSplitOptions.None).Contains(pi.tblInvoice.fldInvoiceNumber.ToString) = False Then
                         If s <> "" Then s &= ", "
                         s &= pi.tblInvoice.fldInvoiceNumber.ToString
                     End If
@@ -439,11 +444,12 @@ Public Class Payment
             Else
                 ' For a debit memo it lists the IDs of the payments the memo is applied to, not
                 ' invoice numbers.
-                Dim pmgr As New PaymentInvoiceManager(PaymentID, PaymentInvoiceManager.IDType.DebitMemo, False)
-                For Each pi As PaymentInvoice In pmgr
-                    If s <> "" Then s &= ", "
-                    s &= pi.PIPaymentID.ToString
-                Next
+                Using pmgr As New PaymentInvoiceManager(PaymentID, PaymentInvoiceManager.IDType.DebitMemo, False)
+                    For Each pi As PaymentInvoice In pmgr
+                        If s <> "" Then s &= ", "
+                        s &= pi.PIPaymentID.ToString
+                    Next
+                End Using
             End If
 
             Return s
