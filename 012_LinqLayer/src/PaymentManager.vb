@@ -327,7 +327,6 @@ Public Class PaymentManager
 
     Public Overrides Sub RefreshItem(itm As Payment)
         db.Refresh(Data.Linq.RefreshMode.OverwriteCurrentValues, itm.PaymentTable)
-        Utility.SubmitChanges(db)
     End Sub
 
     Public Class LimitedPaymentObject
@@ -586,7 +585,7 @@ Public Class PaymentManager
             ElseIf y Is Nothing Then
                 Return -1
             Else
-                Return x.Amount.CompareTo(y.Amount) * -1
+                Return x.Deposited.CompareTo(y.Deposited) * -1
             End If
         End Function
     End Class
@@ -610,7 +609,7 @@ Public Class PaymentManager
             ElseIf y Is Nothing Then
                 Return -1
             Else
-                Return x.Amount.CompareTo(y.Amount) * -1
+                Return x.AppliedAmount.CompareTo(y.AppliedAmount) * -1
             End If
         End Function
     End Class
@@ -634,7 +633,7 @@ Public Class PaymentManager
             ElseIf y Is Nothing Then
                 Return -1
             Else
-                Return x.Amount.CompareTo(y.Amount) * -1
+                Return x.UnappliedAmount.CompareTo(y.UnappliedAmount) * -1
             End If
         End Function
     End Class
@@ -658,7 +657,7 @@ Public Class PaymentManager
             ElseIf y Is Nothing Then
                 Return -1
             Else
-                Return x.Amount.CompareTo(y.Amount) * -1
+                Return x.PaymentTypeString.CompareTo(y.PaymentTypeString) * -1
             End If
         End Function
     End Class
@@ -682,7 +681,7 @@ Public Class PaymentManager
             ElseIf y Is Nothing Then
                 Return -1
             Else
-                Return x.Amount.CompareTo(y.Amount) * -1
+                Return x.PaidInvoices.CompareTo(y.PaidInvoices) * -1
             End If
         End Function
     End Class
@@ -706,7 +705,7 @@ Public Class PaymentManager
             ElseIf y Is Nothing Then
                 Return -1
             Else
-                Return x.Amount.CompareTo(y.Amount) * -1
+                Return x.PaymentTypeDescription.CompareTo(y.PaymentTypeDescription) * -1
             End If
         End Function
     End Class
