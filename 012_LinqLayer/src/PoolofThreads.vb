@@ -32,7 +32,7 @@ Public Class PoolOfThreads
         End If
         ' Stopped and aborted threads are pruned. Unstarted threads also report IsAlive false but
         ' are kept, so they can still be started.
-        Threads.RemoveAll(Function(x) x.IsAlive = False AndAlso (x.ThreadState = ThreadState.Stopped Or x.ThreadState = ThreadState.Aborted))
+        Threads.RemoveAll(Function(x) x.IsAlive = False AndAlso (x.ThreadState.HasFlag(ThreadState.Stopped) OrElse x.ThreadState.HasFlag(ThreadState.Aborted)))
         th = New Thread(ts)
         ' Background threads do not keep the process alive on exit.
         th.IsBackground = True
@@ -53,7 +53,7 @@ Public Class PoolOfThreads
             Threads.Remove(th)
             th = Nothing
         End If
-        Threads.RemoveAll(Function(x) x.IsAlive = False AndAlso (x.ThreadState = ThreadState.Stopped Or x.ThreadState = ThreadState.Aborted))
+        Threads.RemoveAll(Function(x) x.IsAlive = False AndAlso (x.ThreadState.HasFlag(ThreadState.Stopped) OrElse x.ThreadState.HasFlag(ThreadState.Aborted)))
         th = New Thread(ts)
         th.IsBackground = True
         th.Name = ThreadName
