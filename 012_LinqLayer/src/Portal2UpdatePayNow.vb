@@ -39,6 +39,7 @@ Public Class Portal2UpdatePayNow
             apiAuthToken = If(resp?.Token, String.Empty)
         Catch ex As Exception
             ' Any failure leaves the token empty instead of throwing.
+            HandleExceptionXML(ex)
             apiAuthToken = String.Empty
         End Try
     End Sub
