@@ -25,7 +25,7 @@ Public Class PortalPasswordChangedTemplateGenerator
                        Throw New MissingFieldException("The password key needs to be set to use ReplacePortalPassword")
                    End If
 
-                   Return s.Replace(EmailTemplateManager.PORTALPASSWORDKEY, templateData("password"))
+                   Return s.Replace(EmailTemplateManager.PORTALPASSWORDKEY, If(forHTML, System.Net.WebUtility.HtmlEncode(templateData("password")), templateData("password")))
                End Function
     End Function
 End Class
