@@ -151,6 +151,9 @@ Public Module PortalPaymentUtility
                     End If
 
                 End Using
+                If SelectedPortalPayment.Applications.Any(Function(a) Not OTInvoicesLinkedToPortalPayment.Any(Function(x) If(SelectedPortalPayment.IsPortal2Payment, x.Portal2ID, x.PortalID) = a.InvoiceId)) Then
+                    Throw New InvalidOperationException("A portal application has no matching invoice.")
+                End If
                 ' The payment is saved first so that o.PaymentID exists for the allocations below.
                 m.Save(o)
 
@@ -260,16 +263,16 @@ Public Module PortalPaymentUtility
             For Each np In NewContactPayments
 
                 Dim tmp = New PaymentInfo
-                ' There is one entry per application, so an invoice that is not found gives a
-                ' Nothing entry.
-                tmp.OTInvoicesLinkedToPortalPayment = (From x In np.Applications Select GetInvoiceFromPortalID(np.IsPortal2Payment, x.InvoiceId)).ToList
+                ' There is one entry per application whose invoice is found; an invoice that is
+                ' not found is left out.
+                tmp.OTInvoicesLinkedToPortalPayment = (From x In np.Applications Select inv = GetInvoiceFromPortalID(np.IsPortal2Payment, x.InvoiceId) Where inv IsNot Nothing Select inv).ToList
                 Dim ContactInfo As Contact
                 If PassedInContact IsNot Nothing Then
                     ContactInfo = PassedInContact
                 Else
                     ' Without a passed contact, the contact is taken from the first linked
-                    ' invoice.
-                    ContactInfo = tmp.OTInvoicesLinkedToPortalPayment(0).ContactObject
+                    ' invoice, or is Nothing when there is no linked invoice.
+                    ContactInfo = tmp.OTInvoicesLinkedToPortalPayment.FirstOrDefault()?.ContactObject
                 End If
                 tmp.PortalPayment = np
                 tmp.PortalPaymentCreatedDate = Format(np.CreatedAt, "MM/dd/yyyy")
@@ -277,7 +280,7 @@ Public Module PortalPaymentUtility
                 ' With account numbers shown, an account "A17" gives "A17-" followed by the full
                 ' name; an empty account number gives the name alone.
                 tmp.PortalPaymentContactAccountNumberCompanyName = If(RegistrySettings.ShowAccountNumber,
-                                                                            $"{If(ContactInfo.AccountNumber <> String.Empty, $"{ContactInfo.AccountNumber}-", "")}{ContactInfo.FullName}", ContactInfo.FullName)
+                                                                            $"{If(ContactInfo?.AccountNumber <> String.Empty, $"{ContactInfo?.AccountNumber}-", "")}{ContactInfo?.FullName}", ContactInfo?.FullName)
 
                 tmp.PortalPaymentAmount = CDbl(Math.Round(np.Amount, 2))
                 tmp.PortalPaymentAmountString = tmp.PortalPaymentAmount.ToString("c2")
