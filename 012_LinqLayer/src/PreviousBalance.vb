@@ -152,7 +152,7 @@ Public Class PreviousBalance
         ' PriorInvoiceExists stays False.
         Try
             rowCounter = 0
-            Using dt As DataTable = ScalarConnection.DTable(SQL, New SqlParameter("@CurrentInvoiceDate", CStr(CurrentInvoiceDate)), New SqlParameter("@CurrentInvoiceID", _CurrentInvoiceID), New SqlParameter("@ContactID", ContactID))
+            Using dt As DataTable = ScalarConnection.DTable(SQL, New SqlParameter("@CurrentInvoiceDate", ToSQLLongDateFormat(CurrentInvoiceDate)), New SqlParameter("@CurrentInvoiceID", _CurrentInvoiceID), New SqlParameter("@ContactID", ContactID))
                 For Each dr As DataRow In dt.Rows
                     rowCounter += 1
                     If rowCounter = 1 Then
@@ -331,7 +331,10 @@ Public Class PreviousBalance
         Dim strPaymentIDs As String = "", Ct1, Ct2 As String
         Ct1 = CStr(GetInvoicePaymentIDs(_CurrentInvoiceID))
         Ct2 = CStr(GetPaymentIDsToFirstPriorInvoiceOnOrAfter(EffectivePriorDate))
-        Ct2 = Ct2 & CStr(GetPaymentIDsToOtherPriorInvoicesOnOrAfter(EffectivePriorDate))
+        Dim Ct3 As String = CStr(GetPaymentIDsToOtherPriorInvoicesOnOrAfter(EffectivePriorDate))
+        If Ct2 > "" And Ct3 > "" Then Ct2 = Ct2 & ", "
+        Ct2 = Ct2 & Ct3
+        If Ct1 > "" And Ct2 > "" Then Ct1 = Ct1 & ", "
         strPaymentIDs = Ct1 & Ct2
         Return strPaymentIDs
 
