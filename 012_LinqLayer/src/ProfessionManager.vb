@@ -44,6 +44,7 @@ Partial Public Class ProfessionManager
         Else
             RaiseModified(Prof)
         End If
+        Prof.IsNew = False
     End Sub
     Public Overloads Overrides Sub Delete(ByVal Prof As Profession)
         If Prof.ProfessionID <> 0 Then
@@ -66,7 +67,7 @@ Partial Public Class ProfessionManager
         End If
 
         Dim list = (From x In db.valTblProfessions
-                    Where x.fldCurrent = Current
+                    Where (Not Current) OrElse x.fldCurrent
                     Order By x.fldProfession
                     Select x)
         For Each itm In list
