@@ -55,6 +55,9 @@ Public Class ProgressBillHeadingManager : Inherits List(Of ProgressBillHeading) 
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
