@@ -4,7 +4,7 @@ Public Class ProgressForm
     ''' </summary>
     Public Sub StartUpdateProgress(ByVal caption As String, ByVal maximum As Integer, ByVal value As Integer, Optional ByVal showPercent As Boolean = False, Optional ByVal showTime As Boolean = True)
         Dim args() As Object = {caption, maximum, value, showPercent, showTime}
-        If Not Me.Visible Then
+        If Not Me.Visible AndAlso Not progressBar.InvokeRequired Then
             Me.Show()
         End If
         If progressBar.InvokeRequired Then
