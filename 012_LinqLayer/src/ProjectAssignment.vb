@@ -296,7 +296,7 @@ Partial Public Class ProjectAssignment
     End Property
     Public Property BeginTimeString As String
         Get
-            Dim t As DateTime = Nz(_AssignmentTable.fldStatusBeginDate, NullDate)
+            Dim t As DateTime = Nz(_AssignmentTable.fldStatusBeginTime, NullDate)
             If t = NullDate Then Return ""
             Return t.ToShortTimeString
         End Get
@@ -306,6 +306,7 @@ Partial Public Class ProjectAssignment
                     If BeginDate IsNot Nothing Then
                         BeginDate = CType(BeginDate, Date?).Value.Date
                     End If
+                    BeginTime = Nothing
                 Else
                     Dim t As DateTime = NullDate
                     If ValidateTime(value, t, Nothing) Then
@@ -314,6 +315,7 @@ Partial Public Class ProjectAssignment
                         Else
                             BeginDate = New DateTime(DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day, t.Hour, t.Minute, 0)
                         End If
+                        BeginTime = t
                     End If
                 End If
             Catch ex As Exception
@@ -327,7 +329,7 @@ Partial Public Class ProjectAssignment
             Return AssignmentTable.fldStatusEndTime
         End Get
         Set(value As DateTime?)
-            If value <> EndTime Then
+            If value <> EndTime OrElse ((value Is Nothing) Xor (EndTime Is Nothing)) Then
                 AssignmentTable.fldStatusEndTime = value
                 Me.HasChanged = True
                 SetModified()
@@ -348,7 +350,7 @@ Partial Public Class ProjectAssignment
                     Dim t As DateTime = NullDate
                     If ValidateTime(value, t, Nothing) Then
                         EndTime = t
-                        BeginTime = StealTime(#12/30/1899#, BeginTime.Value)
+                        If BeginTime IsNot Nothing Then BeginTime = StealTime(#12/30/1899#, BeginTime.Value)
                         If BeginTime <> NullDate Then
                             ' An end before the begin in the morning is read as afternoon: begin
                             ' 9:00, end 1:30 becomes 13:30. A later end time instead pulls begin
