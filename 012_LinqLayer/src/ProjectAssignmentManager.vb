@@ -50,6 +50,8 @@ Public Class ProjectAssignmentManager
             If Not MyBase.ContainsKey(projectassignment.fldStatusID) Then
                 Dim asg As New ProjectAssignment(projectassignment)
                 MyBase.Add(asg)
+                AddHandler asg.CompletedChanged, AddressOf OnCompletedChanged
+                AddHandler asg.InvalidDate, AddressOf OnInvalidDate
                 _ProjectAssignmentList.Add(asg)
             Else
                 _ProjectAssignmentList.Add(MyBase.FirstOrDefault(projectassignment.fldStatusID))
@@ -292,7 +294,10 @@ Public Class ProjectAssignmentManager
         If ua Is Nothing Then
             Dim s As tblProjectStatus = (From x As tblProjectStatus In MyBase.db.tblProjectStatus Where x.fldStatusID = itemID).FirstOrDefault
             If s IsNot Nothing Then
-                Me.Add(New ProjectAssignment(s))
+                Dim asg As New ProjectAssignment(s)
+                Me.Add(asg)
+                AddHandler asg.CompletedChanged, AddressOf OnCompletedChanged
+                AddHandler asg.InvalidDate, AddressOf OnInvalidDate
             End If
             Return
         End If
@@ -506,12 +511,13 @@ Public Class ProjectAssignmentManager
             End If
 
 
-            Dim theChecklist As New CheckListManager(Assign.StatusID, ClientFileProjectData.TaskType.Status)
-            If theChecklist.Count > 0 Then
-                For iCount As Integer = 0 To theChecklist.Count - 1
-                    theChecklist.Delete(theChecklist.Item(iCount))
-                Next
-            End If
+            Using theChecklist As New CheckListManager(Assign.StatusID, ClientFileProjectData.TaskType.Status)
+                If theChecklist.Count > 0 Then
+                    For iCount As Integer = 0 To theChecklist.Count - 1
+                        theChecklist.Delete(theChecklist.Item(0))
+                    Next
+                End If
+            End Using
             ' Runs at once, before the queued status, relation and checklist deletes are
             ' submitted.
             Utility.RunSQL("DELETE FROM tblDocumentEventRelationship WHERE fldEventTypeID = " & ClientFileProjectData.TaskType.Status & " AND fldEventID = " & Assign.StatusID)
@@ -537,6 +543,7 @@ Public Class ProjectAssignmentManager
                         Project.SetCurrentStatus(_projectID, 0)
                     End If
                 End If
+                pam.Dispose()
             End If
 
         End If
