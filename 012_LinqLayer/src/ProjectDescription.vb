@@ -995,13 +995,12 @@ Partial Public Class ProjectDescription
                 If ExpenseXML = "" Then
                     _projExpenses = New ExpenseDefinitionItemManager
                 Else
-                    ' If the stored XML cannot be deserialized, an empty manager is returned
-                    ' instead of an exception. Calling SetProjectExpensesXML after that writes the
-                    ' empty list over the stored XML.
+                    ' If the stored XML cannot be deserialized, an exception is raised and nothing
+                    ' is cached, so the stored XML is left as it is.
                     Try
                         _projExpenses = OtpXMLSerializer.FromXMLString(Of ExpenseDefinitionItemManager)(ExpenseXML)
                     Catch ex As Exception
-                        _projExpenses = New ExpenseDefinitionItemManager
+                        Throw New InvalidOperationException("The stored expense list could not be read.", ex)
                     End Try
 
                 End If
