@@ -58,7 +58,7 @@ public class ProjectInfo
     Public Sub New(ByVal proj As Project)
         p = proj
         pdm = New ProjectDescriptionManager(p.DescriptionID)
-        pd = pdm(0)
+        If pdm.Count > 0 Then pd = pdm(0)
         typeOptions = New ProjectStatusOptions(p.DescriptionID)
         copyBudgetInfo = MyCompany.Cache.MyCompany2.CopyBudgetInfo
         BudgetRollOverOption = MyCompany.Cache.MyCompany2.BudgetRollOverOption
