@@ -445,6 +445,7 @@ Partial Public Class ProjectManager
                 End If
             End If
 
+            If t IsNot Nothing Then GoTo SKIP
             t = nm.AddNew()
             t.LocationID = am(f).LocationID
             t.DescriptionID = am(f).DescriptionID
@@ -522,6 +523,7 @@ SKIP:
             cl.Completed = False
             nm.Save(cl)
         Next
+        om.Dispose() : nm.Dispose()
     End Sub
 
 
