@@ -114,7 +114,7 @@ Public Class Calls
                Return Utility.nz(CallsTable.fldCallDate, Utility.NullDate)
            End Get
            Set(ByVal value As Date)
-               If CallDate = value AndAlso CallsTable.fldCallDate.HasValue Then Exit Property
+               If CallDate = value.Date AndAlso CallsTable.fldCallDate.HasValue Then Exit Property
                ' Only the date part is stored, so any time component of the value is discarded.
                CallsTable.fldCallDate = value.Date
                HasChanged = True

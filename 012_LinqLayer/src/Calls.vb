@@ -119,10 +119,8 @@ Partial Public Class Calls
             Return nz(CallsTable.fldCallDate, NullDate)
         End Get
         Set(ByVal Value As Date)
-            If Value <> Me.CallDate OrElse CallsTable.fldCallDate Is Nothing Then
-                ' Only the date part is stored. The comparison above uses the incoming value with
-                ' its time, so assigning a value with a nonzero time writes the same date again
-                ' and still marks a Major change.
+            If Value.Date <> Me.CallDate OrElse CallsTable.fldCallDate Is Nothing Then
+                ' Only the date part is stored.
                 CallsTable.fldCallDate = Value.Date
                 Me.HasChanged = True
                 Me.ChangeSeverity = SeverityLevel.Major
