@@ -208,12 +208,11 @@ Partial Public Class CallsManager
                   initialLoad = False
                   Dim dv As IQueryable(Of tblCall)
                   ' A null fldFor becomes 0, so employeeID 0 matches unassigned calls. A null date
-                  ' becomes Utility.NullDate. Both bounds are inclusive, and sorting is by time
-                  ' only, not by date.
+                  ' becomes Utility.NullDate. Both bounds are inclusive.
                   dv = From x In db.tblCalls Where x.fldFor.GetValueOrDefault(0) = employeeID _
                   And x.fldCallDate.GetValueOrDefault(Utility.NullDate) >= startDate _
                   And x.fldCallDate.GetValueOrDefault(Utility.NullDate) <= endDate _
-                  Order By x.fldCallTime Descending
+                  Order By x.fldCallDate Descending, x.fldCallTime Descending
 
                   Return (From x In dv Select New Calls(x)).ToList
 
@@ -234,7 +233,7 @@ Partial Public Class CallsManager
                   dv = From x In db.tblCalls Where EmployeeIDs.Contains(x.fldFor.GetValueOrDefault(0)) _
                   And x.fldCallDate.GetValueOrDefault(Utility.NullDate) >= startDate _
                   And x.fldCallDate.GetValueOrDefault(Utility.NullDate) <= endDate _
-                  Order By x.fldCallTime Descending
+                  Order By x.fldCallDate Descending, x.fldCallTime Descending
 
                   Return (From x In dv Select New Calls(x)).ToList
 
@@ -324,19 +323,11 @@ Partial Public Class CallsManager
 
             Utility.SubmitChanges(db)
 
-            ' HasChanged is still True here because it is cleared only at the end. Calls with a
-            ' ScheduleSourceID can reach the create or complete step a second time below.
+            ' HasChanged is still True here because it is cleared only at the end.
             If c.HasChanged And Not c.Completed Then
                 Utility.CreateActivityListEvent(c, False, Nothing)
             ElseIf c.Completed Then
                 Utility.CompleteActivityListEvent(c, False, Nothing)
-            End If
-            If c.ScheduleSourceID > 0 Then
-                If (c.Popup Or c.ReminderDateTime <> Utility.NullDate Or c.TaskList) And c.HasChanged And Not c.Completed Then
-                    Utility.CreateActivityListEvent(c, False, Nothing)
-                ElseIf c.Completed Then
-                    Utility.CompleteActivityListEvent(c, False, Nothing)
-                End If
             End If
 
             ' Added or Modified is raised only after the submit has succeeded.

@@ -360,11 +360,10 @@ Partial Public Class CallsManager
         If Not initialLoad Then RefreshDataContext()
         initialLoad = False
 
-        ' Both ends of the range are inclusive. A null call date is compared as NullDate, and the
-        ' results are ordered by time of day only, not by date.
+        ' Both ends of the range are inclusive. A null call date is compared as NullDate.
         Return (From x As tblCall In db.tblCalls
                Where x.fldFor.GetValueOrDefault(0) = EmployeeID And x.fldCallDate.GetValueOrDefault(NullDate) >= StartDate And x.fldCallDate.GetValueOrDefault(NullDate) <= EndDate
-               Order By x.fldCallTime Descending
+               Order By x.fldCallDate Descending, x.fldCallTime Descending
                Select New Calls(x)).ToList
     End Function
 
@@ -374,7 +373,7 @@ Partial Public Class CallsManager
 
         Return (From x As tblCall In db.tblCalls
                Where EmployeeIDs.Contains(x.fldFor.GetValueOrDefault(0)) And x.fldCallDate.GetValueOrDefault(NullDate) >= StartDate And x.fldCallDate.GetValueOrDefault(NullDate) <= EndDate
-               Order By x.fldCallTime Descending
+               Order By x.fldCallDate Descending, x.fldCallTime Descending
                Select New Calls(x)).ToList
     End Function
 
@@ -385,7 +384,7 @@ Partial Public Class CallsManager
         ' the argument exactly.
         Return (From x As tblCall In db.tblCalls
                Where EmployeeIDs.Contains(x.fldFor.GetValueOrDefault(0)) And x.fldCallDateCompleted.GetValueOrDefault(NullDate) >= StartDate And x.fldCallDateCompleted.GetValueOrDefault(NullDate) <= EndDate And x.fldCompleted = Completed
-               Order By x.fldCallTime Descending
+               Order By x.fldCallDate Descending, x.fldCallTime Descending
                Select New Calls(x)).ToList
     End Function
 
@@ -493,16 +492,6 @@ Partial Public Class CallsManager
                 CompleteActivityListEvent(c, False, Nothing)
             End If
 
-            If c.ScheduleSourceID > 0 Then
-                If (c.Popup _
-                        Or c.ReminderDateTime <> NullDate _
-                       Or c.TaskList) _
-                   And c.HasChanged And c.Completed = False Then
-                    CreateActivityListEvent(c, False, Nothing)
-                ElseIf c.Completed Then
-                    CompleteActivityListEvent(c, False, Nothing)
-                End If
-            End If
             ' HasChanged is still True at this point; it is cleared only after the events are
             ' raised.
             If c.IsNew Then
