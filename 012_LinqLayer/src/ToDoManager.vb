@@ -798,8 +798,6 @@ Partial Public Class ToDoManager
 	Public Sub ValidateActivityListSettings()
 		Dim x As ToDo
 
-		Me.Clear()
-
 		For Each x In From c In Me Where (c.Completed = False)
 			If (x.ReminderOn = True) Then
 				If (x.ReminderUnit <= 1) Then
