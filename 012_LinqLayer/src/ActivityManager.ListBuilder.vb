@@ -36,24 +36,24 @@ Partial Public Class ActivityManager
                     ' Company is the main key here, so no tie-breaker is added.
                     Case OrderBy.Company
                         ' When internalOrder is True, completed activities are included. When it
-                        ' is False, only rows with fldDone = False are returned. Every case below
-                        ' repeats this same pair of queries.
+                        ' is False, only rows not marked done (fldDone False or null) are returned.
+                        ' Every case below repeats this same pair of queries.
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldCompanyName Descending)
                         End If
                     Case OrderBy.Contact
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldEventFrom Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldEventFrom Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldEventFrom Descending, a.fldCompanyName Descending)
                         End If
                     Case OrderBy.Description
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldDesc Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldDesc Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldDesc Descending, a.fldCompanyName Descending)
                         End If
                     ' Date and time share one query. Rows are ordered by fldDate, then fldTime,
                     ' then company, and are sorted again in memory further down.
@@ -61,37 +61,37 @@ Partial Public Class ActivityManager
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldDate Descending, a.fldTime Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldDate Descending, a.fldTime Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldDate Descending, a.fldTime Descending, a.fldCompanyName Descending)
                         End If
                     Case OrderBy.EventType
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldEventTypeID Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldEventTypeID Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldEventTypeID Descending, a.fldCompanyName Descending)
                         End If
                     Case OrderBy.Hours
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldBudgetHours Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldBudgetHours Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldBudgetHours Descending, a.fldCompanyName Descending)
                         End If
                     Case OrderBy.Priority
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldPriority Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldPriority Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldPriority Descending, a.fldCompanyName Descending)
                         End If
                     Case OrderBy.Unread
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldUnread Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldUnread Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldUnread Descending, a.fldCompanyName Descending)
                         End If
                     Case OrderBy.Staff
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.tblEmployee.fldInitials Descending, a.fldCompanyName Descending)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.tblEmployee.fldInitials Descending, a.fldCompanyName Descending)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.tblEmployee.fldInitials Descending, a.fldCompanyName Descending)
                         End If
                 End Select
             Else
@@ -100,55 +100,55 @@ Partial Public Class ActivityManager
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldCompanyName)
                         End If
                     Case OrderBy.Contact
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldEventFrom, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldEventFrom, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldEventFrom, a.fldCompanyName)
                         End If
                     Case OrderBy.Description
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldDesc, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldDesc, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldDesc, a.fldCompanyName)
                         End If
                     Case OrderBy.EventDate, OrderBy.EventTime
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldDate, a.fldTime, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldDate, a.fldTime, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldDate, a.fldTime, a.fldCompanyName)
                         End If
                     Case OrderBy.EventType
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldEventTypeID, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldEventTypeID, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldEventTypeID, a.fldCompanyName)
                         End If
                     Case OrderBy.Hours
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldBudgetHours, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldBudgetHours, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldBudgetHours, a.fldCompanyName)
                         End If
                     Case OrderBy.Priority
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldPriority, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldPriority, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldPriority, a.fldCompanyName)
                         End If
                     Case OrderBy.Unread
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.fldUnread, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.fldUnread, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.fldUnread, a.fldCompanyName)
                         End If
                     Case OrderBy.Staff
                         If internalOrder Then
                             query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID Order By a.tblEmployee.fldInitials, a.fldCompanyName)
                         Else
-                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And a.fldDone = False Order By a.tblEmployee.fldInitials, a.fldCompanyName)
+                            query = (From a In manager.db.tblCurrentEvents Where a.fldEmployeeID = employeeID And If(a.fldDone = False, True) Order By a.tblEmployee.fldInitials, a.fldCompanyName)
                         End If
                 End Select
             End If
