@@ -26,4 +26,27 @@ Public Class ActivityListTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub EventsLoadedByTheirIDsSaveWithNoListDate()
+        StandIn.Use()
+        Try
+            Dim ev As New tblCurrentEvent With {.fldEmployeeID = StandIn.NewID(), .fldDesc = "Call back", .fldDone = False}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblCurrentEvents.InsertOnSubmit(ev)
+                db.SubmitChanges()
+            End Using
+
+            Using list As New ActivityManager(New List(Of Integer) From {ev.fldEventID})
+                Dim act As Activity = Assert.Single(list)
+                act.Description = "Called back"
+                list.Save(act)
+            End Using
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                Assert.Equal("Called back", db.tblCurrentEvents.Single(Function(e) e.fldEventID = ev.fldEventID).fldDesc)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
