@@ -145,7 +145,7 @@ Public Class APXAuthentication
         End If
         If response.StatusCode <> 200 Then
             Dim responseObj = JsonConvert.DeserializeObject(Of APXResponseModel)(response.Content)
-            Throw New Exception("There was an error: " & responseObj.Message)
+            Throw New Exception("There was an error: " & responseObj?.Message)
         End If
 
         Dim responseData = JsonConvert.DeserializeObject(Of APXResponseModel)(response.Content)

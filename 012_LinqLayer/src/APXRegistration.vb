@@ -76,7 +76,7 @@ Public Class APXRegistration
                 Dim errorResponse As APXErrorResponseModel = Nothing
                 Try
                     errorResponse = JsonConvert.DeserializeObject(Of APXErrorResponseModel)(response.Content)
-                    Utility.LogTrace(Me, $"There was an error: {errorResponse.error}")
+                    Utility.LogTrace(Me, $"There was an error: {errorResponse?.error}")
                 Catch ex As JsonException
                     Utility.LogException($"There was an error connecting to APX: {response.StatusDescription}", ex)
                     Throw New Exception($"There was an error connecting to APX: {response.StatusDescription}")
@@ -84,7 +84,7 @@ Public Class APXRegistration
                     Utility.LogException("Unkown error trying to get APX error.", ex)
                     Throw New Exception($"{ex}")
                 End Try
-                Throw New Exception($"There was an error getting the the APX registration status. {errorResponse.error} {vbNewLine} {response.ErrorMessage}")
+                Throw New Exception($"There was an error getting the the APX registration status. {errorResponse?.error} {vbNewLine} {response.ErrorMessage}")
         End Select
 
         Dim registrationStatusResponse = JsonConvert.DeserializeObject(Of APXRegistrationStatusResponse)(response.Content)
