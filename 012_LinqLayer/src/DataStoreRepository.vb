@@ -915,10 +915,18 @@ Public Class DataStoreRepository
     Public Shared Sub PrePopulateEmployeeInfo()
         System.Threading.Tasks.Task.Factory.StartNew(
             Sub()
-                If EmployeeCompanyIDCache.Any Then EmployeeCompanyIDCache.Clear()
-                If EmployeeInitialsCache.Any Then EmployeeInitialsCache.Clear()
-                If EmployeeNameCache.Any Then EmployeeNameCache.Clear()
-                If EmployeeEmailCache.Any Then EmployeeEmailCache.Clear()
+                SyncLock EmployeeCompanyIDCacheSyncRoot
+                    If EmployeeCompanyIDCache.Any Then EmployeeCompanyIDCache.Clear()
+                End SyncLock
+                SyncLock EmployeeInitialsCacheSyncRoot
+                    If EmployeeInitialsCache.Any Then EmployeeInitialsCache.Clear()
+                End SyncLock
+                SyncLock EmployeeNameCacheSyncRoot
+                    If EmployeeNameCache.Any Then EmployeeNameCache.Clear()
+                End SyncLock
+                SyncLock EmployeeEmailCacheSyncRoot
+                    If EmployeeEmailCache.Any Then EmployeeEmailCache.Clear()
+                End SyncLock
                 Using eman As New EmployeeManager(False)
                     SyncLock EmployeeCompanyIDCacheSyncRoot
                         For Each e As Employee In eman
@@ -1126,8 +1134,12 @@ Public Class DataStoreRepository
     ''' </summary>
     Public Shared Sub PrePopulateWorkCodeInfo()
         System.Threading.Tasks.Task.Factory.StartNew(Sub()
-                                                      If WorkCodeDescCache.Count > 0 Then WorkCodeDescCache.Clear()
-                                                      If WorkCodeLongDescCache.Count > 0 Then WorkCodeLongDescCache.Clear()
+                                                      SyncLock WorkCodeDescCacheSyncRoot
+                                                          If WorkCodeDescCache.Count > 0 Then WorkCodeDescCache.Clear()
+                                                      End SyncLock
+                                                      SyncLock WorkCodeLongDescCacheSyncRoot
+                                                          If WorkCodeLongDescCache.Count > 0 Then WorkCodeLongDescCache.Clear()
+                                                      End SyncLock
                                                       Using wcm As New WorkCodeManager(False, False)
                                                           SyncLock WorkCodeDescCacheSyncRoot
                                                               For Each wc In wcm
@@ -1270,7 +1282,9 @@ Public Class DataStoreRepository
     ''' </summary>
     Public Shared Sub PrePopulateDocCategories()
         System.Threading.Tasks.Task.Factory.StartNew(Sub()
-                                                      If DocumentCategoryDescCache.Any Then DocumentCategoryDescCache.Clear()
+                                                      SyncLock DocumentCategoryDescCacheSyncRoot
+                                                          If DocumentCategoryDescCache.Any Then DocumentCategoryDescCache.Clear()
+                                                      End SyncLock
                                                       Using dc As New DocCategoryManager(False, OTMy.EmployeeID)
                                                           SyncLock DocumentCategoryDescCacheSyncRoot
                                                               For Each dcat In dc
@@ -1541,12 +1555,24 @@ Public Class DataStoreRepository
     ''' </summary>
     Public Shared Sub PrePopulateContactData()
         System.Threading.Tasks.Task.Factory.StartNew(Sub()
-                                                      If ContactNameCache.Any Then ContactNameCache.Clear()
-                                                      If BillToIDCache.Any Then BillToIDCache.Clear()
-                                                      If AccountManagerCache.Any Then AccountManagerCache.Clear()
-                                                      If BillingManagerCache.Any Then BillingManagerCache.Clear()
-                                                      If AccountNumberCache.Any Then AccountNumberCache.Clear()
-                                                      If ContactCompanyIDCache.Any Then ContactCompanyIDCache.Clear()
+                                                      SyncLock ContactNameCacheSyncRoot
+                                                          If ContactNameCache.Any Then ContactNameCache.Clear()
+                                                      End SyncLock
+                                                      SyncLock BillToIDCacheSyncRoot
+                                                          If BillToIDCache.Any Then BillToIDCache.Clear()
+                                                      End SyncLock
+                                                      SyncLock AccountManagerCacheSyncRoot
+                                                          If AccountManagerCache.Any Then AccountManagerCache.Clear()
+                                                      End SyncLock
+                                                      SyncLock BillingManagerCacheSyncRoot
+                                                          If BillingManagerCache.Any Then BillingManagerCache.Clear()
+                                                      End SyncLock
+                                                      SyncLock AccountNumberCacheSyncRoot
+                                                          If AccountNumberCache.Any Then AccountNumberCache.Clear()
+                                                      End SyncLock
+                                                      SyncLock ContactCompanyIDCacheSyncRoot
+                                                          If ContactCompanyIDCache.Any Then ContactCompanyIDCache.Clear()
+                                                      End SyncLock
 
 
                                                       Using cnm As New ContactNameManager(False)
