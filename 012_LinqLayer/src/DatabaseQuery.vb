@@ -56,10 +56,10 @@ Public Class DatabaseQuery
         Dim success As Boolean = False
         Dim sc As SqlConnection = GetConnection()
         Dim sm As New SqlCommand(sql, sc)
-        For Each item In params
-            sm.Parameters.Add(item)
-        Next
         Try
+            For Each item In params
+                sm.Parameters.Add(item)
+            Next
             sm.ExecuteNonQuery()
             success = True
         Catch ex As Exception
@@ -78,11 +78,11 @@ Public Class DatabaseQuery
         End If
         Dim sc As SqlConnection = GetConnection()
         Dim sm As New SqlCommand(String.Format(dom, field, table, where), sc)
-        For Each item In params
-            sm.Parameters.Add(item)
-        Next
         Dim output As Object = Nothing
         Try
+            For Each item In params
+                sm.Parameters.Add(item)
+            Next
             ' Nothing when no row comes back or the query fails; DBNull.Value when the first
             ' column is null.
             output = sm.ExecuteScalar()
@@ -164,11 +164,11 @@ Public Class DatabaseQuery
         Dim sm As New SqlCommand(sql, sc) With {
             .CommandTimeout = 1800
         }
-        For Each sp In parameters
-            sm.Parameters.Add(sp)
-        Next
         Dim dr As SqlDataReader = Nothing
         Try
+            For Each sp In parameters
+                sm.Parameters.Add(sp)
+            Next
             dr = sm.ExecuteReader()
             ' Load merges into whatever dt already holds. On error, dt is returned with what
             ' was loaded before the failure.
