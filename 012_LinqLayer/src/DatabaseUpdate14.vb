@@ -346,7 +346,7 @@ Partial Public Class DatabaseUpdate
 
     Public Sub UpdateAPXPayNowExpirationDatesToFirmportal()
         ' Nothing is sent unless the portal is enabled for company 0.
-        Dim c = New MyCompany(0)
+        Using c As New MyCompany(0)
         If c.MyCompany2.Portal2Enabled Then
             Dim list As New List(Of Integer)
             ' Only invoices with an expiry date and a portal ID are read.
@@ -393,6 +393,7 @@ Partial Public Class DatabaseUpdate
                 End If
             End Using
         End If
+        End Using
     End Sub
     Public Sub AddEmancipationDay()
         ' Skips the insert when a holiday with this name already exists, so it is added once. 4
