@@ -40,4 +40,25 @@ Public Class DatabaseUpdateStepTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub FixCountriesKeepsTheFirstOfADuplicatedCountry()
+        StandIn.Use()
+        Try
+            Dim name As String = "Country " & StandIn.NewID()
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.valTblCountries.InsertAllOnSubmit({New valTblCountry With {.fldCountryName = name}, New valTblCountry With {.fldCountryName = name}})
+                db.SubmitChanges()
+            End Using
+
+            Using update As New DatabaseUpdate(True, True)
+                update.RunCustomQueries("{FixCountries}")
+            End Using
+
+            Assert.Equal(1, Utility.DCount("*", "valTblCountries", "fldCountryName = @p0", New SqlParameter("@p0", name)))
+            Assert.Equal(1, Utility.DCount("*", "valTblCountries", "fldCountryName = @p0", New SqlParameter("@p0", "United States")))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
