@@ -54,4 +54,30 @@ Public Class ContactManagerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnExtensionTypedAfterTheNumberIsSplitOff()
+        Dim c As New Contact(New tblContact)
+        c.WorkPhoneString = "555-1234x12"
+        Assert.Equal("555-1234", c.WorkPhone)
+        Assert.Equal("12", c.WorkExtension)
+    End Sub
+
+    <Fact>
+    Public Sub LimitedContactsLoadWhenAClientHasNoInformationRow()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "No information row", .fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Dim load = Task.Run(Function() ContactManager.GetLimitedContacts(""))
+            Assert.True(load.Wait(TimeSpan.FromSeconds(60)))
+            Assert.DoesNotContain(load.Result, Function(x) x.LimitedContactID = row.fldContactID)
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
