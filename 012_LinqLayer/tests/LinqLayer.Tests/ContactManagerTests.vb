@@ -80,4 +80,25 @@ Public Class ContactManagerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ANewContactGetsItsOfficesTaxRegion()
+        StandIn.Use()
+        Try
+            Dim companyID As Integer = StandIn.NewID()
+            Utility.RunSQL("INSERT INTO tblMyCompanyInfo2 (fldCompanyID, DefaultTaxRegionID) VALUES (@p0, 77)", New SqlClient.SqlParameter("@p0", companyID))
+            Dim row As New tblContact With {.fldCompanyName = "Other office's client", .fldCurrent = True, .fldCompanyID = companyID}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Using contacts As New ContactManager(row.fldContactID, ContactManager.ID_Type.ContactID, -1)
+                contacts.Save(Assert.Single(contacts))
+            End Using
+            Assert.Equal(77, CInt(Utility.DLookup("TaxRegionID", "ContactInformation", "ContactID = @p0", New SqlClient.SqlParameter("@p0", row.fldContactID))))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
