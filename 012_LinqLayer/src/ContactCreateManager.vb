@@ -39,11 +39,10 @@ Public Class ContactCreateManager
 
     Public Overrides Sub Save(cc As ContactCreate)
         ' Only unsaved entries are inserted; rows already tracked by the context are updated by
-        ' SubmitChanges. HasChanged is cleared before submitting, so an exception there leaves it
-        ' False.
+        ' SubmitChanges. HasChanged is cleared only after the submit succeeds.
         If cc.Identity = 0 Then db.tblContactCreateQueues.InsertOnSubmit(cc.ContactCreateTable)
-        cc.HasChanged = False
         Utility.SubmitChanges(db)
+        cc.HasChanged = False
     End Sub
 
     Public Overrides Function AddNew() As ContactCreate

@@ -326,9 +326,9 @@ Partial Public Class ContactUpdateManager
         If itm.Identity = 0 Then
             db.tblContactUpdateQueues.InsertOnSubmit(itm.ContactUpdateTable)
         End If
-        ' The flag is cleared before submitting.
-        itm.HasChanged = False
         Utility.SubmitChanges(db)
+        ' The flag is cleared only after the submit succeeds.
+        itm.HasChanged = False
         ' IsNew decides whether listeners get Added or Modified. It is reset so that later
         ' saves of the same entry report Modified.
         If itm.IsNew Then

@@ -113,9 +113,9 @@ Partial Public Class WorkCodeManager
 
         If Not wc.IsNew Then wc.ModifiedDate = Date.Now
 
-        ' The flag is cleared before submitting, so it stays cleared even if SubmitChanges throws.
-        wc.HasChanged = False
         Utility.SubmitChanges(db)
+        ' The flag is cleared only after the submit succeeds.
+        wc.HasChanged = False
         If wc.IsNew Then
             RaiseAdded(wc)
         Else
