@@ -290,7 +290,7 @@ Partial Public Class ContactUpdateManager
         RaiseDeleted(itm)
         ' The deletion is submitted at once, so each call makes its own round trip. The
         ' Deleted event fires before the row is removed.
-        db.tblContactUpdateQueues.DeleteOnSubmit(itm.ContactUpdateTable)
+        If itm.Identity <> 0 Then db.tblContactUpdateQueues.DeleteOnSubmit(itm.ContactUpdateTable)
         Utility.SubmitChanges(db)
         Remove(itm)
     End Sub

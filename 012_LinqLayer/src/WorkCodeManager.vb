@@ -136,7 +136,7 @@ Partial Public Class WorkCodeManager
         ' Listeners are notified before the delete is submitted. If the submit throws, the item is
         ' still in the list.
         RaiseDeleted(wc)
-        db.valTblWorkCodes.DeleteOnSubmit(wc.WorkCodeTable)
+        If wc.WorkCodeID <> 0 Then db.valTblWorkCodes.DeleteOnSubmit(wc.WorkCodeTable)
         Utility.SubmitChanges(db)
         Me.Remove(wc)
     End Sub
