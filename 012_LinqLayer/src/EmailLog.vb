@@ -2,9 +2,8 @@ Imports System.ServiceModel
 
 #Region "Emails"
 ''' <summary>
-''' Wraps one tblEmailLog row. Each setter keeps a copy of the last value it wrote. Most flag
-''' HasChanged only when the new value differs from that copy; fldDateSent, fldScheduleID and
-''' fldEmailTo compare with the row's current value instead.
+''' Wraps one tblEmailLog row. Each setter keeps a copy of the last value it wrote, and flags
+''' HasChanged only when the new value differs from the row's current value.
 ''' </summary>
 Public Class EmailLog
     Inherits ManagedDTO
@@ -63,7 +62,7 @@ Public Class EmailLog
             Return _EmailLog.fldAutoReminderNum
         End Get
         Set(value As Integer)
-            If value <> _fldAutoReminderNum Then
+            If value <> _EmailLog.fldAutoReminderNum Then
                 HasChanged = True
                 _EmailLog.fldAutoReminderNum = value
                 _fldAutoReminderNum = _EmailLog.fldAutoReminderNum
@@ -91,7 +90,7 @@ Public Class EmailLog
             Return _EmailLog.fldSentByEmployeeID
         End Get
         Set(value As Integer)
-            If value <> _fldSentByEmployeeID Then
+            If value <> _EmailLog.fldSentByEmployeeID Then
                 HasChanged = True
                 _EmailLog.fldSentByEmployeeID = value
                 _fldSentByEmployeeID = _EmailLog.fldSentByEmployeeID
@@ -107,7 +106,7 @@ Public Class EmailLog
         Set(value As String)
             ' VB string <> treats Nothing and "" as equal, so swapping one for the other is
             ' not flagged as a change.
-            If value <> _fldEmailData Then
+            If value <> _EmailLog.fldEmailData Then
                 HasChanged = True
                 _EmailLog.fldEmailData = value
                 _fldEmailData = _EmailLog.fldEmailData
@@ -121,8 +120,6 @@ Public Class EmailLog
             Return _EmailLog.fldEmailTo
         End Get
         Set(value As String)
-            ' Like fldDateSent and fldScheduleID, this one compares with the row's current value,
-            ' not with the copy of the last written value.
             If value <> fldEmailTo Then
                 HasChanged = True
                 _EmailLog.fldEmailTo = value
@@ -137,7 +134,7 @@ Public Class EmailLog
             Return _EmailLog.fldEmailFrom
         End Get
         Set(value As String)
-            If value <> _fldEmailFrom Then
+            If value <> _EmailLog.fldEmailFrom Then
                 HasChanged = True
                 _EmailLog.fldEmailFrom = value
                 _fldEmailFrom = _EmailLog.fldEmailFrom
