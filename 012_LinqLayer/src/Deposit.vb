@@ -187,6 +187,7 @@ Public Class DepositManager
                 db.tblDeposits.InsertOnSubmit(itm.DepositTable)
             End If
             SubmitChanges(db)
+            itm.HasChanged = False
         End If
     End Sub
 
