@@ -245,6 +245,7 @@ Public Class DocEventRelationshipManager
             End If
             ' SubmitChanges sends every pending change on the shared context, not only this link.
             Utility.SubmitChanges(Db)
+            r.HasChanged = False
         End If
     End Sub
     ''' <summary>
@@ -259,6 +260,7 @@ Public Class DocEventRelationshipManager
             End If
         Next
         Utility.SubmitChanges(Db)
+        Me.ForEach(Sub(r) r.HasChanged = False)
     End Sub
 
     Public Sub Delete(ByVal r As DocEventRelationship) Implements IManagerObject(Of DocEventRelationship).Delete
