@@ -81,6 +81,7 @@ Public Class EmployeeDeptRelationshipsManager
 
             ' Each call submits on its own, so Save() makes one submit per changed link.
             Utility.SubmitChanges(db)
+            rel.HasChanged = False
         End If
     End Sub
 
@@ -91,6 +92,7 @@ Public Class EmployeeDeptRelationshipsManager
             db.tblEmployeeDeptRelationships.DeleteOnSubmit(rel.EmployeeDeptRelationTable)
             Utility.SubmitChanges(db)
         End If
+        Me.Remove(rel)
     End Sub
 
 #End Region
