@@ -530,6 +530,7 @@ Public Class EmployeeReviewManager
         ' The XML goes through a separate parameterised statement, not through the data context,
         ' so the row and the XML are two separate writes.
         SaveEncryptedData(itm.EmployeeReviewID, itm.SensitiveData)
+        itm.HasChanged = False
     End Sub
 
     Public Sub Save() Implements IManagerObject(Of EmployeeReview).Save
