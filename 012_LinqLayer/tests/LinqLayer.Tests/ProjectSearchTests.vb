@@ -37,4 +37,24 @@ Public Class ProjectSearchTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DocumentsFoundByTheirProjects()
+        StandIn.Use()
+        Try
+            Dim project As New tblProject With {.fldProjDesc = "Audit"}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblProjects.InsertOnSubmit(project)
+                db.SubmitChanges()
+                db.tblDocuments.InsertAllOnSubmit({New tblDocument With {.fldDocumentFileName = "Plan.pdf", .fldDocumentProjectID = project.fldProjectID},
+                                                   New tblDocument With {.fldDocumentFileName = "Report.pdf", .fldDocumentProjectID = project.fldProjectID}})
+                db.SubmitChanges()
+            End Using
+
+            Dim docs As New DocumentManager(New List(Of Integer))
+            Assert.Equal({"Plan.pdf", "Report.pdf"}, docs.GetDocuments(New List(Of Integer) From {project.fldProjectID}).Select(Function(d) d.FileName).OrderBy(Function(n) n))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
