@@ -53,6 +53,10 @@ namespace AlneBex.DMS.Tests
             var read = dms.Get<IDocManager>().Get(document.DocumentID);
             Assert.Equal(contactID, read.ContactID);
             Assert.Equal(stored, read.PhysicalLocation.Replace('\\', '/'));
+            // moved into the company's document folder, the file is found there and its path mended
+            var moved = Path.Combine(dmsFolder, Path.GetFileName(download));
+            File.Move(stored, moved);
+            Assert.Equal(moved, dms.Get<IDocManager>().Get(document.DocumentID).DocumentPath.Split('#')[1].Replace('\\', '/'));
         }
 
         [Fact]
