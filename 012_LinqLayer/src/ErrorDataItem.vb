@@ -136,6 +136,7 @@ Public Class ErrorDataItem
                     wcfServiceClient.PostErrorReport(companyName, machinename, userName, ItemToProcess.ExceptionType, ItemToProcess.Message, ItemToProcess.StackTrace, ItemToProcess.Assembly, ItemToProcess.Version, ItemToProcess.ErrorDate)
                 Catch ex As Exception
                     'skip over
+                    If wcfServiceClient.State = System.ServiceModel.CommunicationState.Faulted Then wcfServiceClient.Abort()
                 End Try
             End Using
             ' Written after the attempt even when the post failed, so a failure is not retried the
