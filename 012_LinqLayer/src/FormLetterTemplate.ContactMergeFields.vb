@@ -767,14 +767,14 @@ Partial Public Class FormLetterTemplate
                             ' fallback whenever the contact has a city, because the merged
                             ' city would no longer be blank.
                             Dim emptyCity As Boolean = city = ""
-                            If addr1 = "" Then
-                                addr1 = nz(DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
-                            End If
                             If addr2 = "" AndAlso addr1 = "" Then
                                 addr2 = nz(DLookup("fldAddressLine2", "tblContacts", "fldContactID = " & contactID), "")
                             End If
                             If addr3 = "" AndAlso addr1 = "" Then
                                 addr3 = nz(DLookup("fldAddressLine3", "tblContacts", "fldContactID = " & contactID), "")
+                            End If
+                            If addr1 = "" Then
+                                addr1 = nz(DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
                             End If
                             country_temp = nz(DLookup("fldCountry", "tblAltContacts", "fldAltContactID = " & altID), "")
                             ' country_temp is the alternate's own country. The contact's state
@@ -852,14 +852,14 @@ Partial Public Class FormLetterTemplate
                             ElseIf addr1.Contains(vbCr) Then
                                 addr1 = addr1.Substring(0, addr1.IndexOf(ControlChars.Cr))
                             End If
-                            If addr1 = "" Then
-                                addr1 = nz(DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
-                            End If
                             If addr2 = "" AndAlso addr1 = "" Then
                                 addr2 = nz(DLookup("fldAddressLine2", "tblContacts", "fldContactID = " & contactID), "")
                             End If
                             If addr3 = "" AndAlso addr1 = "" Then
                                 addr3 = nz(DLookup("fldAddressLine3", "tblContacts", "fldContactID = " & contactID), "")
+                            End If
+                            If addr1 = "" Then
+                                addr1 = nz(DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
                             End If
                             If city = "" Then
                                 city = nz(DLookup("fldCity", "tblContacts", "fldContactID = " & contactID), "")

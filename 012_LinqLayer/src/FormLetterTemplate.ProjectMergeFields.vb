@@ -532,13 +532,14 @@ Partial Public Class FormLetterTemplate
                             strState = nz(DLookup("[State/Province]", "tblFamilyInfo F LEFT JOIN valTblStates S ON S.StateID = F.fldFamilyState", "fldFamilyInfoID = " & depID), "")
                             strZip = nz(DLookup("fldFamilyZipCode", "tblFamilyInfo", "fldFamilyInfoID = " & depID), "")
                             Dim cityBlank As Boolean = strCity = ""
+                            Dim a1Blank As Boolean = strA1 = ""
                             If strA1 = "" Then ' Use contact address if no alt address
                                 strA1 = nz(DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
                             End If
-                            If strA2 = "" AndAlso strA1 = "" Then ' Use contact address if no alt address
+                            If strA2 = "" AndAlso a1Blank Then ' Use contact address if no alt address
                                 strA2 = nz(DLookup("fldAddressLine2", "tblContacts", "fldContactID = " & contactID), "")
                             End If
-                            If strA3 = "" AndAlso strA1 = "" Then ' Use contact address if no alt address
+                            If strA3 = "" AndAlso a1Blank Then ' Use contact address if no alt address
                                 strA3 = nz(DLookup("fldAddressLine3", "tblContacts", "fldContactID = " & contactID), "")
                             End If
                             If strCity = "" Then

@@ -203,9 +203,9 @@ Partial Public Class FormLetterTemplate
                             ' As with the alternate, the main contact's zip is borrowed only when
                             ' the family city was also empty.
                             Dim isCTY As Boolean = (cty = "")
-                            If ln1 = "" Then ln1 = Utility.nz(Utility.DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
                             If ln2 = "" AndAlso ln1 = "" Then ln2 = Utility.nz(Utility.DLookup("fldAddressLine2", "tblContacts", "fldContactID = " & contactID), "")
                             If ln3 = "" AndAlso ln1 = "" Then ln3 = Utility.nz(Utility.DLookup("fldAddressLine3", "tblContacts", "fldContactID = " & contactID), "")
+                            If ln1 = "" Then ln1 = Utility.nz(Utility.DLookup("fldAddressLine1", "tblContacts", "fldContactID = " & contactID), "")
                             If cty = "" Then cty = Utility.nz(Utility.DLookup("fldCity", "tblContacts", "fldContactID = " & contactID), "")
                             If st = "" Then st = Utility.nz(Utility.DLookup("[State/Province]", "tblContacts C LEFT JOIN valTblStates S ON S.StateID = C.fldState", "fldContactID = " & contactID), "")
                             If zp = "" Then
