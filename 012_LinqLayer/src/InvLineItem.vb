@@ -507,7 +507,7 @@ Partial Public Class InvLineItem
             If Not _TimeCardID.HasValue Then
                 ' This returns the lowest time card ID on the line, or 0 when there are none.
                 ' RefreshAssociatedTimeCards clears it.
-                _TimeCardID = nz(DLookup("min( fldTimeCardID )", "tblTimeCard", "LineItemID = " & LineItemID), 0)
+                _TimeCardID = If(LineItemID = 0, 0, nz(DLookup("min( fldTimeCardID )", "tblTimeCard", "LineItemID = " & LineItemID), 0))
             End If
             Return _TimeCardID
         End Get
