@@ -1119,7 +1119,6 @@ Partial Public Class Employee
             Else
                 Dim ImageMemoryStream As System.IO.MemoryStream = New System.IO.MemoryStream(SignatureGraphic)
                 Dim ReturnImage As Image = Image.FromStream(ImageMemoryStream)
-                ImageMemoryStream.Dispose()
                 Return ReturnImage
             End If
         End Get
