@@ -55,6 +55,29 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub AnAddedAlternateNameIsSavedOnceBesideTheContact()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldFirstName = "Ann", .fldLastName = "Lee", .fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Using names As New IndividualContactNameManager
+                Dim contactNames = names.GetFiltered(row.fldContactID)
+                contactNames.AddNew(row.fldContactID, IndividualContactName.ContactType.Alternate).FirstName = "Bob"
+                contactNames.Save()
+            End Using
+            ' the contact's own name stays in tblContacts
+            Assert.Equal(1, Utility.DCount("*", "tblAltContacts", "fldContactID = " & row.fldContactID))
+            Assert.Equal("Bob", CStr(Utility.DLookup("fldFirstName", "tblAltContacts", "fldContactID = " & row.fldContactID)))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnExtensionTypedAfterTheNumberIsSplitOff()
         Dim c As New Contact(New tblContact)
         c.WorkPhoneString = "555-1234x12"

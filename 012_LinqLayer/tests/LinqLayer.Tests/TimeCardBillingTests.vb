@@ -35,4 +35,24 @@ Public Class TimeCardBillingTests
         Utility.ForceOverrideSQLConnectionString(Nothing)
     End Sub
 
+    <Fact>
+    Public Sub DeletingAnUnsavedLineLeavesOtherInvoicesCardsBilled()
+        StandIn.Use()
+        Try
+            Dim invoiceID As Integer = StandIn.NewID()
+            ' a card billed on another invoice's line that was since removed carries line 0
+            Dim card As New tblTimeCard With {.fldTimeCardDate = #3/1/2024#, .fldTimeCardInvoiceID = invoiceID, .fldTimeCardInvoiced = True, .LineItemID = 0}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblTimeCards.InsertOnSubmit(card)
+                db.SubmitChanges()
+            End Using
+
+            Call New InvLineItem(StandIn.NewID()).Delete()
+
+            Assert.Equal(invoiceID, CInt(Utility.DLookup("fldTimeCardInvoiceID", "tblTimeCard", "fldTimeCardID = " & card.fldTimeCardID)))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
