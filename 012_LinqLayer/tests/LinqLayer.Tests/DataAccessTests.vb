@@ -4,7 +4,8 @@ Imports Xunit
 ''' <summary>
 ''' The data access the programs share, on the server the program is set to: a value looked up
 ''' through ScalarConnection, a new row's identity handed back to the manager that saved it,
-''' appointments saved together in one transaction, and a SQL error handed back as SqlException.
+''' appointments saved together in one transaction, a value cleared on a loaded row written back, and
+''' a SQL error handed back as SqlException.
 ''' </summary>
 Public Class DataAccessTests
 
@@ -60,6 +61,27 @@ Public Class DataAccessTests
                 Assert.Throws(Of SqlException)(Sub() appointments.Save())
             End Using
             Assert.Equal(0, Utility.DCount("*", "tblSchedule", "fldScheduleContactID = " & contactID))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AClearedSyncTokenIsSaved()
+        StandIn.Use()
+        Try
+            Dim row As New tblGoogleSync With {.fldEmployeeID = StandIn.NewID(), .fldContactToken = "token", .fldContactSyncDate = #1/1/2024#,
+                .fldTaskSyncDate = #1/1/2024#, .fldCalendarSyncDate = #1/1/2024#, .fldMailSyncDate = #1/1/2024#}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblGoogleSyncs.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Using syncs As New GoogleSyncManager(row.fldEmployeeID)
+                Assert.Single(syncs).fldContactToken = ""
+                syncs.Save()
+            End Using
+            Assert.Equal("", CStr(Utility.nz(Utility.DLookup("fldContactToken", "tblGoogleSync", "ID = " & row.ID), "")))
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
