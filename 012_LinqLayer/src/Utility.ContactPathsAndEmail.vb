@@ -403,7 +403,7 @@ Partial Public Module Utility
         Dim PaymentDetails As String = String.Empty
         Dim LineBreak = If(forHTML, "<br>", vbCrLf)
         Dim Amount As Double = nz(DLookup("fldPaymentAmount", "tblPayment", "fldPaymentID = @p0", New SqlParameter("@p0", paymentID)), 0)
-        Dim Dt As Date = nz(DLookup("fldPaymentDate", "tblPayment", "fldPaymentID = @p0", New SqlParameter("@p0", paymentID)), "")
+        Dim Dt As Date = nz(DLookup("fldPaymentDate", "tblPayment", "fldPaymentID = @p0", New SqlParameter("@p0", paymentID)), NullDate)
         If Not String.IsNullOrEmpty(PaymentDetails) Then
             PaymentDetails &= LineBreak
         End If
