@@ -57,6 +57,8 @@ Partial Public Class EventTypeManager
             Else
                 RaiseModified(itm)
             End If
+            itm.IsNew = False
+            itm.HasChanged = False
         End If
     End Sub
 #End Region
