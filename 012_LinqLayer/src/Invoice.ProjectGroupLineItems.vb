@@ -198,9 +198,8 @@ Partial Public Class Invoice
             ' item.
             Dim grps As New Dictionary(Of Integer, List(Of Integer))
             For Each tc In tcs
-                ' Every billable card must have a work code, because .Value throws when it is
-                ' Nothing.
-                Dim groupID As Integer = Utility.GetWorkCodeGroup(tc.fldTimeCardWorkCodeID.Value)
+                ' A card with no work code uses work code 0, as the full-detail path does.
+                Dim groupID As Integer = Utility.GetWorkCodeGroup(Utility.nz(tc.fldTimeCardWorkCodeID, 0))
                 If grps.ContainsKey(groupID) Then
                     grps(groupID).Add(tc.fldTimeCardID)
                 Else

@@ -13,7 +13,7 @@ Partial Public Class Invoice
             ' inside the filter below.
             Dim tcList = From tc In db.tblTimeCards
                 Where tc.fldTimeCardBillable = True And tc.fldTimeCardInvoiceID = InvoiceID
-                Group tc By wcID = tc.fldTimeCardWorkCodeID Into wcGroup = Group
+                Group tc By wcID = If(tc.fldTimeCardWorkCodeID, 0) Into wcGroup = Group
 
             ' A line item expires when its work code no longer has any billable card. Line items
             ' with WorkCodeID 0 are never removed here. This is also deferred, so each use below
@@ -126,9 +126,9 @@ Partial Public Class Invoice
                     liToGet.ShowQuantity = True
                     liToGet.Quantity = Utility.nz(tc.fldTimeCardBillableTime, 0) + Utility.nz(tc.fldTimeCardMarkUpHrs, 0)
                     If DefaultLongWorkCodes Then
-                        liToGet.GroupHeaderName = Utility.GetWorkCodeLongDescription(tc.fldTimeCardWorkCodeID)
+                        liToGet.GroupHeaderName = Utility.GetWorkCodeLongDescription(liToGet.WorkCodeID)
                     Else
-                        liToGet.GroupHeaderName = Utility.GetWorkCodeDescription(tc.fldTimeCardWorkCodeID)
+                        liToGet.GroupHeaderName = Utility.GetWorkCodeDescription(liToGet.WorkCodeID)
                     End If
                     liToGet.InvoiceID = InvoiceID
                     liToGet.LineItemTypeID = InvoiceManager.InvoiceType.WorkCode_Invoice
@@ -170,7 +170,7 @@ Partial Public Class Invoice
         Using db As New PelriNorDataContext(Utility.GetSQLConnectionString(120))
             Dim tcList = From tc In db.tblTimeCards
                 Where tc.fldTimeCardBillable = True And tc.fldTimeCardInvoiceID = InvoiceID
-                Group tc By empID = tc.fldTimeCardEmployeeID Into wcGroup = Group
+                Group tc By empID = If(tc.fldTimeCardEmployeeID, 0) Into wcGroup = Group
 
             ' Line items with EmployeeID 0 are never treated as expired.
             Dim expiredLookupItems As IEnumerable(Of InvLineItem) = From invli In invLIM
