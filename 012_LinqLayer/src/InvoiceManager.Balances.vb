@@ -15,7 +15,7 @@ Partial Public Class InvoiceManager
             ' applied to invoices adds 40; payments dated after dtDate are left out.
             credits = nz(DLookup("SUM(p.fldPaymentAmount - COALESCE(pi.Amount, 0))",
                                  "( SELECT fldPIPaymentID, SUM(fldPIAmount) as Amount FROM tblPaymentInvoice GROUP BY fldPIPaymentID ) as PI RIGHT JOIN tblPayment p ON pi.fldPIPaymentID = p.fldPaymentID",
-                                "p.fldPaymentContactID = " & contactID & " AND p.fldPaymentDate <= '" & dtDate & "'"), 0)
+                                "p.fldPaymentContactID = " & contactID & " AND p.fldPaymentDate <= '" & dtDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"), 0)
         End If
 
         Return credits
