@@ -138,14 +138,14 @@ Public Class RetainerRequestManager
         pmnt.IsPayNow = True
         pmnt.PaymentTypeID = GetPaymentTypeFromTransactionID(payNowPayment.transactionId)
         pmnt.CheckCreditCardNumber = payNowPayment.confirmationNumber
+        ' The payment is saved before the request, which then takes its PaymentID from it.
+        mgr.Save(pmnt)
+
         ' Set Transaction as synced. It should already be synced but just in case. 
         Using apx = New APXPayments
             Dim merchantId As String = MyCompany.Cache.MyCompany2.APXMerchantID
             apx.SetTransactionSyncedFlag(payNowPayment.transactionId, merchantId)
         End Using
-
-        ' The payment is saved before the request, which then takes its PaymentID from it.
-        mgr.Save(pmnt)
 
         ' Update RR
         Dim rr = (From req In Me Where req.PayNowToken = payNowPayment.payNowTokenId).FirstOrDefault

@@ -316,12 +316,9 @@ namespace Portal2.Module.Jobs
 					payment.APXVoidableLastCheck = DateTime.Now;
 					payment.CheckCreditCardNumber = transaction.confirmationNumber;
 					payment.PaymentTypeID = Utility.GetPaymentTypeFromTransactionID(transaction.transactionId);
-					this._logger.Trace(String.Format("[APX Unsynced Payments] [{0}] Setting APX transaction synced flag.", this._syncJobName));
-					// The gateway is marked as synced before the payment is saved. If the save
-					// throws, the exception is logged by the caller, and this transaction is not
-					// returned by later unsynced fetches.
-					linqLayerApxPayments.SetTransactionSyncedFlag(transaction.transactionId, MyCompany.get_Cache(0).MyCompany2.APXMerchantID);
 					paymentRepository.Save(payment);
+					this._logger.Trace(String.Format("[APX Unsynced Payments] [{0}] Setting APX transaction synced flag.", this._syncJobName));
+					linqLayerApxPayments.SetTransactionSyncedFlag(transaction.transactionId, MyCompany.get_Cache(0).MyCompany2.APXMerchantID);
 					this._logger.Trace(String.Format("[APX Unsynced Payments] [{0}] OTW payment created with ID = {1}", this._syncJobName, payment.PaymentID));
 					return payment.PaymentID;
 				}
