@@ -35,6 +35,39 @@ Public Class TimeCardBillingTests
         Utility.ForceOverrideSQLConnectionString(Nothing)
     End Sub
 
+    <Theory>
+    <InlineData(InvoiceManager.InvoiceType.Department_Invoice, InvoiceManager.InvoiceDetailLevel.Summary_Detail)>
+    <InlineData(InvoiceManager.InvoiceType.Staff_Invoice, InvoiceManager.InvoiceDetailLevel.Partial_Detail)>
+    <InlineData(InvoiceManager.InvoiceType.Staff_Invoice, InvoiceManager.InvoiceDetailLevel.Summary_Detail)>
+    <InlineData(InvoiceManager.InvoiceType.WorkCode_Invoice, InvoiceManager.InvoiceDetailLevel.Summary_Detail)>
+    <InlineData(InvoiceManager.InvoiceType.WorkCode_Invoice, InvoiceManager.InvoiceDetailLevel.Full_Detail)>
+    <InlineData(InvoiceManager.InvoiceType.Group_Invoice, InvoiceManager.InvoiceDetailLevel.Summary_Detail)>
+    Public Sub ACardWithNoStaffOrWorkCodeIsBilled(invoiceType As InvoiceManager.InvoiceType, detailLevel As InvoiceManager.InvoiceDetailLevel)
+        StandIn.Use()
+        Try
+            Dim client As New tblContact With {.fldCompanyName = "Client", .fldCurrent = True, .fldCompanyID = 0}
+            Dim invoice As New tblInvoice With {.fldInvoiceDate = #3/31/2024#, .fldInvoiceStatusID = InvoiceManager.InvoiceStatus.In_Process}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(client)
+                db.SubmitChanges()
+                invoice.fldInvoiceContactID = client.fldContactID
+                db.tblInvoices.InsertOnSubmit(invoice)
+                db.SubmitChanges()
+                db.tblTimeCards.InsertOnSubmit(New tblTimeCard With {.fldTimeCardContactID = client.fldContactID, .fldTimeCardDate = #3/1/2024#,
+                    .fldTimeCardBillable = True, .fldTimeCardBillableTime = 2, .fldTimeCardBillableRate = 50, .fldTimeCardInvoiceID = invoice.fldInvoiceID})
+                db.SubmitChanges()
+            End Using
+
+            Using invoices As New InvoiceManager(client.fldContactID, invoice.fldInvoiceID)
+                Dim inv As Invoice = Assert.Single(invoices)
+                inv.CreateLineItems(invoiceType, detailLevel)
+                Assert.Equal(100.0, Assert.Single(inv.InvoiceLineItems).Amount)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub DeletingAnUnsavedLineLeavesOtherInvoicesCardsBilled()
         StandIn.Use()
