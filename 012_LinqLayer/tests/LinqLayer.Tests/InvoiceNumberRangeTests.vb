@@ -7,18 +7,17 @@ Imports Xunit
 Public Class InvoiceNumberRangeTests
 
     <Fact>
-    Public Sub ARangeAddedBelowAnOpenRangeEndsWhereThatOneBegins()
+    Public Sub TheNextNumberIsFoundAfterTheSelectedRangeIsDeleted()
         StandIn.Use()
         Try
             Dim ranges As New InvoiceNumberRangeManager(0)
-            Dim open As InvoiceNumberRange = ranges.OrderBy(Function(r) r.BeginningNumber).Last
-            Dim below As InvoiceNumberRange = ranges.AddNew()
-            below.BeginningNumber = open.BeginningNumber - 10
-            ranges.Save()
+            Dim lowest As Integer = ranges.Min(Function(r) r.BeginningNumber)
+            Dim added As InvoiceNumberRange = ranges.AddNew()
+            added.BeginningNumber = lowest - 1000
+            added.SelectedRange = True
+            ranges.Delete(added)
 
-            Assert.Equal(open.BeginningNumber - 1, below.EndingNumber)
-            Assert.Contains(open, ranges)
-            Assert.Equal(ranges.OrderBy(Function(r) r.BeginningNumber), ranges)
+            Assert.Equal(ranges(0).NextNumberAvailableInRange, ranges.NextInvoiceNumber)
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
