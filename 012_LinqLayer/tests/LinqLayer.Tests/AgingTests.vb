@@ -34,4 +34,32 @@ Public Class AgingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnUnappliedPaymentIsCreditedInTheOpeningBalance()
+        StandIn.Use()
+        Try
+            Dim companyID As Integer = StandIn.NewID()
+            Dim client As New tblContact With {.fldCompanyName = "Credited client", .fldCompanyID = companyID}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblMyCompanyInfos.InsertOnSubmit(New tblMyCompanyInfo With {.fldCompanyID = companyID, .fldIncludeCredits = True})
+                db.tblContacts.InsertOnSubmit(client)
+                db.SubmitChanges()
+                Dim invoice As New tblInvoice With {.fldInvoiceContactID = client.fldContactID, .fldInvoiceDate = #3/1/2024#, .fldInvoiceAmount = 500,
+                    .fldInvoiceDiscount = 0, .fldFinanceChargeAmount = 0, .fldInvoiceStatusID = InvoiceManager.InvoiceStatus.Final}
+                Dim applied As New tblPayment With {.fldPaymentContactID = client.fldContactID, .fldPaymentAmount = 300, .fldPaymentDate = #3/5/2024#}
+                db.tblInvoices.InsertOnSubmit(invoice)
+                db.tblPayments.InsertAllOnSubmit({applied, New tblPayment With {.fldPaymentContactID = client.fldContactID, .fldPaymentAmount = 40, .fldPaymentDate = #3/6/2024#}})
+                db.SubmitChanges()
+                db.tblPaymentInvoices.InsertOnSubmit(New tblPaymentInvoice With {.fldPIInvoiceID = invoice.fldInvoiceID, .fldPIPaymentID = applied.fldPaymentID, .fldPIAmount = 300, .fldPIDate = #3/5/2024#})
+                db.SubmitChanges()
+            End Using
+
+            Using invoices As New InvoiceManager(client.fldContactID)
+                Assert.Equal(160.0, invoices.CalculateBeginningBalance(#3/31/2024#, client.fldContactID))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
