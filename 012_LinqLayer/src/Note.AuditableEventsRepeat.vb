@@ -81,8 +81,10 @@ Public Class Note : Inherits LinqLayer.Auditable
             ' the note is not editable.
             If _HasChanged <> value Then
                 _HasChanged = value
-                Me.ModifiedBy = My.MyNamespace.EmployeeID
-                Me.ModifiedDate = DateTime.Now
+                If value Then
+                    Me.ModifiedBy = My.MyNamespace.EmployeeID
+                    Me.ModifiedDate = DateTime.Now
+                End If
                 ' Marking dirty raises severity to Minor only when nothing is set yet, so an
                 ' earlier Major survives. Clearing dirty resets severity to None.
                 If value Then
@@ -328,8 +330,8 @@ Public Class Note : Inherits LinqLayer.Auditable
         Set(ByVal value As Integer?)
             If Not IsEditable Then Exit Property
             ' With Integer?, setting Nothing makes the lifted <> yield Nothing, which If treats as
-            ' False, so a null type is never written.
-            If TypeID <> value Then
+            ' False, so clearing a stored type is checked on its own.
+            If TypeID <> value OrElse (value Is Nothing AndAlso _NotesTable.EventTypeID IsNot Nothing) Then
                 RaiseAuditableValueChanged(Me, "EventTypeID", value, TypeID)
                 _NotesTable.EventTypeID = value
                 HasChanged = True
@@ -364,8 +366,8 @@ Public Class Note : Inherits LinqLayer.Auditable
         End Get
         Set(ByVal value As Integer?)
             If Not IsEditable Then Exit Property
-            ' As with TypeID, assigning Nothing is skipped by the lifted comparison.
-            If ActivityListEmployeeID <> value Then
+            ' As with TypeID, clearing is checked on its own.
+            If ActivityListEmployeeID <> value OrElse (value Is Nothing AndAlso _NotesTable.ActivityListEmployeeID IsNot Nothing) Then
                 RaiseAuditableValueChanged(Me, "ActivityListEmployeeID", value, ActivityListEmployeeID)
                 _NotesTable.ActivityListEmployeeID = value
                 HasChanged = True

@@ -43,7 +43,7 @@ Partial Public Class Note : Inherits Auditable : Implements ICalendarEvent, ILoc
             ' leaves the previous editableBinding in place.
             manager = CType(value, NoteManager)
             If manager IsNot Nothing Then
-                Me.editableBinding = Function() manager.IsEditable
+                Me.editableBinding = Function() manager Is Nothing OrElse manager.IsEditable
             End If
         End Set
     End Property
@@ -314,9 +314,9 @@ Partial Public Class Note : Inherits Auditable : Implements ICalendarEvent, ILoc
             Return nz(_NotesTable.EventTypeID, 0)
         End Get
         Set(value As Integer?)
-            ' Comparing with Nothing yields Nothing, and GetValueOrDefault turns that into False.
-            ' So assigning Nothing never stores anything, and a null column reads as 0.
-            If Not Me.IsEditable OrElse Not (Me.TypeID <> value).GetValueOrDefault Then Exit Property
+            ' Comparing with Nothing yields Nothing, and GetValueOrDefault turns that into False,
+            ' so clearing a stored type is checked on its own. A null column reads as 0.
+            If Not Me.IsEditable OrElse Not ((Me.TypeID <> value).GetValueOrDefault OrElse (value Is Nothing AndAlso _NotesTable.EventTypeID IsNot Nothing)) Then Exit Property
             RaiseAuditableValueChanged(Me, "EventTypeID", value, TypeID)
             _NotesTable.EventTypeID = value
             HasChanged = True
@@ -347,7 +347,7 @@ Partial Public Class Note : Inherits Auditable : Implements ICalendarEvent, ILoc
             Return nz(_NotesTable.ActivityListEmployeeID, 0)
         End Get
         Set(value As Integer?)
-            If Not Me.IsEditable OrElse Not (Me.ActivityListEmployeeID <> value).GetValueOrDefault Then Exit Property
+            If Not Me.IsEditable OrElse Not ((Me.ActivityListEmployeeID <> value).GetValueOrDefault OrElse (value Is Nothing AndAlso _NotesTable.ActivityListEmployeeID IsNot Nothing)) Then Exit Property
             RaiseAuditableValueChanged(Me, NameOf(ActivityListEmployeeID), value, ActivityListEmployeeID)
             _NotesTable.ActivityListEmployeeID = value
             HasChanged = True

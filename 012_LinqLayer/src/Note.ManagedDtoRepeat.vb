@@ -71,8 +71,10 @@ Partial Public Class Note
             ' which skip the write while the note is locked.
             If _HasChanged <> value Then
                 _HasChanged = value
-                ModifiedBy = My.MyNamespace.EmployeeID
-                ModifiedDate = DateTime.Now
+                If value Then
+                    ModifiedBy = My.MyNamespace.EmployeeID
+                    ModifiedDate = DateTime.Now
+                End If
                 ' Setting True lifts severity to Minor only from None, so a higher level is kept.
                 ' Setting False always resets it to None.
                 If value Then

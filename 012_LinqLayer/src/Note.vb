@@ -87,7 +87,7 @@ Partial Public Class Note
             If (Me.manager IsNot Nothing) Then
                 ' The lambda reads the manager field at each call, so IsEditable follows the
                 ' current manager's lock state.
-                Me.editableBinding = Function() manager.IsEditable
+                Me.editableBinding = Function() manager Is Nothing OrElse manager.IsEditable
             End If
         End Set
     End Property
@@ -121,20 +121,23 @@ Partial Public Class Note
             Return _HasChanged
         End Get
         Set(ByVal Value As Boolean)
-            ' Stamps and severity change only when the flag flips. A second edit while it is
-            ' already True leaves ModifiedBy and ModifiedDate as they were. Both stamps go
-            ' through setters that skip the write when the note is not editable.
+            ' Stamps and severity change only when the flag flips, and the stamps only when it
+            ' is set. A second edit while it is already True leaves ModifiedBy and ModifiedDate
+            ' as they were. Both stamps go through setters that skip the write when the note is
+            ' not editable.
             If _HasChanged <> Value Then
                 _HasChanged = Value
-                ModifiedBy = OTMy.EmployeeID
-                ' For an OT API update the stored date comes from _otApiModifedDate. When that
-                ' is NullDate, the modified date is left untouched rather than set to now.
-                If IsOTApiRequest Then
-                    If Not _otApiModifedDate.Equals(Utility.NullDate) Then
-                        ModifiedDate = _otApiModifedDate
+                If Value Then
+                    ModifiedBy = OTMy.EmployeeID
+                    ' For an OT API update the stored date comes from _otApiModifedDate. When that
+                    ' is NullDate, the modified date is left untouched rather than set to now.
+                    If IsOTApiRequest Then
+                        If Not _otApiModifedDate.Equals(Utility.NullDate) Then
+                            ModifiedDate = _otApiModifedDate
+                        End If
+                    Else
+                        ModifiedDate = Date.Now
                     End If
-                Else
-                    ModifiedDate = Date.Now
                 End If
                 ' Raising sets Minor only when the level is zero, so a higher level already
                 ' set is kept. Clearing always resets to None.
@@ -406,9 +409,9 @@ Partial Public Class Note
         End Get
         Set(ByVal value As Integer?)
 
-            ' This is a Nullable comparison, so assigning Nothing makes it yield Nothing,
-            ' which If treats as False. A Nothing value therefore never reaches the record.
-            If Me.IsEditable AndAlso TypeID <> value Then
+            ' A Nullable comparison with Nothing yields Nothing, so clearing a stored type is
+            ' checked on its own.
+            If Me.IsEditable AndAlso (TypeID <> value OrElse (value Is Nothing AndAlso _NotesTable.EventTypeID IsNot Nothing)) Then
 
                 Me._NotesTable.EventTypeID = value
                 Me.HasChanged = True
@@ -449,8 +452,8 @@ Partial Public Class Note
             Return nz(_NotesTable.ActivityListEmployeeID, 0)
         End Get
         Set(ByVal value As Integer?)
-            ' Same Nullable rule as TypeID: assigning Nothing is never written.
-            If Me.IsEditable AndAlso ActivityListEmployeeID <> value Then
+            ' Same Nullable rule as TypeID.
+            If Me.IsEditable AndAlso (ActivityListEmployeeID <> value OrElse (value Is Nothing AndAlso _NotesTable.ActivityListEmployeeID IsNot Nothing)) Then
                 _NotesTable.ActivityListEmployeeID = value
                 HasChanged = True
             End If
