@@ -56,7 +56,7 @@ Public Class FileAccessType
             If manager IsNot Nothing Then
                 ' The lambda reads manager.IsEditable at each call, so locking or unlocking
                 ' the manager applies to every item without rebinding.
-                editableBinding = Function() manager.IsEditable
+                editableBinding = Function() manager Is Nothing OrElse manager.IsEditable
             End If
         End Set
     End Property

@@ -385,7 +385,7 @@ Partial Public Class DocAccessRelations
             manager = DirectCast(value, DocAccessRelationsManager)
             If manager IsNot Nothing Then
                 ' The lambda reads the manager field when it is invoked, not when it is bound.
-                Me.editableBinding = Function() manager.IsEditable
+                Me.editableBinding = Function() manager Is Nothing OrElse manager.IsEditable
             End If
         End Set
     End Property
