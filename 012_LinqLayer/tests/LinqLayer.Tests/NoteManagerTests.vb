@@ -45,4 +45,48 @@ Public Class NoteManagerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ASavedNoteHasNothingLeftToSubmit()
+        StandIn.Use()
+        Try
+            Using notes As New NoteManager(Load_Type.Quick)
+                Dim n As Note = notes.AddNew()
+                n.ContactID = StandIn.NewID() : n.NoteDate = Date.Today : n.Notes = "Saved once"
+                notes.Save(n)
+                Assert.Empty(notes.db.GetChangeSet().Updates)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EditingOneProjectNoteInAContactsHistoryKeepsTheOthers()
+        StandIn.Use()
+        Try
+            Dim owner As New tblContact With {.fldCompanyName = "History", .fldCurrent = True}
+            Dim p As New tblProject With {.fldProjDesc = "Audit", .fldProjectDueDate = Date.Today}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(owner)
+                db.SubmitChanges()
+                p.fldProjectContactID = owner.fldContactID
+                db.tblProjects.InsertOnSubmit(p)
+                db.SubmitChanges()
+                db.tblProjectNotes.InsertAllOnSubmit({New tblProjectNote With {.fldProjectNoteProjectID = p.fldProjectID, .fldProjectNoteText = "First"},
+                                                      New tblProjectNote With {.fldProjectNoteProjectID = p.fldProjectID, .fldProjectNoteText = "Second"}})
+                db.SubmitChanges()
+            End Using
+            Using history As New NoteItemsManager(owner.fldContactID, 0)
+                Dim first = history.First(Function(x) x.Type = "Project" AndAlso x.Note = "First")
+                first.Note = "First, edited"
+                history.Save(first)
+            End Using
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                Assert.Equal({"First, edited", "Second"}, db.tblProjectNotes.Where(Function(x) x.fldProjectNoteProjectID = p.fldProjectID).Select(Function(x) x.fldProjectNoteText).ToList.OrderBy(Function(t) t))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
