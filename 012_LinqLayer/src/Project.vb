@@ -1100,7 +1100,7 @@ Partial Public Class Project
       Return _ProjectTable.NotUnprocessedPopupDays
     End Get
     Set(ByVal value As Integer)
-      If (value <> nz(_ProjectTable.NotUnprocessedPopupDays, 0)) Then
+      If (value <> nz(_ProjectTable.NotUnprocessedPopupDays, 5)) Then
         _ProjectTable.NotUnprocessedPopupDays = value
         HasChanged = True
       End If
