@@ -243,8 +243,8 @@ Public Class PreviousBalance
         ' With no other prior invoices the query is skipped and 0 is returned, because an
         ' empty IN () list is not valid SQL.
         If InvoiceIDs > "" Then
-            Params.Add(New SqlParameter("@dtDate", CStr(dtDate)))
-            Params.Add(New SqlParameter("@EffectiveCurrentDate", CStr(EffectiveCurrentDate)))
+            Params.Add(New SqlParameter("@dtDate", ToSQLLongDateFormat(dtDate)))
+            Params.Add(New SqlParameter("@EffectiveCurrentDate", ToSQLLongDateFormat(EffectiveCurrentDate)))
             ' Unlike the first-prior query, this one is also capped at EffectiveCurrentDate.
             Payments = nz(ScalarConnection.RunScalar("SELECT SUM(fldPIAmount) AS TotalPayments FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (" & InvoiceIDs & ") AND fldPIDate < @dtDate AND fldPIDate <= @EffectiveCurrentDate", Params.ToArray()), 0)
         End If
@@ -277,8 +277,8 @@ Public Class PreviousBalance
             Params.Add(New SqlParameter("@ID" & Params.Count, InvoiceID))
         Next
         If InvoiceIDs > "" Then
-            Params.Add(New SqlParameter("@dtDate", CStr(dtDate)))
-            Params.Add(New SqlParameter("@EffectiveCurrentDate", CStr(EffectiveCurrentDate)))
+            Params.Add(New SqlParameter("@dtDate", ToSQLLongDateFormat(dtDate)))
+            Params.Add(New SqlParameter("@EffectiveCurrentDate", ToSQLLongDateFormat(EffectiveCurrentDate)))
             Payments = nz(ScalarConnection.RunScalar("SELECT SUM(fldPIAmount) AS TotalPayments FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (" & InvoiceIDs & ") AND fldPIDate >= @dtDate AND fldPIDate <= @EffectiveCurrentDate", Params.ToArray()), 0)
         End If
         Return Payments
@@ -364,7 +364,7 @@ Public Class PreviousBalance
         If PriorInvoiceExists Then
             Dim SQL As String = "SELECT fldPIPaymentID FROM tblPaymentInvoice WHERE fldPIInvoiceID = @InvoiceID AND fldPIDate >= @dtDate"
             Try
-                Using dt As DataTable = ScalarConnection.DTable(SQL, New SqlParameter("@InvoiceID", FirstPriorInvoiceID), New SqlParameter("@dtDate", CStr(dtDate)))
+                Using dt As DataTable = ScalarConnection.DTable(SQL, New SqlParameter("@InvoiceID", FirstPriorInvoiceID), New SqlParameter("@dtDate", ToSQLLongDateFormat(dtDate)))
                     For Each dr As DataRow In dt.Rows
                         If PaymentIDs > "" Then PaymentIDs = PaymentIDs & ", "
                         PaymentIDs = PaymentIDs & dr("fldPIPaymentID")
@@ -387,8 +387,8 @@ Public Class PreviousBalance
         Next
         If InvoiceIDs > "" Then
             Dim SQL As String = "SELECT fldPIPaymentID FROM tblPaymentInvoice WHERE fldPIInvoiceID IN (" & InvoiceIDs & ") AND fldPIDate >= @dtDate AND fldPIDate <= @EffectiveCurrentDate"
-            Params.Add(New SqlParameter("@dtDate", CStr(dtDate)))
-            Params.Add(New SqlParameter("@EffectiveCurrentDate", CStr(EffectiveCurrentDate)))
+            Params.Add(New SqlParameter("@dtDate", ToSQLLongDateFormat(dtDate)))
+            Params.Add(New SqlParameter("@EffectiveCurrentDate", ToSQLLongDateFormat(EffectiveCurrentDate)))
             Try
                 Using dt As DataTable = ScalarConnection.DTable(SQL, Params.ToArray())
                     For Each dr As DataRow In dt.Rows
