@@ -116,7 +116,7 @@ Partial Public Class ProjectManager
             cl.TaskTypeID = TaskType.Project
         Next
         cm.Save()
-        info.Dispose()
+        cm.Dispose() : info.Dispose()
 
     End Sub
 
@@ -164,7 +164,7 @@ Partial Public Class ProjectManager
         Next
         cm.Save()
         RefreshActivityList()
-        info.Dispose()
+        cm.Dispose() : info.Dispose()
     End Sub
 
     Public Sub CreateProjectFromExisting(proj As Project)
