@@ -511,13 +511,7 @@ Public Class ProjectAssignmentManager
             End If
 
 
-            Using theChecklist As New CheckListManager(Assign.StatusID, ClientFileProjectData.TaskType.Status)
-                If theChecklist.Count > 0 Then
-                    For iCount As Integer = 0 To theChecklist.Count - 1
-                        theChecklist.Delete(theChecklist.Item(0))
-                    Next
-                End If
-            End Using
+            DeleteChecklist(Assign.StatusID)
             ' Runs at once, before the queued status, relation and checklist deletes are
             ' submitted.
             Utility.RunSQL("DELETE FROM tblDocumentEventRelationship WHERE fldEventTypeID = " & ClientFileProjectData.TaskType.Status & " AND fldEventID = " & Assign.StatusID)
@@ -558,13 +552,7 @@ Public Class ProjectAssignmentManager
 
             Dim v_Assign As ProjectAssignment = MyBase.First
             If v_Assign.StatusID <> 0 Then
-                Using theChecklist As New CheckListManager(v_Assign.StatusID, ClientFileProjectData.TaskType.Status)
-                    If theChecklist.Count > 0 Then
-                        For iCount As Integer = 0 To theChecklist.Count - 1
-                            theChecklist.Delete(theChecklist.Item(0))
-                        Next
-                    End If
-                End Using
+                DeleteChecklist(v_Assign.StatusID)
                 Utility.DeleteActivityListEvent(v_Assign, True, Nothing)
                 MyBase.db.tblProjectStatus.DeleteOnSubmit(v_Assign.AssignmentTable)
                 Dim _q = From x As tblProjectStatusRelation In MyBase.db.tblProjectStatusRelations Where x.fldProjectStatusID = v_Assign.StatusID
@@ -575,6 +563,17 @@ Public Class ProjectAssignmentManager
             MyBase.Remove(v_Assign)
         End While
         Utility.SubmitChanges(MyBase.db)
+    End Sub
+
+    ''' <summary>
+    ''' Deletes every checklist item of the status; each delete is submitted at once.
+    ''' </summary>
+    Private Shared Sub DeleteChecklist(ByVal StatusID As Integer)
+        Using theChecklist As New CheckListManager(StatusID, ClientFileProjectData.TaskType.Status)
+            For iCount As Integer = 0 To theChecklist.Count - 1
+                theChecklist.Delete(theChecklist.Item(0))
+            Next
+        End Using
     End Sub
 
     Private Function RelationExists(ByVal ProjectID As Integer, ByVal StatusID As Integer) As Boolean
