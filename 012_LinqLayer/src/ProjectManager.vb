@@ -473,6 +473,7 @@ Partial Public Class ProjectManager
 
     Public Overloads Sub Save(ByVal refresh As Boolean)
         Dim ProjectIDList As New List(Of Integer)
+        Dim ProjectList As New List(Of Project)
         ' Changed projects are submitted one by one on the calling thread before any
         ' propagation starts.
         For Each proj As Project In Me
@@ -480,19 +481,16 @@ Partial Public Class ProjectManager
                 SaveQuick(proj)
                 proj.HasChanged = False
                 ProjectIDList.Add(proj.ProjectID)
+                ProjectList.Add(proj)
             End If
         Next
         If ProjectIDList.Count > 0 Then
             ' Propagation runs on a background task after every changed project has been
-            ' submitted. Projects are looked up again by ID, so each ID is read after
-            ' SaveQuick has run. Exceptions thrown inside this task do not reach the caller of
-            ' Save.
+            ' submitted. The saved projects are collected on the calling thread, so the task
+            ' does not scan the manager's list. Exceptions thrown inside this task do not
+            ' reach the caller of Save.
             Task.Factory.StartNew(Sub()
-                                   For Each ProjectID As Integer In ProjectIDList
-                                       ' GetProject never returns Nothing. If a project leaves
-                                       ' the list before the task runs, a new empty Project is
-                                       ' propagated instead.
-                                       Dim proj As Project = Me.GetProject(ProjectID)
+                                   For Each proj As Project In ProjectList
                                        PropagateChanges(proj, Not refresh)
                                    Next
                                End Sub)
