@@ -53,6 +53,7 @@ Public Class ProjectNotes
         End Get
         Set(ByVal value As Integer)
             ProjectNotesTable.fldProjectNoteProjectID = value
+            HasChanged = True
         End Set
     End Property
     Public Property Text() As String
