@@ -178,9 +178,9 @@ Public Class QuestionnaireLink
         Get
             Dim _Value = _answerDisplay
             If OnAnswerID > 0 Then
-                ' Only an empty cache triggers the lookup here; HasChanged does not. The text
-                ' therefore stays the same after OnAnswerID changes.
-                If String.IsNullOrEmpty(_Value) Then
+                ' An empty cache or a set HasChanged triggers the lookup here, as for the
+                ' other display texts.
+                If String.IsNullOrEmpty(_Value) OrElse HasChanged Then
                     Using _qMgr As New QuestionnaireChoiceManager(_answerID)
                         _Value = If(_qMgr.Count = 0, "", _qMgr.Item(0).Display)
                     End Using
