@@ -87,6 +87,7 @@ Partial Public Class QuestionnaireLinkManager
                 ' onto the row fetched through this context and submitted again.
                 If isNew Then Throw ex
                 Dim dq As LinkedQuestionnaire = (From x In db.LinkedQuestionnaires Where x.ID = itm.Identity).FirstOrDefault
+                If dq Is Nothing Then Throw
                 dq.QuestionnaireID = itm.QuestionnaireID
                 dq.LinkedQuestionnaireID = itm.LinkedQuestionnaireID
                 dq.QuestionID = itm.OnQuestionID
