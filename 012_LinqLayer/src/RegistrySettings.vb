@@ -33,8 +33,8 @@ Public Class RegistrySettings
     End Interface
     ''' <summary>
     ''' This is the in-memory store used when UseFakeReg is set. Values keep their runtime type
-    ''' instead of being turned into text as the registry does. GetValue uses DirectCast, so a read
-    ''' must ask for exactly the stored type or it throws InvalidCastException. Keys use the
+    ''' instead of being turned into text as the registry does. GetValue converts with CType, so a
+    ''' read may ask for the stored value as text, as the typed getters do. Keys use the
     ''' dictionary's default case-sensitive comparison, while registry value names are
     ''' case-insensitive.
     ''' </summary>
@@ -44,7 +44,7 @@ Public Class RegistrySettings
 
         Public Function GetValue(Of T)(ByVal valueName As String, Optional ByVal defaultValue As T = Nothing) As T Implements ISettings.GetValue
             If Me.ContainsKey(valueName) Then
-                Return DirectCast(Me.Item(valueName), T)
+                Return CType(Me.Item(valueName), T)
             Else
                 Return defaultValue
             End If
