@@ -169,7 +169,9 @@ Public Class RetainerRequestManager
     ' IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
-
+            If disposing AndAlso db IsNot Nothing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
