@@ -406,7 +406,6 @@ Partial Public Class ScheduleManager
 	''' </summary>
 	''' <remarks></remarks>
 	Public Sub ValidateActivityListSettings()
-		Clear()
 		Dim itms = Where(Function(x)
 							 Return x.ReminderOn
 						 End Function)
