@@ -377,8 +377,10 @@ Partial Public Class ScheduleManager
             Else
                 RemoveAll(Function(x) x.AppointmentID = itemID)
             End If
-        Else
+        ElseIf db.tblSchedules.Any(Function(x) x.fldScheduleID = itemID) Then
             RefreshItem(item)
+        Else
+            RemoveAll(Function(x) x.AppointmentID = itemID)
         End If
     End Sub
 
@@ -978,11 +980,14 @@ Partial Public Class ScheduleManager
         ElseIf MultiID > 0 And data.Employees.Count = 1 And data.StartDate = data.EndDate Then
             ' Do we need to remove it because appointment has changed
             RunSQL("DELETE FROM tblScheduleMultiple WHERE fldScheduleMultipleID = " & MultiID)
+            RunSQL("DELETE FROM tblScheduleMultipleStaff WHERE fldScheduleMultipleID = @p0", New SqlParameter("@p0", MultiID))
             appt.ScheduleMultipleID = 0
 
             ' If there is only one employee then save the object
             ' because we won't be saving it in CreateAppt..()
             appt.EmployeeID = data.Employees(0)
+            Save(appt)
+            Exit Sub
         End If
 
         CreateAppointmentsForGroup(data, MultiID)
@@ -1645,7 +1650,6 @@ Partial Public Class ScheduleManager
     ''' </summary>
     ''' <remarks>This should only be executed when necessary</remarks>
     Public Sub ValidateActivityListSettings()
-        Clear()
         For Each d As Schedule In From c As Schedule In Me Where Not c.Completed
             If d.ReminderOn Then
                 ' If the time is not set plug in the defaults
