@@ -22,11 +22,11 @@ Partial Public Class ScheduleManager
 
             Dim _list = New List(Of Schedule)
             Dim _x = (From _i In db.tblSchedules
-                      Where _i.fldScheduleContactID = contactid And _i.fldScheduleEmployeeID = employeeid
+                      Where (contactid Is Nothing OrElse _i.fldScheduleContactID = contactid) And (employeeid Is Nothing OrElse _i.fldScheduleEmployeeID = employeeid)
                       Order By _i.fldScheduleBegin Descending
                       Select New Schedule(_i))
 
-            For Each _i In _x.AsParallel
+            For Each _i In _x.AsParallel.AsOrdered
                 ' Each entry is flagged by looking up its ContactID in ExcludedEMployeeIDs.
                 _i.IsInExcludedList = ExcludedEMployeeIDs.Contains(_i.ContactID)
                 _list.Add(_i)
@@ -67,7 +67,7 @@ Partial Public Class ScheduleManager
                               Select New Schedule(_i))
             End If
 
-            For Each _i In _x.AsParallel
+            For Each _i In _x.AsParallel.AsOrdered
                 _i.IsInExcludedList = ExcludedEMployeeIDs.Contains(_i.ContactID)
                 _list.Add(_i)
             Next
