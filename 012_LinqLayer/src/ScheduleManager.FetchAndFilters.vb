@@ -211,9 +211,9 @@ Partial Public Class ScheduleManager
         Me.InitialLoad = False
 
         Dim RetList As New List(Of Schedule)
-        ' The group join with DefaultIfEmpty yields one row per linked staff row, or one row when
-        ' there are none. Empty status or PD exclusion lists filter nothing.
-        Dim res As IQueryable(Of Schedule) = (From x In db.tblSchedules Group Join memp In db.tblScheduleMultipleStaffs On x.fldScheduleMultipleID Equals memp.fldScheduleMultipleID Into sList = Group From multiStaff In sList.DefaultIfEmpty Where Not EmployeeIDList.Contains(CInt(x.fldScheduleEmployeeID)) And x.fldScheduleDate >= CDate(DateIn) And x.fldScheduleDate <= CDate(DateOut) And Not (_ExcludedStatusList.Contains(x.fldScheduleStatusID)) And Not (_ExcludedPdList.Contains(x.fldSchedulePDID)) Order By x.fldScheduleBegin Descending Select New Schedule(x))
+        ' The group join keeps one row per schedule, however many staff rows are linked.
+        ' Empty status or PD exclusion lists filter nothing.
+        Dim res As IQueryable(Of Schedule) = (From x In db.tblSchedules Group Join memp In db.tblScheduleMultipleStaffs On x.fldScheduleMultipleID Equals memp.fldScheduleMultipleID Into sList = Group Where Not EmployeeIDList.Contains(CInt(x.fldScheduleEmployeeID)) And x.fldScheduleDate >= CDate(DateIn) And x.fldScheduleDate <= CDate(DateOut) And Not (_ExcludedStatusList.Contains(x.fldScheduleStatusID)) And Not (_ExcludedPdList.Contains(x.fldSchedulePDID)) Order By x.fldScheduleBegin Descending Select New Schedule(x))
         For Each val In res
             val.IsInExcludedList = ExcludedContactIDs.Contains(val.ContactID)
             val.MonthView = CurrentMonthView
@@ -251,6 +251,7 @@ Partial Public Class ScheduleManager
 
     Public Sub RefreshDataContext()
         ' The old context and the entities it tracked are no longer used by this manager.
+        If Me.db IsNot Nothing Then Me.db.Dispose()
         Me.db = New LinqDataContext
     End Sub
 
