@@ -169,6 +169,7 @@ Partial Public Class ScheduleManager
         ' The flagged appointments are copied first, so the set being processed is fixed
         ' before any flag is cleared.
         af.AddRange(Where(Function(f) f.ReminderNeedsUpdated))
+        cMax = af.Count
         For Each appointment As Schedule In af
             UpdateReminderInternal(appointment)
             If showProgress Then
