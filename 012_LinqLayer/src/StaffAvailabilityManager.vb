@@ -58,7 +58,7 @@ Public Class StaffAvailabilityManager
         If itm.AvailabilityID > 0 Then
             db.StaffAvailabilityTables.DeleteOnSubmit(itm.TableSource)
             For Each e In itm.Exceptions
-                db.StaffAvailabilityExceptionsTables.DeleteOnSubmit(e.TableSource)
+                If e.ExceptionID <> 0 Then db.StaffAvailabilityExceptionsTables.DeleteOnSubmit(e.TableSource)
             Next
             db.SubmitChanges()
         End If
@@ -87,7 +87,14 @@ Public Class StaffAvailabilityManager
             ' longer show an ID of 0.
             Dim newItems = (From x In modifiedItems
                             Where x.AvailabilityID = 0).ToList
-            db.SubmitChanges()
+            Try
+                db.SubmitChanges()
+            Catch
+                For Each itm In modifiedItems
+                    itm.HasChanged = True
+                Next
+                Throw
+            End Try
             AfterCreate(newItems)
 
         End If
@@ -99,7 +106,12 @@ Public Class StaffAvailabilityManager
             ' Must be read before SubmitChanges, because AfterCreate requires the ID to be
             ' nonzero after the submit.
             Dim mustCreate = itm.AvailabilityID = 0
-            db.SubmitChanges()
+            Try
+                db.SubmitChanges()
+            Catch
+                itm.HasChanged = True
+                Throw
+            End Try
             If mustCreate Then AfterCreate(New List(Of StaffAvailability) From {itm})
         End If
     End Sub
@@ -151,7 +163,7 @@ Public Class StaffAvailabilityManager
                 For Each itm As StaffAvailabilityException In e.OldItems
                     ' Only exceptions that are really gone are deleted, since an item can be
                     ' in OldItems and still be in the collection.
-                    If Not parentitm.Exceptions.Contains(itm) Then
+                    If Not parentitm.Exceptions.Contains(itm) AndAlso itm.ExceptionID <> 0 Then
                         db.StaffAvailabilityExceptionsTables.DeleteOnSubmit(itm.TableSource)
                         deleted = True
                     End If
