@@ -36,12 +36,12 @@ Public Class StaffBudget
         End Get
         Set(ByVal value As Date)
             value = value.Date
-            ' The end is never stored earlier than the start.
-            If value < BeginDate Then
+            ' The end is never stored earlier than the start, unless it is 1/1/0001 for no end date.
+            If value < BeginDate AndAlso value <> #1/1/0001# Then
                 value = BeginDate
             End If
             If value <> EndDate Then
-                StaffBudgetRow.EndDate = value
+                StaffBudgetRow.EndDate = If(value = #1/1/0001#, Nothing, CType(value, Date?))
                 HasChanged = True
                 RaiseEvent DateChanged(Me)
             End If
@@ -150,11 +150,16 @@ Public Class StaffBudget
     Public Sub CopyTo(ByVal b As StaffBudget)
         ' Each value goes through b's setters, so clamping, rounding and rate-based recalculation
         ' apply to b as for a direct edit.
-        b.BeginDate = BeginDate
-        b.EndDate = EndDate
+        b.EmployeeID = EmployeeID
+        If BeginDate > b.EndDate AndAlso b.EndDate <> #1/1/0001# Then
+            b.EndDate = EndDate
+            b.BeginDate = BeginDate
+        Else
+            b.BeginDate = BeginDate
+            b.EndDate = EndDate
+        End If
         b.Cost = Cost
         b.Hours = Hours
         b.BillableHours = BillableHours
-        b.EmployeeID = EmployeeID
     End Sub
 End Class
