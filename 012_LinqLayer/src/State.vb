@@ -56,7 +56,7 @@ Partial Public Class State
     Public Property Name As String
         Get
             If _StateTable Is Nothing Then
-                Return 0
+                Return ""
             Else
                 Return _StateTable.StateName.IfNull("")
             End If
