@@ -96,12 +96,13 @@ Public Class StateManager
 
    Public Overloads Overrides Sub Save(c As State)
        ' A StateID of 0 marks a row never stored, so only that case queues an insert.
-       If c.StateID = 0 Then
+       Dim wasAdded As Boolean = (c.StateID = 0)
+       If wasAdded Then
            db.valTblStates.InsertOnSubmit(c.StateTable)
        End If
        ' Submitting before raising the event lets handlers see the saved row.
        SubmitChanges(db)
-       If c.IsNew Then
+       If wasAdded Then
            RaiseAdded(c)
        Else
            RaiseModified(c)
