@@ -167,13 +167,14 @@ Public Class TaxRegionManager
 
     Public Overrides Sub Delete(ByVal itm As TaxRegion)
 
-        ' A region with RegionID 0 was never inserted, so it is neither deleted nor removed from
-        ' the list.
+        ' A region with RegionID 0 was never inserted, so it is only removed from the list.
         If itm.RegionID <> 0 Then
             ' Listeners are told of the deletion before the row is submitted.
             RaiseDeleted(itm)
             db.valtblTaxRegions.DeleteOnSubmit(itm.TaxRegionTable)
             Utility.SubmitChanges(db)
+            Remove(itm)
+        Else
             Remove(itm)
         End If
 
@@ -188,16 +189,17 @@ Public Class TaxRegionManager
     End Sub
 
     Public Overrides Sub Save(ByVal itm As TaxRegion)
-        If itm.RegionID = 0 Then
+        Dim inserted As Boolean = itm.RegionID = 0
+        If inserted Then
             db.valtblTaxRegions.InsertOnSubmit(itm.TaxRegionTable)
         End If
         ' This submits every pending change in the shared context, not just this item, so Save()
         ' runs one submit per item.
         Utility.SubmitChanges(db)
 
-        ' IsNew is set only by the parameterless constructor and never cleared, so a new region
-        ' raises Added on every save.
-        If itm.IsNew Then
+        ' IsNew is set only by the parameterless constructor and never cleared, so Added is raised
+        ' only when this save inserted the row.
+        If itm.IsNew AndAlso inserted Then
             RaiseAdded(itm)
         Else
             RaiseModified(itm)
