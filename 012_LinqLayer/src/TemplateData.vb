@@ -125,7 +125,9 @@ Public Class TemplateData
                     End If
                     ' Stored as Object() holding the raw lookup value. ConvertToIntArray parses
                     ' each element through CStr.
-                    Add(InvoiceIDs_Key, New Object() {invoiceID})
+                    If Not ContainsKey(InvoiceIDs_Key) Then
+                        Add(InvoiceIDs_Key, New Object() {invoiceID})
+                    End If
                     If Not ContainsKey(ContactID_Key) Then
                         Add(ContactID_Key, GetInvoiceContactID(CInt(invoiceID)))
                     End If
@@ -302,12 +304,16 @@ Public Class TemplateData
             Next
 
             ' email_to is a String() here, but a single value in the employee_id branch below.
-            Add(EmailTo_Key, employeeEmails.ToArray())
+            If Not ContainsKey(EmailTo_Key) Then
+                Add(EmailTo_Key, employeeEmails.ToArray())
+            End If
         ElseIf ContainsKey(EmployeeID_Key) Then
             'find employee email of single employee
             Dim eid = CInt(Me(EmployeeID_Key))
             Using EM As New EmployeeManager(eid)
-                Add(EmailTo_Key, GetEmail(EM(0).EmailAddress))
+                If Not ContainsKey(EmailTo_Key) Then
+                    Add(EmailTo_Key, GetEmail(EM(0).EmailAddress))
+                End If
             End Using
         End If
 
