@@ -21,6 +21,8 @@ Public Class TimeCard
     Private _expAmount As Double = -1
     Private _expTTL As Integer = 5000
     Private _expChecked As DateTime = #1/1/1970#
+    Private _expAmount2 As Double = -1
+    Private _expChecked2 As DateTime = #1/1/1970#
     Dim lastProjectValue As Integer = 0
     Dim lastAssignmentValue As Integer = 0
     Public _otApiCreatedDate As DateTime = NullDate
@@ -212,6 +214,12 @@ Public Class TimeCard
                     If TimeCardCreate = False Then
                         If ProjectID > 0 Then ProjectID = 0
                     End If
+                    ' Runs before the new contact is stored, so the comparison is against the
+                    ' previous contact.
+                    If _TimeCardTable.fldTimeCardContactID <> value Then
+                        If TimeCardCreate = False Then ProjectID = 0
+                        StatusID = 0
+                    End If
                     ' Settings are read for the company of the new contact, not the current one.
                     Dim rp As Boolean = nz(DLookup("fldProjectRequire", "tblMyCompanyInfo", "fldCompanyID = " & GetContactCompanyID(value)), False)
                     Dim sc As Boolean = nz(DLookup("fldTimeCardShowCompletedProjects", "tblMyCompanyInfo", "fldCompanyID= " & GetContactCompanyID(value)), False)
@@ -227,13 +235,9 @@ Public Class TimeCard
                             End If
                         End Using
                     End If
-                    ' Runs before the new contact is stored, so the comparison is against the
-                    ' previous contact.
-                    If _TimeCardTable.fldTimeCardContactID <> value Then
-                        ProjectID = 0
-                        StatusID = 0
-                    End If
                     _TimeCardTable.fldTimeCardContactID = value
+                    _acctMgrId = 0
+                    _billMgrId = 0
                     ' Invoice code, rate and billable flag are worked out only after the new
                     ' contact is stored, because each reads ContactID.
                     InvoiceCodeID = GetDefaultBillingCode(4, ContactID, WorkCodeID, ProjectID)
@@ -1489,14 +1493,14 @@ Public Class TimeCard
     Public ReadOnly Property ExpenseMileageAmount2() As Double
         Get
             If TimeCardID = 0 Then Return 0
-            If _expAmount < 0 OrElse _expChecked.AddMilliseconds(_expTTL) < Date.Now Then
+            If _expAmount2 < 0 OrElse _expChecked2.AddMilliseconds(_expTTL) < Date.Now Then
                 ' Includes reimbursable items as well as billable ones and returns the total
                 ' without rounding.
-                _expAmount = (ExpenseItems.Where(Function(x) x.Billable Or x.Reimburse).Sum(Function(x) CDbl(x.Amount) + x.MarkupAmount) +
+                _expAmount2 = (ExpenseItems.Where(Function(x) x.Billable Or x.Reimburse).Sum(Function(x) CDbl(x.Amount) + x.MarkupAmount) +
                     MileageItems.Where(Function(x) x.Billable Or x.Reimbursable).Sum(Function(x) x.Amount))
-                _expChecked = Date.Now
+                _expChecked2 = Date.Now
             End If
-            Return _expAmount
+            Return _expAmount2
         End Get
     End Property
     ''' <summary>
