@@ -376,6 +376,7 @@ Public Class EmployeeDepartmentManager
         ' department are removed before the department row itself.
         RunSQL("DELETE FROM tblWorkCodeDeptRelationships WHERE fldWorkCodeDeptID = " & ed.EmployeeDeptID)
         SubmitChanges(db)
+        Me.Remove(ed)
     End Sub
 
     'implements the refresh capability of this class
@@ -390,6 +391,9 @@ Public Class EmployeeDepartmentManager
     'IDisposable
     Protected Overrides Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing Then
+                db.Dispose()
+            End If
         End If
         Me.disposedValue = True
     End Sub
