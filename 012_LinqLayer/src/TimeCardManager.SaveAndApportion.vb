@@ -16,7 +16,7 @@ Partial Public Class TimeCardManager
                 Dim ShowTimeCardWarning As Nullable(Of Boolean) = (clientRequired AndAlso clientRequired) AndAlso (workRequired AndAlso workRequired)
                 ShowTimeCardWarning = If(ShowTimeCardWarning, False)
 
-                If Utility.nz(ShowTimeCardWarning, False) Then
+                If Utility.nz(ShowTimeCardWarning, False) AndAlso (tc.ProjectID = 0 OrElse Not tc.ProjectID.HasValue) Then
                     Dim OnlyRequireProjectsOnceHasBeenCreated As Boolean = Utility.nz(Utility.DLookup("fldProjectRequire", "tblMyCompanyinfo", "fldCompanyID = " & Utility.GetContactCompanyID(tc.ContactID)), False)
                     If OnlyRequireProjectsOnceHasBeenCreated Then
                         Dim ProjectRequire As Boolean = Utility.nz(Utility.DLookup("RequireProjectOnlyIfExists", "tblMyCompanyInfo2", "fldCompanyID = " & Utility.GetContactCompanyID(tc.ContactID)), False)
@@ -147,7 +147,7 @@ Partial Public Class TimeCardManager
                     If Utility.nz(Utility.DLookup("count( fldProjectID )", "tblProject", String.Format("fldProjectContactID = {0} {1}", tc.ContactID, If(ShowCompleted, "", "and isnull( fldProjectCompleted, 0 ) = 0"))), 0) > 0 Then
                         blnAllowZeroTime = True
                     End If
-                Else
+                ElseIf ProjectRequire Then
                     blnAllowZeroTime = True
                 End If
             End If
