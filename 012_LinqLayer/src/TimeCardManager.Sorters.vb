@@ -400,7 +400,7 @@ Partial Public Class TimeCardManager
                 End If
             Else
                 If y Is Nothing Then
-                    Return 1
+                    Return -1
                 Else
                     If x.TimeCardID = 0 Or y.TimeCardID = 0 Then
                         Return If(x.TimeCardID = y.TimeCardID, 0, If(x.TimeCardID = 0, 1, -1))
