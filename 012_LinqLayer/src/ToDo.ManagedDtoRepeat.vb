@@ -190,7 +190,7 @@ Public Class ToDo
             Return nz(ToDoTable.fldToDoDate, NullDate)
         End Get
         Set(ByVal value As Date)
-            If ToDoDate <> value Then
+            If ToDoDate <> value.Date Then
                 HasChanged = True
             End If
             ToDoTable.fldToDoDate = value.Date
@@ -282,7 +282,7 @@ Public Class ToDo
                 Dim Complete As Boolean
                 ' The company setting is read from the cache on every change. When it is off,
                 ' completion never waits on the checklist.
-                If MyCompany.Cache(-1).MyCompany2.CompleteCheckListBeforeTask Then
+                If value AndAlso MyCompany.Cache(-1).MyCompany2.CompleteCheckListBeforeTask Then
                     Complete = (Me.CheckListItems.Where(Function(c) c.Completed = False).Count = 0)
                 Else
                     Complete = True
