@@ -272,10 +272,10 @@ Partial Public Class ToDo
                 HasChanged = True
                 ChangeSeverity = SeverityLevel.Major
 
-                ' This check runs for both directions of the change. When it blocks, the flag
+                ' This check runs only when completing. When it blocks, the flag
                 ' is left False and the completion stamps are cleared. Neither event is
                 ' raised, but HasChanged stays set.
-                If MyCompany.Cache.MyCompany2.CompleteCheckListBeforeTask Then
+                If value AndAlso MyCompany.Cache.MyCompany2.CompleteCheckListBeforeTask Then
 
                     If Me.CheckListItems.Where(Function(c) c.Completed = False).Count <> 0 Then
 
@@ -734,7 +734,6 @@ Partial Public Class ToDo
         Set(ByVal value As Integer)
             If CreatedBy <> value Then Me.HasChanged = True
             ToDoTable.fldCreatedBy = value
-            Me.HasChanged = True
         End Set
     End Property
     Public Property PhoneNumber As String
