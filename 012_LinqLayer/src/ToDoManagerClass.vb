@@ -117,7 +117,7 @@ Partial Public Class ToDoManager
             .Popup = td.Popup
             .ReminderUnit = td.ReminderUnit
             .ReminderValue = td.ReminderValue
-            .ReminderDateTime = GetReminderDate(StealTime(td.ToDoDate, td.ToDoTime), .ReminderUnit, .ReminderValue)
+            .ReminderDateTime = GetReminderDate(StealTime(.ToDoDate, .ToDoTime), .ReminderUnit, .ReminderValue)
             .ReminderOn = td.ReminderOn
             .ActivityUnit = td.ActivityUnit
             .ActivityValue = td.ActivityValue
@@ -447,10 +447,10 @@ Partial Public Class ToDoManager
                 If x.Completed AndAlso x.RecurToDoID = 0 AndAlso x.RecurOn = True Then
                     recurList.Add(x)
                 End If
-
-                x.HasChanged = False
             End If
         Next
+
+        SubmitChanges(db)
 
         For Each x In Me
             If x.HasChanged Then
@@ -459,6 +459,7 @@ Partial Public Class ToDoManager
                 Else
                     Me.RaiseModified(x)
                 End If
+                x.HasChanged = False
             End If
         Next
 
@@ -563,8 +564,6 @@ Partial Public Class ToDoManager
         Dim o = From x In Me
                 Where x.Completed = False
                 Select x
-
-        Me.Clear()
 
         For Each x In o
             If x.ReminderOn = True Then
