@@ -237,7 +237,7 @@ Partial Public Module Utility
                     End If
                 Case 3
                     'it's monthly, so first figure out the day and then the month
-                    Dim dd As Integer = dta.Month - dtst.Month
+                    Dim dd As Integer = (dta.Year - dtst.Year) * 12 + dta.Month - dtst.Month
                     If dtst.Day > dt.Day Then
                         dtend = dtst.AddMonths(dd)
                     Else
