@@ -129,10 +129,10 @@ Partial Public Module Utility
                     ' On a name clash the new name is the first "name(n).ext" not yet in the
                     ' target, counting from 1. With a.pdf and a(1).pdf already there, a.pdf
                     ' becomes a(2).pdf.
-                    Dim tmpName As String = MakeStringPathFriendly(sourceFile.Name.Substring(0, sourceFile.Name.LastIndexOf("."))) & "(" & CStr(cnt) & ")" & sourceFile.Extension
+                    Dim tmpName As String = MakeStringPathFriendly(IO.Path.GetFileNameWithoutExtension(sourceFile.Name)) & "(" & CStr(cnt) & ")" & sourceFile.Extension
                     Do While New FileInfo(IO.Path.Combine(Target.FullName, tmpName)).Exists
                         cnt += 1
-                        tmpName = MakeStringPathFriendly(sourceFile.Name.Substring(0, sourceFile.Name.LastIndexOf("."))) & "(" & CStr(cnt) & ")" & sourceFile.Extension
+                        tmpName = MakeStringPathFriendly(IO.Path.GetFileNameWithoutExtension(sourceFile.Name)) & "(" & CStr(cnt) & ")" & sourceFile.Extension
                     Loop
                     targetOverrideFileName = tmpName
                     Dim newSourceFileFullname As String = Source.FullName
@@ -258,10 +258,12 @@ Partial Public Module Utility
         GetTimeCardDecimalPlaces = 0
         Dim CID As Integer = GetContactCompanyID(ContactID)
         ' The cache is keyed by company ID, so all contacts of one company share one value.
-        If Not DecimalPlacesCache.ContainsKey(CID) Then
-            DecimalPlacesCache.Add(CID, MyCompany.Cache(GetContactCompanyID(ContactID)).MyCompany1.TimeCardDecimals)
-        End If
-        Return DecimalPlacesCache(CID)
+        SyncLock DecimalPlacesCache
+            If Not DecimalPlacesCache.ContainsKey(CID) Then
+                DecimalPlacesCache.Add(CID, MyCompany.Cache(GetContactCompanyID(ContactID)).MyCompany1.TimeCardDecimals)
+            End If
+            Return DecimalPlacesCache(CID)
+        End SyncLock
     End Function
     Public Function GetTimeCardDecimalPlacesActual(ContactID As Integer) As Integer
         GetTimeCardDecimalPlacesActual = 0
@@ -292,10 +294,13 @@ Partial Public Module Utility
         Try
             ' A missing file or any failure gives Nothing rather than an exception.
             If Not f Is Nothing AndAlso f.Exists Then
-                Dim newBM As Bitmap = Icon.ExtractAssociatedIcon(f.FullName).ToBitmap
-                Dim thumb As Image
-                thumb = newBM.GetThumbnailImage(size.Width, size.Height, Nothing, IntPtr.Zero)
-                Return thumb
+                Using ico As Icon = Icon.ExtractAssociatedIcon(f.FullName)
+                    Using newBM As Bitmap = ico.ToBitmap
+                        Dim thumb As Image
+                        thumb = newBM.GetThumbnailImage(size.Width, size.Height, Nothing, IntPtr.Zero)
+                        Return thumb
+                    End Using
+                End Using
             Else
                 Return Nothing
             End If
@@ -500,7 +505,7 @@ Partial Public Module Utility
         Try
             ' Line breaks are turned into %0D%0A so they survive in the mailto link. True only
             ' means the mail handler started.
-            Process.Start($"mailto:{SendTo}?Subject={Subject}&Body={Body}".Replace(vbCrLf, "%0D%0A"))
+            Process.Start($"mailto:{SendTo}?Subject={Uri.EscapeDataString(If(Subject, ""))}&Body={Uri.EscapeDataString(If(Body, ""))}".Replace(vbCrLf, "%0D%0A"))
             Return True
         Catch ex As Exception
             Return False
