@@ -20,7 +20,7 @@ Partial Public Module Utility
     Private _objectLoggers As New Dictionary(Of String, NLog.Logger)
     Public Sub SetupLogger()
         Dim loggingConfig As NLog.Config.LoggingConfiguration = New NLog.Config.LoggingConfiguration()
-        Dim logFileLayout As String = "${longdate} [${level:uppercase=true}] ${logger}: ${message}${onexception:inner= ${exception:format=ToString}"
+        Dim logFileLayout As String = "${longdate} [${level:uppercase=true}] ${logger}: ${message}${onexception:inner= ${exception:format=ToString}}"
 
         ' This is the per-user temp folder, e.g. %TEMP%\PelriNor\OTW_Logs.
         Dim logArchivesDirectory As String = Path.Combine(Path.GetTempPath(), "PelriNor\OTW_Logs")
@@ -268,13 +268,14 @@ Partial Public Module Utility
                 cmdstr = cmdstr & " WHERE " & [where]
             End If
             Dim cm As New SqlClient.SqlCommand(cmdstr, cn)
-            ' Errors opening or executing are caught and not reported, so the method returns
-            ' normally either way.
+            ' Errors opening or executing are passed on to the caller after the cleanup below
+            ' has run.
             Try
                 cm.Parameters.Add(New SqlClient.SqlParameter("@ImageData", imgarray))
                 cn.Open()
                 cm.ExecuteNonQuery()
             Catch ex As Exception
+                Throw
             Finally
                 cm.Dispose()
                 If Not cn.State = ConnectionState.Closed Then
