@@ -70,11 +70,13 @@ Partial Public Module Utility
             ' Logged here, then passed on to the caller unchanged.
             Throw
         Catch exp As ChangeConflictException
-            ' The exception is not rethrown, and the throw skips afterSubmit and SaveAuditItems,
-            ' so no audit items are saved for a submit that hit conflicts.
+            ' The conflicts are resolved and the exception is then passed on; the throw skips
+            ' afterSubmit and SaveAuditItems, so no audit items are saved for a submit that hit
+            ' conflicts.
             For Each occ In db.ChangeConflicts
                 AttemptResolve(occ)
             Next
+            Throw
         End Try
 
         If DebugNotes AndAlso NoteCount < GetDuplicateNoteCount() Then
