@@ -169,6 +169,7 @@ Partial Public Module Utility
                 a = am.GetActivity(eventID)
                 If a IsNot Nothing Then am.Delete(a)
             End If
+            If disposeAM Then am.Dispose()
             Exit Sub
         End If
         SyncLock _activityCreateLock
@@ -281,6 +282,7 @@ Partial Public Module Utility
                 If pm.Count = 0 Then
                     'RQF0267508 - In some cases the proj description is null or an empty string as initialized above, earlier it was throwing index out of bound exception.
                     DeleteActivityListEvent(a, PostponeRefresh, am)
+                    If disposeAM Then am.Dispose()
                     Exit Sub
                 End If
 
@@ -507,7 +509,7 @@ Partial Public Module Utility
                 refreshList = True
             End If
         End SyncLock
-        If refreshList Then
+        If refreshList AndAlso Not PostponeRefresh Then
             RefreshActivityList()
         End If
         If disposeAM Then
@@ -631,7 +633,7 @@ Partial Public Module Utility
         SyncLock _activityCreateLock
             Dim eventID As Integer = GetEventID(s.AppointmentID, 3)
             ' More than one entry can carry the same appointment id. The lookup repeats after each
-            ' delete until it returns zero.
+            ' delete until it returns zero or the entry cannot be loaded.
             While eventID > 0
                 If eventID <> 0 Then
                     Dim a As Activity = am.GetActivity(eventID)
@@ -639,6 +641,7 @@ Partial Public Module Utility
                         am.Delete(a)
                     End If
                     refreshList = True
+                    If a Is Nothing Then Exit While
                     eventID = GetEventID(s.AppointmentID, 3)
                 End If
             End While
