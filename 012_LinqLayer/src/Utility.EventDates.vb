@@ -415,11 +415,12 @@ Partial Public Module Utility
                 Case CType(EventListTypeEnum.NewProject, Integer), CType(EventListTypeEnum.Prebill, Integer),
                      CType(EventListTypeEnum.ProjectStatus, Integer), CType(EventListTypeEnum.TransactionTicket, Integer),
                      CType(EventListTypeEnum.DocumentRouting, Integer), CType(EventListTypeEnum.CaseStatus, Integer),
-                     CType(EventListTypeEnum.ProjectDocument, Integer), CType(EventListTypeEnum.ProjectChecklist, Integer),
-                     CType(EventListTypeEnum.ProjectNote, Integer)
+                     CType(EventListTypeEnum.ProjectDocument, Integer), CType(EventListTypeEnum.ProjectChecklist, Integer)
                     ' For all of these types a.ID is used directly as a project ID. A missing due
                     ' date falls back to the created date, then to EventDate.
                     dueDate = nz(DLookup("IsNull(fldProjectDueDate, fldCreatedDate)", "tblProject", "fldProjectID = @p0", {New SqlClient.SqlParameter("@p0", a.ID)}), a.EventDate)
+                Case CType(EventListTypeEnum.ProjectNote, Integer)
+                    dueDate = nz(DLookup("IsNull(fldProjectDueDate, fldCreatedDate)", "tblProject", "fldProjectID = @p0", {New SqlClient.SqlParameter("@p0", GetEventProjectID(a))}), a.EventDate)
                 Case CType(EventListTypeEnum.Note, Integer), CType(EventListTypeEnum.DropboxFile, Integer)
                     dueDate = nz(DLookup("IsNull(fldNoteDate, fldCreatedDate)", "tblNotes", "fldNoteID = @p0", {New SqlClient.SqlParameter("@p0", a.ID)}), a.EventDate)
                 Case CType(EventListTypeEnum.OtherContactActivity, Integer)
