@@ -93,22 +93,22 @@ Partial Public Module Utility
             Exception.Add(New XElement(XName.Get("Target_Site"), ex.TargetSite.Module.Name))
         End If
 
-        If ex Is GetType(SqlException) Then
+        If TypeOf ex Is SqlException Then
             Dim e As SqlException = ex
             Exception.Add(New XElement(XName.Get("Procedure"), e.Procedure))
 
-            Dim Err As New XElement(XName.Get("SQL Errors"))
+            Dim Err As New XElement(XName.Get("SQL_Errors"))
             Dim i As Integer = 1
             For Each e2 As SqlError In e.Errors
-                Dim el As New XElement(XName.Get("ERROR" & i & ":"))
+                Dim el As New XElement(XName.Get("ERROR" & i))
                 el.Add(New XElement(XName.Get("Procedure"), e2.Procedure))
-                el.Add(New XElement(XName.Get("Line Number"), e2.LineNumber))
+                el.Add(New XElement(XName.Get("Line_Number"), e2.LineNumber))
                 el.Add(New XElement(XName.Get("Message"), e2.Message))
                 Err.Add(el)
                 i += 1
             Next e2
             Exception.Add(Err)
-        ElseIf ex Is GetType(ObjectResolutionFailedException) Then
+        ElseIf TypeOf ex Is ObjectResolutionFailedException Then
             Dim e As ObjectResolutionFailedException = ex
             If e.ChangeConflict IsNot Nothing Then
                 Dim ChangeConflictException As New XElement(XName.Get("ChangeConflict"))
@@ -123,15 +123,15 @@ Partial Public Module Utility
                     MemberConflict.Add(New XAttribute(XName.Get("Type"), m.Member.DeclaringType.Name))
                     MemberConflict.Add(New XAttribute(XName.Get("IsResolved"), m.IsResolved))
                     MemberConflict.Add(New XAttribute(XName.Get("IsModified"), m.IsModified))
-                    MemberConflict.Add(New XAttribute(XName.Get("OriginalValue"), m.OriginalValue))
+                    MemberConflict.Add(New XAttribute(XName.Get("OriginalValue"), If(m.OriginalValue, "")))
 
                     ' A modified member records its current value. An unmodified one records the
                     ' database value instead.
                     If m.IsModified Then
 
-                        MemberConflict.Add(New XAttribute(XName.Get("CurrentValue"), m.CurrentValue))
+                        MemberConflict.Add(New XAttribute(XName.Get("CurrentValue"), If(m.CurrentValue, "")))
                     Else
-                        MemberConflict.Add(New XAttribute(XName.Get("DatabaseValue"), m.DatabaseValue))
+                        MemberConflict.Add(New XAttribute(XName.Get("DatabaseValue"), If(m.DatabaseValue, "")))
 
                     End If
 
@@ -155,10 +155,10 @@ Partial Public Module Utility
                         ' The key becomes an element name, so it must be a valid XML name.
                         Dim element As New XElement(XName.Get(de_Key.ToString), New XAttribute(XName.Get("Value"), de_Value.ToString))
                         data.Add(element)
-                        Exception.Add(data)
                     End If
 
                 Next i
+                If data.HasElements Then Exception.Add(data)
             End If
         End If
 
