@@ -244,11 +244,11 @@ Partial Public Module Utility
 
     Public Function Round_Up(ByVal nValue As Double, ByVal nDecimalPlaces As Integer, Optional RoundUp As Boolean = True) As Double
 
-        If nDecimalPlaces = 0 Then
-            Round_Up = Math.Round(nValue, 9)
+        If Not RoundUp Then
+            Round_Up = Math.Round(nValue, nDecimalPlaces)
         Else
             If nDecimalPlaces = 0 Then
-                Round_Up = nValue
+                Round_Up = Math.Ceiling(Math.Round(nValue, 8))
             Else
                 ' The scaled value is rounded to 8 places before Ceiling so binary noise cannot
                 ' push it up a step. 0.07 * 100 is 7.000000000000001 as a Double, and without the
@@ -372,7 +372,7 @@ Partial Public Module Utility
 
         'If the time is earlier than the beginning time and before noon, move it to the afternoon.
         If dtBeginningTime <> #12:00:00 AM# Then
-            If dtBeginningTime > dtValidTime And dtValidTime < #12:00:00 PM# Then
+            If dtBeginningTime > dtValidTime And dtValidTime < #12/30/1899 12:00:00 PM# Then
                 dtValidTime = DateAdd("h", 12, dtValidTime)
             End If
         End If
