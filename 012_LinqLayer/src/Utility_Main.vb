@@ -148,13 +148,14 @@ Partial Public Module Utility
             If actNew IsNot Nothing Then
                 actNew.Done = True
                 am.Save(actNew)
-                If bDispose Then am.Dispose()
 
                 ' Callers completing many records pass PostponeRefresh and then call
                 ' RefreshActivityList once afterwards.
                 If Not PostponeRefresh Then RefreshActivityList()
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
 
     End Sub
@@ -176,11 +177,12 @@ Partial Public Module Utility
             If actNew IsNot Nothing Then
                 actNew.Done = True
                 am.Save(actNew)
-                If bDispose Then am.Dispose()
 
                 If Not PostponeRefresh Then RefreshActivityList()
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
     End Sub
 
@@ -234,13 +236,13 @@ Partial Public Module Utility
 
                         am.Save(actNew)
 
-                        If bDispose Then am.Dispose()
-
                         If Not PostponeRefresh Then RefreshActivityList()
                     End If
                 End If
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
 
     End Sub
@@ -313,11 +315,12 @@ Partial Public Module Utility
             If actNew IsNot Nothing Then
                 actNew.Done = True
                 am.Save(actNew)
-                If bDispose Then am.Dispose()
 
                 If Not PostponeRefresh Then RefreshActivityList()
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
     End Sub
 
@@ -977,8 +980,8 @@ Partial Public Module Utility
             If t.ReminderOn Then
                 actNew.ActivityListOn = t.ReminderOn
                 actNew.ActivityListDate = GetReminderDate(t.ToDoDate.AddHours(t.ToDoTime.Hour).AddMinutes(t.ToDoTime.Minute), t.ActivityUnit(), t.ActivityValue())
-                actNew.ActivityListUnit = t.ReminderUnit()
-                actNew.ActivityListValue = t.ReminderValue
+                actNew.ActivityListUnit = t.ActivityUnit()
+                actNew.ActivityListValue = t.ActivityValue()
             Else
                 actNew.ActivityListOn = 0
             End If
