@@ -337,9 +337,9 @@ Partial Public Class WPFActivityList
         If Appointments.DaysOfWeek Is Nothing Then GetDaysOfWeek()
         Using am = New ActivityManager(Activity.EventTypes.Appointment, EmployeeIDs.ToList)
             Dim DashboardAppointments As New ObservableCollection(Of DashboardAppointment)
-            ' Keeps appointments created on the selected day, from its midnight up to but not
+            ' Keeps appointments taking place on the selected day, from its midnight up to but not
             ' including the next midnight.
-            For Each act In am.Where(Function(x) x.CreationDate >= selectedDate.Date AndAlso x.CreationDate < selectedDate.Date.AddDays(1)).ToList
+            For Each act In am.Where(Function(x) x.EventDate >= selectedDate.Date AndAlso x.EventDate < selectedDate.Date.AddDays(1)).ToList
                 Dim d As DashboardAppointment
                 With act
                     ' End time is start plus budget hours; 9:00 AM with 1.5 hours shows 10:30 AM.
