@@ -422,13 +422,13 @@ Partial Public Class WPFActivityList
                 ' EventTypeID. Exit For keeps it from being counted twice when arrays overlap.
                 If activitySet.Value.Contains(activity.EventTypeID) Then
                     'The activity is represented in our activitySummary Series
-                    Dim activitySummaryItem = activitySummaryList.First(Function(x) activitySet.Value.Contains(activity.EventTypeID))
+                    Dim activitySummaryItem = activitySummaryList(activityChartSeries.Keys.ToList().IndexOf(activitySet.Key))
                     activitySummaryItem.Value += 1
                     ' Overdue means the event date is before the current moment, whether or not
                     ' the activity is done.
                     If activity.EventDate < DateTime.Now Then
                         'The activity date has passed and it is represented in our overdueActivities Series
-                        Dim overdueActivityItem = overdueActivityList.First(Function(x) activitySet.Value.Contains(activity.EventTypeID))
+                        Dim overdueActivityItem = overdueActivityList(activityChartSeries.Keys.ToList().IndexOf(activitySet.Key))
                         overdueActivityItem.Value += 1
                     End If
                     Exit For
@@ -439,7 +439,7 @@ Partial Public Class WPFActivityList
             If activity.EventTypeID = 5 Then
                 For Each assignSet In assignmentChartSeries
                     If assignSet.Value.Contains(Utility.GetStatusDescriptionID(activity.ID)) Then
-                        Dim assignmentItem = assignmentList.First(Function(x) assignSet.Value.Contains(Utility.GetStatusDescriptionID(activity.ID)))
+                        Dim assignmentItem = assignmentList(assignmentChartSeries.Keys.ToList().IndexOf(assignSet.Key))
                         assignmentItem.Value += 1
                         Exit For
                     End If
@@ -449,7 +449,7 @@ Partial Public Class WPFActivityList
             If Not activity.Done Then
                 For Each prioritySet In priorityChartSeries
                     If prioritySet.Value.Contains(activity.Priority) Then
-                        Dim priorityItem = priorityList.First(Function(x) prioritySet.Value.Contains(activity.Priority))
+                        Dim priorityItem = priorityList(priorityChartSeries.Keys.ToList().IndexOf(prioritySet.Key))
                         priorityItem.Value += 1
                         Exit For
                     End If
