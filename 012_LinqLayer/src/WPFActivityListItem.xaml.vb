@@ -255,6 +255,7 @@ Implements IDisposable
     Private Selected As New LinearGradientBrush(Colors.White, Colors.LightSteelBlue, 90)
     Private WithoutTime As Boolean = False
     Private firstTime As Boolean = True
+    Private loadingDone As Boolean = False
     ReadOnly Property Contact() As String
         Get
             Return _Contact
@@ -390,10 +391,10 @@ Implements IDisposable
             lContact.Text = mcontact
         End If
 
-        ' Runs only when the date changes. A new mTime alone, or the clock passing midnight, does
-        ' not redo the relative text such as "Today".
-        If firstTime OrElse _DueDate <> mdue Then
+        ' Runs when the date, the view or the shown due text changes.
+        If firstTime OrElse _DueDate <> mdue OrElse _currentView <> view OrElse lDue.Text <> GetDateString(mdue, mTime, mEventType = 5) Then
             _DueDate = mdue
+            _currentView = view
             ' Event type 5 shows the date without the time, and it is the only type that offers
             ' Check List in the menu.
             lDue.Text = GetDateString(mdue, mTime, mEventType = 5)
@@ -406,11 +407,13 @@ Implements IDisposable
             lTask.Text = mdescription
         End If
 
-        ' Setting IsChecked to a new value fires chkDone_Checked or chkDone_UnChecked, so loading
-        ' data raises CompletedChanged as well.
+        ' Setting IsChecked to a new value fires chkDone_Checked or chkDone_UnChecked; loadingDone
+        ' keeps them from raising CompletedChanged while data is loaded.
         If firstTime OrElse _Done <> mdone Then
             _Done = mdone
+            loadingDone = True
             chkDone.IsChecked = mdone
+            loadingDone = False
 
         End If
 
@@ -473,8 +476,7 @@ Implements IDisposable
             lEmployee.Text = Employee
         End If
 
-        ' The view is stored after the due-date block has already called IsPastDue. That highlight
-        ' therefore used the view from the previous call.
+        ' The view is also stored here when the due-date block did not run.
         _currentView = view
         Try
             imgType.Source = mImage
@@ -511,6 +513,7 @@ Implements IDisposable
     End Sub
 
     Private Sub btnComplete_Click(sender As Object, e As RoutedEventArgs)
+        WithoutTime = False
         Done = True
     End Sub
 
@@ -548,9 +551,8 @@ Implements IDisposable
     Private Sub CboPriority_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
         If cboPriority.Items.Count = 0 Then Exit Sub
         If cboPriority.SelectedIndex = -1 Then cboPriority.SelectedIndex = 2 'Set to normal
-        ' The Priority setter already raises PriorityChanged, so once loaded, a change is reported
-        ' twice.
-        Priority = cboPriority.SelectedIndex + 1
+        ' The field is set directly, so a change is reported once, and only once loaded.
+        _Priority = cboPriority.SelectedIndex + 1
         If Me.IsLoaded Then RaiseEvent PriorityChanged(EventID, Priority)
     End Sub
     Private Sub chkDone_MouseLeftButtonUp(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles chkDone.MouseLeftButtonUp
@@ -561,12 +563,12 @@ Implements IDisposable
     ''' </summary>
     Private Sub chkDone_Checked(sender As Object, e As RoutedEventArgs) Handles chkDone.Checked
         DebugPrint("chkDone_Checked")
-        RaiseEvent CompletedChanged(EventID, True, False)
+        If Not loadingDone Then RaiseEvent CompletedChanged(EventID, True, False)
 
 
     End Sub
     Private Sub chkDone_UnChecked(sender As Object, e As RoutedEventArgs) Handles chkDone.Unchecked
-        RaiseEvent CompletedChanged(EventID, False, False)
+        If Not loadingDone Then RaiseEvent CompletedChanged(EventID, False, False)
     End Sub
     ''' <summary>
     ''' diff is today minus the due date in days, so positive values are past dates. With today as
@@ -601,9 +603,8 @@ Implements IDisposable
 
             IsSelected = True
             RaiseEvent SelectItem(EventID)
-            ' Passes False without changing _Unread. OnUnreadChanged reads _Unread, so the bold
-            ' text stays until SetData clears it.
-            RaiseEvent UnreadChanged(EventID, False)
+            ' Clears _Unread through the setter, which raises UnreadChanged(False) and unbolds the text.
+            Unread = False
             RaiseEvent ItemDoubleClicked(EventID)
         Else
 
