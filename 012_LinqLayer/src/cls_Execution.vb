@@ -102,7 +102,7 @@ Public Class ErrorMessage(Of T As Exception)
         If RegistrySettings.DebugLogging Then Call Logging.Log.Info(Logging.Log.App.PelriNorPro, Logging.Log.Category.Core, Logging.Log.EventType.Running, _startmessage)
         Dim x As New Task(_startaction)
         Call x.ContinueWith(Sub(q)
-                                If q.Exception IsNot Nothing AndAlso q.Exception.GetType = GetType(T) Then
+                                If q.Exception IsNot Nothing AndAlso q.Exception.InnerException IsNot Nothing AndAlso q.Exception.InnerException.GetType = GetType(T) Then
                                     Dim z = DirectCast(q.Exception.InnerException, T)
                                     If RegistrySettings.DebugLogging Then Call Logging.Log.Info(Logging.Log.App.PelriNorPro, Logging.Log.Category.Core, Logging.Log.EventType.Exception, _errormessage)
                                     Call _erroraction.Invoke(CType(q.Exception.InnerException, T))
