@@ -13,7 +13,7 @@ Public Class AuditData
     End Sub
     Public Sub Save()
         ScalarConnection.RunSQL(String.Format("INSERT INTO AuditData (Object, ObjectID, AuditType, AuditedBy, AuditDate, AuditData, ComputerID, ComputerLoginNameID) VALUES ('{0}', {1}, {2}, {3}, '{4}', '{5}', {6}, {7})", _
-                                Replace(Me.Object, "'", "''"), Me.ObjectID, Convert.ToInt32(Me.AuditType), Me.AuditedBy, Me.AuditDate, Replace(Me.AuditData.ToString, "'", ""), Utility.ComputerNameID, Utility.ComputerLoginNameID))
+                                Replace(Me.Object, "'", "''"), Me.ObjectID, Convert.ToInt32(Me.AuditType), Me.AuditedBy, Me.AuditDate, Replace(Me.AuditData.ToString, "'", "''"), Utility.ComputerNameID, Utility.ComputerLoginNameID))
     End Sub
 
     Public Sub CreateXML(ByVal fieldName As String, ByVal oldValue As String, ByVal newValue As String)
