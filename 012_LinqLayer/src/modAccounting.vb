@@ -275,8 +275,8 @@ Public Class PaymentItemsManager
                                    ' The invoice numbers this credit memo was applied to are
                                    ' gathered with duplicates skipped, so each appears once in
                                    ' PaidInvoices.
-                                   For Each pi As PaymentInvoice In New PaymentInvoiceManager(c.InvoiceID, PaymentInvoiceManager.IDType.InvoiceID, False)
-                                       Dim invnum As Integer = Utility.DLookup("fldInvoiceNumber", "tblInvoice", "fldInvoiceID = " & pi.PICreditMemoID)
+                                   For Each pi As PaymentInvoice In New PaymentInvoiceManager(c.InvoiceID, PaymentInvoiceManager.IDType.CreditMemo, False)
+                                       Dim invnum As Integer = Utility.DLookup("fldInvoiceNumber", "tblInvoice", "fldInvoiceID = " & pi.PIInvoiceID)
                                        If Not ilist.Contains(invnum) Then ilist.Add(invnum)
                                    Next
                                    ' This sums what has been applied from this credit memo.
