@@ -103,7 +103,7 @@ Public Class EmailLogManager
                 ' deletes a freshly queried row instead.
                 db.tblEmailLogs.DeleteOnSubmit(itm._EmailLog)
             Catch ex As Exception
-                Dim dataRecord As LinqLayer.tblEmailLog = (From x In db.tblEmailLogs Where x.fldScheduleID = itm.Identity).FirstOrDefault()
+                Dim dataRecord As LinqLayer.tblEmailLog = (From x In db.tblEmailLogs Where x.fldEmailLogID = itm.Identity).FirstOrDefault()
                 If dataRecord IsNot Nothing Then
                     db.tblEmailLogs.DeleteOnSubmit(dataRecord)
                 End If
@@ -136,7 +136,7 @@ Public Class EmailLogManager
             If IsNew Then Throw ex
             ' When an update fails, the record is re-queried, rebound and submitted once more. If
             ' no row is found, the original error is rethrown.
-            Dim dataRecord As tblEmailLog = (From x In db.tblEmailLogs Where x.fldScheduleID = itm.Identity).FirstOrDefault()
+            Dim dataRecord As tblEmailLog = (From x In db.tblEmailLogs Where x.fldEmailLogID = itm.Identity).FirstOrDefault()
             If dataRecord Is Nothing Then Throw ex
             itm.DataSource = dataRecord
             Utility.SubmitChanges(db)
