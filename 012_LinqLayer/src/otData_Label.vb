@@ -315,6 +315,7 @@ Partial Public Class LabelConfigManager
 
             If itm.IsNew Then
                 RaiseAdded(itm)
+                itm.IsNew = False
             Else
                 RaiseModified(itm)
             End If
