@@ -241,10 +241,10 @@ Partial Public Class Ports
                     Return IPAddr
                 Else
                     Dim asIP As System.Net.IPAddress
-                    ' Only text that parses as an IP address reaches the DNS call. Lookup errors
-                    ' are swallowed, and the first returned address that passes the filter is
-                    ' used.
-                    If System.Net.IPAddress.TryParse(IPAddr, asIP) Then
+                    ' Only text that does not parse as an IP address reaches the DNS call. Lookup
+                    ' errors are swallowed, and the first returned address that passes the filter
+                    ' is used.
+                    If Not System.Net.IPAddress.TryParse(IPAddr, asIP) Then
                         Dim addr As System.Net.IPAddress() = Nothing
                         Try
                             addr = Net.Dns.GetHostAddresses(IPAddr)
