@@ -101,6 +101,7 @@ Public Class ProjectDescriptionManager
         Else
             RaiseModified(ProjDesc)
         End If
+        If ProjDesc.DescriptionID <> 0 Then ProjDesc.IsNew = False
     End Sub
 
     Public Overrides Sub Save()
