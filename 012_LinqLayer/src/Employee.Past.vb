@@ -24,10 +24,13 @@ Partial Public Class Employee
 #End Region
 
 #Region " Public Properties "
-    ReadOnly Property IsNew As Boolean
+    Property IsNew As Boolean
         Get
             Return _isNew
         End Get
+        Friend Set(value As Boolean)
+            _isNew = value
+        End Set
     End Property
     Public Overrides Property DataSource() As Object
         Get

@@ -138,6 +138,7 @@ Partial Public Class EmployeeManager
                 Else
                     RaiseAppropriateSaveEvent(d)
                 End If
+                d.IsNew = False
                 d.HasChanged = False
             End If
             ' NeedsSync is cleared on every record, including unchanged ones.
@@ -173,6 +174,7 @@ Partial Public Class EmployeeManager
         Else
             RaiseAppropriateSaveEvent(Emp)
         End If
+        Emp.IsNew = False
         If Emp.InitialsChanged Then
             Emp.InitialsChanged = False
             Utility.UpdateEmployeeInitialsCache(Emp.EmployeeID)
@@ -209,6 +211,7 @@ Partial Public Class EmployeeManager
         ElseIf UpdateEmpInQB = True Then
             RaiseAppropriateSaveEvent(Emp)
         End If
+        Emp.IsNew = False
         If Emp.InitialsChanged Then
             Emp.InitialsChanged = False
             Utility.UpdateEmployeeInitialsCache(Emp.EmployeeID)
