@@ -417,8 +417,9 @@ Partial Public Class ScheduleManager
         Dim cnt As Integer = Me.Count
         Dim lister As New List(Of Schedule)
         ' The flagged items are copied first, so the set is fixed before UpdateReminderInternal
-        ' clears their flags. Progress is reported against the full list count, cnt.
+        ' clears their flags.
         lister.AddRange(Me.Where(Function(x) x.ReminderNeedsUpdated))
+        cnt = lister.Count
         For Each item As Schedule In lister
             UpdateReminderInternal(item)
             If showProgress Then

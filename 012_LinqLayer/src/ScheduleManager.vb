@@ -1094,6 +1094,7 @@ Partial Public Class ScheduleManager
         Dim total As Integer = Me.Count
         Dim l1 As New List(Of Schedule)
         l1.AddRange(Me.Where(Function(x) x.ReminderNeedsUpdated))
+        total = l1.Count
 
         For Each a In l1
 
