@@ -688,7 +688,6 @@ Partial Public Class ScheduleManager
 
     End Sub
     Public Sub ValidateActivityListSettings()
-        Clear()
         For Each appointment In From c In Me Where c.Completed = False
             If appointment.ReminderOn Then
                 If appointment.ReminderUnit <= 1 AndAlso appointment.ReminderValue <= 1 Then
