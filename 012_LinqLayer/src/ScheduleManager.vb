@@ -1054,8 +1054,10 @@ Partial Public Class ScheduleManager
             Else
                 Me.RemoveAll(Function(x) x.AppointmentID = itemID)
             End If
-        Else
+        ElseIf db.tblSchedules.Any(Function(x) x.fldScheduleID = itemID) Then
             RefreshItem(itm)
+        Else
+            Me.RemoveAll(Function(x) x.AppointmentID = itemID)
         End If
     End Sub
 
