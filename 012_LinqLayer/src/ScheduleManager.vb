@@ -1167,13 +1167,16 @@ Partial Public Class ScheduleManager
 
         Else
             ' An existing group narrowed to one employee on a single day is dissolved. The group
-            ' row is deleted and the appointment gets that employee as primary, with
-            ' ScheduleMultipleID set back to 0.
+            ' and staff rows are deleted and the appointment, saved alone, gets that employee as
+            ' primary, with ScheduleMultipleID set back to 0.
             If recordID > 0 And data.Employees.Count = 1 And data.StartDate = data.EndDate Then
 
                 RunSQL("DELETE FROM tblScheduleMultiple WHERE fldScheduleMultipleID = " & recordID)
+                RunSQL("DELETE FROM tblScheduleMultipleStaff WHERE fldScheduleMultipleID = @p0", New SqlParameter("@p0", recordID))
                 appt.ScheduleMultipleID = 0
                 appt.EmployeeID = data.Employees(0)
+                Save(appt)
+                Exit Sub
 
             End If
         End If
