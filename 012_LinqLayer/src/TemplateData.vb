@@ -106,7 +106,9 @@ Public Class TemplateData
                     Else
                         ' Only reached when no contact matched, so the recipient address later
                         ' comes from the employee record.
-                        Add(EmployeeID_Key, contactID)
+                        If Not ContainsKey(EmployeeID_Key) Then
+                            Add(EmployeeID_Key, contactID)
+                        End If
                     End If
                 Else
                     ' A contact ID already in the dictionary is kept in preference to the
@@ -244,7 +246,9 @@ Public Class TemplateData
                 If invoiceID = 0 Then
                     Throw New ArgumentException("Could not find invoiceID for invoice_number: " & id)
                 Else
-                    Add(InvoiceIDs_Key, New Object() {invoiceID})
+                    If Not ContainsKey(InvoiceIDs_Key) Then
+                        Add(InvoiceIDs_Key, New Object() {invoiceID})
+                    End If
                     If Not ContainsKey(ContactID_Key) Then
                         Add(ContactID_Key, GetInvoiceContactID(CInt(invoiceID)))
                     End If
