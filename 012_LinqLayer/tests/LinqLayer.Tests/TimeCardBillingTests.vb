@@ -88,4 +88,56 @@ Public Class TimeCardBillingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ACardWithoutAProjectIsSavedWhereNoProjectIsRequired()
+        StandIn.Use()
+        Try
+            Dim client As New tblContact With {.fldCompanyName = "Client", .fldCurrent = True}
+            Dim work As New valTblWorkCode With {.fldWorkCodeDesc = "Preparation"}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(client)
+                db.valTblWorkCodes.InsertOnSubmit(work)
+                db.SubmitChanges()
+            End Using
+
+            Using cards As New TimeCardManager(StandIn.NewID())
+                Dim card = cards.AddNew()
+                card.TimeCardDate = #3/1/2024#
+                card.ContactID = client.fldContactID
+                card.WorkCodeID = work.fldWorkCodeID
+                cards.Save(card)
+                Assert.NotEqual(0, card.TimeCardID)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ACardWithAProjectIsSavedWhereProjectsAreRequired()
+        StandIn.Use()
+        Try
+            Dim office As New tblMyCompanyInfo With {.fldCompanyID = StandIn.NewID(), .fldProjectRequire = True}
+            Dim client As New tblContact With {.fldCompanyName = "Client", .fldCurrent = True, .fldCompanyID = office.fldCompanyID}
+            Dim work As New valTblWorkCode With {.fldWorkCodeDesc = "Preparation"}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblMyCompanyInfos.InsertOnSubmit(office)
+                db.tblContacts.InsertOnSubmit(client)
+                db.valTblWorkCodes.InsertOnSubmit(work)
+                db.SubmitChanges()
+            End Using
+
+            Using cards As New TimeCardManager(StandIn.NewID())
+                Dim card = cards.AddNew()
+                card.TimeCardDate = #3/1/2024#
+                card.ContactID = client.fldContactID
+                card.WorkCodeID = work.fldWorkCodeID
+                card.ProjectID = StandIn.NewID()
+                cards.Save()
+                Assert.NotEqual(0, card.TimeCardID)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
 End Class
