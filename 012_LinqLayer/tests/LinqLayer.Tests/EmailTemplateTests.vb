@@ -26,4 +26,23 @@ Public Class EmailTemplateTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AGivenRecipientIsKeptWhenAnEmployeeIsResolved()
+        StandIn.Use()
+        Try
+            Dim staff As New tblEmployee With {.fldEmailAddress = "staff@example.com"}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblEmployees.InsertOnSubmit(staff)
+                db.SubmitChanges()
+            End Using
+            Dim data As New TemplateData
+            data.Add(TemplateData.EmailTo_Key, "office@example.com")
+
+            data.ResolveIDType(staff.fldEmployeeID, TemplateData.EmployeeID_Key)
+
+            Assert.Equal("office@example.com", data(TemplateData.EmailTo_Key))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
 End Class
