@@ -559,6 +559,8 @@ Partial Public Class ToDoManager
 
 		Next
 
+		Utility.SubmitChanges(db)
+
 		For Each TD As ToDo In Me
 				If (TD.HasChanged) Then
 					If (TD.IsNew) Then
