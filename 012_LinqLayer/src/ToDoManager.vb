@@ -553,8 +553,6 @@ Partial Public Class ToDoManager
                            End If
                        End If
                    End If
-
-                   TD.HasChanged = False
                End If
 
 		Next
@@ -568,6 +566,7 @@ Partial Public Class ToDoManager
 					Else
 						RaiseModified(TD)
 					End If
+					TD.HasChanged = False
 				End If
 			Next
 
