@@ -753,7 +753,7 @@ Partial Public Class ToDoManager
 			.Popup = td.Popup
 			.ReminderUnit = td.ReminderUnit
 			.ReminderValue = td.ReminderValue
-			.ReminderDateTime = Utility.GetReminderDate(Utility.StealTime(td.ToDoDate, td.ToDoTime), .ReminderUnit, .ReminderValue)
+			.ReminderDateTime = Utility.GetReminderDate(Utility.StealTime(.ToDoDate, .ToDoTime), .ReminderUnit, .ReminderValue)
 			.ReminderOn = td.ReminderOn
 			.ActivityUnit = td.ActivityUnit
 			.ActivityValue = td.ActivityValue
