@@ -146,7 +146,7 @@ Public Class ToDo
             Return Utility.nz(ToDoTable.fldToDoDate, Utility.NullDate)
         End Get
         Set(value As Date)
-            If Me.ToDoDate <> value Then
+            If Me.ToDoDate <> value.Date Then
                 HasChanged = True
             End If
             ToDoTable.fldToDoDate = value.Date

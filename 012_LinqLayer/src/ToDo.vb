@@ -174,7 +174,7 @@ Partial Public Class ToDo
             Return Utility.nz(ToDoTable.fldToDoDate, Utility.NullDate)
         End Get
         Set(ByVal Value As Date)
-            If Me.ToDoDate <> Value Then Me.HasChanged = True
+            If Me.ToDoDate <> Value.Date Then Me.HasChanged = True
             ToDoTable.fldToDoDate = Value.Date
             ChangeSeverity = SeverityLevel.Major
 
