@@ -767,12 +767,10 @@ Public Class ToDo
             Return nz(ToDoTable.fldCreatedBy, 0)
         End Get
         Set(ByVal value As Integer)
-            ' HasChanged is set on every assignment, even when the ID is unchanged.
             If CreatedBy <> value Then
                 HasChanged = True
             End If
             ToDoTable.fldCreatedBy = value
-            HasChanged = True
         End Set
     End Property
     Public Property PhoneNumber As String
