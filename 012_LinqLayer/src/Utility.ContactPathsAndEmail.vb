@@ -268,10 +268,12 @@ Partial Public Module Utility
     Public Function GetTimeCardDecimalPlacesActual(ContactID As Integer) As Integer
         GetTimeCardDecimalPlacesActual = 0
         Dim CID As Integer = GetContactCompanyID(ContactID)
-        If Not DecimalPlacesActualCache.ContainsKey(CID) Then
-            DecimalPlacesActualCache.Add(CID, MyCompany.Cache(GetContactCompanyID(ContactID)).MyCompany2.TimeCardDecimalsActual)
-        End If
-        Return DecimalPlacesActualCache(CID)
+        SyncLock DecimalPlacesActualCache
+            If Not DecimalPlacesActualCache.ContainsKey(CID) Then
+                DecimalPlacesActualCache.Add(CID, MyCompany.Cache(GetContactCompanyID(ContactID)).MyCompany2.TimeCardDecimalsActual)
+            End If
+            Return DecimalPlacesActualCache(CID)
+        End SyncLock
     End Function
 
     Public Function SetTimeCardDecimalPlaces(ContactID As Integer) As Integer
