@@ -4,8 +4,8 @@ Imports Xunit
 ''' <summary>
 ''' The data access the programs share, on the server the program is set to: a value looked up
 ''' through ScalarConnection, a new row's identity handed back to the manager that saved it,
-''' appointments saved together in one transaction, a value cleared on a loaded row written back, and
-''' a SQL error handed back as SqlException.
+''' appointments saved together in one transaction, a value cleared on a loaded row written back, an
+''' edit of a row deleted meanwhile refused, and a SQL error handed back as SqlException.
 ''' </summary>
 Public Class DataAccessTests
 
@@ -82,6 +82,25 @@ Public Class DataAccessTests
                 syncs.Save()
             End Using
             Assert.Equal("", CStr(Utility.nz(Utility.DLookup("fldContactToken", "tblGoogleSync", "ID = " & row.ID), "")))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnEditOfARowDeletedMeanwhileIsNotTakenAsSaved()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Deleted meanwhile"}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.Single(Function(c) c.fldContactID = row.fldContactID).fldCompanyName = "Edited"
+                Utility.RunSQL("DELETE FROM tblContacts WHERE fldContactID = " & row.fldContactID)
+                Assert.Throws(Of System.Data.Linq.ChangeConflictException)(Sub() Utility.SubmitChanges(db))
+            End Using
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
