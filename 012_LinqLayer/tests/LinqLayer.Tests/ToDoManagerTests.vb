@@ -2,7 +2,7 @@ Imports Xunit
 
 ''' <summary>
 ''' To-dos saved through ToDoManager.Save(): the stamps and events of a save, and the next occurrence
-''' a completed recurring to-do gets.
+''' a completed recurring to-do gets; reopening a to-do whose checklist is not done.
 ''' </summary>
 Public Class ToDoManagerTests
 
@@ -42,6 +42,27 @@ Public Class ToDoManagerTests
                 Assert.Equal(Date.Today.AddDays(7).AddHours(9).AddMinutes(-15), nextOne.ReminderDateTime)
             End Using
         Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ATaskWithAnOpenChecklistItemIsReopenedWhenChecklistsMustBeDone()
+        StandIn.Use()
+        Dim company = MyCompany.Cache.MyCompany2, rule As Boolean = company.CompleteCheckListBeforeTask, disabled As Boolean = Utility.DisableUI
+        Try
+            Dim td As New ToDo With {.CheckListItems = New CheckListManager()}
+            td.Completed = True
+            td.CheckListItems.AddNew()
+            company.CompleteCheckListBeforeTask = True
+            Utility.DisableUI = True
+            Dim reopened As Boolean
+            AddHandler td.ToDoUnCompleted, Sub(ByRef t As ToDo) reopened = True
+            td.Completed = False
+            Assert.True(reopened)
+        Finally
+            company.CompleteCheckListBeforeTask = rule
+            Utility.DisableUI = disabled
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
     End Sub
