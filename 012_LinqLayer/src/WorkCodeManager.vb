@@ -196,8 +196,10 @@ Partial Public Class WorkCodeManager
         Dim wc As WorkCode = Me.FirstOrDefault(workcodeID)
         If wc Is Nothing Then
             Dim tmp = (From x In db.valTblWorkCodes Where x.fldWorkCodeID = workcodeID).FirstOrDefault
-            wc = New WorkCode(tmp)
-            Me.Add(wc)
+            If tmp IsNot Nothing Then
+                wc = New WorkCode(tmp)
+                Me.Add(wc)
+            End If
         End If
 
         Return wc
