@@ -203,11 +203,12 @@ Partial Public Module Utility
             If actNew IsNot Nothing Then
                 actNew.Done = True
                 am.Save(actNew)
-                If bDispose Then am.Dispose()
 
                 If Not PostponeRefresh Then RefreshActivityList()
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
     End Sub
 
@@ -265,11 +266,12 @@ Partial Public Module Utility
             If actNew IsNot Nothing Then
                 actNew.Done = True
                 am.Save(actNew)
-                If bDispose Then am.Dispose()
 
                 If Not PostponeRefresh Then RefreshActivityList()
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
     End Sub
 
@@ -290,11 +292,12 @@ Partial Public Module Utility
             If actNew IsNot Nothing Then
                 actNew.Done = True
                 am.Save(actNew)
-                If bDispose Then am.Dispose()
 
                 If Not PostponeRefresh Then RefreshActivityList()
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
     End Sub
 
@@ -344,11 +347,12 @@ Partial Public Module Utility
             If actNew IsNot Nothing Then
                 actNew.Done = True
                 am.Save(actNew)
-                If bDispose Then am.Dispose()
 
                 If Not PostponeRefresh Then RefreshActivityList()
             End If
         End If
+
+        If bDispose Then am.Dispose()
 
     End Sub
 
