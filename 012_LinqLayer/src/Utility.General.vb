@@ -123,7 +123,7 @@ Partial Public Module Utility
         ' When no beginning time is passed, dtmBeginningTime keeps the default Date. That equals
         ' this literal, so the adjustment is skipped.
         If dtmBeginningTime <> #12:00:00 AM# Then
-            If dtmBeginningTime > dtValidTime And dtValidTime < #12:00:00 PM# Then
+            If dtmBeginningTime > dtValidTime And dtValidTime < #12/30/1899 12:00:00 PM# Then
                 dtValidTime = DateAdd("h", 12, dtValidTime)
             End If
         End If
