@@ -391,13 +391,13 @@ Implements IDisposable
             lContact.Text = mcontact
         End If
 
-        ' Runs when the date, the view or the shown due text changes.
-        If firstTime OrElse _DueDate <> mdue OrElse _currentView <> view OrElse lDue.Text <> GetDateString(mdue, mTime, mEventType = 5) Then
+        ' Runs when the date, the view or the shown due text changes. Event type 5 shows the date
+        ' without the time, and it is the only type that offers Check List in the menu.
+        Dim dueText As String = GetDateString(mdue, mTime, mEventType = 5)
+        If firstTime OrElse _DueDate <> mdue OrElse _currentView <> view OrElse lDue.Text <> dueText Then
             _DueDate = mdue
             _currentView = view
-            ' Event type 5 shows the date without the time, and it is the only type that offers
-            ' Check List in the menu.
-            lDue.Text = GetDateString(mdue, mTime, mEventType = 5)
+            lDue.Text = dueText
             IsPastDue()
 
         End If
@@ -476,8 +476,6 @@ Implements IDisposable
             lEmployee.Text = Employee
         End If
 
-        ' The view is also stored here when the due-date block did not run.
-        _currentView = view
         Try
             imgType.Source = mImage
         Catch ex As Exception
