@@ -1,4 +1,4 @@
-// Parent host of the cytelor server, the start the suite lacked: serves the management contract
+// Parent host of the cytelor server: serves the management contract
 // on net.tcp port 9011, starts one child per company registry folder and stops them all on Ctrl+C.
 using System;
 using System.Diagnostics;
