@@ -1,4 +1,4 @@
-// The auto reminder service, the start the engine lacked: creates AutoEngine and runs its loop on a
+// The auto reminder service: creates AutoEngine and runs its loop on a
 // thread of its own; stopping sets StopSignal and wakes the loop. Run as a service by mono-service
 // (or the Windows service manager), or in a console with -console until Ctrl+C.
 using System;
