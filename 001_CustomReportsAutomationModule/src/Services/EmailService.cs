@@ -69,7 +69,7 @@ namespace CustomReportsAutomation.Module.Services
 
                 // The SmtpClient and MailMessage are not disposed after sending.
                 var mailClient =
-                    new SmtpClient(smtpServer, Convert.ToInt32(smptPort))
+                    new SmtpClient(smtpServer, smptPort)
                     {
                         Credentials = new NetworkCredential(userName, password)
                     };
@@ -115,7 +115,7 @@ namespace CustomReportsAutomation.Module.Services
                 _logger.Trace($"[Email Service] Sending error email message to the following emails: {string.Join(", ", toAddress.Split(';'))}");
 
                 var mailClient =
-                    new SmtpClient(smtpServer, Convert.ToInt32(smptPort))
+                    new SmtpClient(smtpServer, smptPort)
                     {
                         Credentials = new NetworkCredential(userName, password)
                     };
