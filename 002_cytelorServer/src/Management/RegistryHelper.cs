@@ -67,11 +67,9 @@ namespace cytelor.Server.Management
         /// </summary>
         public static string[] CompanyRegistryFolders()
         {
-            string[] result;
             RegistryKey key = OpenKeys("");
             if (key == null || key.GetSubKeyNames().Count() == 0) return new string[] { "" };
-            result = key.GetSubKeyNames().ToArray();
-            return result;
+            return key.GetSubKeyNames().ToArray();
         }
 
         /// <summary>
@@ -84,7 +82,7 @@ namespace cytelor.Server.Management
 
             RegistryKey key = OpenKeys(regFolder);
             if (key == null) return EmptyConfig();
-            var result = new SQLConfig
+            return new SQLConfig
             {
                 Display = String.IsNullOrEmpty(regFolder) ? "LocalServer" : regFolder,
                 Server = (string)key.GetValue("SQLServer", withDefaults ? config.Server : ""),
@@ -94,12 +92,11 @@ namespace cytelor.Server.Management
                 Password = (string)key.GetValue("SQLPass", withDefaults ? config.Password : ""),
                 Endpoint = (string)key.GetValue("PortalEndpoint", withDefaults ? config.Endpoint : "")
             };
-            return result;
         }
 
         private static SQLConfig EmptyConfig()
         {
-            var result = new SQLConfig {
+            return new SQLConfig {
                 Display = "LocalServer",
                 Server = "",
                 Instance = "",
@@ -107,7 +104,6 @@ namespace cytelor.Server.Management
                 User = "",
                 Password = "",
                 Endpoint = "" };
-            return result;
         }
 
         private static SQLConfig DefaultConfig()
