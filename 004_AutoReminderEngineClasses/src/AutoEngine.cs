@@ -321,7 +321,7 @@ namespace AutoReminderEngine.Classes
                     if (serviceMessages.Count > 0)
                     {
                         NotificationServiceClient client = new NotificationServiceClient();
-                        bool myResult = client.SendTextMessage(serviceMessages.ToArray(), myInfo.CompanyName, myInfo.CompanyID, true);
+                        client.SendTextMessage(serviceMessages.ToArray(), myInfo.CompanyName, myInfo.CompanyID, true);
                     }
                 }
                 catch (Exception ex)
@@ -376,7 +376,7 @@ namespace AutoReminderEngine.Classes
                     if (serviceMessages.Count > 0)
                     {
                         NotificationServiceClient client = new NotificationServiceClient();
-                        bool emailResult = client.SendEmail(serviceMessages.ToArray(), myInfo.CompanyName, myInfo.CompanyID);
+                        client.SendEmail(serviceMessages.ToArray(), myInfo.CompanyName, myInfo.CompanyID);
                     }
                 }
                 catch (Exception ex)
@@ -513,8 +513,7 @@ namespace AutoReminderEngine.Classes
         }
         private EmailTemplateManager GetManager(ScheduleItem myEvent)
         {
-            EmailTemplateManager templateManager = new EmailTemplateManager(myEvent.CompanyID, LinqLayer.EmailTemplateManager.TemplateType.Standard);
-            return templateManager;
+            return new EmailTemplateManager(myEvent.CompanyID, LinqLayer.EmailTemplateManager.TemplateType.Standard);
         }
         private EmailTemplate GetTemplate(EmailTemplateManager myTemplateManager, TemplateTypes myType)
         {

@@ -121,14 +121,13 @@ namespace AutoReminderEngine.Classes
             if (string.IsNullOrEmpty(config.Database)) config.Database = "PelriNorPro";
             if (string.IsNullOrEmpty(config.User)) config.User = "sa";
             if (string.IsNullOrEmpty(config.Password)) config.Password = "<SQL_PASSWORD>";
-            var builder = new SqlConnectionStringBuilder
+            return new SqlConnectionStringBuilder
             {
                 DataSource = String.Format(@"{0}\{1}", config.Server, config.Instance),
                 InitialCatalog = config.Database,
                 UserID = config.User,
                 Password = config.Password
             };
-            return builder;
         }
     }
 }
