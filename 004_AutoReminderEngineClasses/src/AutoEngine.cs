@@ -190,19 +190,19 @@ namespace AutoReminderEngine.Classes
         /// </summary>
         public void WriteLog(EventLogEntryType myType, string logMessage, string[] args = null)
         {
-            string temp = "";
+            string message = "";
             if (args != null)
             {
-                temp = string.Format(logMessage, args);
+                message = string.Format(logMessage, args);
             }
             else
             {
-                temp = logMessage;
+                message = logMessage;
             }
 
             if (MyLog != null)
             {
-                MyLog.WriteEntry(temp, myType);
+                MyLog.WriteEntry(message, myType);
             }
         }
 
@@ -288,29 +288,29 @@ namespace AutoReminderEngine.Classes
             if (myTexts.Count() > 0)
             {
                 List<TextMessage> serviceMessages = new List<TextMessage>();
-                foreach (ScheduleItem temp in myTexts)
+                foreach (ScheduleItem scheduleItem in myTexts)
                 {
                     try
                     {
                         // A null interval or contact throws inside the try, which skips this item
                         // and counts it as a crash.
-                        AutoReminderInterval myInterval = new AutoReminderIntervalManager(temp.CompanyID.ToString(), temp.TypeID.Value).FirstOrDefault();
+                        AutoReminderInterval myInterval = new AutoReminderIntervalManager(scheduleItem.CompanyID.ToString(), scheduleItem.TypeID.Value).FirstOrDefault();
                         // Joins the date part of BeginDate with the time part of BeginTime and
                         // parses the result with the current culture.
-                        DateTime eventStart = DateTime.Parse(temp.BeginDate.Value.ToShortDateString() + " " + temp.BeginTime.Value.ToShortTimeString());
-                        AutoReminderContact myContact = AutoReminderContact.GetContact(temp.ReminderContactID, temp.ReminderContactType);
+                        DateTime eventStart = DateTime.Parse(scheduleItem.BeginDate.Value.ToShortDateString() + " " + scheduleItem.BeginTime.Value.ToShortTimeString());
+                        AutoReminderContact myContact = AutoReminderContact.GetContact(scheduleItem.ReminderContactID, scheduleItem.ReminderContactType);
                         string textMessage = myInterval.GetTextMessage(eventStart, myContact.FirstName, myContact.LastName);
                         if (myContact.Phone.Trim().Length > 0)
                         {
                             // The log entry is written before the hub is called, so the message is
                             // logged even if the send fails.
                             serviceMessages.Add(new TextMessage() { ID = Guid.NewGuid().ToString("N"), TextData = textMessage, SendTo = myContact.Phone });
-                            myReminder.AddLog(temp.ScheduleID, -1, temp.ReminderNum, textMessage, "", myContact.Phone);
+                            myReminder.AddLog(scheduleItem.ScheduleID, -1, scheduleItem.ReminderNum, textMessage, "", myContact.Phone);
                         }
                     }
                     catch (Exception ex)
                     {
-                        WriteToEventViewer(ex.ToString() + string.Format(" ScheduleID: {0} | ContactID: {1} | ContactType: {2} |ReminderNum: {3} ", temp.ScheduleID, temp.ContactID, temp.ReminderContactType, temp.ReminderNum));
+                        WriteToEventViewer(ex.ToString() + string.Format(" ScheduleID: {0} | ContactID: {1} | ContactType: {2} |ReminderNum: {3} ", scheduleItem.ScheduleID, scheduleItem.ContactID, scheduleItem.ReminderContactType, scheduleItem.ReminderNum));
                         crashTextAdjustment++;
                     }
                 }
@@ -338,24 +338,24 @@ namespace AutoReminderEngine.Classes
             if (myEmails.Count() > 0)
             {
                 List<EmailMessage> serviceMessages = new List<EmailMessage>();
-                foreach (ScheduleItem temp in myEmails)
+                foreach (ScheduleItem scheduleItem in myEmails)
                 {
                     try
                     {
-                        TemplateTypes templateType = GetTemplateType(temp);
-                        EmailTemplateManager managerForCompany = GetManager(temp);
+                        TemplateTypes templateType = GetTemplateType(scheduleItem);
+                        EmailTemplateManager managerForCompany = GetManager(scheduleItem);
                         EmailTemplate templateForEvent = GetTemplate(managerForCompany, templateType);
-                        AutoReminderContact tempContact = AutoReminderContact.GetContact(temp.ReminderContactID, temp.ReminderContactType);
-                        if (tempContact != null)
+                        AutoReminderContact myContact = AutoReminderContact.GetContact(scheduleItem.ReminderContactID, scheduleItem.ReminderContactType);
+                        if (myContact != null)
                         {
-                            if (tempContact.FirstName.ToLower() == "zzyzxcrash" && tempContact.LastName.ToLower() == "123456789abcdef")
+                            if (myContact.FirstName.ToLower() == "zzyzxcrash" && myContact.LastName.ToLower() == "123456789abcdef")
                             {
                                 throw new Exception("Unable to comprehend zzyzx");
                             }
-                            if (tempContact.Email.Trim().Length > 0)
+                            if (myContact.Email.Trim().Length > 0)
                             {
                                 // Only the part before the first '#' is used as the address.
-                                EmailMessage message = GenerateServiceMessage(temp, templateType, tempContact.Email.Split('#')[0]);
+                                EmailMessage message = GenerateServiceMessage(scheduleItem, templateType, myContact.Email.Split('#')[0]);
                                 // The returned template is not added to the message; the call only
                                 // converts and saves the template views.
                                 templateForEvent = GenerateTemplateViews(managerForCompany, templateForEvent);
@@ -365,7 +365,7 @@ namespace AutoReminderEngine.Classes
                     }
                     catch (Exception ex)
                     {
-                        WriteToEventViewer(ex.ToString() + " ScheduleID: " + temp.ScheduleID);
+                        WriteToEventViewer(ex.ToString() + " ScheduleID: " + scheduleItem.ScheduleID);
                         crashEmailAdjustment++;
                     }
                 }
