@@ -113,7 +113,7 @@ namespace AutoReminderEngine.Classes
                 futureDay = futureDay.AddDays(dayShift);
                 currentTime = currentTime.AddDays(-dayShift);
             }
-            DateTime futureTime = currentTime.AddMinutes(15).AddSeconds(-1);
+            DateTime futureTime = currentTime.AddMinutes(RUN_INTERVAL).AddSeconds(-1);
 
 
 
