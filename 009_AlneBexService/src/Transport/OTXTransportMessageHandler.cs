@@ -49,8 +49,6 @@ namespace AlneBex.Service.Transport
 
         private void HandleTestOTXConnection(TransportMessage<TestOTXConnectionMessage> testOTXConnectionMessage, ITransportQueue transportQueue)
         {
-            ITransportQueue queue = transportQueue;
-
             // The reply goes to the configuration app and copies RespondBackTo from the request,
             // so the requester can match the reply to its test.
             TransportMessage<TransportClientConnected> message = new TransportMessage<TransportClientConnected>
@@ -60,13 +58,11 @@ namespace AlneBex.Service.Transport
                 Message = new TransportClientConnected()
             };
 
-            queue.EnqueueMessage(message);
+            transportQueue.EnqueueMessage(message);
         }
 
         private void HandleWIPLockDateChangedMessage(TransportMessage<WIPLockDateChangedMessage> wipLockDateChangedMessage, ITransportQueue transportQueue)
         {
-            ITransportQueue queue = transportQueue;
-
             // This is a notice, not a reply, so RespondBackTo is empty. No data from the incoming
             // message is forwarded, because the app only needs to be told to refresh.
             TransportMessage<RefreshWIPLockDateMessage> message = new TransportMessage<RefreshWIPLockDateMessage>
@@ -76,7 +72,7 @@ namespace AlneBex.Service.Transport
                 Message = new RefreshWIPLockDateMessage()
             };
 
-            queue.EnqueueMessage(message);
+            transportQueue.EnqueueMessage(message);
         }
     }
 }
