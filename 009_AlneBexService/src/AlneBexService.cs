@@ -177,9 +177,9 @@ namespace AlneBex.Service
 
         private IAzureResources GetAzureResources()
         {
-            var rs = kernel.Get<IAzureResources>();
-            rs.Initialize(GetAuthClient());
-            return rs;
+            var resources = kernel.Get<IAzureResources>();
+            resources.Initialize(GetAuthClient());
+            return resources;
         }
 
         private ICompanyConfiguration GetCompanyConfiguration()
