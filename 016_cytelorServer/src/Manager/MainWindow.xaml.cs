@@ -80,7 +80,7 @@ namespace cytelor.Server.Manager
             this.Dispatcher.Invoke(
                 new Action(() =>
                 {
-                    var caretIndex = (txtDebug.SelectionStart >= txtDebug.Text.LastIndexOf(Environment.NewLine));
+                    var caretOnLastLine = (txtDebug.SelectionStart >= txtDebug.Text.LastIndexOf(Environment.NewLine));
                     try
                     {
                         //Return Carriage
@@ -94,7 +94,7 @@ namespace cytelor.Server.Manager
                         txtDebug.Text = "[" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:sssf") + "] " + message + error;
                     }
 
-                    if (caretIndex)
+                    if (caretOnLastLine)
                     {
                         txtDebug.ScrollToEnd();
                         txtDebug.SelectionLength = 0;
@@ -145,7 +145,7 @@ namespace cytelor.Server.Manager
             if (Service != null)
             {
                 Service.ChannelFactory.Faulted -= ChannelFactory_Faulted;
-                Action OnFail = () =>
+                Action Unsubscribe = () =>
                 {
                     try
                     {
@@ -154,7 +154,7 @@ namespace cytelor.Server.Manager
                     catch { ;}
                 };
 
-                OnFail.Wait(2, false);
+                Unsubscribe.Wait(2, false);
             }
 
             Service = new ManagementServiceClient(new InstanceContext(callback), binding, address);
