@@ -57,7 +57,7 @@ namespace cytelor.Server
         /// The child executable is resolved against the current working directory, not the assembly
         /// location.
         /// </summary>
-        static string pathToDll = System.IO.Path.Combine(Environment.CurrentDirectory, @"cytelor.serverchild.exe");
+        static string pathToChildExe = System.IO.Path.Combine(Environment.CurrentDirectory, @"cytelor.serverchild.exe");
         static object isWorking = new object();
         static CustomizedProcessManager ProcessManager;
 
@@ -229,7 +229,7 @@ namespace cytelor.Server
                     {
                         LogStuff("info", "Creating Server For " + config.Display);
 
-                        var processInfo = new ProcessStartInfo(pathToDll);
+                        var processInfo = new ProcessStartInfo(pathToChildExe);
                         processInfo.CreateNoWindow = true;
                         processInfo.UseShellExecute = false;
 
