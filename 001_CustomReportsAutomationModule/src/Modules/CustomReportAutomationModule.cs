@@ -34,11 +34,11 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			// IDs are joined with commas despite the "Dashed" names, e.g. IDs 3, 7
+			// IDs are joined with commas, e.g. IDs 3, 7
 			// and 12 become "3,7,12". An empty selection yields an empty string rather than null.
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var AccountManagerCommaSeparatedList = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerCommaSeparatedList = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var ContactCommaSeparatedList = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
 			var OfficeCommaSeparatedList = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs) : string.Empty;
 			// Only the first selected office company names the report header. With no selection
 			// the ID is 0, and that value is what GetMyCompanyNameByID receives.
@@ -54,11 +54,11 @@ namespace CustomReportsAutomation.Module.Modules
 				var reportDataHolder = ReportGenerator.LoadARRealizationSummary(customReport.ReportingPeriodPriorDate, customReport.ReportingPeriodForwardDate
 										  , customReport.SortPrimaryText, customReport.BillMgrText, customReport.AcctMgrText
 										  , (customReport.AccountManagerIDs.Any()) ? customReport.AccountManagerIDs.Count() : 0
-										  , AccountManagerDashedNames
+										  , AccountManagerCommaSeparatedList
 										  , (customReport.BillingManagerIDs.Any()) ? customReport.BillingManagerIDs.Count() : 0
-										  , BillingManagerDashedNames
+										  , BillingManagerCommaSeparatedList
 										  , (customReport.ContactIDs.Any()) ? customReport.ContactIDs.Count() : 0
-										  , ContactDashedNames
+										  , ContactCommaSeparatedList
 
 										  , (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.Count() : 0
 										  , OfficeCommaSeparatedList
@@ -108,9 +108,9 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var AccountManagerCommaSeparatedList = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerCommaSeparatedList = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var ContactCommaSeparatedList = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
 			var OfficeCommaSeparatedList = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs) : string.Empty;
 			// The header office is the first selected office company, or 0 when none is selected.
 			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
@@ -122,11 +122,11 @@ namespace CustomReportsAutomation.Module.Modules
 				var reportDataHolder = ReportGenerator.LoadARRealizationPartial(customReport.ReportingPeriodPriorDate, customReport.ReportingPeriodForwardDate
 										  , customReport.SortPrimaryText, customReport.BillMgrText, customReport.AcctMgrText
 										  , (customReport.AccountManagerIDs.Any()) ? customReport.AccountManagerIDs.Count() : 0
-										  , AccountManagerDashedNames
+										  , AccountManagerCommaSeparatedList
 										  , (customReport.BillingManagerIDs.Any()) ? customReport.BillingManagerIDs.Count() : 0
-										  , BillingManagerDashedNames
+										  , BillingManagerCommaSeparatedList
 										  , (customReport.ContactIDs.Any()) ? customReport.ContactIDs.Count() : 0
-										  , ContactDashedNames
+										  , ContactCommaSeparatedList
 
 										  , (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.Count() : 0
 										  , OfficeCommaSeparatedList
@@ -169,15 +169,15 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var AccountManagerCommaSeparatedList = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerCommaSeparatedList = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
 			// Work codes, departments, staff and project types use the same comma-joined int
 			// format, with an empty string when nothing is selected.
-			var WorkCodeDashedNames = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues) : string.Empty;
-			var DepartmentDashedNames = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues) : string.Empty;
-			var StaffDashedNames = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs) : string.Empty;
-			var ProjectTypeDashedNames = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var WorkCodeCommaSeparatedList = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues) : string.Empty;
+			var DepartmentCommaSeparatedList = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues) : string.Empty;
+			var StaffCommaSeparatedList = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs) : string.Empty;
+			var ProjectTypeCommaSeparatedList = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs) : string.Empty;
+			var ContactCommaSeparatedList = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
 
 			// The company-name lookup uses OfficeCompanyIDs, while the office count passed below
 			// comes from OfficeIDs and billing offices go through BillingOfficeCompanyIDs
@@ -191,7 +191,7 @@ namespace CustomReportsAutomation.Module.Modules
 				// Arguments are positional and follow the order of LoadWIPSummaryReport's
 				// parameters, so reordering the lists here changes which filter each one applies
 				// to.
-				var reportDataHolder = ReportGenerator.LoadWIPSummaryReport(AccountManagerDashedNames, BillingManagerDashedNames, WorkCodeDashedNames, DepartmentDashedNames, StaffDashedNames, customReport.BillingOfficeCompanyIDs, ProjectTypeDashedNames, ContactDashedNames
+				var reportDataHolder = ReportGenerator.LoadWIPSummaryReport(AccountManagerCommaSeparatedList, BillingManagerCommaSeparatedList, WorkCodeCommaSeparatedList, DepartmentCommaSeparatedList, StaffCommaSeparatedList, customReport.BillingOfficeCompanyIDs, ProjectTypeCommaSeparatedList, ContactCommaSeparatedList
 											, customReport.GroupByContact, customReport.ReportingPeriodPriorDate, customReport.ReportingPeriodForwardDate, ReportGenerator.GetMyCompanyName(), ReportUtility.REPORT_VERSION_STRING
 											, (customReport.OfficeIDs.Any()) ? customReport.OfficeIDs.Count() : 0, ReportGenerator.GetMyCompanyNameByID(OfficeCompanyID), customReport.AcctMgrText
 											, customReport.BillMgrText, customReport.CompanyText, customReport.DepartmentText, customReport.StaffText, customReport.WorkCodeText, customReport.IncludeExpenses, customReport.CustomDescription, customReport.TitlePerPage);
@@ -226,15 +226,15 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
-			var ProjectTypeDashedNames = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs) : string.Empty;
-			var StaffDashedNames = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs) : string.Empty;
-			var WorkCodeDashedNames = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues) : string.Empty;
-			var DepartmentDashedNames = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues) : string.Empty;
+			var AccountManagerCommaSeparatedList = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerCommaSeparatedList = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var ProjectTypeCommaSeparatedList = (customReport.projectTypeIDs.Any()) ? string.Join(",", customReport.projectTypeIDs) : string.Empty;
+			var StaffCommaSeparatedList = (customReport.staffIDs.Any()) ? string.Join(",", customReport.staffIDs) : string.Empty;
+			var WorkCodeCommaSeparatedList = (customReport.workCodeIDValues.Any()) ? string.Join(",", customReport.workCodeIDValues) : string.Empty;
+			var DepartmentCommaSeparatedList = (customReport.departmentIDValues.Any()) ? string.Join(",", customReport.departmentIDValues) : string.Empty;
 			// Billing entity types follow the same comma-joined int format as the other ID lists.
 			var BillingEntityTypesCommaSeparatedString = (customReport.BillingEntityTypesIDs.Any()) ? string.Join(",", customReport.BillingEntityTypesIDs) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var ContactCommaSeparatedList = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
 			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
 			try
@@ -244,9 +244,9 @@ namespace CustomReportsAutomation.Module.Modules
 				// This long positional list must match LoadWIPFullReport's parameter order
 				// exactly. Many neighbouring arguments are bools or strings, so a swap would still
 				// compile.
-				var reportDataHolder = ReportGenerator.LoadWIPFullReport(customReport.ReportingPeriodPriorDate, customReport.ReportingPeriodForwardDate, customReport.SortPrimaryText, AccountManagerDashedNames
-											, BillingManagerDashedNames, customReport.BillingOfficeCompanyIDs, ProjectTypeDashedNames, StaffDashedNames, WorkCodeDashedNames, customReport.BillingStatusID, customReport.billingStatusSelectedValue
-											, DepartmentDashedNames, BillingEntityTypesCommaSeparatedString, ContactDashedNames, customReport.GroupByContact, customReport.WIPGrpByAcctMgr, customReport.WIPSubGrpOrder
+				var reportDataHolder = ReportGenerator.LoadWIPFullReport(customReport.ReportingPeriodPriorDate, customReport.ReportingPeriodForwardDate, customReport.SortPrimaryText, AccountManagerCommaSeparatedList
+											, BillingManagerCommaSeparatedList, customReport.BillingOfficeCompanyIDs, ProjectTypeCommaSeparatedList, StaffCommaSeparatedList, WorkCodeCommaSeparatedList, customReport.BillingStatusID, customReport.billingStatusSelectedValue
+											, DepartmentCommaSeparatedList, BillingEntityTypesCommaSeparatedString, ContactCommaSeparatedList, customReport.GroupByContact, customReport.WIPGrpByAcctMgr, customReport.WIPSubGrpOrder
 											, customReport.GroupWorkCodeGroup, customReport.GroupProject, customReport.SortSecondaryText, customReport.ShowSummaries, ReportGenerator.GetMyCompanyName(), ReportUtility.REPORT_VERSION_STRING
 											, (customReport.OfficeIDs.Any()) ? customReport.OfficeIDs.Count() : 0, ReportGenerator.GetMyCompanyNameByID(OfficeCompanyID), customReport.OneAcctMgrPerPage
 											, customReport.ShowBillingHistory, customReport.SuppressSubTotals, customReport.CustomDescription, customReport.AcctMgrText, customReport.BillMgrText, customReport.CompanyText, customReport.DepartmentText
@@ -284,12 +284,12 @@ namespace CustomReportsAutomation.Module.Modules
 			customReport.ReportsCustomTable = customTable;
 			customReport.AutomationSettings = automationSettings;
 
-			var AccountManagerDashedNames = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
-			var BillingManagerDashedNames = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
+			var AccountManagerCommaSeparatedList = (customReport.AccountManagerIDs.Any()) ? string.Join(",", customReport.AccountManagerIDs) : string.Empty;
+			var BillingManagerCommaSeparatedList = (customReport.BillingManagerIDs.Any()) ? string.Join(",", customReport.BillingManagerIDs) : string.Empty;
 			// Billing offices here are taken from OfficeCompanyIDs, the same collection that
 			// supplies the header company below.
 			var BillingOfficeCommaSeparatedString = (customReport.OfficeCompanyIDs.Any()) ? string.Join(",", customReport.OfficeCompanyIDs) : string.Empty;
-			var ContactDashedNames = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
+			var ContactCommaSeparatedList = (customReport.ContactIDs.Any()) ? string.Join(",", customReport.ContactIDs) : string.Empty;
 			var OfficeCompanyID = (customReport.OfficeCompanyIDs.Any()) ? customReport.OfficeCompanyIDs.FirstOrDefault() : 0;
 
 
@@ -300,8 +300,8 @@ namespace CustomReportsAutomation.Module.Modules
 				// The office count argument comes from OfficeIDs, while the office list comes from
 				// OfficeCompanyIDs.
 				var reportDataHolder = ReportGenerator.LoadWIPAgedSummaryReport(customReport.ReportingPeriodPriorDate, customReport.ReportingPeriodForwardDate, customReport.IncludeExpenses
-																, customReport.SortPrimaryText, AccountManagerDashedNames, BillingManagerDashedNames, (customReport.OfficeIDs.Any()) ? customReport.OfficeIDs.Count() : 0
-																, BillingOfficeCommaSeparatedString, ContactDashedNames, customReport.GroupByAccountManager, customReport.BillingGrpBillingMgr, customReport.TitlePerPage
+																, customReport.SortPrimaryText, AccountManagerCommaSeparatedList, BillingManagerCommaSeparatedList, (customReport.OfficeIDs.Any()) ? customReport.OfficeIDs.Count() : 0
+																, BillingOfficeCommaSeparatedString, ContactCommaSeparatedList, customReport.GroupByAccountManager, customReport.BillingGrpBillingMgr, customReport.TitlePerPage
 																, ReportGenerator.GetMyCompanyName(), ReportUtility.REPORT_VERSION_STRING
 																, ReportGenerator.GetMyCompanyNameByID(OfficeCompanyID)
 																, customReport.AcctMgrText, customReport.CustomDescription, customReport.BillMgrText);
