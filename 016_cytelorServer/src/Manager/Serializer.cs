@@ -70,9 +70,9 @@ namespace cytelor.Server.Manager
             XmlWriterSettings settings = new XmlWriterSettings();
             settings.Encoding = new UTF8Encoding(false);
             settings.Indent = true;
-            XmlWriter stringwriter = XmlWriter.Create(output, settings);
-            stringwriter.WriteStartDocument(StandAlone);
-            return stringwriter;
+            XmlWriter xmlWriter = XmlWriter.Create(output, settings);
+            xmlWriter.WriteStartDocument(StandAlone);
+            return xmlWriter;
         }
     }
 }
