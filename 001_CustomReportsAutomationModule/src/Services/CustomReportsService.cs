@@ -50,19 +50,19 @@ namespace CustomReportsAutomation.Module.Services
 
             switch (soruceReport.Group)
             {
-                case 0:
+                case (int)ReportManager.Group.WIP:
                     reportManager = new ReportManager(ReportManager.Group.WIP);
                     break;
-                case 1:
+                case (int)ReportManager.Group.AR:
                     reportManager = new ReportManager(ReportManager.Group.AR);
                     break;
-                case 2:
+                case (int)ReportManager.Group.AP:
                     reportManager = new ReportManager(ReportManager.Group.AP);
                     break;
-                case 3:
+                case (int)ReportManager.Group.GL:
                     reportManager = new ReportManager(ReportManager.Group.GL);
                     break;
-                case 4:
+                case (int)ReportManager.Group.Other:
                     reportManager = new ReportManager(ReportManager.Group.Other);
                     break;
             }
