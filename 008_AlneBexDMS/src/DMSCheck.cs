@@ -50,8 +50,7 @@ namespace AlneBex.DMS
                     // Throws if RootPath returns an empty or missing path, and the exception goes
                     // to the caller unchanged.
                     var acl = Directory.GetAccessControl(RootPath(companyID));
-                    var authClassName = typeof(SecurityIdentifier);
-                    var rules = acl.GetAccessRules(true, true, authClassName);
+                    var rules = acl.GetAccessRules(true, true, typeof(SecurityIdentifier));
                     // Any single Allow rule that carries full Read rights sets the result to true.
                     // Deny rules are not taken into account.
                     foreach (FileSystemAccessRule rule in rules)
