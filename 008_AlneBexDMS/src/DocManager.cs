@@ -22,9 +22,7 @@ namespace AlneBex.DMS
 
         public Document AddNew()
         {
-            // The casts pick the base-class or interface member over a DocumentManager overload
-            // with the same name.
-            return ((ManagerBase<Document>)documentManager).AddNew();
+            return documentManager.AddNew();
         }
 
         public Document AddNew(FileInfo file)
@@ -34,12 +32,12 @@ namespace AlneBex.DMS
 
         public void Delete(Document doc)
         {
-            ((ManagerBase<Document>)documentManager).Delete(doc);
+            documentManager.Delete(doc);
         }
 
         public Document Get(int id)
         {
-            return ((IRefreshableList<Document>)documentManager).Get(id);
+            return documentManager.Get(id);
         }
 
         public List<Document> GetDocuments(Func<tblDocument, bool> filter)
@@ -72,7 +70,7 @@ namespace AlneBex.DMS
 
         public void Save()
         {
-            ((ManagerBase<Document>)documentManager).Save();
+            documentManager.Save();
         }
 
         public void Save(bool moveFile)
@@ -87,7 +85,7 @@ namespace AlneBex.DMS
 
         public void Save(Document doc)
         {
-            ((ManagerBase<Document>)documentManager).Save(doc);
+            documentManager.Save(doc);
         }
 
         public void Save(Document doc, DateTime docDate)
