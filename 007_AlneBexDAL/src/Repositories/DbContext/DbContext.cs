@@ -95,10 +95,10 @@ namespace AlneBex.DAL.Repositories.DbContext
 
 		private void DeleteRecords()
 		{
-			foreach (var both in deleted.GroupBy(x => x.GetType()))
+			foreach (var itemsOfType in deleted.GroupBy(x => x.GetType()))
 			{
-				var table = GetTableProperty(both.First());
-				((ITable)table.GetValue(db)).DeleteAllOnSubmit(both);
+				var table = GetTableProperty(itemsOfType.First());
+				((ITable)table.GetValue(db)).DeleteAllOnSubmit(itemsOfType);
 			}
 		}
 
@@ -134,18 +134,18 @@ namespace AlneBex.DAL.Repositories.DbContext
 
 		private void SaveOrInsertRecords()
 		{
-			foreach (var both in saved.GroupBy(x => x.GetType()))
+			foreach (var itemsOfType in saved.GroupBy(x => x.GetType()))
 			{
 				var insert = new List<object>();
-				var table = GetTableProperty(both.First());
-				var pk = GetPrimaryKey(both.First());
+				var table = GetTableProperty(itemsOfType.First());
+				var pk = GetPrimaryKey(itemsOfType.First());
 
 				if (pk.PropertyType != typeof(int))
 				{
 					throw new NotImplementedException("Primary Keys of this type have yet to be implemented");
 				}
 
-				foreach (var item in both)
+				foreach (var item in itemsOfType)
 				{
 					// A key of 0 marks a new row. Only those rows are queued for insert, and the
 					// rest rely on change tracking.
