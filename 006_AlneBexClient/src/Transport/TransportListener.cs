@@ -111,8 +111,8 @@ namespace AlneBex.Client.Transport
         {
             lock (sync)
             {
-                foreach (var x in transportMessageHandlers)
-                    if (x.Handle(message, this))
+                foreach (var handler in transportMessageHandlers)
+                    if (handler.Handle(message, this))
                         break;
             }
         }
@@ -418,7 +418,7 @@ namespace AlneBex.Client.Transport
             azureResources.AuthenticateAsync().GetAwaiter().GetResult();
 
             var i = azureResources.HybridConnectionResources.Count;
-            var j = 0;
+            var index = 0;
 
             var listeners = new HybridConnectionListener[i];
 
@@ -442,7 +442,7 @@ namespace AlneBex.Client.Transport
 
                 BeginAcceptLoop(listener);
 
-                listeners[j++] = listener;
+                listeners[index++] = listener;
             }
 
             initializeTime.Stop();
