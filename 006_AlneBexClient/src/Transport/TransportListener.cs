@@ -417,10 +417,9 @@ namespace AlneBex.Client.Transport
 
             azureResources.AuthenticateAsync().GetAwaiter().GetResult();
 
-            var i = azureResources.HybridConnectionResources.Count;
             var index = 0;
 
-            var listeners = new HybridConnectionListener[i];
+            var listeners = new HybridConnectionListener[azureResources.HybridConnectionResources.Count];
 
             foreach (var hybridConnectionResource in azureResources.HybridConnectionResources)
             {
