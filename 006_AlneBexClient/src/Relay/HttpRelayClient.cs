@@ -51,14 +51,14 @@ namespace AlneBex.Client.Relay
 
             if (route == null)
             {
-                var unknownOrRequestType = request.GetType().GetInterfaces().
+                var routedInterface = request.GetType().GetInterfaces().
                                                                               Where(x => x.GetCustomAttribute<RequestRouteAttribute>() != null).
                                                                               FirstOrDefault();
 
-                if (unknownOrRequestType == null)
+                if (routedInterface == null)
                     throw new InvalidOperationException("Could not locate resource uri.");
 
-                route = unknownOrRequestType.GetCustomAttribute<RequestRouteAttribute>();
+                route = routedInterface.GetCustomAttribute<RequestRouteAttribute>();
             }
 
             if(!azureResources.IsAuthenticated)
