@@ -243,9 +243,9 @@ namespace cytelor
 		{
 			try
 			{
-				var headerNumber = projectHandler.GetOrAdd(folder);
+				var folderOnPortal = projectHandler.GetOrAdd(folder);
 				// A null result from the handler is reported as 0.
-				return headerNumber == null ? 0 : headerNumber.Id;
+				return folderOnPortal == null ? 0 : folderOnPortal.Id;
 			}
 			catch (RootFolderNotFoundException e)
 			{
