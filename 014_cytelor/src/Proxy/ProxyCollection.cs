@@ -41,7 +41,7 @@ namespace cytelor.Proxy
 		{
 			// Assumes the array has room for Count items from arrayIndex; no bounds check is made
 			// up front.
-			foreach(TProxy i in this) array[arrayIndex++] = i;
+			foreach(TProxy item in this) array[arrayIndex++] = item;
 		}
 
 		public int Count
