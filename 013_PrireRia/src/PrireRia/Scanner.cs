@@ -216,9 +216,9 @@ namespace PrireRia
         /// <param name="ex">Exception to be logged</param>
         public static void WriteToLog(Exception ex)
         {
-            var r2 = Assembly.GetExecutingAssembly().GetName();
-            var serviceName = r2.Name;
-            var ver = r2.Version.ToString();
+            var assemblyName = Assembly.GetExecutingAssembly().GetName();
+            var serviceName = assemblyName.Name;
+            var ver = assemblyName.Version.ToString();
             try
             {
                 using (MessageProxySoapClient client = new MessageProxySoapClient(Storage.GetProxyBinding(), Storage.GetProxyEndpoint()))
