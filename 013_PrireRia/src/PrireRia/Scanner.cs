@@ -1263,12 +1263,11 @@ namespace PrireRia
                                         continue;
                                     }
 
-                                    var cc = cont.Contact;
                                     DFCustomer c = new DFCustomer();
                                     // The customer element joins the extract log even when
                                     // AddCustomer rejects it. Appointments and transactions are
                                     // extracted only for accepted customers.
-                                    XElement xCust = ExtractContact(entities, cc, c);
+                                    XElement xCust = ExtractContact(entities, cont.Contact, c);
                                     xParent.Add(xCust);
                                     String err = "";
 
