@@ -175,8 +175,7 @@ namespace PrireRia
 		}
 		private static enDayOfWeek GetDayOfWeek()
 		{
-			var bNow = DateTime.Now;
-			switch (bNow.DayOfWeek)
+			switch (DateTime.Now.DayOfWeek)
 			{
 				case DayOfWeek.Sunday: return enDayOfWeek.Sunday;
 				case DayOfWeek.Monday: return enDayOfWeek.Monday;
