@@ -265,8 +265,7 @@ namespace PrireRia
 
         private void WriteToRegistry(string valueName, object value)
         {
-            var localMachine = Registry.CurrentUser;
-            var pelriNorKey = localMachine.CreateSubKey(@"Software\Dormetro\SecAttr");
+            var pelriNorKey = Registry.CurrentUser.CreateSubKey(@"Software\Dormetro\SecAttr");
             pelriNorKey.SetValue(valueName, value);
 
             pelriNorKey.Close();
@@ -274,8 +273,7 @@ namespace PrireRia
 
         string GetRegistryValue(string valueName)
         {
-            var localMachine = Registry.CurrentUser;
-            var pelriNorKey = localMachine.OpenSubKey(@"Software\Dormetro\SecAttr", false);
+            var pelriNorKey = Registry.CurrentUser.OpenSubKey(@"Software\Dormetro\SecAttr", false);
             var value = pelriNorKey.GetValue(valueName, "");
 
             return value.ToString();
