@@ -636,14 +636,14 @@ namespace AlroLor.Module
             FindFoldersResults fResults;
             // MAPI property 0x10F4 is used as a boolean. Filtering on false keeps only folders
             // where it is false.
-            ExtendedPropertyDefinition PidTagFolderTypePropDef =
+            ExtendedPropertyDefinition PidTagAttributeHiddenPropDef =
                 new ExtendedPropertyDefinition(0x10F4, MapiPropertyType.Boolean);
 
             FolderView fView = new FolderView(viewSize, offset, OffsetBasePoint.Beginning);
 
             //Get Search Properties
             fView.PropertySet = new PropertySet(BasePropertySet.IdOnly);
-            fView.PropertySet.Add(PidTagFolderTypePropDef);
+            fView.PropertySet.Add(PidTagAttributeHiddenPropDef);
             fView.PropertySet.Add(FolderSchema.ParentFolderId);
             fView.PropertySet.Add(FolderSchema.DisplayName);
             fView.PropertySet.Add(FolderSchema.FolderClass);
@@ -687,7 +687,7 @@ namespace AlroLor.Module
                 {
                     //Specify where to search for folders and search terms
                     SearchFilter.SearchFilterCollection searchFilterCollection = null;
-                    SearchFilter searchFilterNotHiddenFolders = new SearchFilter.IsEqualTo(PidTagFolderTypePropDef, false);
+                    SearchFilter searchFilterNotHiddenFolders = new SearchFilter.IsEqualTo(PidTagAttributeHiddenPropDef, false);
                     // A FolderType without a case leaves the filter null, and FindFolders is then
                     // called without a search filter.
                     switch (typeOfFoldersToObtain)
