@@ -193,16 +193,15 @@ namespace AlroLor.Module.EWS_Modules {
             List<AppointmentModel> unsyncedOTAppointments) {
             foreach (var otAppointment in unsyncedOTAppointments) {
                 try {
-                    var model = otAppointment;
-                    bool isRepeatingOTAppointment = IsOTAppointmentRepeating(model);
+                    bool isRepeatingOTAppointment = IsOTAppointmentRepeating(otAppointment);
                     // One appointment in a series stands for the whole group. Once the group is in
                     // _processed, the other occurrences are skipped.
-                    if (isRepeatingOTAppointment && IsRepeatingOTAppointmentProcessed(model)) {
-                        _logger.Trace($"[OMX] [Calendar Module] The OT repeat series with repeat ID = {model.ScheduleRepeatID} has already been processed. Skipping.");
+                    if (isRepeatingOTAppointment && IsRepeatingOTAppointmentProcessed(otAppointment)) {
+                        _logger.Trace($"[OMX] [Calendar Module] The OT repeat series with repeat ID = {otAppointment.ScheduleRepeatID} has already been processed. Skipping.");
                         continue;
                     }
 
-                    EWSAppointmentModel ewsAppointment = FindEWSAppointmentMatch(model, orphanEWSAppointments, employee);
+                    EWSAppointmentModel ewsAppointment = FindEWSAppointmentMatch(otAppointment, orphanEWSAppointments, employee);
                     if (ewsAppointment == null) {
                         _logger.Trace("[OMX] [Calendar Module] No EWS match found, importing OT appointment to EWS.");
                         if (isRepeatingOTAppointment) {
@@ -211,29 +210,29 @@ namespace AlroLor.Module.EWS_Modules {
                             // created. Later appointments of the same repeat ID are then skipped
                             // instead of each creating another series. The mark stays even if the
                             // create call throws.
-                            _processed.Add(_repeatingGroups[model.ScheduleRepeatID]);
-                            _ewsService.CreateNewEWSAppointmentSeries(exchangeService, calendarFolderToSync, _repeatingGroups[model.ScheduleRepeatID]);
+                            _processed.Add(_repeatingGroups[otAppointment.ScheduleRepeatID]);
+                            _ewsService.CreateNewEWSAppointmentSeries(exchangeService, calendarFolderToSync, _repeatingGroups[otAppointment.ScheduleRepeatID]);
                         } else {
                             _logger.Trace("[OMX] [Calendar Module] The OT appointment is a single appointment.");
-                            _ewsService.CreateNewEWSAppointment(exchangeService, calendarFolderToSync, model, OMXUtility.AppointmentType.OTAppointmentModel);
+                            _ewsService.CreateNewEWSAppointment(exchangeService, calendarFolderToSync, otAppointment, OMXUtility.AppointmentType.OTAppointmentModel);
                         }
                     } else {
                         _logger.Trace("[OMX] [Calendar Module] The OT appointment was found to match to an appointment in EWS.");
-                        var otIsNewer = OMXUtility.IsDate1Greater(model.ModifiedDate, ewsAppointment.LastModifiedTime);
+                        var otIsNewer = OMXUtility.IsDate1Greater(otAppointment.ModifiedDate, ewsAppointment.LastModifiedTime);
                         if (otIsNewer) {
                             _logger.Trace("[OMX] [Calendar Module] The OT appointment has the latest changes.");
                             if (isRepeatingOTAppointment && ewsAppointment.AppointmentType != AppointmentType.Single) {
                                 _logger.Trace("[OMX] [Calendar Module] The OT appointment is part of a repeating series. Will update the matching EWS repeating series.");
-                                _processed.Add(_repeatingGroups[model.ScheduleRepeatID]);
-                                _ewsService.UpdateEWSAppointmentSeries(exchangeService, calendarFolderToSync, _repeatingGroups[model.ScheduleRepeatID], ewsAppointment.UniqueID);
+                                _processed.Add(_repeatingGroups[otAppointment.ScheduleRepeatID]);
+                                _ewsService.UpdateEWSAppointmentSeries(exchangeService, calendarFolderToSync, _repeatingGroups[otAppointment.ScheduleRepeatID], ewsAppointment.UniqueID);
                             } else {
                                 _logger.Trace("[OMX] [Calendar Module] The OT appointment is a single appointment. Will update the matching EWS appointment.");
-                                _ewsService.UpdateEWSAppointment(exchangeService, calendarFolderToSync, ewsAppointment.UniqueID, model);
+                                _ewsService.UpdateEWSAppointment(exchangeService, calendarFolderToSync, ewsAppointment.UniqueID, otAppointment);
                             }
                         } else if (employee.ExchangeUpdateAppointments && !otIsNewer) { // last modified time only matters when appointment syncing is in both ways.
                             _logger.Trace("[OMX] [Calendar Module] The matching EWS appointment has the latest changes. Will update the OT appointment.");
-                            _ewsService.SetEWSAppointmentOTLinkID(exchangeService, ewsAppointment.UniqueID, model.OTLinkID);
-                            _appointmentService.UpdateAppointment(model.ScheduleID, ewsAppointment, OMXUtility.AppointmentType.EWSAppointmentModel);
+                            _ewsService.SetEWSAppointmentOTLinkID(exchangeService, ewsAppointment.UniqueID, otAppointment.OTLinkID);
+                            _appointmentService.UpdateAppointment(otAppointment.ScheduleID, ewsAppointment, OMXUtility.AppointmentType.EWSAppointmentModel);
                         }
 
                         // A matched Exchange item is removed from the orphan list. Anything still
