@@ -81,7 +81,7 @@ namespace AlroLor.Module
             // Reads Values under the lock; Cast throws if Value cannot be cast to V.
             lock (this.lockObject)
             {
-                return base.Values.Cast<V>().Select(value => value).ToList<V>();
+                return base.Values.Cast<V>().ToList<V>();
             }
         }
 
