@@ -589,10 +589,9 @@ namespace PrireRia
         private static String StripNumber(string s)
         {
             string retVal = "";
-            string str = s;
-            for (int i = 0; i < str.Length; i++)
+            for (int i = 0; i < s.Length; i++)
             {
-                char c = str[i];
+                char c = s[i];
                 int n;
                 if (Int32.TryParse(c.ToString(), out n))
                 {
@@ -929,8 +928,7 @@ namespace PrireRia
         /// <returns>The last error message</returns>
         private static String ExtractTransactions(ScanResults ret, SyncSettings settings, DFBusinessLocation busLoc, String err, Int32 contID, TimeCardManager tcm, ref XElement xCust)
         {
-            var tcS = tcm.Where(t => t.ContactID == contID);
-            foreach (var tc in tcS)
+            foreach (var tc in tcm.Where(t => t.ContactID == contID))
             {
                 Boolean bad = false;
                 using (var invMan = new InvoiceManager(contID, tc.InvoiceID, InvoiceManager.ID_Type.InvoiceID, false))
