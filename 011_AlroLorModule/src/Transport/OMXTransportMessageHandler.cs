@@ -123,12 +123,12 @@ namespace AlroLor.Module.Transport
       /// Replies with the cached authentication status for every requested employee without
       /// contacting Exchange; an empty ID list still sends a reply with an empty list.
       /// </summary>
-      public void HandleGetExchangeConnectionStatusForAllEmployeesMessage(TransportMessage<GetEmployeesStatusConnectionToExchangeMessage> testEmployeesConnectionToExchangeMessage, ITransportQueue transportQueue)
+      public void HandleGetExchangeConnectionStatusForAllEmployeesMessage(TransportMessage<GetEmployeesStatusConnectionToExchangeMessage> getEmployeesStatusConnectionToExchangeMessage, ITransportQueue transportQueue)
       {
          List<EmployeeAuthenticationStatusToExchange> employeesStatusConnection = new List<EmployeeAuthenticationStatusToExchange>();
 
          //Get each employee id from the list, get exchange authentication status of each employee
-         foreach (int employeeID in testEmployeesConnectionToExchangeMessage.Message.EmployeeIDs)
+         foreach (int employeeID in getEmployeesStatusConnectionToExchangeMessage.Message.EmployeeIDs)
          {
             _logger.Trace(string.Format("[OMX Transport Message Handler] Getting auth status to Exchange for employee with ID = {0}.", employeeID));
             //Checking to see if employee is in authentication list
@@ -146,7 +146,7 @@ namespace AlroLor.Module.Transport
          transportQueue.EnqueueMessage(new TransportMessage<ReturnEmployeesStatusConnectionToExchangeMessage>
          {
             To = TransportClientType.OutlookTime,
-            RespondBackTo = testEmployeesConnectionToExchangeMessage.RespondBackTo,
+            RespondBackTo = getEmployeesStatusConnectionToExchangeMessage.RespondBackTo,
             Message = new ReturnEmployeesStatusConnectionToExchangeMessage
             {
                EmployeesAuthenticationStatusToExchange = employeesStatusConnection
@@ -204,9 +204,9 @@ namespace AlroLor.Module.Transport
       /// Read-only status lookup used when the client's home view loads; it never contacts
       /// Exchange.
       /// </summary>
-      public void HandleGetExchangeConnectionStatusForSpecificEmployeeMessageOnHomeLoad(TransportMessage<GetSpecficEmployeeStatusConnectionToExchangeForHomeLoadMessage> testSpecificEmployeeConnectionToExchangeMessage, ITransportQueue transportQueue)
+      public void HandleGetExchangeConnectionStatusForSpecificEmployeeMessageOnHomeLoad(TransportMessage<GetSpecficEmployeeStatusConnectionToExchangeForHomeLoadMessage> getSpecificEmployeeStatusConnectionToExchangeMessage, ITransportQueue transportQueue)
       {
-         int employeeID = testSpecificEmployeeConnectionToExchangeMessage.Message.EmployeeID;
+         int employeeID = getSpecificEmployeeStatusConnectionToExchangeMessage.Message.EmployeeID;
 
          _logger.Trace(string.Format("[OMX Transport Message Handler] Getting auth status to Exchange for employee with ID = {0}.", employeeID));
          //Checking to see if employee is in authentication list
@@ -221,7 +221,7 @@ namespace AlroLor.Module.Transport
          transportQueue.EnqueueMessage(new TransportMessage<ReturnSpecificEmployeeStatusConnectionMessageForHomeLoad>
          {
             To = TransportClientType.OutlookTime,
-            RespondBackTo = testSpecificEmployeeConnectionToExchangeMessage.RespondBackTo,
+            RespondBackTo = getSpecificEmployeeStatusConnectionToExchangeMessage.RespondBackTo,
             Message = new ReturnSpecificEmployeeStatusConnectionMessageForHomeLoad
             {
                EmployeeAuthenticationStatusToExchange = employeeAuthenticationStatusConnection
