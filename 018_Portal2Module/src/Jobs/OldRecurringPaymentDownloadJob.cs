@@ -487,7 +487,7 @@ namespace Portal2.Module.Jobs
             _logger.Trace(string.Format("[APX 1.0 Recurring Payments] [{0}] APX 1.0 schedule status is {1}", _syncJobName, paymentScheduleStatusResponse.Status));
             // Status 0 is active. Every terminal flag is cleared first, then Failing and Failed
             // are worked out from the gateway's failing and failed payment lists.
-            if (paymentScheduleStatusResponse.Status == 0)
+            if (paymentScheduleStatusResponse.Status == (int)APXUtility.APXScheduleStatus.Active)
             {
                 // Active 0
                 _logger.Trace("[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Checking schedule active status");
@@ -576,7 +576,7 @@ namespace Portal2.Module.Jobs
                     }
                 }
             }
-            else if (paymentScheduleStatusResponse.Status == 1 &&
+            else if (paymentScheduleStatusResponse.Status == (int)APXUtility.APXScheduleStatus.Completed &&
                      paymentSchedule.NumberOfSuccessfulPayments == paymentSchedule.NumberOfPayments)
             {
                 // Completed (all payments are successful and all scheduled payments have been completed)
@@ -591,7 +591,7 @@ namespace Portal2.Module.Jobs
                 paymentSchedule.Failing = false;
                 paymentSchedule.Failed = false;
             }
-            else if (paymentScheduleStatusResponse.Status == 4)
+            else if (paymentScheduleStatusResponse.Status == (int)APXUtility.APXScheduleStatus.Suspended)
             {
                 // suspended (in APX, set to Terminated by the merchant)
                 _logger.Trace("[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Changing APX 1.0 schedule status to Suspended.");
@@ -602,7 +602,7 @@ namespace Portal2.Module.Jobs
                 paymentSchedule.Failing = false;
                 paymentSchedule.Failed = false;
             }
-            else if (paymentScheduleStatusResponse.Status == 3)
+            else if (paymentScheduleStatusResponse.Status == (int)APXUtility.APXScheduleStatus.SuspensionPending)
             {
                 // suspension pending (part of suspended)
                 _logger.Trace("[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Changing APX 1.0 schedule status to Suspended but APX status is suspension pending.");
@@ -613,7 +613,7 @@ namespace Portal2.Module.Jobs
                 paymentSchedule.Failing = false;
                 paymentSchedule.Failed = false;
             }
-            else if (paymentScheduleStatusResponse.Status == 5)
+            else if (paymentScheduleStatusResponse.Status == (int)APXUtility.APXScheduleStatus.Expired)
             {
                 // expired
                 _logger.Trace("[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Changing APX 1.0 schedule status to Expired.");
