@@ -177,11 +177,11 @@ namespace Portal2.Module.Jobs
             List<int> paymentIDsToRefresh = new List<int>();
             // One schedule repository and one gateway client are shared by all schedules in the
             // run. Each schedule gets its own payment repository.
-            using (var _repo = _apxRecurringPaymentScheduleRepositoryFactory())
+            using (var scheduleRepository = _apxRecurringPaymentScheduleRepositoryFactory())
             {
                 using (var apxSubmit = new APXRecurringPayments())
                 {
-                    bool databaseProvider = false;
+                    bool getAllSchedules = false;
                     bool migratingFromAPX20 = false;
 
                     try
@@ -189,25 +189,25 @@ namespace Portal2.Module.Jobs
                         // A true registry flag means every schedule is checked. A false flag, or
                         // any failure reading it, means only schedules that are due are checked.
                         // The lowest-sorted company registry folder decides.
-                        databaseProvider = RegistryHelper.GetAllAPXRecurringPaymentSchedules(RegistryHelper.CompanyRegistryFolders().OrderBy(x => x).FirstOrDefault());
+                        getAllSchedules = RegistryHelper.GetAllAPXRecurringPaymentSchedules(RegistryHelper.CompanyRegistryFolders().OrderBy(x => x).FirstOrDefault());
                     }
                     catch (Exception)
                     {
-                        databaseProvider = false;
+                        getAllSchedules = false;
                     }
 
                     IList<APXRecurringPaymentSchedule> schedules;
-                    if (databaseProvider)
+                    if (getAllSchedules)
                     {
                         _logger.Trace("[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Getting all old recurring schedules from the DB.");
-                        schedules = _repo.Get(x => x.tblAPXRecurringPaymentSchedules);
+                        schedules = scheduleRepository.Get(x => x.tblAPXRecurringPaymentSchedules);
                     }
                     else
                     {
                         _logger.Trace("[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Getting upcoming old recurring schedules from the DB.");
                         // Due means a next payment date on or before today that is not completed
                         // and not expired. A null Completed or Expired counts as false.
-                        schedules = _repo.Get(
+                        schedules = scheduleRepository.Get(
                             x =>
                             x.tblAPXRecurringPaymentSchedules.Where(
                                 y =>
@@ -229,13 +229,13 @@ namespace Portal2.Module.Jobs
                         // saved.
                         try
                         {
-                            using (var _paymentRepo = _paymentRepositoryFactory())
+                            using (var paymentRepository = _paymentRepositoryFactory())
                             {
                                 _logger.Trace(
                                     "[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Checking for linked payments for payment schedule with APX ID = " +
                                     schedule.APXScheduleIdentifier);
                                 IList<Payment> linkedPayments =
-                                    _paymentRepo.Get(
+                                    paymentRepository.Get(
                                         x =>
                                         x.tblPayments.Where(
                                             y => y.APXScheduleIdentifier == schedule.APXScheduleIdentifier));
@@ -297,7 +297,7 @@ namespace Portal2.Module.Jobs
                                     foreach (SuccessfulPaymentsResponse unlinkedPayment in unlinkedScheduledPayment)
                                     {
                                         _logger.Trace("[APX 1.0 Recurring Payments] [" + this._syncJobName + "] Starting to create a OTW payment.");
-                                        Payment onTheWebPayment = _paymentRepo.Create();
+                                        Payment onTheWebPayment = paymentRepository.Create();
 
                                         onTheWebPayment.ContactID = schedule.ContactID;
                                         // The cent amount is converted to currency the same way,
@@ -326,7 +326,7 @@ namespace Portal2.Module.Jobs
 
                                             // The payment is saved before its ID is read, so that
                                             // the generated PaymentID is the one sent to clients.
-                                            _paymentRepo.Save(onTheWebPayment);
+                                            paymentRepository.Save(onTheWebPayment);
                                             paymentIDsToRefresh.Add(onTheWebPayment.PaymentID);
                                         }
                                         _logger.Trace(string.Format("[APX 1.0 Recurring Payments] [{0}] OTW payment created with ID = {1}", _syncJobName, onTheWebPayment.PaymentID));
@@ -375,7 +375,7 @@ namespace Portal2.Module.Jobs
 
                                 // The schedule is saved only after its status has been updated, so
                                 // totals and status are stored together.
-                                _repo.Save(schedule);
+                                scheduleRepository.Save(schedule);
                                 _logger.Trace($"[APX 1.0 Recurring Payments] [{_syncJobName}] Saved APX 1.0 payment schedule.");
 
                                 if (migratingFromAPX20)
