@@ -31,7 +31,7 @@ namespace Portal2.Module.Jobs
         private readonly Func<IRetainerRequestRepository> _retainerRequestRepository;
         private readonly ITransportListener _transportListener;
 
-        private IJob _UnsyncedPaymentDownloadJob = null;
+        private IJob _payNowDownloadJob = null;
         private string _syncJobName = string.Empty;
 
         private const string APXRecurringNullDate = "1900-01-01";
@@ -60,8 +60,8 @@ namespace Portal2.Module.Jobs
         public void Start()
         {
             _logger.Trace(string.Format("[{0}] Creating APX 1.0 PayNow download job.", _syncJobName));
-            _UnsyncedPaymentDownloadJob = _jobFactory();
-            _UnsyncedPaymentDownloadJob
+            _payNowDownloadJob = _jobFactory();
+            _payNowDownloadJob
                 .SetName(_syncJobName)
                 .ExecuteOnCondition(() =>
                 {
@@ -87,11 +87,11 @@ namespace Portal2.Module.Jobs
 
                     // On cancel the job is dropped and not re-enqueued; Start must be called again
                     // to resume, because Stop would then dereference null.
-                    if (_UnsyncedPaymentDownloadJob.Canceled)
+                    if (_payNowDownloadJob.Canceled)
                     {
                         _logger.Trace(string.Format("[{0}] Canceling APX 1.0 PayNow download job.", _syncJobName));
                         HasJobStarted = false;
-                        _UnsyncedPaymentDownloadJob = null;
+                        _payNowDownloadJob = null;
 
                         return;
                     }
@@ -103,7 +103,7 @@ namespace Portal2.Module.Jobs
                     _logger.Trace(string.Format("[{0}] Next job run time is at {1} local time.", _syncJobName, _nextJobRunTime.ToString()));
 
                     _logger.Trace(string.Format("[{0}] Enqueuing APX 1.0 PayNow download job.", _syncJobName));
-                    _UnsyncedPaymentDownloadJob.Enqueue();
+                    _payNowDownloadJob.Enqueue();
                 })
                 .OnCompleted(task =>
                 {
@@ -121,7 +121,7 @@ namespace Portal2.Module.Jobs
         public void Stop()
         {
             _logger.Trace(string.Format("[APX 1.0 PayNow] [{0}] Cancel Requested.", _syncJobName));
-            _UnsyncedPaymentDownloadJob.Cancel();
+            _payNowDownloadJob.Cancel();
         }
 
         public void StartNow()

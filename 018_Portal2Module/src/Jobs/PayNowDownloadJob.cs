@@ -31,7 +31,7 @@ namespace Portal2.Module.Jobs
         private readonly Func<IPaymentInvoiceRepository> _paymentInvoiceRepository = null;
         private readonly ITransportListener _transportListener = null;
 
-        private IJob _paymentDownloadJob = null;
+        private IJob _payNowDownloadJob = null;
         private string _syncJobName = string.Empty;
 
         public PayNowDownloadJob(ILoggerFactoryAdapter loggerFactory,
@@ -57,9 +57,9 @@ namespace Portal2.Module.Jobs
         {
             _logger.Trace(string.Format("[{0}] Creating PayNow download job.", _syncJobName));
 
-            _paymentDownloadJob = _jobFactory();
+            _payNowDownloadJob = _jobFactory();
 
-            _paymentDownloadJob
+            _payNowDownloadJob
                 .SetName(_syncJobName)
                 .ExecuteOnCondition(() =>
                 {
@@ -86,12 +86,12 @@ namespace Portal2.Module.Jobs
                     // After a cancel the job is not re-enqueued and the reference is cleared, so
                     // Start must be called again to resume; Stop called after this point would
                     // dereference null.
-                    if (_paymentDownloadJob.Canceled)
+                    if (_payNowDownloadJob.Canceled)
                     {
                         _logger.Trace(string.Format("[{0}] Canceling PayNow download job.", _syncJobName));
 
                         HasJobStarted = false;
-                        _paymentDownloadJob = null;
+                        _payNowDownloadJob = null;
                     }
                     else
                     {
@@ -103,7 +103,7 @@ namespace Portal2.Module.Jobs
                         _logger.Trace(string.Format("[{0}] Next job run time is at {1} local time.", _syncJobName, _nextJobRunTime.ToString()));
 
                         _logger.Trace(string.Format("[{0}] Enqueuing PayNow download job.", _syncJobName));
-                        _paymentDownloadJob.Enqueue();
+                        _payNowDownloadJob.Enqueue();
                     }
                 })
                 .OnCompleted((task) =>
@@ -123,7 +123,7 @@ namespace Portal2.Module.Jobs
         {
             _logger.Trace(string.Format("[Portal 2] [{0}] Cancel Requested.", _syncJobName));
 
-            _paymentDownloadJob.Cancel();
+            _payNowDownloadJob.Cancel();
         }
 
         public void StartNow()
