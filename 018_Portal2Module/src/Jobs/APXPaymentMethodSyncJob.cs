@@ -184,7 +184,7 @@ namespace Portal2.Module.Jobs
             // Both loads rethrow on failure, so a database error ends the run before any processor
             // call and the job shows as faulted.
             List<Contact> contacts = GetContactsWithAPX();
-            List<APXPaymentInfo> ddBitems = GetOTPaymentMethods();
+            List<APXPaymentInfo> otPaymentMethods = GetOTPaymentMethods();
             string merchantID = MyCompany.get_Cache(-1).MyCompany2.APXMerchantID;
 
             using (APXProPay apxEntrypoint = new APXProPay())
@@ -193,7 +193,7 @@ namespace Portal2.Module.Jobs
                 {
                     // Only this payer's local token IDs; these decide both what may be deleted and
                     // what counts as already present.
-                    List<string> contactSpecificMethodsIDs = ddBitems.Where(x => x.PayerID == contact.APXPayerID).Select(x => x.PaymentMethodID).Distinct().ToList();
+                    List<string> contactSpecificMethodsIDs = otPaymentMethods.Where(x => x.PayerID == contact.APXPayerID).Select(x => x.PaymentMethodID).Distinct().ToList();
 
                     try
                     {

@@ -168,21 +168,21 @@ namespace Portal2.Module.Jobs
             _runtimeTimer.Start();
 
             List<PortalServiceModel.ViewModels.APXPaymentMethodDTO> portal2PaymentMethods = Manager.Instance.GetAllAPXPaymentMethods();
-            List<APXPaymentInfo> ddBitems = GetOTPaymentMethods();
+            List<APXPaymentInfo> otPaymentMethods = GetOTPaymentMethods();
 
             // An empty or null portal list skips both steps, so a failed or empty portal fetch
             // never deletes local rows.
             if (portal2PaymentMethods != null && portal2PaymentMethods.Any())
             {
                 List<int> availablePortal2PaymentMethodIDs = portal2PaymentMethods.Select(x => x.ID).Distinct().ToList();
-                // ddBitems holds only rows with a non-zero portal ID, and -1 is excluded here, so
+                // otPaymentMethods holds only rows with a non-zero portal ID, and -1 is excluded here, so
                 // only rows with a positive or other non-sentinel portal ID that the portal
                 // dropped are deleted.
-                List<APXPaymentInfo> paymentInfoThatShouldBeDeleted = ddBitems.Where(x => !availablePortal2PaymentMethodIDs.Contains(x.Portal2ID) && x.Portal2ID != -1).ToList();
+                List<APXPaymentInfo> paymentInfoThatShouldBeDeleted = otPaymentMethods.Where(x => !availablePortal2PaymentMethodIDs.Contains(x.Portal2ID) && x.Portal2ID != -1).ToList();
 
                 // Portal IDs already stored locally; the 0 and -1 checks repeat what the load and
                 // the sentinel already exclude.
-                List<int> syncedPortal2IDs = ddBitems.Where(x => x.Portal2ID != 0 && x.Portal2ID != -1).Select(x => x.Portal2ID).Distinct().ToList();
+                List<int> syncedPortal2IDs = otPaymentMethods.Where(x => x.Portal2ID != 0 && x.Portal2ID != -1).Select(x => x.Portal2ID).Distinct().ToList();
                 List<Contact> Portal2Contacts = GetPortal2Contacts();
 
                 List<PortalServiceModel.ViewModels.APXPaymentMethodDTO> portal2MethodsThatShouldBeCreated = portal2PaymentMethods.Where(x => !syncedPortal2IDs.Contains(x.ID)).ToList();
