@@ -573,8 +573,8 @@ namespace Portal2.Services
             {
                 // This wrapper keeps the PDF from being opened until UpdateInvoice needs it for a
                 // create after a 404.
-                Func<Stream> getPath = () => (funcInvoicePDFStream(invoice));
-                this.UpdateInvoice(invoice, getPath);
+                Func<Stream> getPDFStream = () => (funcInvoicePDFStream(invoice));
+                this.UpdateInvoice(invoice, getPDFStream);
                 retVal = true;
             }
             else
