@@ -20,8 +20,7 @@ namespace Portal2.Services
             {
                 // FirstOrDefault returns null when no questionnaire has this ID, and reading
                 // Deserialized then throws a NullReferenceException.
-                QuestionnaireObject questionnaireObject = qm.FirstOrDefault().Deserialized;
-                return questionnaireObject;
+                return qm.FirstOrDefault().Deserialized;
             }
         }
 
