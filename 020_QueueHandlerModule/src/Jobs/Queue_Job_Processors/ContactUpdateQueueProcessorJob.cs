@@ -182,7 +182,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
 
                     var tax_entity_dto = JsonConvert.DeserializeObject<UpdateTaxEntityDTO>(jobParams["tax_entity_dto"]);
 
-                    var passed = false;
+                    var failed = false;
 
                     try
                     {
@@ -233,13 +233,12 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                     }
                     catch (Exception ex)
                     {
-                        // Despite its name, passed set to true marks a failure, and that keeps the
-                        // job in the queue.
-                        passed = true;
+                        // A failure keeps the job in the queue.
+                        failed = true;
                         _logger.Error($"[{_jobName}] Contact update creation failed.", ex);
                     }
 
-                    if (passed == false)
+                    if (failed == false)
                     {
                         _queueJobsModule.RemoveJobFromQueue(job.ID);
                     }

@@ -187,7 +187,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
 
                     if (esig != null)
                     {
-                        var passed = false;
+                        var failed = false;
 
                         esig.HandleJobParameters(
                             jobParams, 
@@ -265,15 +265,15 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                                 }
                                 catch (Exception ex)
                                 {
-                                    // passed set to true means a failure: the job stays queued so
-                                    // the download is tried again.
-                                    passed = true;
+                                    // A failure keeps the job queued so the download is tried
+                                    // again.
+                                    failed = true;
                                     _logger.Error($"[{_jobName}] Esign document creation failed.", ex);
                                 }
                             }
                             else
                             {
-                                passed = true;
+                                failed = true;
                                 _logger.Error($"[{_jobName}] DMS cannot be accessed. Esig document will not download: {DMSStatus}");
                             }
                         }
@@ -282,7 +282,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                         // import succeeding.
                         esignIDsToUdpate.Add(esig_obj.reference_id);
                         repo.Save(esig);                            
-                        if (passed == false)
+                        if (failed == false)
                         {
                             _queueJobsModule.RemoveJobFromQueue(job.ID);
                         }
