@@ -5,8 +5,8 @@ namespace QueueHandler.Module.Services
     public interface IRackSpaceCloudService
     {
         /// <summary>
-        /// Despite its name this returns a MemoryStream synchronously, not a task.
+        /// Returns the object's content in a MemoryStream, read synchronously.
         /// </summary>
-        MemoryStream GetObjectStreamAsync(string objectName);
+        MemoryStream GetObjectStream(string objectName);
     }
 }

@@ -34,13 +34,13 @@ namespace QueueHandler.Module.Services
         /// Retrieves a stream from a file stored in the rackspace cloud.
         /// </summary>
         /// <param name="objectName">The filename of the object we are trying to retrieve.</param>
-        public MemoryStream GetObjectStreamAsync(string objectName)
+        public MemoryStream GetObjectStream(string objectName)
         { 
             // The caller owns the returned stream and must dispose it.
             var memoryStream = new MemoryStream();
 
             // The whole object is buffered in memory using 65536-byte chunks, so large files cost
-            // an equal amount of RAM. Despite the method name, this call is synchronous.
+            // an equal amount of RAM.
             _store.GetObject(ESignatureCloudContainer,
                                                     objectName,
                                                     memoryStream,

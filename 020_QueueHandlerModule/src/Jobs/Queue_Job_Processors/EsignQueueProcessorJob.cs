@@ -222,7 +222,7 @@ namespace QueueHandler.Module.Jobs.Queue_Job_Processors
                                         if (!IsInsideDirectory(tempFile.FullName, tempDirectory))
                                             throw new InvalidDataException($"The esignature file name '{esig_obj.file_name}' does not resolve to a location inside the temporary directory");
 
-                                        using (var memStream = _rackSpaceCloudService.GetObjectStreamAsync(esig_obj.file_path))
+                                        using (var memStream = _rackSpaceCloudService.GetObjectStream(esig_obj.file_path))
                                         {
                                             using (var fileStream = new FileStream(tempFile.FullName, FileMode.Create))
                                             {
