@@ -139,8 +139,6 @@ namespace Portal2.Module.Jobs
             _runtimeTimer.Reset();
             _runtimeTimer.Start();
 
-            var tempPayments = new List<int>();
-
             var invoiceIDs = new List<int>();
             var paymentIDs = new List<int>();
 
