@@ -18,7 +18,7 @@ namespace Portal2.Module
                 logger.Trace(string.Format("Account number is: {0} and portal 2 api Key is set: {1}", acctNumber, !string.IsNullOrEmpty(portal2APIKey)));
                 // The result is not used here, but the call's side effects still run and any
                 // exception lands in the catch.
-                bool isPortal2Enabled = Manager.Instance.IsPortal2Enabled();
+                Manager.Instance.IsPortal2Enabled();
             }
             catch (Exception exception)
             {
