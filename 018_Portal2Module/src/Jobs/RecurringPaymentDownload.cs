@@ -459,10 +459,10 @@ namespace Portal2.Module.Jobs
                 var failingPaymentList = failingPaymentsResponse.Item.ScheduledPaymentList;
 
                 // Number of days failing minus one
-                int numberOfDaysFailingIncremented = failingPaymentList.Any() ? failingPaymentList.FirstOrDefault().DaysFailing - 1 : 0;
+                int daysFailingMinusOne = failingPaymentList.Any() ? failingPaymentList.FirstOrDefault().DaysFailing - 1 : 0;
 
                 // If failing date exist, add number of days failed to it to get the most recent failing date
-                DateTime retryDate = failingPaymentList.Any() ? numberOfDaysFailingIncremented > 0 ? Convert.ToDateTime(failingPaymentList.FirstOrDefault().ScheduledPaymentDate).AddDays(numberOfDaysFailingIncremented) : Convert.ToDateTime(failingPaymentList.FirstOrDefault().ScheduledPaymentDate) : Utility.NullDate;
+                DateTime retryDate = failingPaymentList.Any() ? daysFailingMinusOne > 0 ? Convert.ToDateTime(failingPaymentList.FirstOrDefault().ScheduledPaymentDate).AddDays(daysFailingMinusOne) : Convert.ToDateTime(failingPaymentList.FirstOrDefault().ScheduledPaymentDate) : Utility.NullDate;
 
                 // If the last failing date is more recent than successful payment, its failing.
                 // There could be a rare scenario where the payment status is "FAILING [A RETRY IS SCHEDULED]", so we need to check date of failing payment vs date of successful payment. 
