@@ -132,7 +132,7 @@ namespace SqlServerStandIn
             List<Tok> t = Tokenize(text);
             var current = new List<Tok>();
             int depth = 0;
-            foreach (Tok tok in t.Concat(new[] { new Tok { Kind = K.Op, Text = "," } }))
+            foreach (Tok tok in t.Concat(new[] { new Tok { Kind = TokenKind.Op, Text = "," } }))
             {
                 if (IsOp(tok, "(")) depth++;
                 if (IsOp(tok, ")")) depth--;
@@ -159,20 +159,20 @@ namespace SqlServerStandIn
         /// <summary>A literal of an EXEC argument or parameter default: a number, a string or NULL.</summary>
         private static object Constant(List<Tok> value, IDictionary<string, object> parameters)
         {
-            if (value.Count == 2 && IsOp(value[0], "-") && value[1].Kind == K.Num) return Negate(Constant(value.GetRange(1, 1), parameters));
+            if (value.Count == 2 && IsOp(value[0], "-") && value[1].Kind == TokenKind.Num) return Negate(Constant(value.GetRange(1, 1), parameters));
             if (value.Count != 1) throw new FormatException("The stand-in takes only constants, parameters and NULL as procedure arguments.");
             Tok v = value[0];
             switch (v.Kind)
             {
-                case K.Str: return v.Text;
-                case K.Num:
+                case TokenKind.Str: return v.Text;
+                case TokenKind.Num:
                     if (int.TryParse(v.Text, NumberStyles.None, CultureInfo.InvariantCulture, out int n)) return n;
                     if (long.TryParse(v.Text, NumberStyles.None, CultureInfo.InvariantCulture, out long l)) return l;
                     return decimal.Parse(v.Text, NumberStyles.Float, CultureInfo.InvariantCulture);
-                case K.Var:
+                case TokenKind.Var:
                     if (parameters != null && parameters.TryGetValue(v.Text, out object p)) return p;
                     throw new FormatException("Must declare the scalar variable \"" + v.Text + "\".");
-                case K.Word:
+                case TokenKind.Word:
                     if (IsWord(v, "NULL") || IsWord(v, "DEFAULT")) return null;
                     break;
             }
@@ -186,7 +186,7 @@ namespace SqlServerStandIn
         private static IEnumerable<Statement> Exec(List<Tok> t, IDictionary<string, object> parameters, Schema schema)
         {
             int i = 1;
-            if (At(t, i)?.Kind == K.Var && IsOp(At(t, i + 1), "=")) i += 2; // the return status is always 0
+            if (At(t, i)?.Kind == TokenKind.Var && IsOp(At(t, i + 1), "=")) i += 2; // the return status is always 0
             string name = ObjectName(t, ref i);
             if (!schema.Routines.TryGetValue(name, out Schema.Routine routine) || routine.Kind != "P")
                 throw new FormatException("Could not find stored procedure '" + name + "'.");
@@ -204,7 +204,7 @@ namespace SqlServerStandIn
             {
                 List<Tok> arg = args[k];
                 if (arg.Count == 0) continue;
-                if (arg.Count > 2 && arg[0].Kind == K.Var && IsOp(arg[1], "="))
+                if (arg.Count > 2 && arg[0].Kind == TokenKind.Var && IsOp(arg[1], "="))
                     values[arg[0].Text] = Constant(arg.GetRange(2, arg.Count - 2), parameters);
                 else if (k < routine.Parameters.Count)
                     values[routine.Parameters[k].Name] = Constant(arg, parameters);
@@ -262,7 +262,7 @@ namespace SqlServerStandIn
             for (int i = 0; i < nodes.Count; i++)
             {
                 if (nodes[i].Kids != null) Substitute(nodes[i].Kids, byName);
-                else if (nodes[i].Tok.Kind == K.Var && byName.TryGetValue(nodes[i].Tok.Text, out List<Node> arg))
+                else if (nodes[i].Tok.Kind == TokenKind.Var && byName.TryGetValue(nodes[i].Tok.Text, out List<Node> arg))
                     nodes[i] = new Node { Kids = arg };
             }
         }
@@ -325,7 +325,7 @@ namespace SqlServerStandIn
             var events = new List<string>();
             while (i < t.Count && !IsWord(t[i], "AS"))
             {
-                if (t[i].Kind == K.Word) events.Add(t[i].Upper);
+                if (t[i].Kind == TokenKind.Word) events.Add(t[i].Upper);
                 i++;
             }
             int bodyStart = i + 1;
@@ -369,7 +369,7 @@ namespace SqlServerStandIn
         {
             Tok first = t[i];
             if (IsOp(first, ";")) { i++; return ""; }
-            switch (first.Kind == K.Word ? first.Upper : "")
+            switch (first.Kind == TokenKind.Word ? first.Upper : "")
             {
                 case "BEGIN":
                 {
@@ -417,7 +417,7 @@ namespace SqlServerStandIn
                     return sb.ToString();
                 }
                 case "SET":
-                    if (At(t, i + 1)?.Kind != K.Var)
+                    if (At(t, i + 1)?.Kind != TokenKind.Var)
                     {
                         i++;
                         Until(t, ref i, false); // SET NOCOUNT ON and other options
@@ -440,7 +440,7 @@ namespace SqlServerStandIn
         }
 
         private static string Source(Tok t) =>
-            t.Kind == K.Str ? "'" + t.Text.Replace("'", "''") + "'" : t.Kind == K.Ident ? "[" + t.Text + "]" : t.Text;
+            t.Kind == TokenKind.Str ? "'" + t.Text.Replace("'", "''") + "'" : t.Kind == TokenKind.Ident ? "[" + t.Text + "]" : t.Text;
 
         /// <summary>The tokens of one statement (or, without <paramref name="statement"/>, of one condition or
         /// expression): up to the next word at depth 0 that starts a statement.</summary>
@@ -453,7 +453,7 @@ namespace SqlServerStandIn
             {
                 Tok x = t[i];
                 if (depth == 0 && IsOp(x, ";")) { i++; break; }
-                if (depth == 0 && x.Kind == K.Word && result.Count > 0 && cases == 0 && StatementWords.Contains(x.Text))
+                if (depth == 0 && x.Kind == TokenKind.Word && result.Count > 0 && cases == 0 && StatementWords.Contains(x.Text))
                 {
                     bool always = IsWord(x, "END") || IsWord(x, "ELSE") || IsWord(x, "BEGIN") || IsWord(x, "IF") || IsWord(x, "WHILE")
                         || IsWord(x, "RETURN") || IsWord(x, "DECLARE") || IsWord(x, "BREAK");
@@ -463,7 +463,7 @@ namespace SqlServerStandIn
                 else if (IsOp(x, ")")) depth--;
                 else if (IsWord(x, "CASE")) cases++;
                 else if (IsWord(x, "END") && cases > 0) cases--;
-                if (depth == 0 && x.Kind == K.Word) topWords.Add(x.Text);
+                if (depth == 0 && x.Kind == TokenKind.Word) topWords.Add(x.Text);
                 result.Add(x);
                 i++;
             }
@@ -474,9 +474,9 @@ namespace SqlServerStandIn
         {
             // translated as the expression of a SELECT, then the SELECT taken off again
             // (in parentheses, so that "@a = 1" stays a comparison)
-            var select = new List<Tok> { new Tok { Kind = K.Word, Text = "SELECT" }, new Tok { Kind = K.Op, Text = "(" } };
+            var select = new List<Tok> { new Tok { Kind = TokenKind.Word, Text = "SELECT" }, new Tok { Kind = TokenKind.Op, Text = "(" } };
             select.AddRange(RowTables(tokens, body));
-            select.Add(new Tok { Kind = K.Op, Text = ")" });
+            select.Add(new Tok { Kind = TokenKind.Op, Text = ")" });
             string sql = TranslateStatement(select, null, body.Schema, null, body.Locals).Sql;
             return sql.Substring("SELECT".Length).Trim();
         }
@@ -501,7 +501,7 @@ namespace SqlServerStandIn
                 string row = inserted ? "NEW" : "OLD";
                 body.Schema.Columns.TryGetValue(body.TriggerTable, out List<string> all);
                 // only the columns the statement names (MariaDB does not take the whole row of a wide table here)
-                var named = new HashSet<string>(tokens.Where(n => n.Kind == K.Word || n.Kind == K.Ident).Select(n => n.Text), StringComparer.OrdinalIgnoreCase);
+                var named = new HashSet<string>(tokens.Where(n => n.Kind == TokenKind.Word || n.Kind == TokenKind.Ident).Select(n => n.Text), StringComparer.OrdinalIgnoreCase);
                 List<string> columns = (all ?? new List<string>()).Where(named.Contains).ToList();
                 if (columns.Count == 0 && all != null) columns.Add(all[0]);
                 string select = "(SELECT " + string.Join(", ", columns.Select(c => (has ? row + ".`" + c + "`" : "NULL") + " AS `" + c + "`"))
@@ -511,8 +511,8 @@ namespace SqlServerStandIn
                     && !new[] { "WHERE", "INNER", "LEFT", "RIGHT", "JOIN", "ON", "GROUP", "ORDER", "UNION", "CROSS", "FULL" }.Contains(tokens[k + 1].Upper)));
                 if (!aliased)
                 {
-                    result.Add(new Tok { Kind = K.Word, Text = "AS" });
-                    result.Add(new Tok { Kind = K.Ident, Text = x.Text });
+                    result.Add(new Tok { Kind = TokenKind.Word, Text = "AS" });
+                    result.Add(new Tok { Kind = TokenKind.Ident, Text = x.Text });
                 }
             }
             return result;

@@ -27,11 +27,11 @@ namespace SqlServerStandIn
 
     internal static partial class TSqlRewriter
     {
-        internal enum K { Word, Ident, Str, Num, Var, SysVar, Op }
+        internal enum TokenKind { Word, Ident, Str, Num, Var, SysVar, Op }
 
         internal sealed class Tok
         {
-            public K Kind;
+            public TokenKind Kind;
             public string Text; // Word/Num/Op as written; Ident and Str unquoted; Var/SysVar with the @
             public int Pos;     // where it starts in the batch
             public string Upper => Text.ToUpperInvariant();
@@ -147,7 +147,7 @@ namespace SqlServerStandIn
                         }
                         text.Append(s[j++]);
                     }
-                    list.Add(new Tok { Kind = c == '\'' ? K.Str : K.Ident, Text = text.ToString(), Pos = i });
+                    list.Add(new Tok { Kind = c == '\'' ? TokenKind.Str : TokenKind.Ident, Text = text.ToString(), Pos = i });
                     i = j + 1;
                     continue;
                 }
@@ -156,7 +156,7 @@ namespace SqlServerStandIn
                     int j = i + 1;
                     if (j < s.Length && s[j] == '@') j++;
                     while (j < s.Length && IsWordChar(s[j])) j++;
-                    list.Add(new Tok { Kind = s.Length > i + 1 && s[i + 1] == '@' ? K.SysVar : K.Var, Text = s.Substring(i, j - i), Pos = i });
+                    list.Add(new Tok { Kind = s.Length > i + 1 && s[i + 1] == '@' ? TokenKind.SysVar : TokenKind.Var, Text = s.Substring(i, j - i), Pos = i });
                     i = j;
                     continue;
                 }
@@ -177,7 +177,7 @@ namespace SqlServerStandIn
                             while (j < s.Length && char.IsDigit(s[j])) j++;
                         }
                     }
-                    list.Add(new Tok { Kind = K.Num, Text = s.Substring(i, j - i), Pos = i });
+                    list.Add(new Tok { Kind = TokenKind.Num, Text = s.Substring(i, j - i), Pos = i });
                     i = j;
                     continue;
                 }
@@ -185,18 +185,18 @@ namespace SqlServerStandIn
                 {
                     int j = i;
                     while (j < s.Length && IsWordChar(s[j])) j++;
-                    list.Add(new Tok { Kind = K.Word, Text = s.Substring(i, j - i), Pos = i });
+                    list.Add(new Tok { Kind = TokenKind.Word, Text = s.Substring(i, j - i), Pos = i });
                     i = j;
                     continue;
                 }
                 string two = s.Substring(i, Math.Min(2, s.Length - i));
                 if (two == "<>" || two == "!=" || two == ">=" || two == "<=" || two == "!<" || two == "!>")
                 {
-                    list.Add(new Tok { Kind = K.Op, Text = two == "!<" ? ">=" : two == "!>" ? "<=" : two, Pos = i });
+                    list.Add(new Tok { Kind = TokenKind.Op, Text = two == "!<" ? ">=" : two == "!>" ? "<=" : two, Pos = i });
                     i += 2;
                     continue;
                 }
-                list.Add(new Tok { Kind = K.Op, Text = c.ToString(), Pos = i });
+                list.Add(new Tok { Kind = TokenKind.Op, Text = c.ToString(), Pos = i });
                 i++;
             }
             return list;
@@ -204,9 +204,9 @@ namespace SqlServerStandIn
 
         private static bool IsWordChar(char c) => char.IsLetterOrDigit(c) || c == '_' || c == '#' || c == '$';
 
-        private static bool IsOp(Tok t, string op) => t != null && t.Kind == K.Op && t.Text == op;
+        private static bool IsOp(Tok t, string op) => t != null && t.Kind == TokenKind.Op && t.Text == op;
 
-        private static bool IsWord(Tok t, string word) => t != null && t.Kind == K.Word && string.Equals(t.Text, word, StringComparison.OrdinalIgnoreCase);
+        private static bool IsWord(Tok t, string word) => t != null && t.Kind == TokenKind.Word && string.Equals(t.Text, word, StringComparison.OrdinalIgnoreCase);
 
         // ---- statements ----
 
@@ -229,13 +229,13 @@ namespace SqlServerStandIn
                     topWords.Clear();
                     continue;
                 }
-                if (depth == 0 && t.Kind == K.Word && current.Count > 0 && StartsStatement(current, topWords, t))
+                if (depth == 0 && t.Kind == TokenKind.Word && current.Count > 0 && StartsStatement(current, topWords, t))
                 {
                     result.Add(current);
                     current = new List<Tok>();
                     topWords.Clear();
                 }
-                if (depth == 0 && t.Kind == K.Word) topWords.Add(t.Text);
+                if (depth == 0 && t.Kind == TokenKind.Word) topWords.Add(t.Text);
                 current.Add(t);
             }
             if (current.Count > 0) result.Add(current);
@@ -244,9 +244,9 @@ namespace SqlServerStandIn
 
         private static bool StartsStatement(List<Tok> current, HashSet<string> topWords, Tok t)
         {
-            string first = current[0].Kind == K.Word ? current[0].Upper : "";
+            string first = current[0].Kind == TokenKind.Word ? current[0].Upper : "";
             Tok prev = current[current.Count - 1];
-            string p = prev.Kind == K.Word ? prev.Upper : prev.Text;
+            string p = prev.Kind == TokenKind.Word ? prev.Upper : prev.Text;
             switch (t.Upper)
             {
                 case "SELECT":
@@ -336,12 +336,12 @@ namespace SqlServerStandIn
                 nodes.Insert(i, new Node { Kids = query });
                 // a whole item of a select list keeps its column name
                 Tok next = i + 1 < nodes.Count ? nodes[i + 1].Tok : null;
-                int clause = nodes.FindLastIndex(i, n => n.Tok != null && n.Tok.Kind == K.Word
+                int clause = nodes.FindLastIndex(i, n => n.Tok != null && n.Tok.Kind == TokenKind.Word
                     && new[] { "SELECT", "FROM", "WHERE", "ORDER", "GROUP", "HAVING", "ON" }.Contains(n.Tok.Upper));
                 if (clause >= 0 && nodes[clause].Tok.Upper == "SELECT" && (next == null || IsOp(next, ",") || IsWord(next, "FROM")))
                 {
-                    nodes.Insert(i + 1, new Node { Tok = new Tok { Kind = K.Word, Text = "AS" } });
-                    nodes.Insert(i + 2, new Node { Tok = new Tok { Kind = K.Ident, Text = name } });
+                    nodes.Insert(i + 1, new Node { Tok = new Tok { Kind = TokenKind.Word, Text = "AS" } });
+                    nodes.Insert(i + 2, new Node { Tok = new Tok { Kind = TokenKind.Ident, Text = name } });
                 }
             }
         }
@@ -358,7 +358,7 @@ namespace SqlServerStandIn
             Rename(nodes, tables, aliases);
         }
 
-        private static bool IsName(Tok t) => t != null && (t.Kind == K.Ident || (t.Kind == K.Word && !Keywords.Contains(t.Text)));
+        private static bool IsName(Tok t) => t != null && (t.Kind == TokenKind.Ident || (t.Kind == TokenKind.Word && !Keywords.Contains(t.Text)));
 
         private static void CollectAliases(List<Node> nodes, IDictionary<string, string> tables, Dictionary<string, string> aliases)
         {
@@ -389,11 +389,11 @@ namespace SqlServerStandIn
 
         // ---- rewriting ----
 
-        private enum P { Term, Glue, Plus, Sep }
+        private enum PieceType { Term, Glue, Plus, Sep }
 
         private sealed class Piece
         {
-            public P Type;
+            public PieceType Type;
             public string Text;
             public bool Stringy;
         }
@@ -425,7 +425,7 @@ namespace SqlServerStandIn
                 {
                     case "SET":
                         if (second == "NOCOUNT" || second == "FMTONLY") return new Statement { Directive = second + " " + WordAt(nodes, 2) };
-                        if (nodes.Count > 1 && nodes[1].Tok?.Kind == K.Var) break;
+                        if (nodes.Count > 1 && nodes[1].Tok?.Kind == TokenKind.Var) break;
                         if (second == "TRANSACTION" && WordAt(nodes, 4) != "SNAPSHOT") break;
                         return new Statement { Directive = "" }; // ANSI_NULLS, IDENTITY_INSERT, XACT_ABORT, DATEFORMAT ...
                     case "BEGIN":
@@ -453,7 +453,7 @@ namespace SqlServerStandIn
                     case "ROLLBACK":
                         return Finish("ROLLBACK", 0);
                     case "DECLARE":
-                        if (nodes.Count == 4 && nodes[1].Tok?.Kind == K.Var && IsWord(nodes[2].Tok, "TABLE") && nodes[3].Kids != null)
+                        if (nodes.Count == 4 && nodes[1].Tok?.Kind == TokenKind.Var && IsWord(nodes[2].Tok, "TABLE") && nodes[3].Kids != null)
                         {
                             // a table variable: a temporary table of this connection, made anew by each batch
                             string name = "`" + nodes[1].Tok.Text + "`";
@@ -483,7 +483,7 @@ namespace SqlServerStandIn
                             if (IsWord(nodes[i].Tok, "DEFAULT") && IsWord(nodes[i + 1].Tok, "VALUES"))
                             {
                                 nodes[i] = new Node { Kids = new List<Node>() };
-                                nodes[i + 1] = new Node { Tok = new Tok { Kind = K.Word, Text = "VALUES ()" } };
+                                nodes[i + 1] = new Node { Tok = new Tok { Kind = TokenKind.Word, Text = "VALUES ()" } };
                             }
                         }
                         break;
@@ -492,10 +492,10 @@ namespace SqlServerStandIn
                         bool assigns = false;
                         for (int i = 1; i + 1 < nodes.Count; i++)
                         {
-                            if (nodes[i].Tok?.Kind == K.Var && !IsParameter(nodes[i].Tok.Text) && IsOp(nodes[i + 1].Tok, "=")
+                            if (nodes[i].Tok?.Kind == TokenKind.Var && !IsParameter(nodes[i].Tok.Text) && IsOp(nodes[i + 1].Tok, "=")
                                 && (IsWord(nodes[i - 1].Tok, "SELECT") || IsOp(nodes[i - 1].Tok, ",")))
                             {
-                                nodes[i + 1] = new Node { Tok = new Tok { Kind = K.Op, Text = ":=" } };
+                                nodes[i + 1] = new Node { Tok = new Tok { Kind = TokenKind.Op, Text = ":=" } };
                                 assigns = true;
                             }
                         }
@@ -537,7 +537,7 @@ namespace SqlServerStandIn
             private bool IsParameter(string name) => parameters != null && parameters.ContainsKey(name);
 
             private static string WordAt(List<Node> nodes, int i) =>
-                i < nodes.Count && nodes[i].Tok != null && nodes[i].Tok.Kind == K.Word ? nodes[i].Tok.Upper : "";
+                i < nodes.Count && nodes[i].Tok != null && nodes[i].Tok.Kind == TokenKind.Word ? nodes[i].Tok.Upper : "";
 
             /// <summary>DECLARE @a int = 1, @b nvarchar(10)  ->  SET @a = 1, @b = CAST(NULL AS CHAR)</summary>
             private string Declare(List<Node> nodes)
@@ -545,7 +545,7 @@ namespace SqlServerStandIn
                 var parts = new List<string>();
                 foreach (List<Node> item in SplitArgs(nodes.GetRange(1, nodes.Count - 1)))
                 {
-                    if (item.Count == 0 || item[0].Tok?.Kind != K.Var) throw new FormatException("DECLARE of a table or cursor is not supported by the stand-in.");
+                    if (item.Count == 0 || item[0].Tok?.Kind != TokenKind.Var) throw new FormatException("DECLARE of a table or cursor is not supported by the stand-in.");
                     int eq = item.FindIndex(n => IsOp(n.Tok, "="));
                     // a typed NULL: MariaDB would type a variable that starts as plain NULL as binary
                     List<Node> type = item.GetRange(1, (eq < 0 ? item.Count : eq) - 1);
@@ -566,13 +566,13 @@ namespace SqlServerStandIn
                 List<Node> target = nodes.GetRange(1, set - 1);
                 List<Node> sources = nodes.GetRange(from + 1, where - from - 1);
                 string targetName = target.Count == 1 && target[0].Tok != null ? target[0].Tok.Text : null;
-                bool targetInSources = targetName != null && sources.Any(n => n.Tok != null && (n.Tok.Kind == K.Word || n.Tok.Kind == K.Ident)
+                bool targetInSources = targetName != null && sources.Any(n => n.Tok != null && (n.Tok.Kind == TokenKind.Word || n.Tok.Kind == TokenKind.Ident)
                     && string.Equals(n.Tok.Text, targetName, StringComparison.OrdinalIgnoreCase));
                 var result = new List<Node> { nodes[0] };
                 if (!targetInSources)
                 {
                     result.AddRange(target);
-                    result.Add(new Node { Tok = new Tok { Kind = K.Op, Text = "," } });
+                    result.Add(new Node { Tok = new Tok { Kind = TokenKind.Op, Text = "," } });
                 }
                 result.AddRange(sources);
                 result.Add(nodes[set]);
@@ -581,11 +581,11 @@ namespace SqlServerStandIn
                 {
                     Node n = nodes[i];
                     // an unqualified column on the left of '=' is the target's
-                    if (assignmentStart && targetName != null && n.Tok != null && (n.Tok.Kind == K.Word || n.Tok.Kind == K.Ident)
+                    if (assignmentStart && targetName != null && n.Tok != null && (n.Tok.Kind == TokenKind.Word || n.Tok.Kind == TokenKind.Ident)
                         && i + 1 < from && IsOp(nodes[i + 1].Tok, "="))
                     {
-                        result.Add(new Node { Tok = new Tok { Kind = K.Ident, Text = targetName } });
-                        result.Add(new Node { Tok = new Tok { Kind = K.Op, Text = "." } });
+                        result.Add(new Node { Tok = new Tok { Kind = TokenKind.Ident, Text = targetName } });
+                        result.Add(new Node { Tok = new Tok { Kind = TokenKind.Op, Text = "." } });
                     }
                     assignmentStart = IsOp(n.Tok, ",");
                     result.Add(n);
@@ -604,13 +604,13 @@ namespace SqlServerStandIn
                     Node next = i + 1 < nodes.Count ? nodes[i + 1] : null;
                     if (n.Kids != null)
                     {
-                        pieces.Add(new Piece { Type = P.Term, Text = "(" + Emit(n.Kids) + ")", Stringy = IsStringy(n.Kids, 0) && n.Kids.Count <= 2 });
+                        pieces.Add(new Piece { Type = PieceType.Term, Text = "(" + Emit(n.Kids) + ")", Stringy = IsStringy(n.Kids, 0) && n.Kids.Count <= 2 });
                         continue;
                     }
                     Tok t = n.Tok;
                     switch (t.Kind)
                     {
-                        case K.Word:
+                        case TokenKind.Word:
                         {
                             string u = t.Upper;
                             if ((u == "SELECT" || u == "UPDATE" || u == "DELETE" || u == "DISTINCT") && IsWord(next?.Tok, "TOP"))
@@ -621,7 +621,7 @@ namespace SqlServerStandIn
                                 i += 2;
                                 if (IsWord(At(nodes, i + 1), "PERCENT")) { i++; limit = null; }
                                 if (IsWord(At(nodes, i + 1), "WITH") && IsWord(At(nodes, i + 2), "TIES")) i += 2;
-                                pieces.Add(new Piece { Type = P.Sep, Text = t.Text });
+                                pieces.Add(new Piece { Type = PieceType.Sep, Text = t.Text });
                                 continue;
                             }
                             if (ddl)
@@ -629,19 +629,19 @@ namespace SqlServerStandIn
                                 if (u == "CLUSTERED" || u == "NONCLUSTERED") continue;
                                 if ((u == "INCLUDE" || u == "WITH") && next?.Kids != null) { i++; continue; }
                                 if ((u == "ON" || u == "TEXTIMAGE_ON") && IsIdentOrWord(next?.Tok, "PRIMARY")) { i++; continue; }
-                                if (u == "IDENTITY") { pieces.Add(new Piece { Type = P.Sep, Text = "AUTO_INCREMENT" }); if (next?.Kids != null) i++; continue; }
-                                if (u == "ALTER" && IsWord(next?.Tok, "COLUMN") && i > 0) { pieces.Add(new Piece { Type = P.Sep, Text = "MODIFY" }); continue; }
-                                if (u == "DEFAULT" && next?.Tok?.Kind == K.Num && IsBinaryColumn(nodes, i))
+                                if (u == "IDENTITY") { pieces.Add(new Piece { Type = PieceType.Sep, Text = "AUTO_INCREMENT" }); if (next?.Kids != null) i++; continue; }
+                                if (u == "ALTER" && IsWord(next?.Tok, "COLUMN") && i > 0) { pieces.Add(new Piece { Type = PieceType.Sep, Text = "MODIFY" }); continue; }
+                                if (u == "DEFAULT" && next?.Tok?.Kind == TokenKind.Num && IsBinaryColumn(nodes, i))
                                 {
                                     // SQL Server keeps an integer default of a binary column as its 4 bytes (0 -> 0x00000000)
-                                    pieces.Add(new Piece { Type = P.Sep, Text = "DEFAULT 0x" + unchecked((int)long.Parse(next.Tok.Text)).ToString("X8") });
+                                    pieces.Add(new Piece { Type = PieceType.Sep, Text = "DEFAULT 0x" + unchecked((int)long.Parse(next.Tok.Text)).ToString("X8") });
                                     i++;
                                     continue;
                                 }
                                 string column = ColumnType(nodes, i);
                                 if (column != null)
                                 {
-                                    pieces.Add(new Piece { Type = P.Sep, Text = column });
+                                    pieces.Add(new Piece { Type = PieceType.Sep, Text = column });
                                     if (next?.Kids != null) i++;
                                     continue;
                                 }
@@ -662,7 +662,7 @@ namespace SqlServerStandIn
                                 int end = FindEnd(nodes, i);
                                 List<Node> inner = nodes.GetRange(i + 1, end - i - 1);
                                 bool stringy = inner.Where((x, k) => k > 0 && (IsWord(inner[k - 1].Tok, "THEN") || IsWord(inner[k - 1].Tok, "ELSE")) && IsStringy(inner, k)).Any();
-                                pieces.Add(new Piece { Type = P.Term, Text = "CASE " + Emit(inner) + " END", Stringy = stringy });
+                                pieces.Add(new Piece { Type = PieceType.Term, Text = "CASE " + Emit(inner) + " END", Stringy = stringy });
                                 i = end;
                                 continue;
                             }
@@ -677,38 +677,38 @@ namespace SqlServerStandIn
                                     fetch = Emit(new List<Node> { nodes[i + 3] });
                                     i += 5;
                                 }
-                                pieces.Add(new Piece { Type = P.Sep, Text = "LIMIT " + fetch + " OFFSET " + offset });
+                                pieces.Add(new Piece { Type = PieceType.Sep, Text = "LIMIT " + fetch + " OFFSET " + offset });
                                 continue;
                             }
-                            pieces.Add(new Piece { Type = Keywords.Contains(u) ? P.Sep : P.Term, Text = t.Text, Stringy = IsTextColumn(nodes, i) });
+                            pieces.Add(new Piece { Type = Keywords.Contains(u) ? PieceType.Sep : PieceType.Term, Text = t.Text, Stringy = IsTextColumn(nodes, i) });
                             break;
                         }
-                        case K.Ident:
+                        case TokenKind.Ident:
                             if (ddl)
                             {
                                 string column = ColumnType(nodes, i);
                                 if (column != null)
                                 {
-                                    pieces.Add(new Piece { Type = P.Sep, Text = column });
+                                    pieces.Add(new Piece { Type = PieceType.Sep, Text = column });
                                     if (next?.Kids != null) i++;
                                     break;
                                 }
                             }
-                            pieces.Add(new Piece { Type = P.Term, Text = "`" + t.Text.Replace("`", "``") + "`", Stringy = IsTextColumn(nodes, i) });
+                            pieces.Add(new Piece { Type = PieceType.Term, Text = "`" + t.Text.Replace("`", "``") + "`", Stringy = IsTextColumn(nodes, i) });
                             break;
-                        case K.Str:
-                            pieces.Add(new Piece { Type = P.Term, Text = Literal(t.Text), Stringy = true });
+                        case TokenKind.Str:
+                            pieces.Add(new Piece { Type = PieceType.Term, Text = Literal(t.Text), Stringy = true });
                             break;
-                        case K.Num:
-                            pieces.Add(new Piece { Type = P.Term, Text = t.Text });
+                        case TokenKind.Num:
+                            pieces.Add(new Piece { Type = PieceType.Term, Text = t.Text });
                             break;
-                        case K.Var:
-                        case K.SysVar:
-                            pieces.Add(new Piece { Type = P.Term, Text = Leaf(t), Stringy = IsParameter(t.Text) && parameters[t.Text] is string });
+                        case TokenKind.Var:
+                        case TokenKind.SysVar:
+                            pieces.Add(new Piece { Type = PieceType.Term, Text = Leaf(t), Stringy = IsParameter(t.Text) && parameters[t.Text] is string });
                             break;
                         default:
                             string op = t.Text;
-                            P type = op == "+" ? P.Plus : op == "." || op == "*" || op == "/" || op == "%" ? P.Glue : P.Sep;
+                            PieceType type = op == "+" ? PieceType.Plus : op == "." || op == "*" || op == "/" || op == "%" ? PieceType.Glue : PieceType.Sep;
                             pieces.Add(new Piece { Type = type, Text = op });
                             break;
                     }
@@ -720,7 +720,7 @@ namespace SqlServerStandIn
             private static Tok At(List<Node> nodes, int i) => i >= 0 && i < nodes.Count ? nodes[i].Tok : null;
 
             private static bool IsIdentOrWord(Tok t, string text) =>
-                t != null && (t.Kind == K.Word || t.Kind == K.Ident) && string.Equals(t.Text, text, StringComparison.OrdinalIgnoreCase);
+                t != null && (t.Kind == TokenKind.Word || t.Kind == TokenKind.Ident) && string.Equals(t.Text, text, StringComparison.OrdinalIgnoreCase);
 
             private static bool IsDefinitionStart(List<Node> nodes, int nameIndex)
             {
@@ -733,7 +733,7 @@ namespace SqlServerStandIn
             {
                 switch (t.Kind)
                 {
-                    case K.Var:
+                    case TokenKind.Var:
                         if (locals != null && locals.TryGetValue(t.Text, out string local)) return local;
                         if (tableVariables.Contains(t.Text)) return "`" + t.Text + "`";
                         if (!IsParameter(t.Text)) return t.Text;
@@ -741,7 +741,7 @@ namespace SqlServerStandIn
                         string marker = "\u0001" + (found.Count - 1) + "\u0002";
                         // a real (float4) value compared with a FLOAT column must be a FLOAT too
                         return parameters[t.Text] is float ? "CAST(" + marker + " AS FLOAT)" : marker;
-                    case K.SysVar:
+                    case TokenKind.SysVar:
                         switch (t.Upper)
                         {
                             case "@@IDENTITY": return IdentityExpression;
@@ -751,8 +751,8 @@ namespace SqlServerStandIn
                             case "@@SPID": return "CONNECTION_ID()";
                         }
                         return t.Text;
-                    case K.Str: return Literal(t.Text);
-                    case K.Ident: return "`" + t.Text.Replace("`", "``") + "`";
+                    case TokenKind.Str: return Literal(t.Text);
+                    case TokenKind.Ident: return "`" + t.Text.Replace("`", "``") + "`";
                 }
                 return t.Text;
             }
@@ -775,7 +775,7 @@ namespace SqlServerStandIn
                 int i = 0;
                 while (i < pieces.Count)
                 {
-                    if (pieces[i].Type != P.Term && pieces[i].Type != P.Glue)
+                    if (pieces[i].Type != PieceType.Term && pieces[i].Type != PieceType.Glue)
                     {
                         Append(sb, pieces[i].Text);
                         i++;
@@ -789,21 +789,21 @@ namespace SqlServerStandIn
                         // is a qualified name (a.b.c) whose last part is
                         var term = new StringBuilder();
                         bool first = true, lastWasTerm = false, qualifiedName = true, lastStringy = false;
-                        while (i < pieces.Count && (pieces[i].Type == P.Glue || (pieces[i].Type == P.Term && !lastWasTerm)))
+                        while (i < pieces.Count && (pieces[i].Type == PieceType.Glue || (pieces[i].Type == PieceType.Term && !lastWasTerm)))
                         {
                             string text = pieces[i].Text;
                             if (first) stringy |= pieces[i].Stringy;
-                            if (pieces[i].Type == P.Glue && text != ".") qualifiedName = false;
-                            if (pieces[i].Type == P.Term) lastStringy = pieces[i].Stringy;
+                            if (pieces[i].Type == PieceType.Glue && text != ".") qualifiedName = false;
+                            if (pieces[i].Type == PieceType.Term) lastStringy = pieces[i].Stringy;
                             if (text == "." || (term.Length > 0 && term[term.Length - 1] == '.')) term.Append(text);
                             else Append(term, text);
-                            lastWasTerm = pieces[i].Type == P.Term;
+                            lastWasTerm = pieces[i].Type == PieceType.Term;
                             first = false;
                             i++;
                         }
                         if (qualifiedName && lastStringy) stringy = true;
                         terms.Add(term.ToString());
-                        if (i + 1 < pieces.Count && pieces[i].Type == P.Plus && (pieces[i + 1].Type == P.Term || pieces[i + 1].Type == P.Glue))
+                        if (i + 1 < pieces.Count && pieces[i].Type == PieceType.Plus && (pieces[i + 1].Type == PieceType.Term || pieces[i + 1].Type == PieceType.Glue))
                         {
                             i++;
                             continue;
@@ -830,15 +830,15 @@ namespace SqlServerStandIn
                 if (i >= nodes.Count) return false;
                 Tok t = nodes[i].Tok;
                 if (t == null) return nodes[i].Kids.Count > 0 && IsStringy(nodes[i].Kids, 0);
-                if (t.Kind == K.Str) return true;
-                if (t.Kind == K.Var) return IsParameter(t.Text) && parameters[t.Text] is string;
-                if ((t.Kind == K.Ident || t.Kind == K.Word) && (i + 1 >= nodes.Count || nodes[i + 1].Kids == null))
+                if (t.Kind == TokenKind.Str) return true;
+                if (t.Kind == TokenKind.Var) return IsParameter(t.Text) && parameters[t.Text] is string;
+                if ((t.Kind == TokenKind.Ident || t.Kind == TokenKind.Word) && (i + 1 >= nodes.Count || nodes[i + 1].Kids == null))
                 {
                     int last = i;
                     while (last + 2 < nodes.Count && IsOp(nodes[last + 1].Tok, ".")) last += 2;
                     return nodes[last].Tok != null && IsTextColumn(nodes, last);
                 }
-                if (t.Kind != K.Word || i + 1 >= nodes.Count || nodes[i + 1].Kids == null) return false;
+                if (t.Kind != TokenKind.Word || i + 1 >= nodes.Count || nodes[i + 1].Kids == null) return false;
                 string u = t.Upper;
                 List<Node> kids = nodes[i + 1].Kids;
                 if (StringFunctions.Contains(u)) return true;
@@ -955,7 +955,7 @@ namespace SqlServerStandIn
                         stringy = StringFunctions.Contains(u);
                         break;
                 }
-                return new Piece { Type = P.Term, Text = text, Stringy = stringy };
+                return new Piece { Type = PieceType.Term, Text = text, Stringy = stringy };
             }
 
             private static string DatePart(List<Node> part)
@@ -1053,7 +1053,7 @@ namespace SqlServerStandIn
             private static string ColumnType(List<Node> nodes, int i)
             {
                 Tok before = At(nodes, i - 1);
-                if (before == null || !(before.Kind == K.Ident || (before.Kind == K.Word && !Keywords.Contains(before.Text)))) return null;
+                if (before == null || !(before.Kind == TokenKind.Ident || (before.Kind == TokenKind.Word && !Keywords.Contains(before.Text)))) return null;
                 if (!IsDefinitionStart(nodes, i - 1)) return null;
                 string name = TypeName(nodes.GetRange(i, Math.Min(2, nodes.Count - i)), out string size);
                 bool max = string.Equals(size, "MAX", StringComparison.OrdinalIgnoreCase);
