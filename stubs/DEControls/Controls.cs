@@ -225,9 +225,8 @@ namespace DEControls.Controls
             var panel = new StackPanel();
             foreach (var activity in viewModel.Activities)
             {
-                var a = activity;
-                var button = new Button { Content = a.ToString(), HorizontalContentAlignment = HorizontalAlignment.Left };
-                button.Click += (s, e) => CompletedActivityClicked?.Invoke(this, new CompletedActivityEventArgs(a.EventTypeID, a.EventID, a.EmployeeID));
+                var button = new Button { Content = activity.ToString(), HorizontalContentAlignment = HorizontalAlignment.Left };
+                button.Click += (s, e) => CompletedActivityClicked?.Invoke(this, new CompletedActivityEventArgs(activity.EventTypeID, activity.EventID, activity.EmployeeID));
                 panel.Children.Add(button);
             }
             Content = panel;
