@@ -17,10 +17,6 @@ namespace Nancy.Hosting.Wcf
     {
         private readonly NancyEngine engine;
 
-        public NancyWcfGenericService() : this(new DefaultNancyBootstrapper())
-        {
-        }
-
         public NancyWcfGenericService(INancyBootstrapper bootstrapper)
         {
             engine = new NancyEngine(bootstrapper);

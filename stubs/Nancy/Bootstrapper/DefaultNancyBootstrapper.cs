@@ -17,10 +17,6 @@ namespace Nancy.Bootstrapper
         private readonly Func<Type, object> moduleFactory;
         private readonly Lazy<Type[]> moduleTypes = new Lazy<Type[]>(FindModuleTypes);
 
-        public DefaultNancyBootstrapper() : this(Activator.CreateInstance)
-        {
-        }
-
         public DefaultNancyBootstrapper(Func<Type, object> moduleFactory)
         {
             this.moduleFactory = moduleFactory;
