@@ -47,43 +47,32 @@ Public Class APXProPay
     ''' cast to the response type.
     ''' </summary>
     Public Function GetAPXTransactionStatus(TransactionID As String)
-        Dim response = Me.ProcessAPIRequest(Of APXTransactionStatusResponse)($"/get_transaction_status?transactionId={TransactionID}")
-
-        Return response
+        Return Me.ProcessAPIRequest(Of APXTransactionStatusResponse)($"/get_transaction_status?transactionId={TransactionID}")
     End Function
 
     Public Function VoidAPXPayment(TransactionID As String)
         ' Void and refund both POST with the transaction ID in the query string and no body.
-        Dim response = Me.ProcessAPIRequest(Of APXRefundVoidResponse)($"/void_transaction?transactionId={TransactionID}", Method.Post)
-
-        Return response
+        Return Me.ProcessAPIRequest(Of APXRefundVoidResponse)($"/void_transaction?transactionId={TransactionID}", Method.Post)
     End Function
 
     Public Function RefundAPXPayment(TransactionID As String)
-        Dim response = Me.ProcessAPIRequest(Of APXRefundVoidResponse)($"/refund_transaction?transactionId={TransactionID}", Method.Post)
-
-        Return response
+        Return Me.ProcessAPIRequest(Of APXRefundVoidResponse)($"/refund_transaction?transactionId={TransactionID}", Method.Post)
     End Function
 
     Public Function GetAPXPaymentMethod(PaymentMethodID As String)
-        Dim response = Me.ProcessAPIRequest(Of APXPaymentMethodResponse)($"/get_payment_method?paymentMethodId={PaymentMethodID}")
-
-        Return response
+        Return Me.ProcessAPIRequest(Of APXPaymentMethodResponse)($"/get_payment_method?paymentMethodId={PaymentMethodID}")
     End Function
 
     Public Function GetExistingAPXPaymentMethods(PayerID As String, MerchantID As String)
-        Dim response = Me.ProcessAPIRequest(Of APXPaymentMethodsResponse)($"/get_existing_paymentMethods?payerId={PayerID}&merchantId={MerchantID}")
-        Return response
+        Return Me.ProcessAPIRequest(Of APXPaymentMethodsResponse)($"/get_existing_paymentMethods?payerId={PayerID}&merchantId={MerchantID}")
     End Function
 
     Public Function GetDeletedAPXPaymentMethods(PayerID As String, MerchantID As String)
-        Dim response = Me.ProcessAPIRequest(Of APXPaymentMethodsResponse)($"/get_deleted_paymentMethods?payerId={PayerID}&merchantId={MerchantID}")
-        Return response
+        Return Me.ProcessAPIRequest(Of APXPaymentMethodsResponse)($"/get_deleted_paymentMethods?payerId={PayerID}&merchantId={MerchantID}")
     End Function
 
     Public Function GetAPXReportsUrl(merchantId As String) As APXReportsUrlResponse
-        Dim response = Me.ProcessAPIRequest(Of APXReportsUrlResponse)($"/get_reports_url?merchantId={merchantId}")
-        Return response
+        Return Me.ProcessAPIRequest(Of APXReportsUrlResponse)($"/get_reports_url?merchantId={merchantId}")
     End Function
 
     ''' <summary>
