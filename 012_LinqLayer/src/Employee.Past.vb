@@ -1121,8 +1121,7 @@ Partial Public Class Employee
                 Return Nothing
             Else
                 Dim ImageMemoryStream As System.IO.MemoryStream = New System.IO.MemoryStream(SignatureGraphic)
-                Dim ReturnImage As Image = Image.FromStream(ImageMemoryStream)
-                Return ReturnImage
+                Return Image.FromStream(ImageMemoryStream)
             End If
         End Get
         Set(ByVal value As System.Drawing.Image)
@@ -2473,8 +2472,7 @@ Partial Public Class Employee
 
     Public Property EmployeeBurden() As Decimal
         Get
-            Dim EmployeeApptBurden As Decimal = nz(_EmployeeTable.fldEmployeeBurden, 0)
-            Return EmployeeApptBurden
+            Return nz(_EmployeeTable.fldEmployeeBurden, 0)
         End Get
         Set(ByVal Value As Decimal)
             If Value <> EmployeeBurden Then
@@ -2596,9 +2594,7 @@ Partial Public Class Employee
     End Property
     Public Property IPAddress() As String
         Get
-            Dim s As String = nz(_EmployeeTable.fldIPAddress, "")
-
-            Return s
+            Return nz(_EmployeeTable.fldIPAddress, "")
         End Get
         Set(ByVal Value As String)
             If Value <> IPAddress Then
@@ -3050,8 +3046,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncContacts() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncContacts, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncContacts, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncContacts Then
@@ -3066,8 +3061,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncCalls() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncCalls, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncCalls, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncCalls Then
@@ -3082,8 +3076,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncToDos() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncToDos, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncToDos, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncToDos Then
@@ -3098,8 +3091,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncSchedule() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncSchedule, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncSchedule, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncSchedule Then
@@ -3113,8 +3105,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncContactsAccountManager() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncContactsAccountManager, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncContactsAccountManager, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncContactsAccountManager Then
@@ -3129,8 +3120,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncScheduleCompleted() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncScheduleCompleted, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncScheduleCompleted, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncScheduleCompleted Then
@@ -3145,8 +3135,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncCallsCompleted() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncCallsCompleted, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncCallsCompleted, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncCallsCompleted Then
@@ -3161,8 +3150,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncToDosCompleted() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncToDosCompleted, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncToDosCompleted, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncToDosCompleted Then
@@ -3177,8 +3165,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncEmail() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncEmail, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncEmail, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncEmail Then
@@ -3194,8 +3181,7 @@ Partial Public Class Employee
 
     Property OutlookSyncAutoEnabled() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncAutoEnabled, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncAutoEnabled, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncAutoEnabled Then
@@ -3206,8 +3192,7 @@ Partial Public Class Employee
     End Property
     Property OutlookSyncInterval() As Integer
         Get
-            Dim ret As Integer = nz(_EmployeeTable.fldOutlookSyncInterval, 0)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncInterval, 0)
         End Get
         Set(ByVal value As Integer)
             If value <> OutlookSyncInterval Then
@@ -3219,8 +3204,7 @@ Partial Public Class Employee
 
     Property OutlookSyncTo() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncTo, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncTo, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncTo Then
@@ -3232,8 +3216,7 @@ Partial Public Class Employee
 
     Property OutlookSyncFrom() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncFrom, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncFrom, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncFrom Then
@@ -3245,8 +3228,7 @@ Partial Public Class Employee
 
     Property OutlookSyncCategories() As Boolean
         Get
-            Dim ret As Boolean = nz(_EmployeeTable.fldOutlookSyncCategories, False)
-            Return ret
+            Return nz(_EmployeeTable.fldOutlookSyncCategories, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> OutlookSyncCategories Then
@@ -3906,8 +3888,7 @@ Partial Public Class Employee
 
     Public Property ProjectEditWorkList() As Boolean
         Get
-            Dim editWorkList As Boolean = nz(EmployeeTable.ProjectEditWorkList, False)
-            Return editWorkList
+            Return nz(EmployeeTable.ProjectEditWorkList, False)
         End Get
         Set(ByVal value As Boolean)
             If value <> ProjectEditWorkList Then
@@ -4050,8 +4031,7 @@ Partial Public Class Employee
             If Admin Then
                 Return True
             Else
-                Dim hasStaffInformation As Boolean = nz(EmployeeTable.StaffInformation, False)
-                Return hasStaffInformation
+                Return nz(EmployeeTable.StaffInformation, False)
             End If
         End Get
         Set(ByVal value As Boolean)
@@ -4065,8 +4045,7 @@ Partial Public Class Employee
 
     Public Property MobileAccess() As Boolean
         Get
-            Dim x = nz(EmployeeTable.fldMobileAccess, True)
-            Return x
+            Return nz(EmployeeTable.fldMobileAccess, True)
         End Get
         Set(ByVal Value As Boolean)
             If Value <> MobileAccess Then
