@@ -69,9 +69,7 @@ Partial Public Class AssignmentDescManager
 
                   ' Union puts the "unprocessed" status together with the current ones and drops
                   ' duplicate rows. x2 already leaves "unprocessed" out, so it comes only from x1.
-                  Dim returnValue = (x1.Union(x2)).ToList
-
-                  Return returnValue
+                  Return (x1.Union(x2)).ToList
               End Function
         Clear()
         AddRange(client.Invoke())

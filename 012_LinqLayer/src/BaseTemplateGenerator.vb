@@ -354,9 +354,7 @@ Public MustInherit Class BaseTemplateGenerator
         End If
 
         startTag += startKey.Length
-        Dim listStr = htmlBody.Substring(startTag, endTag - startTag)
-
-        Return listStr
+        Return htmlBody.Substring(startTag, endTag - startTag)
     End Function
     Public Shared Function ReplacePaymentInfo() As Func(Of String, TemplateData, Boolean, String)
         Return Function(s, data, forHTML)

@@ -375,8 +375,7 @@ Public Class DemandForceLogManager
     ''' <remarks></remarks>
     Public Shared Function UnaddressedIssueCount() As Integer
         ' Same condition as HasUnaddressedIssues, counted instead of looked up.
-        Dim ret As Integer = DCount("LogID", "DemandForceLog", "IsNull(Successful,0) = 0 AND IsNull(ErrorMessage,'') <> '' AND IsNull(IssueAddressed,0) = 0")
-        Return ret
+        Return DCount("LogID", "DemandForceLog", "IsNull(Successful,0) = 0 AND IsNull(ErrorMessage,'') <> '' AND IsNull(IssueAddressed,0) = 0")
     End Function
 
 #End Region

@@ -93,8 +93,7 @@ Partial Public Class FormLetterTemplate
         Dim databaseString As String = String.Format("Initial Catalog={0};", RegistrySettings.GetRegistryValue("Database", "PelriNorPro"))
         Dim uidString As String = String.Format("User ID={0};Password={1};", RegistrySettings.GetRegistryValue("SQLUser", "sa"), RegistrySettings.GetRegistryValue("SQLPass", "YOUR_SQL_PASSWORD"))
 
-        Dim connectionString As String = String.Format("{0}{1}{2}", dataSourceString, databaseString, uidString)
-        Return connectionString
+        Return String.Format("{0}{1}{2}", dataSourceString, databaseString, uidString)
 
     End Function
 
