@@ -59,17 +59,17 @@ Partial Public Class AssignmentDescManager
                       RefreshDataContext()
                   End If
                   InitialLoad = False
-                  Dim x1 = (From x In db.valTblProjectStatuses
+                  Dim unprocessedStatus = (From x In db.valTblProjectStatuses
                             Where x.fldProjectStatusDesc.ToLower = "unprocessed"
                             Select New AssignmentDesc(x))
-                  Dim x2 = (From x In db.valTblProjectStatuses
+                  Dim currentStatuses = (From x In db.valTblProjectStatuses
                             Where x.fldCurrent = True And x.fldProjectStatusDesc.ToLower <> "unprocessed"
                             Order By x.fldSortOrder, x.fldProjectStatusDesc
                             Select New AssignmentDesc(x))
 
                   ' Union puts the "unprocessed" status together with the current ones and drops
-                  ' duplicate rows. x2 already leaves "unprocessed" out, so it comes only from x1.
-                  Return (x1.Union(x2)).ToList
+                  ' duplicate rows. currentStatuses already leaves "unprocessed" out, so it comes only from unprocessedStatus.
+                  Return (unprocessedStatus.Union(currentStatuses)).ToList
               End Function
         Clear()
         AddRange(client.Invoke())
