@@ -16,7 +16,7 @@ Public Class DataStoreRepository
     ''' </summary>
     Private Shared pdescIDCache As New Dictionary(Of Integer, Integer)
     Private Shared pdescCache As New Dictionary(Of Integer, String)
-    Private Shared pdescCache2 As New Dictionary(Of Integer, String)
+    Private Shared pdescByDescIDCache As New Dictionary(Of Integer, String)
     Private Shared pAliasCache As New Dictionary(Of Integer, String)
     Private Shared pStatDescCache As New Dictionary(Of Integer, String)
 
@@ -56,7 +56,7 @@ Public Class DataStoreRepository
 
     Private Shared pDueDateCache As New Dictionary(Of Integer, Date)
     Private Shared contPortalCache As New Dictionary(Of Integer, Integer)
-    Private Shared contPortalCache2 As New Dictionary(Of Integer, Integer)
+    Private Shared portalIDByContCache As New Dictionary(Of Integer, Integer)
     Private Shared contEmailCache As New Dictionary(Of Integer, String)
 
     Private Shared schdTypeCacheLock = New Object
@@ -291,21 +291,21 @@ Public Class DataStoreRepository
     End Property
 
     '----------------------------------------------------------------------'
-    '  Project Description 2
+    '  Project Description by description ID
     '______________________________________________________________________'
-    Private Shared ProjectDescriptionCache2SyncRoot = New Object
+    Private Shared ProjectDescriptionByDescIDCacheSyncRoot = New Object
 
-    Public Shared Property ProjectDescriptionCache2() As Dictionary(Of Integer, String)
+    Public Shared Property ProjectDescriptionByDescIDCache() As Dictionary(Of Integer, String)
         Get
-            Return pdescCache2
+            Return pdescByDescIDCache
         End Get
         Set(value As Dictionary(Of Integer, String))
-            pdescCache2 = value
+            pdescByDescIDCache = value
         End Set
     End Property
 
     '----------------------------------------------------------------------'
-    '  Project Description 1
+    '  Project Description by project ID
     '______________________________________________________________________'
     Private Shared ProjectDescriptionCacheSyncRoot = New Object
 
@@ -391,14 +391,14 @@ Public Class DataStoreRepository
     ''' An unknown description ID caches an empty string.
     ''' </summary>
     Public Shared Function GetProjectDescriptionFromDescID(ByVal descID As Integer) As String
-        SyncLock ProjectDescriptionCache2SyncRoot
+        SyncLock ProjectDescriptionByDescIDCacheSyncRoot
 
-            If Not ProjectDescriptionCache2.ContainsKey(descID) Then
+            If Not ProjectDescriptionByDescIDCache.ContainsKey(descID) Then
                 Dim p As Object = Utility.nz(Utility.DLookup("fldProjectDescription", "valtblProjectDescriptions", "fldProjectDescID = @p0", New SqlClient.SqlParameter("@p0", descID)), "")
-                ProjectDescriptionCache2.Add(descID, CStr(p))
+                ProjectDescriptionByDescIDCache.Add(descID, CStr(p))
             End If
 
-            Return ProjectDescriptionCache2(descID)
+            Return ProjectDescriptionByDescIDCache(descID)
         End SyncLock
     End Function
     ''' <summary>
@@ -501,8 +501,8 @@ Public Class DataStoreRepository
         SyncLock ProjectDisplayAsCacheSyncRoot
 
             If Not ProjectDisplayAsCache.ContainsKey(projID) Then
-                Dim lst1 As Object = Utility.nz(Utility.DLookup("ProjectDesc", "tblProjectDescriptions", "fldProjectID = @p0", New SqlClient.SqlParameter("@p0", projID)), "")
-                ProjectDisplayAsCache.Add(projID, CStr(lst1))
+                Dim displayAs As Object = Utility.nz(Utility.DLookup("ProjectDesc", "tblProjectDescriptions", "fldProjectID = @p0", New SqlClient.SqlParameter("@p0", projID)), "")
+                ProjectDisplayAsCache.Add(projID, CStr(displayAs))
             End If
 
         End SyncLock
@@ -570,8 +570,8 @@ Public Class DataStoreRepository
     ''' </summary>
     Public Shared Sub PrePopulateProjectData()
         System.Threading.Tasks.Task.Factory.StartNew(Sub()
-                                                      SyncLock ProjectDescriptionCache2SyncRoot
-                                                          If ProjectDescriptionCache2.Any Then ProjectDescriptionCache2.Clear()
+                                                      SyncLock ProjectDescriptionByDescIDCacheSyncRoot
+                                                          If ProjectDescriptionByDescIDCache.Any Then ProjectDescriptionByDescIDCache.Clear()
                                                       End SyncLock
                                                       SyncLock ProjectDescriptionIDCacheSyncRoot
                                                           If ProjectDescriptionIDCache.Any Then ProjectDescriptionIDCache.Clear()
@@ -580,10 +580,10 @@ Public Class DataStoreRepository
                                                           If ProjectDueDateCache.Any Then ProjectDueDateCache.Clear()
                                                       End SyncLock
                                                       Using pdc As New ProjectDescriptionManager(False)
-                                                          SyncLock ProjectDescriptionCache2SyncRoot
+                                                          SyncLock ProjectDescriptionByDescIDCacheSyncRoot
                                                               For Each p In pdc
-                                                                  If Not ProjectDescriptionCache2.ContainsKey(p.DescriptionID) Then
-                                                                      ProjectDescriptionCache2.Add(p.DescriptionID, p.Description)
+                                                                  If Not ProjectDescriptionByDescIDCache.ContainsKey(p.DescriptionID) Then
+                                                                      ProjectDescriptionByDescIDCache.Add(p.DescriptionID, p.Description)
                                                                   End If
                                                               Next p
                                                           End SyncLock
@@ -1374,13 +1374,13 @@ Public Class DataStoreRepository
             contPortalCache = value
         End Set
     End Property
-    Private Shared ContactPortalIDCache2SyncRoot = New Object
+    Private Shared PortalIDByContactCacheSyncRoot = New Object
     ''' <summary>
     ''' Inverse of ContactPortalIDCache: maps a contact ID to its portal ID.
     ''' </summary>
-    Public Shared ReadOnly Property ContactPortalIDCache2 As Dictionary(Of Integer, Integer)
+    Public Shared ReadOnly Property PortalIDByContactCache As Dictionary(Of Integer, Integer)
         Get
-            Return contPortalCache2
+            Return portalIDByContCache
         End Get
     End Property
 
@@ -1503,7 +1503,7 @@ Public Class DataStoreRepository
         ' Keeps the portal map and its inverse in step. A newly read pair is also recorded
         ' contact-to-portal unless that contact already has an entry. An unmatched portal ID
         ' caches 0.
-        SyncLock ContactPortalIDCache2SyncRoot
+        SyncLock PortalIDByContactCacheSyncRoot
         SyncLock ContactPortalIDCacheSyncRoot
 
             Dim ciID As Integer
@@ -1512,9 +1512,9 @@ Public Class DataStoreRepository
                 ContactPortalIDCache.Add(portalID, ciID)
                 ' Add to the inverse cache.
 
-                SyncLock ContactPortalIDCache2SyncRoot
-                    If Not ContactPortalIDCache2.ContainsKey(ciID) Then
-                        ContactPortalIDCache2.Add(ciID, portalID)
+                SyncLock PortalIDByContactCacheSyncRoot
+                    If Not PortalIDByContactCache.ContainsKey(ciID) Then
+                        PortalIDByContactCache.Add(ciID, portalID)
                     End If
                 End SyncLock
             Else
@@ -1531,12 +1531,12 @@ Public Class DataStoreRepository
     ''' </summary>
     Public Shared Function GetContactPortalID(ByVal contactID As Integer) As Integer
 
-        SyncLock ContactPortalIDCache2SyncRoot
+        SyncLock PortalIDByContactCacheSyncRoot
 
             Dim pid As Integer
-            If Not ContactPortalIDCache2.ContainsKey(contactID) Then
+            If Not PortalIDByContactCache.ContainsKey(contactID) Then
                 pid = CInt(Utility.nz(ScalarConnection.DLookup("PortalID", "ContactInformation", "ContactID = @p0", New SqlClient.SqlParameter("@p0", contactID)), 0))
-                ContactPortalIDCache2.Add(contactID, pid)
+                PortalIDByContactCache.Add(contactID, pid)
 
                 SyncLock ContactPortalIDCacheSyncRoot
                     If Not ContactPortalIDCache.ContainsKey(pid) Then
@@ -1544,7 +1544,7 @@ Public Class DataStoreRepository
                     End If
                 End SyncLock
             Else
-                pid = ContactPortalIDCache2(contactID)
+                pid = PortalIDByContactCache(contactID)
             End If
             Return pid
         End SyncLock
@@ -1652,8 +1652,8 @@ Public Class DataStoreRepository
         SyncLock ContactPortalIDCacheSyncRoot
             ContactPortalIDCache.Clear()
         End SyncLock
-        SyncLock ContactPortalIDCache2SyncRoot
-            ContactPortalIDCache2.Clear()
+        SyncLock PortalIDByContactCacheSyncRoot
+            PortalIDByContactCache.Clear()
         End SyncLock
     End Sub
 
@@ -1678,10 +1678,10 @@ Public Class DataStoreRepository
         End SyncLock
         ' The portal ID is read from the inverse map first so the matching portal-to-contact entry
         ' can be removed as well.
-        SyncLock ContactPortalIDCache2SyncRoot
-            If ContactPortalIDCache2.ContainsKey(ContactID) Then
-                Dim pid As Integer = ContactPortalIDCache2(ContactID)
-                ContactPortalIDCache2.Remove(ContactID)
+        SyncLock PortalIDByContactCacheSyncRoot
+            If PortalIDByContactCache.ContainsKey(ContactID) Then
+                Dim pid As Integer = PortalIDByContactCache(ContactID)
+                PortalIDByContactCache.Remove(ContactID)
                 SyncLock ContactPortalIDCacheSyncRoot
                     If ContactPortalIDCache.ContainsKey(pid) Then ContactPortalIDCache.Remove(pid)
                 End SyncLock
