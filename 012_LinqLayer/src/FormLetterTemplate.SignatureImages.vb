@@ -116,8 +116,8 @@ Partial Public Class FormLetterTemplate
         
 
 
-        Dim Font1 As New Font("Arial", 16, FontStyle.Bold)
-        Dim Font2 As New Font("Arial", 12)
+        Dim nameFont As New Font("Arial", 16, FontStyle.Bold)
+        Dim detailFont As New Font("Arial", 12)
 
         Dim Scene As New Drawing.Size(640, 92)
 
@@ -128,9 +128,9 @@ Partial Public Class FormLetterTemplate
 
         ' Sizes are measured before drawing because each line's position depends on them. The name
         ' starts at y=5, the address 5px below the name, and city/state/zip 3px below the address.
-        Dim cNameSize As SizeF = g.MeasureString(compName, Font1)
-        Dim addressSize As SizeF = g.MeasureString(address, Font2)
-        Dim cityStateSize As SizeF = g.MeasureString(cityStateZip, Font2)
+        Dim cNameSize As SizeF = g.MeasureString(compName, nameFont)
+        Dim addressSize As SizeF = g.MeasureString(address, detailFont)
+        Dim cityStateSize As SizeF = g.MeasureString(cityStateZip, detailFont)
         ' SizeF values are Single. They are rounded to Integer on the way into
         ' CalculateCenterOffset and Point.
         Dim cNameLoc As Point = New Point(CalculateCenterOffset(Scene.Width, cNameSize.Width), 5)
@@ -139,14 +139,14 @@ Partial Public Class FormLetterTemplate
 
         ' Without this fill the bitmap background stays transparent.
         g.FillRectangle(Brushes.White, 0, 0, Scene.Width, Scene.Height)
-        g.DrawString(compName, Font1, Brushes.Black, cNameLoc.X, cNameLoc.Y)
-        g.DrawString(address, Font2, Brushes.Black, addressLoc.X, addressLoc.Y)
-        g.DrawString(cityStateZip, Font2, Brushes.Black, cityStateLoc.X, cityStateLoc.Y)
+        g.DrawString(compName, nameFont, Brushes.Black, cNameLoc.X, cNameLoc.Y)
+        g.DrawString(address, detailFont, Brushes.Black, addressLoc.X, addressLoc.Y)
+        g.DrawString(cityStateZip, detailFont, Brushes.Black, cityStateLoc.X, cityStateLoc.Y)
 
         ' The graphics and fonts are released here, but the returned bitmap belongs to the caller.
         g.Dispose()
-        Font1.Dispose()
-        Font2.Dispose()
+        nameFont.Dispose()
+        detailFont.Dispose()
         Return image1
     End Function
 
@@ -160,8 +160,8 @@ Partial Public Class FormLetterTemplate
     End Function
 
     Private Shared Function CreateSignature(Line1 As String, Line2 As String, Line3 As String) As Image
-        Dim Font1 As New Font("Arial", 14, FontStyle.Bold Or FontStyle.Italic)
-        Dim Font2 As New Font("Arial", 11)
+        Dim nameFont As New Font("Arial", 14, FontStyle.Bold Or FontStyle.Italic)
+        Dim detailFont As New Font("Arial", 11)
 
         Dim Scene As New Drawing.Size(284, 85)
 
@@ -170,21 +170,21 @@ Partial Public Class FormLetterTemplate
         Dim g As Graphics = Graphics.FromImage(staffSig)
 
 
-        Dim l1Size As SizeF = g.MeasureString(Line1, Font1)
-        Dim l2Size As SizeF = g.MeasureString(Line2, Font2)
-        Dim l3Size As SizeF = g.MeasureString(Line3, Font2)
+        Dim l1Size As SizeF = g.MeasureString(Line1, nameFont)
+        Dim l2Size As SizeF = g.MeasureString(Line2, detailFont)
+        Dim l3Size As SizeF = g.MeasureString(Line3, detailFont)
 
         Dim l1Loc As Point = New Point(5, 5)
         Dim l2Loc As Point = New Point(5, l1Size.Height + 10)
         Dim l3Loc As Point = New Point(5, l1Size.Height + 10 + l2Size.Height + 3)
 
         g.FillRectangle(Brushes.White, 0, 0, Scene.Width, Scene.Height)
-        g.DrawString(Line1, Font1, Brushes.Black, l1Loc.X, l1Loc.Y)
-        g.DrawString(Line2, Font2, Brushes.Black, l2Loc.X, l2Loc.Y)
-        g.DrawString(Line3, Font2, Brushes.Black, l3Loc.X, l3Loc.Y)
+        g.DrawString(Line1, nameFont, Brushes.Black, l1Loc.X, l1Loc.Y)
+        g.DrawString(Line2, detailFont, Brushes.Black, l2Loc.X, l2Loc.Y)
+        g.DrawString(Line3, detailFont, Brushes.Black, l3Loc.X, l3Loc.Y)
         g.Dispose()
-        Font1.Dispose()
-        Font2.Dispose()
+        nameFont.Dispose()
+        detailFont.Dispose()
         Return staffSig
 
     End Function
