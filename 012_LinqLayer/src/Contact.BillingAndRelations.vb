@@ -799,7 +799,6 @@ Partial Public Class Contact
     End Sub
 
     Private Sub FormatPrintAs(Optional sp As ContactDependant = Nothing)
-        '2023.11.08 Ticket #25007 
         If nz(DLookup("DisablePrintAsOnLacerteSync", "tblMyCompanyInfo2", "fldCompanyID = @p0", New System.Data.SqlClient.SqlParameter("@p0", CompanyID)), False) = True Then Return
         If ContactID <> 0 Then
             ContactTable.fldPrintAs = GetFormattedPrintAs(sp)
