@@ -127,7 +127,7 @@ Partial Public Class DatabaseUpdate
         ' Read from the name: an entry without a description is written again from its note.
         Using db As New PelriNorDataContext(GetSQLConnectionString(120)), actMgr As New ActivityManager(ActivityManager.TimeSpanEnum.Days4)
             Dim unnamed = (From e In db.tblCurrentEvents, n In db.tblProjectNotes
-                           Where e.fldEventTypeID = 18 AndAlso e.fldID = n.fldProjectNoteID AndAlso (e.fldDesc Is Nothing OrElse e.fldDesc = "") AndAlso
+                           Where e.fldEventTypeID = Activity.EventTypes.ActivityProjectNote AndAlso e.fldID = n.fldProjectNoteID AndAlso (e.fldDesc Is Nothing OrElse e.fldDesc = "") AndAlso
                                  n.fldProjectNoteDate IsNot Nothing AndAlso n.fldProjectNoteTime IsNot Nothing
                            Select n, e.fldEmployeeID).ToList
             For Each x In unnamed
