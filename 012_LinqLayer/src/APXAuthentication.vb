@@ -143,7 +143,7 @@ Public Class APXAuthentication
         If Not response.ErrorException Is Nothing Then
             Throw New Exception("There was an error connecting to APX. " & response.ErrorException.Message)
         End If
-        If response.StatusCode <> 200 Then
+        If response.StatusCode <> Net.HttpStatusCode.OK Then
             Dim responseObj = JsonConvert.DeserializeObject(Of APXResponseModel)(response.Content)
             Throw New Exception("There was an error: " & responseObj?.Message)
         End If
@@ -174,7 +174,7 @@ Public Class APXAuthentication
             Throw New Exception("There was an error connecting to APX. " & response.ErrorException.Message)
         End If
 
-        If response.StatusCode <> 200 Then
+        If response.StatusCode <> Net.HttpStatusCode.OK Then
             ' Any non-200 refresh falls back to creating a new token rather than failing;
             ' transport errors above still throw.
             Return OldCreateToken()
