@@ -81,7 +81,7 @@ Partial Public Class EmployeeManager
         Dim newEmp As New Employee
         Dim emp_info As New EmployeeInformation
         emp_info.EmployeeID = newEmp.EmployeeID
-        emp_info.AltWorkScheduleType = 0
+        emp_info.AltWorkScheduleType = CInt(Employee.AltWorkSchedulTypes.Five_Eight)
         emp_info.IsAltWorkSchedule = False
         emp_info.ScheduleAppointmentConflictChecking = True
         newEmp.EmployeeTable.EmployeeInformations.Add(emp_info)
