@@ -202,7 +202,7 @@ Partial Public Class DatabaseUpdate
 
     <CustomFunction(IsCustomFunction:=True, IsVisible:=True, Description:="Stores the defaults of the company invoice settings that are still empty.")>
     Private Sub PopulateNewInvoiceSettings()
-        ' The settings a new invoice copies from the company (Invoice.5). Each reads its default
+        ' The settings a new invoice copies from the company (Invoice.SaveAndPayments.vb). Each reads its default
         ' while empty; writing that back stores it, and a stored value is written unchanged.
         Using db As New PelriNorDataContext(GetSQLConnectionString(120))
             For Each row In db.tblMyCompanyInfo2s
