@@ -727,7 +727,7 @@ Public Class Calls
                ' Exceptions are shown in a message box instead of propagating to the caller.
                Try
                    Dim temp As Date = Utility.NewDate
-                   If Utility.ValidateTime(Value, temp, Nothing) Then CallTime = CDate(temp)
+                   If Utility.ValidateTime(Value, temp, Nothing) Then CallTime = temp
                Catch ex As Exception
                    MsgBox(ex.Message)
                End Try
@@ -966,7 +966,7 @@ Public Class Calls
 
        Public Property ResourceID As Integer Implements PelnoDex.Base.ISchedule.ResourceID
            Get
-               Return CType(_recid, Integer)
+               Return _recid
            End Get
            Set(value As Integer)
                _recid = value
@@ -979,12 +979,12 @@ Public Class Calls
        End Property
        Public ReadOnly Property BackImage As Image Implements ICalendarEvent.BackImage
            Get
-               Return CType(_ico, Image)
+               Return _ico
            End Get
        End Property
        Public ReadOnly Property DocImage As Image Implements ICalendarEvent.DocImage
            Get
-               Return CType(_doc, Image)
+               Return _doc
            End Get
        End Property
        Public ReadOnly Property ForeColor As System.Drawing.Color Implements ICalendarEvent.ForeColor
