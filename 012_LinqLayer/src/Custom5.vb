@@ -192,10 +192,9 @@ Public Class Custom5Manager
     End Sub
 
     Private Function GetAllCustomFields() As List(Of String)
-        Dim l As List(Of String) = (From c As tblContact In db.tblContacts
+        Return (From c As tblContact In db.tblContacts
                                     Where c.fldCustom5 <> ""
                                     Select c.fldCustom5).Distinct.ToList
-        Return l
     End Function
 
     Public Overrides Sub RefreshItem(itemID As Integer)
