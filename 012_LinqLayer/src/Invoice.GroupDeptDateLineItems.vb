@@ -303,8 +303,8 @@ Partial Public Class Invoice
                      g = Group).Select(Function(g) New With {
                          .ServiceDate = g.TimeCardDate,
                          .Description = g.g.Aggregate("", Function(d, x) makeDescriptionLine(d, x.w)),
-                         .Amount = g.g.Sum(Function(x) CDbl(x.t.BillableAmountPlusOverRide)),
-                         .Quantity = g.g.Sum(Function(x) CDbl(x.t.BillableTimeWithMarkups)),
+                         .Amount = g.g.Sum(Function(x) x.t.BillableAmountPlusOverRide),
+                         .Quantity = g.g.Sum(Function(x) x.t.BillableTimeWithMarkups),
                          .TimeCards = g.g.Select(Function(x) x.t)})
 
 

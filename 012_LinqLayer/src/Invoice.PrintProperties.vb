@@ -45,7 +45,7 @@ Partial Public Class Invoice
         Set(value As Boolean)
             ' Boolean setters in this class also write when the column is null, so assigning False
             ' replaces the null even though the getter already reads False.
-            If value <> IncludeBillingClosing OrElse CType(InvoiceTable.fldInvoiceIncludeBillingClosing, Boolean?) Is Nothing Then
+            If value <> IncludeBillingClosing OrElse InvoiceTable.fldInvoiceIncludeBillingClosing Is Nothing Then
                 InvoiceTable.fldInvoiceIncludeBillingClosing = value
             End If
         End Set
@@ -69,7 +69,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceToBePrinted, False)
         End Get
         Set(value As Boolean)
-            If value <> ToBePrinted OrElse CType(InvoiceTable.fldInvoiceToBePrinted, Boolean?) Is Nothing Then
+            If value <> ToBePrinted OrElse InvoiceTable.fldInvoiceToBePrinted Is Nothing Then
                 InvoiceTable.fldInvoiceToBePrinted = value
             End If
         End Set
@@ -184,7 +184,7 @@ Partial Public Class Invoice
         Set(value As InvoiceManager.InvoiceStatus)
             ' The null check forces a write when the column is empty, even if the value equals the
             ' In_Process default.
-            If value <> Me.InvoiceStatus OrElse CType(InvoiceTable.fldInvoiceStatusID, Integer?) Is Nothing Then
+            If value <> Me.InvoiceStatus OrElse InvoiceTable.fldInvoiceStatusID Is Nothing Then
                 ' LegacyTaxRequired is read before and after the status write, and sales tax is
                 ' revalidated only when that result flips.
                 Dim changeTax As Boolean = LegacyTaxRequired
@@ -219,7 +219,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoicePrintOnLetterhead, False)
         End Get
         Set(value As Boolean)
-            If value <> PrintOnLetterhead OrElse CType(InvoiceTable.fldInvoicePrintOnLetterhead, Boolean?) Is Nothing Then
+            If value <> PrintOnLetterhead OrElse InvoiceTable.fldInvoicePrintOnLetterhead Is Nothing Then
                 InvoiceTable.fldInvoicePrintOnLetterhead = value
             End If
         End Set
@@ -250,7 +250,7 @@ Partial Public Class Invoice
         End Get
         Set(value As Boolean)
             ' A null column is written here even when the value matches the False default.
-            If value <> SelectForPayment OrElse CType(InvoiceTable.fldInvoiceSelectForPayment, Boolean?) Is Nothing Then
+            If value <> SelectForPayment OrElse InvoiceTable.fldInvoiceSelectForPayment Is Nothing Then
                 InvoiceTable.fldInvoiceSelectForPayment = value
             End If
         End Set
@@ -300,7 +300,7 @@ Partial Public Class Invoice
             ' The flag is written before the override changes because the ExpenseOverride setter
             ' forces 2 while IncludeExpense reads False; writing it afterwards would turn the 1
             ' below into 2.
-            If value <> IncludeExpense OrElse CType(InvoiceTable.fldInvoiceIncludeExpense, Boolean?) Is Nothing Then
+            If value <> IncludeExpense OrElse InvoiceTable.fldInvoiceIncludeExpense Is Nothing Then
                 InvoiceTable.fldInvoiceIncludeExpense = value
                 ' Turning expenses off sets the override to 2 and zeroes the override amount.
                 ' Turning them on sets the override to 1, and the amount is left as it was.
@@ -324,7 +324,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceShowSubtotal, False)
         End Get
         Set(value As Boolean)
-            If value <> ShowSubtotal OrElse CType(InvoiceTable.fldInvoiceShowSubtotal, Boolean?) Is Nothing Then
+            If value <> ShowSubtotal OrElse InvoiceTable.fldInvoiceShowSubtotal Is Nothing Then
                 InvoiceTable.fldInvoiceShowSubtotal = value
             End If
         End Set
@@ -335,7 +335,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoicePrintAging, False)
         End Get
         Set(value As Boolean)
-            If value <> PrintAging OrElse CType(InvoiceTable.fldInvoicePrintAging, Boolean?) Is Nothing Then
+            If value <> PrintAging OrElse InvoiceTable.fldInvoicePrintAging Is Nothing Then
                 InvoiceTable.fldInvoicePrintAging = value
             End If
         End Set
@@ -346,7 +346,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoicePrintPrevBalancePayment, False)
         End Get
         Set(value As Boolean)
-            If value <> PrintPreviousBalancePayment OrElse CType(InvoiceTable.fldInvoicePrintPrevBalancePayment, Boolean?) Is Nothing Then
+            If value <> PrintPreviousBalancePayment OrElse InvoiceTable.fldInvoicePrintPrevBalancePayment Is Nothing Then
                 InvoiceTable.fldInvoicePrintPrevBalancePayment = value
             End If
         End Set
@@ -390,7 +390,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceIncludeLine, False)
         End Get
         Set(value As Boolean)
-            If value <> IncludeLine OrElse CType(InvoiceTable.fldInvoiceIncludeLine, Boolean?) Is Nothing Then
+            If value <> IncludeLine OrElse InvoiceTable.fldInvoiceIncludeLine Is Nothing Then
                 InvoiceTable.fldInvoiceIncludeLine = value
             End If
         End Set
@@ -401,7 +401,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceDblUnderline, False)
         End Get
         Set(value As Boolean)
-            If value <> DblUnderline OrElse CType(InvoiceTable.fldInvoiceDblUnderline, Boolean?) Is Nothing Then
+            If value <> DblUnderline OrElse InvoiceTable.fldInvoiceDblUnderline Is Nothing Then
                 InvoiceTable.fldInvoiceDblUnderline = value
             End If
         End Set
@@ -441,7 +441,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceSupressPennies, False)
         End Get
         Set(value As Boolean)
-            If value <> SuppressPennies OrElse CType(InvoiceTable.fldInvoiceSupressPennies, Boolean?) Is Nothing Then
+            If value <> SuppressPennies OrElse InvoiceTable.fldInvoiceSupressPennies Is Nothing Then
                 InvoiceTable.fldInvoiceSupressPennies = value
             End If
         End Set
@@ -477,7 +477,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldDateSortedHideHours, False)
         End Get
         Set(value As Boolean)
-            If value <> DateSortedHideHours OrElse CType(InvoiceTable.fldDateSortedHideHours, Boolean?) Is Nothing Then
+            If value <> DateSortedHideHours OrElse InvoiceTable.fldDateSortedHideHours Is Nothing Then
                 InvoiceTable.fldDateSortedHideHours = value
             End If
         End Set
@@ -488,7 +488,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldDateSortedHideStaff, False)
         End Get
         Set(value As Boolean)
-            If value <> DateSortedHideStaff OrElse CType(InvoiceTable.fldDateSortedHideStaff, Boolean?) Is Nothing Then
+            If value <> DateSortedHideStaff OrElse InvoiceTable.fldDateSortedHideStaff Is Nothing Then
                 InvoiceTable.fldDateSortedHideStaff = value
             End If
         End Set
@@ -522,7 +522,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceGLID, 0)
         End Get
         Set(value As Integer)
-            If value <> InvoiceGLID OrElse CType(InvoiceTable.fldInvoiceGLID, Integer?) Is Nothing Then
+            If value <> InvoiceGLID OrElse InvoiceTable.fldInvoiceGLID Is Nothing Then
                 InvoiceTable.fldInvoiceGLID = value
             End If
         End Set
@@ -533,7 +533,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceUseLetterheadGraphic, False)
         End Get
         Set(value As Boolean)
-            If value <> UseLetterheadGraphic OrElse CType(InvoiceTable.fldInvoiceUseLetterheadGraphic, Boolean?) Is Nothing Then
+            If value <> UseLetterheadGraphic OrElse InvoiceTable.fldInvoiceUseLetterheadGraphic Is Nothing Then
                 InvoiceTable.fldInvoiceUseLetterheadGraphic = value
             End If
         End Set
@@ -581,7 +581,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceDefaultPrintHours, False)
         End Get
         Set(value As Boolean)
-            If value <> DefaultPrintHours OrElse CType(InvoiceTable.fldInvoiceDefaultPrintHours, Boolean?) Is Nothing Then
+            If value <> DefaultPrintHours OrElse InvoiceTable.fldInvoiceDefaultPrintHours Is Nothing Then
                 InvoiceTable.fldinvoiceDefaultPrintHours = value
             End If
         End Set
@@ -592,7 +592,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceDefaultPrintStaff, False)
         End Get
         Set(value As Boolean)
-            If value <> DefaultPrintStaff OrElse CType(InvoiceTable.fldinvoiceDefaultPrintStaff, Boolean?) Is Nothing Then
+            If value <> DefaultPrintStaff OrElse InvoiceTable.fldinvoiceDefaultPrintStaff Is Nothing Then
                 InvoiceTable.fldinvoiceDefaultPrintStaff = value
             End If
         End Set
@@ -603,7 +603,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldinvoiceDefaultPrintRates, False)
         End Get
         Set(value As Boolean)
-            If value <> DefaultPrintRates OrElse CType(InvoiceTable.fldinvoiceDefaultPrintRates, Boolean?) Is Nothing Then
+            If value <> DefaultPrintRates OrElse InvoiceTable.fldinvoiceDefaultPrintRates Is Nothing Then
                 InvoiceTable.fldinvoiceDefaultPrintRates = value
             End If
         End Set
@@ -614,7 +614,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldinvoiceDefaultPrintColumns, False)
         End Get
         Set(value As Boolean)
-            If value <> DefaultPrintColumns OrElse CType(InvoiceTable.fldinvoiceDefaultPrintColumns, Boolean?) Is Nothing Then
+            If value <> DefaultPrintColumns OrElse InvoiceTable.fldinvoiceDefaultPrintColumns Is Nothing Then
                 InvoiceTable.fldinvoiceDefaultPrintColumns = value
             End If
         End Set
@@ -625,7 +625,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldDateSortedHideRate, False)
         End Get
         Set(value As Boolean)
-            If value <> DateSortedHideRate OrElse CType(InvoiceTable.fldDateSortedHideRate, Boolean?) Is Nothing Then
+            If value <> DateSortedHideRate OrElse InvoiceTable.fldDateSortedHideRate Is Nothing Then
                 InvoiceTable.fldDateSortedHideRate = value
             End If
         End Set
@@ -636,7 +636,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldLetterShowRates, False)
         End Get
         Set(value As Boolean)
-            If value <> LetterShowRates OrElse CType(InvoiceTable.fldLetterShowRates, Boolean?) Is Nothing Then
+            If value <> LetterShowRates OrElse InvoiceTable.fldLetterShowRates Is Nothing Then
                 InvoiceTable.fldLetterShowRates = value
             End If
         End Set
@@ -647,7 +647,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceUnderlineTotal, False)
         End Get
         Set(value As Boolean)
-            If value <> UnderlineTotal OrElse CType(InvoiceTable.fldInvoiceUnderlineTotal, Boolean?) Is Nothing Then
+            If value <> UnderlineTotal OrElse InvoiceTable.fldInvoiceUnderlineTotal Is Nothing Then
                 InvoiceTable.fldInvoiceUnderlineTotal = value
             End If
         End Set
@@ -669,7 +669,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceDefaultLongWorkCodes, False)
         End Get
         Set(value As Boolean)
-            If value <> DefaultLongWorkCodes OrElse CType(InvoiceTable.fldInvoiceDefaultLongWorkCodes, Boolean?) Is Nothing Then
+            If value <> DefaultLongWorkCodes OrElse InvoiceTable.fldInvoiceDefaultLongWorkCodes Is Nothing Then
                 InvoiceTable.fldinvoiceDefaultLongWorkCodes = value
             End If
         End Set
@@ -708,7 +708,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldHasLateCharge, False)
         End Get
         Set(value As Boolean)
-            If value <> HasLateCharge OrElse CType(InvoiceTable.fldhasLateCharge, Boolean?) Is Nothing Then
+            If value <> HasLateCharge OrElse InvoiceTable.fldhasLateCharge Is Nothing Then
                 InvoiceTable.fldHasLateCharge = value
             End If
         End Set
@@ -719,7 +719,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldLateChargeType, 0)
         End Get
         Set(value As Integer)
-            If value <> LateChargeType OrElse CType(InvoiceTable.fldLateChargeType, Integer?) Is Nothing Then
+            If value <> LateChargeType OrElse InvoiceTable.fldLateChargeType Is Nothing Then
                 InvoiceTable.fldLateChargeType = value
             End If
         End Set
@@ -732,7 +732,7 @@ Partial Public Class Invoice
         Set(value As Double)
             ' This compares against a Double? column, unlike the Decimal? checks on the other
             ' amounts. A null rate is still replaced on assignment.
-            If value <> LateChargeInterestRate OrElse CType(InvoiceTable.fldLateChargeInterestRate, Double?) Is Nothing Then
+            If value <> LateChargeInterestRate OrElse InvoiceTable.fldLateChargeInterestRate Is Nothing Then
                 InvoiceTable.fldLateChargeInterestRate = value
             End If
         End Set
@@ -744,7 +744,7 @@ Partial Public Class Invoice
         End Get
         Set(value As Double)
             ' Like the other amounts, a null flat fee is written even when the value is 0.
-            If value <> LateChargeFlatFee OrElse CType(InvoiceTable.fldLateChargeFlatFee, Decimal?) Is Nothing Then
+            If value <> LateChargeFlatFee OrElse InvoiceTable.fldLateChargeFlatFee Is Nothing Then
                 InvoiceTable.fldLateChargeFlatFee = value
             End If
         End Set
@@ -755,7 +755,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldLateChargeEnable, False)
         End Get
         Set(value As Boolean)
-            If value <> LateChargeEnable OrElse CType(InvoiceTable.fldLateChargeEnable, Boolean?) Is Nothing Then
+            If value <> LateChargeEnable OrElse InvoiceTable.fldLateChargeEnable Is Nothing Then
                 InvoiceTable.fldLateChargeEnable = value
             End If
         End Set
@@ -777,7 +777,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldinvoiceDefaultToBeEmailed, False)
         End Get
         Set(value As Boolean)
-            If value <> DefaultToBeEmailed OrElse CType(InvoiceTable.fldinvoiceDefaultToBeEmailed, Boolean?) Is Nothing Then
+            If value <> DefaultToBeEmailed OrElse InvoiceTable.fldinvoiceDefaultToBeEmailed Is Nothing Then
                 InvoiceTable.fldinvoiceDefaultToBeEmailed = value
             End If
         End Set
@@ -788,7 +788,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldinvoiceDefaultEmailFormat, 0)
         End Get
         Set(value As Integer)
-            If value <> DefaultEmailFormat OrElse CType(InvoiceTable.fldinvoiceDefaultEmailFormat, Integer?) Is Nothing Then
+            If value <> DefaultEmailFormat OrElse InvoiceTable.fldinvoiceDefaultEmailFormat Is Nothing Then
                 InvoiceTable.fldinvoiceDefaultEmailFormat = value
             End If
         End Set
@@ -799,7 +799,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoicePrintTimeCardNotes, False)
         End Get
         Set(value As Boolean)
-            If value <> PrintTimeCardNotes OrElse CType(InvoiceTable.fldInvoicePrintTimeCardNotes, Boolean?) Is Nothing Then
+            If value <> PrintTimeCardNotes OrElse InvoiceTable.fldInvoicePrintTimeCardNotes Is Nothing Then
                 InvoiceTable.fldinvoicePrintTimeCardNotes = value
             End If
         End Set
@@ -810,7 +810,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceInlineExpenses, False)
         End Get
         Set(value As Boolean)
-            If value <> InlineExpenses OrElse CType(InvoiceTable.fldInvoiceInlineExpenses, Boolean?) Is Nothing Then
+            If value <> InlineExpenses OrElse InvoiceTable.fldInvoiceInlineExpenses Is Nothing Then
                 InvoiceTable.fldinvoiceInlineExpenses = value
             End If
         End Set
@@ -821,7 +821,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoicePrintWorkCodes, False)
         End Get
         Set(value As Boolean)
-            If value <> PrintWorkCodes OrElse CType(InvoiceTable.fldInvoicePrintWorkCodes, Boolean?) Is Nothing Then
+            If value <> PrintWorkCodes OrElse InvoiceTable.fldInvoicePrintWorkCodes Is Nothing Then
                 InvoiceTable.fldInvoicePrintWorkCodes = value
             End If
         End Set
@@ -832,7 +832,7 @@ Partial Public Class Invoice
             Return Utility.nz(InvoiceTable.fldInvoiceNetDays, 0)
         End Get
         Set(value As Integer)
-            If value <> NetDays OrElse CType(InvoiceTable.fldInvoiceNetDays, Integer?) Is Nothing Then
+            If value <> NetDays OrElse InvoiceTable.fldInvoiceNetDays Is Nothing Then
                 InvoiceTable.fldinvoiceNetDays = value
             End If
         End Set

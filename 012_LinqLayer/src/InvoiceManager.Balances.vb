@@ -52,7 +52,7 @@ Partial Public Class InvoiceManager
         For Each inv In qry
             ' Finance charges and discounts are added to the amount, and a missing value counts as
             ' 0.
-            total += CDbl(inv.fldInvoiceAmount.GetValueOrDefault()) + CDbl(inv.fldFinanceChargeAmount.GetValueOrDefault()) + CDbl(inv.fldInvoiceDiscount.GetValueOrDefault())
+            total += inv.fldInvoiceAmount.GetValueOrDefault() + inv.fldFinanceChargeAmount.GetValueOrDefault() + inv.fldInvoiceDiscount.GetValueOrDefault()
         Next
 
         Return Math.Round(total, 2)
@@ -65,7 +65,7 @@ Partial Public Class InvoiceManager
         For Each inv In qry
             ' The amount and the discount are added as Decimal before the result is converted to
             ' Double.
-            total += CDbl(Decimal.Add(inv.fldInvoiceAmount.GetValueOrDefault(), inv.fldInvoiceDiscount.GetValueOrDefault())) + CDbl(inv.fldFinanceChargeAmount.GetValueOrDefault())
+            total += CDbl(Decimal.Add(inv.fldInvoiceAmount.GetValueOrDefault(), inv.fldInvoiceDiscount.GetValueOrDefault())) + inv.fldFinanceChargeAmount.GetValueOrDefault()
         Next
 
         Return Math.Round(total, 2)

@@ -76,7 +76,7 @@ Partial Public Class InvoiceManager
             ' The ID list is matched against each invoice's ID, and only invoices dated
             ' from startDate to endDate inclusive are returned.
             Return (From x In db.tblInvoices
-                    Where invoiceIDList.Contains(CInt(x.fldInvoiceID)) AndAlso
+                    Where invoiceIDList.Contains(x.fldInvoiceID) AndAlso
                     x.fldInvoiceDate >= startDate AndAlso x.fldInvoiceDate <= endDate
                     Order By x.fldInvoiceDate
                     Select New Invoice(x, Me)).ToList

@@ -366,10 +366,10 @@ WHERE fldInvoiceTypeNewID <> 10 AND (fldInvoiceAmount + fldInvoiceDiscount + fld
         If dt IsNot Nothing Then
 
             For Each r As DataRow In dt.Rows
-                Dim invoiceNumberLong As Int32 = CInt(nz(r("fldInvoiceNumber"), CInt(0)))
+                Dim invoiceNumberLong As Int32 = CInt(nz(r("fldInvoiceNumber"), 0))
                 Dim invoiceDate As Date = CDate(nz(r("fldinvoiceDate"), CDate(Nothing)))
                 Dim clientName As String = CStr(nz(r("fldCompanyName"), ""))
-                Dim invoiceID As Integer = CInt(nz(r("fldInvoiceID"), CInt(0)))
+                Dim invoiceID As Integer = CInt(nz(r("fldInvoiceID"), 0))
                 Dim invoiceAmount As Double = CDbl(nz(r("Amount"), 0.00))
                 Dim rAmountString As String = CStr(nz(invoiceAmount.ToString("c2"), "$0.00"))
 

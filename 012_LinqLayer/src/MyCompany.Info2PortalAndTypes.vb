@@ -528,7 +528,7 @@ Partial Public Class MyCompany
                 Try
                     Dim letterheadImage As Image
 
-                    Using imgStream As New MemoryStream(CType(buffer, Byte()))
+                    Using imgStream As New MemoryStream(buffer)
                         letterheadImage = Image.FromStream(imgStream)
                         values(0) = letterheadImage.Height
                         values(1) = letterheadImage.Width

@@ -182,7 +182,7 @@ Public Module PortalPaymentUtility
                         End If
 
                         ' The allocation date is never earlier than the invoice date.
-                        If CDate(o.PaymentDate) < CDate(inv.InvoiceDate) Then
+                        If o.PaymentDate < inv.InvoiceDate Then
                             z.PIDate = inv.InvoiceDate
                         Else
                             z.PIDate = o.PaymentDate

@@ -329,9 +329,9 @@ Public Class PreviousBalance
     ''' </summary>
     Public Function FindPaymentIDs()
         Dim strPaymentIDs As String = "", Ct1, Ct2 As String
-        Ct1 = CStr(GetInvoicePaymentIDs(_CurrentInvoiceID))
-        Ct2 = CStr(GetPaymentIDsToFirstPriorInvoiceOnOrAfter(EffectivePriorDate))
-        Dim Ct3 As String = CStr(GetPaymentIDsToOtherPriorInvoicesOnOrAfter(EffectivePriorDate))
+        Ct1 = GetInvoicePaymentIDs(_CurrentInvoiceID)
+        Ct2 = GetPaymentIDsToFirstPriorInvoiceOnOrAfter(EffectivePriorDate)
+        Dim Ct3 As String = GetPaymentIDsToOtherPriorInvoicesOnOrAfter(EffectivePriorDate)
         If Ct2 > "" And Ct3 > "" Then Ct2 = Ct2 & ", "
         Ct2 = Ct2 & Ct3
         If Ct1 > "" And Ct2 > "" Then Ct1 = Ct1 & ", "

@@ -1291,7 +1291,7 @@ Partial Public Class Project
           If AutoPopulatePromisedDate() Then
             ' Not (period <> 0) means period = 0, which counts forward from the received date.
             ' Period 1 counts back from the due date and is handled in the DueDate setter.
-            If Not AutoPopulatePeriod() <> CInt(0) Then
+            If Not AutoPopulatePeriod() <> 0 Then
               If Not PromisedDate.HasValue Then
                 If value.HasValue Then
                   PromisedDate = value.Value.Date.AddDays(AutoPopulateDays())
@@ -2555,7 +2555,7 @@ Partial Public Class Project
       Else
         descript = ""
       End If
-      returnVal = CStr(descript)
+      returnVal = descript
       Return returnVal
     End Get
   End Property

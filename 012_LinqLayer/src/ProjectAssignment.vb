@@ -304,7 +304,7 @@ Partial Public Class ProjectAssignment
             Try
                 If value = "" Then
                     If BeginDate IsNot Nothing Then
-                        BeginDate = CType(BeginDate, Date?).Value.Date
+                        BeginDate = BeginDate.Value.Date
                     End If
                     BeginTime = Nothing
                 Else
@@ -426,7 +426,7 @@ Partial Public Class ProjectAssignment
                     ' Turning reminders on with a begin date and no due date sets due to begin
                     ' plus ReminderValue days. This write bypasses date validation.
                     If BeginDate IsNot Nothing AndAlso EndDate Is Nothing Then
-                        AssignmentTable.fldStatusEndDate = CType(BeginDate, Date?).Value.AddDays(ReminderValue)
+                        AssignmentTable.fldStatusEndDate = BeginDate.Value.AddDays(ReminderValue)
                     End If
                 End If
                 AssignmentTable.fldStatusReminderOn = value
@@ -1194,7 +1194,7 @@ Partial Public Class ProjectAssignment
     Public Sub CreateCheckLists()
         ' One checklist item is created per group entry for this description and project
         ' description. All items are saved in one batch.
-        Dim rec = New CheckListAssignmentGroupManager(CInt(DescriptionID), CInt(Utility.GetProjectDescriptionID(ProjectID)))
+        Dim rec = New CheckListAssignmentGroupManager(CInt(DescriptionID), Utility.GetProjectDescriptionID(ProjectID))
         Dim _chkListMgr As CheckListManager = New CheckListManager
         Dim chk As CheckList
         For Each _chlg As CheckListAssignmentGroup In rec

@@ -1811,15 +1811,15 @@ Public Class TimeCard
         If StartTime <> NullDate Then
             ' The start time is the anchor: end = start + ActualTime. For example, 9:00 plus 2.25
             ' h gives 11:15.
-            TimeCardTable.fldTimeCardEndTime = CDate(ToSQLLongDateFormat(CDate(StartTime.Value).AddHours(ActualTime)))
+            TimeCardTable.fldTimeCardEndTime = CDate(ToSQLLongDateFormat(StartTime.Value.AddHours(ActualTime)))
 
         ElseIf EndTime <> NullDate Then
             If StartTime = NullDate Then
 
                 ' With only an end time, the start is worked backwards from it: end − ActualTime.
-                TimeCardTable.fldTimeCardStartTime = CDate(ToSQLLongDateFormat(CDate(EndTime.Value).AddHours(ActualTime * -1)))
+                TimeCardTable.fldTimeCardStartTime = CDate(ToSQLLongDateFormat(EndTime.Value.AddHours(ActualTime * -1)))
             Else
-                TimeCardTable.fldTimeCardEndTime = CDate(ToSQLLongDateFormat(CDate(StartTime.Value).AddHours(ActualTime)))
+                TimeCardTable.fldTimeCardEndTime = CDate(ToSQLLongDateFormat(StartTime.Value.AddHours(ActualTime)))
 
             End If
         End If

@@ -215,7 +215,7 @@ Partial Public Class ToDoManager
                           ' If(..., False) turns a null contact ID into no match, so to-dos
                           ' without a contact are left out.
                           Return (From x In db.tblToDos
-                                  Where If(x.fldToDoContactID = CInt(ContactID), False)
+                                  Where If(x.fldToDoContactID = ContactID, False)
                                   Order By x.fldToDoDate Descending, x.fldToDoTime Descending
                                   Select New ToDo(x)).ToList()
 
@@ -312,17 +312,17 @@ Partial Public Class ToDoManager
                                Select Case idType
                                    Case ID_Type.ContactID
                                        Return (From x In db.tblToDos
-                                               Where If(x.fldToDoContactID = CInt(id), False)
+                                               Where If(x.fldToDoContactID = id, False)
                                                Order By x.fldToDoDate Descending, x.fldToDoTime Descending
                                                Select New ToDo(x)).ToList()
                                    Case ID_Type.EmployeeID
                                        Return (From x In db.tblToDos
-                                               Where If(x.fldToDoEmployeeID = CInt(id), False)
+                                               Where If(x.fldToDoEmployeeID = id, False)
                                                Order By x.fldToDoDate Descending, x.fldToDoTime Descending
                                                Select New ToDo(x)).ToList()
                                    Case ID_Type.ProjectID
                                        Return (From x In db.tblToDos
-                                               Where If(x.fldToDoProjectID = CInt(id), False)
+                                               Where If(x.fldToDoProjectID = id, False)
                                                Order By x.fldToDoDate Descending, x.fldToDoTime Descending
                                                Select New ToDo(x)).ToList()
                                    Case Else
@@ -351,7 +351,7 @@ Partial Public Class ToDoManager
                               initialLoad = False
 
                               Return (From c In db.tblToDos
-                                      Where If(c.fldToDoContactID = CInt(ContactID), False)
+                                      Where If(c.fldToDoContactID = ContactID, False)
                                       Order By c.fldToDoDate Descending, c.fldToDoTime Descending
                                       Select New ToDo(c)).ToList()
 
@@ -365,7 +365,7 @@ Partial Public Class ToDoManager
                               initialLoad = False
 
                               Return (From c In db.tblToDos
-                                      Where If(c.fldToDoContactID = CInt(ContactID) And (c.fldToDoCompleted = False Or c.fldToDoCompleted Is Nothing), False)
+                                      Where If(c.fldToDoContactID = ContactID And (c.fldToDoCompleted = False Or c.fldToDoCompleted Is Nothing), False)
                                       Order By c.fldToDoDate Descending, c.fldToDoTime Descending
                                       Select New ToDo(c)).ToList()
                           End Function
