@@ -442,9 +442,7 @@ Partial Public Class InvoiceManager
 
         ' Invoices with status 3, 4 or 5 dated on or before dtDate count as owed. When none match,
         ' the result is 0.
-        Dim TotalOwed As Double = Utility.nz(Utility.DLookup("SUM(fldInvoiceAmount + fldInvoiceDiscount + fldFinanceChargeAmount)", "tblInvoice", "( fldInvoiceStatusID = 3 OR fldInvoiceStatusID = 4 OR fldInvoiceStatusID = 5 ) AND fldInvoiceDate <= '" & dtDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND fldInvoiceContactID = " & ContactID), 0)
-
-        Return TotalOwed
+        Return Utility.nz(Utility.DLookup("SUM(fldInvoiceAmount + fldInvoiceDiscount + fldFinanceChargeAmount)", "tblInvoice", "( fldInvoiceStatusID = 3 OR fldInvoiceStatusID = 4 OR fldInvoiceStatusID = 5 ) AND fldInvoiceDate <= '" & dtDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' AND fldInvoiceContactID = " & ContactID), 0)
     End Function
 
     Public Function CalculatePaymentsByDate(dtDate As Date, contactID As Integer) As Double

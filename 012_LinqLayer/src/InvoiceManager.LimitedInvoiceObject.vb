@@ -199,8 +199,7 @@ Partial Public Class InvoiceManager
                 If y Is Nothing Then
                     Return 1
                 Else
-                    Dim retval As Integer = x.InvoiceDate.CompareTo(y.InvoiceDate)
-                    Return retval
+                    Return x.InvoiceDate.CompareTo(y.InvoiceDate)
                 End If
             End If
         End Function
@@ -227,8 +226,7 @@ Partial Public Class InvoiceManager
                 Else
                     ' Negating the ascending result reverses the order. For example, a compare
                     ' result of 1 becomes -1, which puts x first.
-                    Dim retval As Integer = (x.InvoiceDate.CompareTo(y.InvoiceDate)) * -1
-                    Return retval
+                    Return (x.InvoiceDate.CompareTo(y.InvoiceDate)) * -1
                 End If
             End If
         End Function

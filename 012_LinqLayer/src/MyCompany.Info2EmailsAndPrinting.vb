@@ -784,8 +784,7 @@ Partial Public Class MyCompany
                 ' Reads the current database value rather than the cached row, so changes made
                 ' elsewhere are seen without reloading. IsNull turns an unset column into an empty
                 ' string.
-                Dim strSettings As String = DLookup("IsNull(DemandForceSettings, '')", "tblMyCompanyInfo2", $"fldCompanyID = {CompanyID}")
-                Return strSettings
+                Return DLookup("IsNull(DemandForceSettings, '')", "tblMyCompanyInfo2", $"fldCompanyID = {CompanyID}")
             End Get
             Set(value As String)
                 ' Written straight to the table and not through HasChanged, so the change is
@@ -800,8 +799,7 @@ Partial Public Class MyCompany
             Get
                 ' Read fresh from the table each time, so a flag set or cleared by another process
                 ' is seen on the next read. An unset column reads as False.
-                Dim blnSyncNow As Boolean = DLookup("IsNull(DemandForceSyncNow,0)", "tblMyCompanyInfo2", $"fldCompanyID = {CompanyID}")
-                Return blnSyncNow
+                Return DLookup("IsNull(DemandForceSyncNow,0)", "tblMyCompanyInfo2", $"fldCompanyID = {CompanyID}")
             End Get
             Set(value As Boolean)
                 ' The flag is written immediately as 1 or 0, independent of the cached row and of

@@ -77,9 +77,7 @@ Public Module OtpXMLSerializer
                         End If
                         XmlSerializerDicitonary.Add(objtype, ObjSerializer)
                     End If
-                    Dim s = ObjSerializer.Deserialize(Reader)
-
-                    Return s
+                    Return ObjSerializer.Deserialize(Reader)
 
                 End Using
             End Using

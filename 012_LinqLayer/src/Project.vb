@@ -507,9 +507,7 @@ Partial Public Class Project
 
   Public ReadOnly Property DescriptionOnly() As String
     Get
-      Dim strProjectDesc As String = Trim(GetProjectDescriptionByDescID(DescriptionID))
-
-      Return strProjectDesc
+      Return Trim(GetProjectDescriptionByDescID(DescriptionID))
     End Get
   End Property
 
@@ -2980,8 +2978,7 @@ Partial Public Class Project
   End Sub
 
   Public Function CreateCheckListsAsync() As System.Threading.Tasks.Task
-    Dim task = System.Threading.Tasks.Task.Factory.Start(AddressOf CreateCheckLists)
-    Return task
+    Return System.Threading.Tasks.Task.Factory.Start(AddressOf CreateCheckLists)
   End Function
 
   ''' <summary>
