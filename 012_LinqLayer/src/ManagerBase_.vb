@@ -408,17 +408,17 @@ Public MustInherit Class ManagerBase(Of TEntity As ManagedDTO)
   ''' garbage-collected, or the manager is disposed.
   ''' </summary>
   Private Shared Function GetManager(ByVal itm As TEntity) As ManagerBase(Of TEntity)
-    Dim wr2 As WeakReference = Nothing
+    Dim managerRef As WeakReference = Nothing
     SyncLock refLock
 
       If ManagerReferences.ContainsKey(itm.ManagerGuid) Then
-        wr2 = ManagerReferences(itm.ManagerGuid)
+        managerRef = ManagerReferences(itm.ManagerGuid)
       End If
 
-      If wr2 Is Nothing OrElse Not wr2.IsAlive Then
+      If managerRef Is Nothing OrElse Not managerRef.IsAlive Then
         Throw New ManagedItemOrphanedException(itm)
       Else
-        Dim mdtm As ManagerBase(Of TEntity) = CType(wr2.Target, ManagerBase(Of TEntity))
+        Dim mdtm As ManagerBase(Of TEntity) = CType(managerRef.Target, ManagerBase(Of TEntity))
         If mdtm Is Nothing OrElse mdtm.disposedValue Then
           Throw New ManagedItemOrphanedException(itm)
         Else

@@ -278,22 +278,22 @@ Public Class Payment
     ''' </summary>
     Public ReadOnly Property AppliedAmount As Double
         Get
-            Dim aa As Double = 0
+            Dim applied As Double = 0
             If PaymentID > 0 Then
                 ' For a debit memo the rows are looked up by debit-memo ID and their sum is
                 ' negated. Unsaved payments (ID 0) always report 0.
                 If IsDebitMemo Then
                     Using pim As New PaymentInvoiceManager(PaymentID, PaymentInvoiceManager.IDType.DebitMemo, False)
-                        aa = CDbl(pim.Sum(Function(p) p.PIAmount) * -1D)
+                        applied = CDbl(pim.Sum(Function(p) p.PIAmount) * -1D)
                     End Using
                 Else
                     Using pim As New PaymentInvoiceManager(PaymentID, PaymentInvoiceManager.IDType.PaymentID, False)
-                        aa = CDbl(pim.Sum(Function(p) p.PIAmount))
+                        applied = CDbl(pim.Sum(Function(p) p.PIAmount))
                     End Using
                 End If
 
             End If
-            Return aa
+            Return applied
         End Get
     End Property
 

@@ -328,14 +328,14 @@ Public Class PreviousBalance
     ''' or after the cutoff) but not on credits.
     ''' </summary>
     Public Function FindPaymentIDs()
-        Dim strPaymentIDs As String = "", Ct1, Ct2 As String
-        Ct1 = GetInvoicePaymentIDs(_CurrentInvoiceID)
-        Ct2 = GetPaymentIDsToFirstPriorInvoiceOnOrAfter(EffectivePriorDate)
-        Dim Ct3 As String = GetPaymentIDsToOtherPriorInvoicesOnOrAfter(EffectivePriorDate)
-        If Ct2 > "" And Ct3 > "" Then Ct2 = Ct2 & ", "
-        Ct2 = Ct2 & Ct3
-        If Ct1 > "" And Ct2 > "" Then Ct1 = Ct1 & ", "
-        strPaymentIDs = Ct1 & Ct2
+        Dim strPaymentIDs As String = "", strCurrentIDs, strPriorIDs As String
+        strCurrentIDs = GetInvoicePaymentIDs(_CurrentInvoiceID)
+        strPriorIDs = GetPaymentIDsToFirstPriorInvoiceOnOrAfter(EffectivePriorDate)
+        Dim strOtherPriorIDs As String = GetPaymentIDsToOtherPriorInvoicesOnOrAfter(EffectivePriorDate)
+        If strPriorIDs > "" And strOtherPriorIDs > "" Then strPriorIDs = strPriorIDs & ", "
+        strPriorIDs = strPriorIDs & strOtherPriorIDs
+        If strCurrentIDs > "" And strPriorIDs > "" Then strCurrentIDs = strCurrentIDs & ", "
+        strPaymentIDs = strCurrentIDs & strPriorIDs
         Return strPaymentIDs
 
     End Function

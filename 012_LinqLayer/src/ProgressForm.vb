@@ -14,7 +14,7 @@ Public Class ProgressForm
         End If
     End Sub
 
-    Private dt1 As Date?
+    Private lastUpdateTime As Date?
     Private values As New List(Of Double)
     Public Delegate Sub UpdateProgress(ByVal caption As String, ByVal maximum As Integer, ByVal value As Integer, ByVal showPercent As Boolean, ByVal showTime As Boolean)
 
@@ -29,7 +29,7 @@ Public Class ProgressForm
         Me.TopMost = True
         ' The first update after the form opens or closes has no earlier timestamp. It only
         ' records the time and hides the estimate.
-        If dt1 IsNot Nothing And showTime Then
+        If lastUpdateTime IsNot Nothing And showTime Then
 
 
             If Not showPercent Then
@@ -37,24 +37,24 @@ Public Class ProgressForm
                 progressBar.ShowProgressIndicators = False
             End If
             lblTime.Visible = True
-            Dim ts As TimeSpan = Date.Now.Subtract(dt1)
-            dt1 = Date.Now
+            Dim ts As TimeSpan = Date.Now.Subtract(lastUpdateTime)
+            lastUpdateTime = Date.Now
 
 
             values.Add(ts.TotalSeconds)
             Dim avg As Double = values.Sum / values.Count
             ' This reads the bar before it is updated below, so remaining steps count from the
             ' previous value.
-            Dim ml As Integer = progressBar.Maximum - progressBar.Value1
+            Dim remainingSteps As Integer = progressBar.Maximum - progressBar.Value1
 
             ' For example, an average of 2 seconds per step with maximum 100 and value 40 gives 60
             ' × 2 = 120 seconds, shown as "2 minutes 0 seconds".
-            Dim ts1 As TimeSpan = TimeSpan.FromSeconds(avg * ml)
+            Dim timeRemaining As TimeSpan = TimeSpan.FromSeconds(avg * remainingSteps)
             Dim s As String = ""
-            If ts1.Hours = 0 Then
-                s = String.Format("Time Remaining : {0} minutes {1} seconds", ts1.Minutes, ts1.Seconds)
+            If timeRemaining.Hours = 0 Then
+                s = String.Format("Time Remaining : {0} minutes {1} seconds", timeRemaining.Minutes, timeRemaining.Seconds)
             Else
-                s = String.Format("Time Remaining : {0} hours {1} minutes {2} seconds", ts1.Hours, ts1.Minutes, ts1.Seconds)
+                s = String.Format("Time Remaining : {0} hours {1} minutes {2} seconds", timeRemaining.Hours, timeRemaining.Minutes, timeRemaining.Seconds)
             End If
 
 
@@ -64,7 +64,7 @@ Public Class ProgressForm
 
         Else
             lblTime.Visible = False
-            dt1 = Date.Now
+            lastUpdateTime = Date.Now
         End If
 
 
@@ -89,7 +89,7 @@ Public Class ProgressForm
     End Sub
     Public Sub OnCloseProgress()
         ' Clearing the timestamp makes the next run start without an estimate.
-        dt1 = Nothing
+        lastUpdateTime = Nothing
         Me.Close()
     End Sub
 

@@ -275,11 +275,11 @@ Partial Public Module Utility
 
         Dim strAMPM As String
         Dim lngHours As Long
-        Dim lngC As Long
+        Dim lngMinutes As Long
         Dim strTime As String
         Dim StartMinutes As Long
         Dim EndMinutes As Long
-        Dim bln1299 As Boolean = False
+        Dim bln24Hour As Boolean = False
         Dim dtBeginningTime As DateTime
 
         strTime = nz(strOriginalTime, "")
@@ -303,7 +303,7 @@ Partial Public Module Utility
         ' A four-digit entry whose first two digits exceed LLC is a 24-hour time. "1500" is kept
         ' at 15:00 rather than having 12 hours added.
         If strTime.Length = 4 Then
-            If Left(strTime, 2).IsNumeric AndAlso Integer.Parse(Left(strTime, 2)) > LLC Then bln1299 = True
+            If Left(strTime, 2).IsNumeric AndAlso Integer.Parse(Left(strTime, 2)) > LLC Then bln24Hour = True
         End If
 
         ' Only the trailing "M" is removed, so "AM" and "PM" fall through to the same A/P form.
@@ -330,7 +330,7 @@ Partial Public Module Utility
             If Len(strTime) < 3 Or Len(strTime) > 4 Then
                 GoTo ValidateTime_Err
             End If
-            lngC = Right(strTime, 2) 'get the last two digits as minutes
+            lngMinutes = Right(strTime, 2) 'get the last two digits as minutes
             lngHours = Left(strTime, Len(strTime) - 2) 'everyting else as the hour
             If strAMPM.IsNullOrEmpty Then 'determine if it should be a PM or an AM
                 ' Without an AM or PM marker, hours 7 to 11 are read as morning and the rest as
@@ -349,7 +349,7 @@ Partial Public Module Utility
             End If
             ' In the A/P form the last character is the marker. For "800p" the minutes are "00"
             ' and the hour is "8".
-            lngC = Left(Right(strTime, 3), 2)  'get middle 2 digits for minutes 
+            lngMinutes = Left(Right(strTime, 3), 2)  'get middle 2 digits for minutes 
             lngHours = Left(strTime, Len(strTime) - 3) 'everything left is hours
         End If
 
@@ -358,10 +358,10 @@ Partial Public Module Utility
         dtValidTime = #12/30/1899#
         ' 12 AM is midnight, so only the minutes are added to the base date.
         If lngHours = 12 AndAlso UCase(strAMPM) = "AM" Then
-            dtValidTime = dtValidTime.AddMinutes(lngC)
+            dtValidTime = dtValidTime.AddMinutes(lngMinutes)
         Else
-            dtValidTime = dtValidTime.AddHours(lngHours).AddMinutes(lngC)
-            If UCase(strAMPM) = "PM" AndAlso (Not lngHours = 12) And (Not bln1299) Or (lngHours < 12 And bln1299) Then
+            dtValidTime = dtValidTime.AddHours(lngHours).AddMinutes(lngMinutes)
+            If UCase(strAMPM) = "PM" AndAlso (Not lngHours = 12) And (Not bln24Hour) Or (lngHours < 12 And bln24Hour) Then
                 dtValidTime = dtValidTime.AddHours(12)
             End If
         End If

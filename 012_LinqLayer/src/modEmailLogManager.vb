@@ -401,18 +401,18 @@ Friend Module SharedScheduleFunctions
         Return ScheduleLookup(Of String)(scheduleID, "fldScheduleResults")
     End Function
     Private Function ScheduleLookup(Of T)(scheduleID As Integer, field As String) As T
-        ' t2 starts as the default of T (0, Nothing or DateTime.MinValue) and is returned when oT
-        ' is Nothing.
-        Dim t2 As T
+        ' result starts as the default of T (0, Nothing or DateTime.MinValue) and is returned when
+        ' value is Nothing.
+        Dim result As T
         Try
-            Dim oT As Object = Utility.nz(Utility.DLookup(field, "tblSchedule", "fldScheduleID = @p0", New SqlParameter("@p0", scheduleID)), t2)
+            Dim value As Object = Utility.nz(Utility.DLookup(field, "tblSchedule", "fldScheduleID = @p0", New SqlParameter("@p0", scheduleID)), result)
             ' DirectCast needs the column's runtime type to be exactly T. An Int16 column read as
             ' Integer, for example, throws InvalidCastException.
-            If oT IsNot Nothing Then t2 = DirectCast(oT, T)
+            If value IsNot Nothing Then result = DirectCast(value, T)
         Catch ex As Exception
             Throw ex
         End Try
-        Return t2
+        Return result
     End Function
 
 End Module
