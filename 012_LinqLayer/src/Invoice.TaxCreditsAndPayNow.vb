@@ -79,10 +79,8 @@ Partial Public Class Invoice
         Get
             'for an actual Credit Memo (not a Credit Entry in A/R Batch Manager)
             Dim totalAppliedToCM As Double = Nz(DLookup("SUM(fldPIAmount)", "tblPaymentInvoice", "fldPICreditMemoID = " & Me.InvoiceID), 0)
-            'bug 12891 (Double-counting the credit's total, which led to the Invoice's amount due being increased
-            'by the Credit Memo total.)
-            'Bug 18156 forgot to change this from invoice total to credit memo total
-            'bug 18730
+            ' The credit memo's own total is used, so the credit is not counted twice (which would
+            ' raise the invoice's amount due by the credit memo total).
             Return Abs(Me.Invoice_Total) - totalAppliedToCM
         End Get
     End Property
@@ -100,7 +98,7 @@ Partial Public Class Invoice
 #End Region
 
 #Region "Sales Tax"
-    'Bug 20840 There should be some form of caching here - we were retrieving the sum of legacy tax line items every time the 
+    'There should be some form of caching here - we were retrieving the sum of legacy tax line items every time the 
     'line item tax or discount value changed.
     Public Property PrimarySalesTaxAmount() As Double
         Get
@@ -232,7 +230,7 @@ Partial Public Class Invoice
         Get
             ' A zero rate is returned without touching the stored TaxRate. This happens when
             ' tax is excluded or a credit memo has no primary tax.
-            If Me.ExcludeSalesTax OrElse (Me.IsCreditMemo AndAlso PrimarySalesTaxAmount = 0) Then  'Bug 18776 - turns out ExcludeSalesTax is used to indicate use of a fixed amount for a legacy credit memo, so we can just leave the rate at zero
+            If Me.ExcludeSalesTax OrElse (Me.IsCreditMemo AndAlso PrimarySalesTaxAmount = 0) Then  'ExcludeSalesTax is used to indicate use of a fixed amount for a legacy credit memo, so we can just leave the rate at zero
                 Return 0
             Else
                 ' The rate is looked up once, rounded to 6 places and stored on the row. Later
@@ -251,7 +249,7 @@ Partial Public Class Invoice
     ''' </summary>
     Private ReadOnly Property TaxRate2() As Double
         Get
-            If Me.ExcludeSalesTax OrElse (Me.IsCreditMemo AndAlso SecondarySalesTaxAmount = 0) Then  'Bug 18776 - turns out ExcludeSalesTax is used to indicate use of a fixed amount for a legacy credit memo, so we can just leave the rate at zero
+            If Me.ExcludeSalesTax OrElse (Me.IsCreditMemo AndAlso SecondarySalesTaxAmount = 0) Then  'ExcludeSalesTax is used to indicate use of a fixed amount for a legacy credit memo, so we can just leave the rate at zero
                 Return 0
             Else
                 If Not InvoiceTable.TaxRate2.HasValue Then
@@ -270,7 +268,7 @@ Partial Public Class Invoice
     ''' </summary>
     Private ReadOnly Property TaxBeforeDiscount() As Boolean
         Get
-            Return MyCompany.Cache(GetContactCompanyID(ContactID)).MyCompany2.ApplySalesTaxBeforeDiscount 'bug 18771
+            Return MyCompany.Cache(GetContactCompanyID(ContactID)).MyCompany2.ApplySalesTaxBeforeDiscount
         End Get
     End Property
 
