@@ -622,9 +622,9 @@ Public Class InvoiceFlatRate
             ' otherwise 3, again without setting HasChanged.
             If (Not Me.InvoiceFlatRateTable.InvoiceStatus.HasValue) Then
                 If (Me.IncludeWip And Me.IncludeRemainingWip And (Not Me.ProjectIDs = "" Or Me.WorkCodeIDs > "")) Then
-                    Me.InvoiceFlatRateTable.InvoiceStatus = 2
+                    Me.InvoiceFlatRateTable.InvoiceStatus = InvoiceManager.InvoiceStatus.Review
                 Else
-                    Me.InvoiceFlatRateTable.InvoiceStatus = 3
+                    Me.InvoiceFlatRateTable.InvoiceStatus = InvoiceManager.InvoiceStatus.Final
                 End If
             End If
             Return Me.InvoiceFlatRateTable.InvoiceStatus
