@@ -298,9 +298,7 @@ Partial Public Module Utility
             If Not f Is Nothing AndAlso f.Exists Then
                 Using ico As Icon = Icon.ExtractAssociatedIcon(f.FullName)
                     Using newBM As Bitmap = ico.ToBitmap
-                        Dim thumb As Image
-                        thumb = newBM.GetThumbnailImage(size.Width, size.Height, Nothing, IntPtr.Zero)
-                        Return thumb
+                        Return newBM.GetThumbnailImage(size.Width, size.Height, Nothing, IntPtr.Zero)
                     End Using
                 End Using
             Else
