@@ -277,9 +277,9 @@ Partial Public Module Utility
         Dim lngHours As Long
         Dim lngMinutes As Long
         Dim strTime As String
-        Dim StartMinutes As Long
-        Dim EndMinutes As Long
-        Dim bln24Hour As Boolean = False
+        Dim lngColonPos As Long
+        Dim lngSpacePos As Long
+        Dim blnIs24Hour As Boolean = False
         Dim dtBeginningTime As DateTime
 
         strTime = nz(strOriginalTime, "")
@@ -290,20 +290,20 @@ Partial Public Module Utility
         ' Only the first colon and, below, the first space are removed. "12:00 pm" becomes
         ' "1200pm".
         If InStr(1&, strTime, ":") Then
-            StartMinutes = InStr(1&, strTime, ":")
-            strTime = Left(strTime, StartMinutes - 1&) &
-                      Right(strTime, Len(strTime) - StartMinutes)
+            lngColonPos = InStr(1&, strTime, ":")
+            strTime = Left(strTime, lngColonPos - 1&) &
+                      Right(strTime, Len(strTime) - lngColonPos)
         End If
         If InStr(1&, strTime, " ") Then
-            EndMinutes = InStr(1&, strTime, " ")
-            strTime = Left(strTime, EndMinutes - 1&) &
-                      Right(strTime, Len(strTime) - EndMinutes)
+            lngSpacePos = InStr(1&, strTime, " ")
+            strTime = Left(strTime, lngSpacePos - 1&) &
+                      Right(strTime, Len(strTime) - lngSpacePos)
         End If
 
         ' A four-digit entry whose first two digits exceed LLC is a 24-hour time. "1500" is kept
         ' at 15:00 rather than having 12 hours added.
         If strTime.Length = 4 Then
-            If Left(strTime, 2).IsNumeric AndAlso Integer.Parse(Left(strTime, 2)) > LLC Then bln24Hour = True
+            If Left(strTime, 2).IsNumeric AndAlso Integer.Parse(Left(strTime, 2)) > LLC Then blnIs24Hour = True
         End If
 
         ' Only the trailing "M" is removed, so "AM" and "PM" fall through to the same A/P form.
@@ -361,7 +361,7 @@ Partial Public Module Utility
             dtValidTime = dtValidTime.AddMinutes(lngMinutes)
         Else
             dtValidTime = dtValidTime.AddHours(lngHours).AddMinutes(lngMinutes)
-            If UCase(strAMPM) = "PM" AndAlso (Not lngHours = 12) And (Not bln24Hour) Or (lngHours < 12 And bln24Hour) Then
+            If UCase(strAMPM) = "PM" AndAlso (Not lngHours = 12) And (Not blnIs24Hour) Or (lngHours < 12 And blnIs24Hour) Then
                 dtValidTime = dtValidTime.AddHours(12)
             End If
         End If
