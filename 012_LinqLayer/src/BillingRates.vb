@@ -122,8 +122,8 @@ Public Class BillingRates
                   nz(DLookup("fldWorkCodeNumeric",
                     "valtblWorkCodes",
                     "fldWorkCodeID = " & WorkCodeID), "")
-                If strWorkCodeNumeric = "" Then strWorkCodeNumeric = CInt(0).ToString
-                If Not strWorkCodeNumeric.IsNumeric Then strWorkCodeNumeric = CInt(0).ToString
+                If strWorkCodeNumeric = "" Then strWorkCodeNumeric = 0.ToString
+                If Not strWorkCodeNumeric.IsNumeric Then strWorkCodeNumeric = 0.ToString
                 _WorkCodeNumeric = Integer.Parse(strWorkCodeNumeric)
             End If
             Return _WorkCodeNumeric
