@@ -52,7 +52,7 @@ Public Class FamilyRelationshipType
             Return CBool(nz(_valTblFamilyRelationshipsTable.fldCurrent, False))
         End Get
         Set(value As Boolean)
-            _valTblFamilyRelationshipsTable.fldCurrent = CBool(value)
+            _valTblFamilyRelationshipsTable.fldCurrent = value
             HasChanged = True
         End Set
     End Property
