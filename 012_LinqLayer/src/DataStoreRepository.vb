@@ -1773,7 +1773,7 @@ Friend NotInheritable Class cEventHelper
             SyncLock dicEventFieldInfos
                 'if t already exists then just return stored fields
                 If dicEventFieldInfos.ContainsKey(t) Then
-                    Return CType(dicEventFieldInfos(t), List(Of Reflection.FieldInfo))
+                    Return dicEventFieldInfos(t)
                 Else
                     Dim lFI As New List(Of Reflection.FieldInfo)
 
