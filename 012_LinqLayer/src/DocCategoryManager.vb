@@ -218,7 +218,7 @@ Public Class DocCategoryManager
                      d.fldDocumentYear = Year And
                      d.fldDocumentProjectID = ProjectID And
                      d.fldDocumentStaffID = EmployeeID And
-                     CBool(d.fldDocumentFileName.ToLower.Contains(FileName.ToLower)) _
+                     d.fldDocumentFileName.ToLower.Contains(FileName.ToLower) _
                      Order By c.fldFileTypeDescription _
                      Select c).Distinct
 
