@@ -155,7 +155,7 @@ Public Module ExtensionMethods
         If DirectCast(o, Object) Is Nothing OrElse IsDBNull(DirectCast(o, Object)) Then
             Return [Null]
         Else
-            Return DirectCast(o, T)
+            Return o
         End If
     End Function
 
