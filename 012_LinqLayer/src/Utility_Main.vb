@@ -739,7 +739,7 @@ Partial Public Module Utility
                     actNew = am.AddNew
                 End If
 
-                actNew.EventTypeID = 18
+                actNew.EventTypeID = Activity.EventTypes.ActivityProjectNote
                 ' NoteDate and NoteTime must have values; reading .Value on an empty Nullable
                 ' throws.
                 actNew.EventDate = n.NoteDate.Value
