@@ -726,7 +726,7 @@ Partial Public Module Utility
             End Using
 
             SyncLock _activityCreateLock
-                Dim intActivityId As Integer = GetEventID(n.ProjectNoteID(), 18)
+                Dim intActivityId As Integer = GetEventID(n.ProjectNoteID(), Activity.EventTypes.ActivityProjectNote)
 
                 If intActivityId <> 0 Then
                     bolLoaded = True
