@@ -307,10 +307,10 @@ namespace Portal2
                 DocumentCategory_ID = documentCategoryID,
                 FileName = fileName,
                 MediaType = mediaType,
-                Year = year > 0 ? year : (int?)null,
+                Year = year > 0 ? year : null,
                 IsUploading = true,
                 SkipEmail = skipEmail,
-                Project_ID = projectID > 0 ? projectID : (int?)null,
+                Project_ID = projectID > 0 ? projectID : null,
                 Autodownload = false
             };
             return documentService.CreateDocument(file, createDocument);
@@ -351,8 +351,8 @@ namespace Portal2
                 DocumentCategory_ID = documentCategoryID,
                 FileName = fileName,
                 MediaType = mediaType,
-                Year = year > 0 ? year : (int?)null,
-                Project_ID = projectID > 0 ? projectID : (int?)null
+                Year = year > 0 ? year : null,
+                Project_ID = projectID > 0 ? projectID : null
             };
 
             return documentService.UpdateDocument(file, document);
@@ -368,9 +368,9 @@ namespace Portal2
                 TaxEntity_ID = taxEntityID,
                 Filename = fileName,
                 Autodownload = autodownload,
-                Year = year > 0 ? year : (int?)null,
+                Year = year > 0 ? year : null,
                 DocumentCategory_ID = documentCategoryID,
-                Project_ID = projectID > 0 ? projectID : (int?)null
+                Project_ID = projectID > 0 ? projectID : null
             };
 
             return documentService.UpdateDocumentDetails(document);
