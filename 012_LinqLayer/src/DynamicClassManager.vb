@@ -22,7 +22,7 @@ Public Class DynamicClassManager
 
     Public Sub New(ByVal table As String, ByVal fields As List(Of String), ByVal where As Dictionary(Of String, String))
         mFields = fields
-        dt = GetData(GenerateSelect(table, fields, where))
+        dt = GetData(GenerateSelect(table, fields, where), where.Values.Select(Function(v, i) New SqlParameter("@w" & i, v)).ToArray)
         mType = GetOrCreateType(GetFieldTypes(dt))
         fieldAliases = EvaluateForAliases(fields)
     End Sub
@@ -231,8 +231,8 @@ Public Class DynamicClassManager
         Return New DynamicClassEnumerator(Me)
     End Function
 
-    Private Shared Function GetData(ByVal sql As String) As DataTable
-        Return ScalarConnection.DTable(sql)
+    Private Shared Function GetData(ByVal sql As String, ParamArray params() As SqlParameter) As DataTable
+        Return ScalarConnection.DTable(sql, params)
     End Function
 
     Private Shared Function EvaluateForAliases(ByVal fields As List(Of String)) As Dictionary(Of String, String)
@@ -264,7 +264,7 @@ Public Class DynamicClassManager
         If where.Count > 0 Then
             For Each kvp As KeyValuePair(Of String, String) In where
                 If whereClause <> "" Then whereClause &= " AND "
-                whereClause &= String.Format(" {0} = {1} ", kvp.Key, kvp.Value)
+                whereClause &= String.Format(" {0} = @w{1} ", kvp.Key, where.Keys.ToList.IndexOf(kvp.Key))
             Next
         End If
 

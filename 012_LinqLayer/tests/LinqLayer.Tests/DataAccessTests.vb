@@ -5,7 +5,8 @@ Imports Xunit
 ''' The data access the programs share, on the server the program is set to: a value looked up
 ''' through ScalarConnection, a new row's identity handed back to the manager that saved it,
 ''' appointments saved together in one transaction, a value cleared on a loaded row written back, an
-''' edit of a row deleted meanwhile refused, and a SQL error handed back as SqlException.
+''' edit of a row deleted meanwhile refused, a table read filtered by a value, and a SQL error handed back
+''' as SqlException.
 ''' </summary>
 Public Class DataAccessTests
 
@@ -101,6 +102,23 @@ Public Class DataAccessTests
                 Utility.RunSQL("DELETE FROM tblContacts WHERE fldContactID = " & row.fldContactID)
                 Assert.Throws(Of System.Data.Linq.ChangeConflictException)(Sub() Utility.SubmitChanges(db))
             End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ATableReadFilteredByANameFindsItsRow()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Filtered " & StandIn.NewID()}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Dim rows As New DynamicClassManager("tblContacts", New List(Of String) From {"fldContactID", "fldCompanyName"}, New Dictionary(Of String, String) From {{"fldCompanyName", row.fldCompanyName}})
+            Assert.Equal(1, rows.Count)
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
