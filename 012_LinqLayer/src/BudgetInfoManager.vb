@@ -46,6 +46,7 @@ Public Class BudgetInfoManager
                     Add(New BudgetInfo(row))
                 Next
             Case IDType.ProjectID
+                _ProjectID = ID
 
                 For Each row In From x In db.ProjectBudgets Where x.ProjectID = ID
                     Add(New BudgetInfo(row))
