@@ -408,10 +408,10 @@ Partial Public Class ContactUpdate
                 _ContactUpdateTable.fldDOI = value
                 HasChanged = True
             Else
-                ' With a date already stored, the new value is read through .Value, so it must
-                ' carry a date at this point. An unchanged date returns early and leaves the row
-                ' and HasChanged as they were.
-                If Not CompareValues(_ContactUpdateTable.fldDOI.Value, value.Value) Then
+                ' With a date already stored, an empty value is refused, as the other setters
+                ' refuse one. An unchanged date returns early and leaves the row and HasChanged as
+                ' they were.
+                If Not value.HasValue OrElse Not CompareValues(_ContactUpdateTable.fldDOI.Value, value.Value) Then
                     Return
                 End If
                 _ContactUpdateTable.fldDOI = value
@@ -427,7 +427,7 @@ Partial Public Class ContactUpdate
                 _ContactUpdateTable.fldFYEnding = value
                 HasChanged = True
             Else
-                If Not CompareValues(_ContactUpdateTable.fldFYEnding.Value, value.Value) Then
+                If Not value.HasValue OrElse Not CompareValues(_ContactUpdateTable.fldFYEnding.Value, value.Value) Then
                     Return
                 End If
                 _ContactUpdateTable.fldFYEnding = value
@@ -463,7 +463,7 @@ Partial Public Class ContactUpdate
                 _ContactUpdateTable.fldDOB = value
                 HasChanged = True
             Else
-                If Not CompareValues(_ContactUpdateTable.fldDOB.Value, value.Value) Then
+                If Not value.HasValue OrElse Not CompareValues(_ContactUpdateTable.fldDOB.Value, value.Value) Then
                     Return
                 End If
                 _ContactUpdateTable.fldDOB = value

@@ -86,6 +86,14 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyDateLeavesAQueuedUpdatesDateAsItWas()
+        Dim update As New ContactUpdate
+        update.DOI = #1/2/2020#
+        update.DOI = Nothing
+        Assert.Equal(#1/2/2020#, update.DOI.Value)
+    End Sub
+
+    <Fact>
     Public Sub LimitedContactsLoadWhenAClientHasNoInformationRow()
         StandIn.Use()
         Try
