@@ -46,11 +46,11 @@ Public Class ContactInformation
   Private _PrintSecondPageHeader As Global.System.Nullable(Of Boolean)
   Private _PrintSecondPageHeaderSource As Global.System.Nullable(Of Integer)
   Private _AlwaysPrintAmountInTotals As System.Nullable(Of Boolean)
-  Private _AlwaysPrintAmountInTotalsSource As System.Nullable(Of Boolean)
+  Private _AlwaysPrintAmountInTotalsSource As System.Nullable(Of Integer)
   Private _SummarizeExpense As System.Nullable(Of Boolean)
   Private _SummarizeExpenseSource As System.Nullable(Of Integer)
   Private _PrintAccountNumber As System.Nullable(Of Boolean)
-  Private _PrintAccountNumberSource As System.Nullable(Of Boolean)
+  Private _PrintAccountNumberSource As System.Nullable(Of Integer)
   Private _PrintExpense As System.Nullable(Of Boolean)
   Private _PrintExpenseSource As System.Nullable(Of Integer)
   Private _GrandSubtotalDesc As String
@@ -528,7 +528,7 @@ Public Property fldInvoiceDefaultPrintStaff() As Global.System.Nullable(Of Boole
   End Property
 
   <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_AlwaysPrintAmountInTotalsSource", DbType:="Int", UpdateCheck:=UpdateCheck.Never)>
-  Public Property AlwaysPrintAmountInTotalsSource() As System.Nullable(Of Boolean)
+  Public Property AlwaysPrintAmountInTotalsSource() As System.Nullable(Of Integer)
     Get
       Return Me._AlwaysPrintAmountInTotalsSource
     End Get
@@ -584,7 +584,7 @@ Public Property fldInvoiceDefaultPrintStaff() As Global.System.Nullable(Of Boole
   End Property
 
   <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_PrintAccountNumberSource", DbType:="Int", UpdateCheck:=UpdateCheck.Never)>
-  Public Property PrintAccountNumberSource() As System.Nullable(Of Boolean)
+  Public Property PrintAccountNumberSource() As System.Nullable(Of Integer)
     Get
       Return Me._PrintAccountNumberSource
     End Get

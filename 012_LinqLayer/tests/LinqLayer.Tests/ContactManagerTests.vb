@@ -86,6 +86,25 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub AContactsTotalsSettingSourceLoadsAsStored()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Totals source", .fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+            Utility.RunSQL("INSERT INTO ContactInformation (ContactID, AlwaysPrintAmountInTotalsSource) VALUES (@p0, 2)", New SqlClient.SqlParameter("@p0", row.fldContactID))
+
+            Using contacts As New ContactManager(row.fldContactID, ContactManager.ID_Type.ContactID, -1)
+                Assert.Equal(2, Assert.Single(contacts).AlwaysPrintAmountInTotalsSource)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnEmptyDateLeavesAQueuedUpdatesDateAsItWas()
         Dim update As New ContactUpdate
         update.DOI = #1/2/2020#
