@@ -197,12 +197,13 @@ Partial Public Module Utility
     End Sub
 
     ''' <summary>
-    ''' The mail is sent synchronously, and send errors go to the caller.
+    ''' The mail is sent synchronously, and send errors go to the caller. The account's password is
+    ''' the SMTPPass registry setting.
     ''' </summary>
     Friend Sub SendSecureSMTPMail(Subject As String, body As String)
         Dim SmtpMail As New SmtpClient("smtp.gmail.com ", 587)
         SmtpMail.EnableSsl = True
-        SmtpMail.Credentials = New NetworkCredential("notify@vendor.example", "<SMTP_PASSWORD>")
+        SmtpMail.Credentials = New NetworkCredential("notify@vendor.example", RegistrySettings.GetRegistryValue("SMTPPass", ""))
         Dim mail As New MailMessage("notify@vendor.example", "beta@vendor.example", Subject, body)
         SmtpMail.Send(mail)
     End Sub
