@@ -402,17 +402,14 @@ Partial Public Class EmployeeManager
         RaiseListRefreshed(Me.GetType)
     End Sub
     ''' <summary>
-    ''' This overload does not clear the list. The fldWorkCodeID values of the department's
-    ''' relationship rows are collected and then used as employee IDs. When ed is Nothing,
-    ''' nothing is excluded.
+    ''' This overload does not clear the list. The employee IDs of the department's
+    ''' relationship rows are collected. When ed is Nothing, nothing is excluded.
     ''' </summary>
     Public Sub Refresh(ByVal ed As EmployeeDepartment, ByVal available As Boolean)
         Dim unavailableTypes As New List(Of Integer)
         If ed IsNot Nothing Then
-            ' The If(..., False) treats a null comparison as no match, so rows without a
-            ' department ID are skipped.
-            For Each ewpr In From x In db.tblWorkCodeDeptRelationships Where If(x.fldWorkCodeDeptID = CType(ed.EmployeeDeptID, Integer?), False)
-                unavailableTypes.Add(ewpr.fldWorkCodeID.Value)
+            For Each ewpr In From x In db.tblEmployeeDeptRelationships Where x.fldDepartmentID = ed.EmployeeDeptID
+                unavailableTypes.Add(ewpr.fldEmployeeID)
             Next
         End If
 

@@ -65,4 +65,24 @@ Public Class StaffTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ADepartmentListsTheStaffInIt()
+        StandIn.Use()
+        Try
+            Dim department As New valTblWorkCodeDept With {.fldWCDeptDesc = "Audit"}
+            Dim staff As New tblEmployee With {.fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.valTblWorkCodeDepts.InsertOnSubmit(department)
+                db.tblEmployees.InsertOnSubmit(staff)
+                db.SubmitChanges()
+                db.tblEmployeeDeptRelationships.InsertOnSubmit(New tblEmployeeDeptRelationships With {.fldEmployeeID = staff.fldEmployeeID, .fldDepartmentID = department.fldWCDeptID})
+                db.SubmitChanges()
+            End Using
+
+            Assert.Equal(staff.fldEmployeeID, Assert.Single(New EmployeeManager(New EmployeeDepartment(department), False)).EmployeeID)
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
