@@ -24,7 +24,7 @@ Partial Public Class Invoice
                                                                                 String.Format("Invoice Date: {0}", charge.LateInvoiceDate.ToShortDateString()) & vbCrLf & vbTab &
                                                                                 String.Format("Late Date: {0}", charge.LateInvoiceLateDate.ToShortDateString()) & vbCrLf & vbTab &
                                                                                 String.Format("Days Late: {0}", charge.DaysLate) & vbCrLf & vbTab &
-                                                                                String.Format("Amount Due: {0}", charge.LateFeeAmount.ToString("C2")) & vbCrLf & vbTab &
+                                                                                String.Format("Amount Due: {0}", charge.LateInvoiceChargeableAmount.ToString("C2")) & vbCrLf & vbTab &
                                                                                 String.Format("Late Charge: {0}{1}", charge.LateFeeAmount.ToString("C2"), vbCrLf & vbCrLf)
                                                                             End Function) & vbCrLf &
                     String.Format("*Late Date is the Invoice Date + the {0} day grace period", Me.LateCharges.First.GracePeriodValue)

@@ -62,4 +62,29 @@ Public Class AgingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ALateChargeShowsTheOverdueInvoicesAmountDue()
+        StandIn.Use()
+        Try
+            Dim client As New tblContact With {.fldCompanyName = "Late client", .fldCompanyID = 0}
+            Dim invoice As New tblInvoice With {.fldInvoiceDate = #4/30/2024#, .fldInvoiceStatusID = InvoiceManager.InvoiceStatus.In_Process}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(client)
+                db.SubmitChanges()
+                invoice.fldInvoiceContactID = client.fldContactID
+                db.tblInvoices.InsertOnSubmit(invoice)
+                db.SubmitChanges()
+                db.tblInvoiceLateCharges.InsertOnSubmit(New tblInvoiceLateCharge With {.InvoiceID = invoice.fldInvoiceID, .InvoiceContactID = client.fldContactID,
+                    .LateInvoiceChargeableAmount = 500, .LateFeeAmount = 7.5, .LateInvoiceDate = #3/1/2024#, .LateFeeAssessDate = #4/30/2024#})
+                db.SubmitChanges()
+            End Using
+
+            Using invoices As New InvoiceManager(client.fldContactID, invoice.fldInvoiceID)
+                Assert.Contains("Amount Due: " & 500.0.ToString("C2"), Assert.Single(invoices).LateFeeBreakDown)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
