@@ -210,6 +210,9 @@ Partial Public Class DocumentManager
             Throw New IO.FileNotFoundException
         End If
         Dim d As New Document
+        d.FileName = File.Name
+        d.FileExtension = File.Extension
+        d.DocumentPath = File.FullName
         Add(d)
         Return d
     End Function

@@ -1,0 +1,23 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' A document added for a file already on disk.
+''' </summary>
+Public Class DocumentManagerTests
+
+    <Fact>
+    Public Sub ADocumentAddedForAFileIsThatFile()
+        StandIn.Use()
+        Dim file As New FileInfo(Path.Combine(Path.GetTempPath(), "Return " & StandIn.NewID() & ".pdf"))
+        Try
+            IO.File.WriteAllText(file.FullName, "signed return")
+            Dim doc As Document = New DocumentManager(New List(Of Integer)).AddNew(file)
+            Assert.Equal({file.Name, ".pdf", file.FullName}, {doc.FileName, doc.FileExtension, doc.PhysicalLocation})
+        Finally
+            file.Delete()
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+End Class
