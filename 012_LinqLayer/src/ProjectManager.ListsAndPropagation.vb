@@ -37,8 +37,8 @@ Partial Public Class ProjectManager
         If Not InitialLoad Then RefreshDataContext()
         InitialLoad = False
         Dim result As New List(Of Project)
-        ' Assumes the manager holds at least one employee for the current ID.
-        Using EmpMgr As New EmployeeManager(Utility.GetEmployeeID)
+        ' Assumes the manager holds at least one employee for the given ID.
+        Using EmpMgr As New EmployeeManager(employee)
             ' Super users and super admins see every company. Other users see only projects whose
             ' contact belongs to their own company.
             If EmpMgr(0).SuperUser Or EmpMgr(0).SuperAdmin Then

@@ -57,4 +57,28 @@ Public Class ProjectSearchTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AStaffMembersProjectsAreThoseOfTheirCompany()
+        StandIn.Use()
+        Try
+            Dim company As Integer = StandIn.NewID()
+            Dim staff As New tblEmployee With {.fldCompanyID = company}
+            Dim client As New tblContact With {.fldCompanyName = "Client", .fldCompanyID = company}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblEmployees.InsertOnSubmit(staff)
+                db.tblContacts.InsertOnSubmit(client)
+                db.SubmitChanges()
+                db.tblProjects.InsertOnSubmit(New tblProject With {.fldProjDesc = "Books", .fldProjectContactID = client.fldContactID})
+                db.SubmitChanges()
+            End Using
+
+            Dim shown As New List(Of String)
+            Using projects As New ProjectManager(Load_Type.LoadNone)
+                Assert.Equal(client.fldContactID, Assert.Single(projects.GetList(False, staff.fldEmployeeID, AddressOf shown.Add)).ContactID)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
