@@ -90,10 +90,10 @@ Public Class QuestionnaireQuestionManager
 
                        If Not InitialLoad Then
                            RefreshDataContext()
-                           InitialLoad = False
                        Else
-                           ' EmptyManager gives an empty list only while InitialLoad is still set;
-                           ' once it is cleared, every row is loaded.
+                           InitialLoad = False
+                           ' EmptyManager gives an empty list on the first load only; every later
+                           ' load reads every row.
                            Select Case cflags
                                Case QuestionManagerCreationFlags.EmptyManager
                                    Return New List(Of QuestionnaireQuestion)

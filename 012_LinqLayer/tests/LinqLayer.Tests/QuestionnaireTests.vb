@@ -25,4 +25,24 @@ Public Class QuestionnaireTests
         Assert.Equal(5, reread.Deserialized.ID)
     End Sub
 
+    <Fact>
+    Public Sub AnEmptyQuestionManagerLoadsTheQuestionsOnRefresh()
+        StandIn.Use()
+        Try
+            Dim row As New PortalQuestionnaireQuestion With {.Xml = <QuestionObject><Display>Reloaded</Display></QuestionObject>}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.PortalQuestionnaireQuestions.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Using questions As New QuestionnaireQuestionManager(QuestionManagerCreationFlags.EmptyManager)
+                Assert.Empty(questions)
+                questions.Refresh()
+                Assert.Contains(row.ID, questions.Select(Function(q) q.Identity))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
