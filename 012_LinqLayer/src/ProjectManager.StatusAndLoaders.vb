@@ -116,12 +116,12 @@ Partial Public Class ProjectManager
     End Function
 
     ''' <summary>
-    ''' Returns the ID of the first description whose text equals Entity. If none exists, one is
-    ''' created with tax-project defaults and saved.
+    ''' Returns the ID of the first description whose text is Entity's tax form, a space and Entity.
+    ''' If none exists, one is created with tax-project defaults and saved.
     ''' </summary>
     Public Function GetProjectDescriptionID(ByVal Entity As String) As Integer
         Dim pdec = New ProjectDescriptionManager(True)
-        pdec.RemoveAll(Function(a) a.Description <> Entity)
+        pdec.RemoveAll(Function(a) a.Description <> Utility.GetLacerteTaxForm(Entity) & " " & Entity)
         If pdec.Count = 0 Then
             Dim newpd As ProjectDescription = pdec.AddNew()
             newpd.UseFYE = True

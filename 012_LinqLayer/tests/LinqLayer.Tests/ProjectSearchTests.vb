@@ -81,4 +81,16 @@ Public Class ProjectSearchTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnEntitysProjectDescriptionIsCreatedOnce()
+        StandIn.Use()
+        Try
+            Using projects As New ProjectManager(Load_Type.LoadNone)
+                Assert.Equal(projects.GetProjectDescriptionID("Partnership"), projects.GetProjectDescriptionID("Partnership"))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
