@@ -12,6 +12,7 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Threading;
 using System.Threading.Tasks;
@@ -20,7 +21,7 @@ namespace AlneBex.Client.Transport
 {
     public class TransportListener : ITransportListener, ITransportQueue
     {
-        private readonly BinaryFormatter formatter = new BinaryFormatter();
+        private readonly BinaryFormatter formatter = new BinaryFormatter { Binder = new TransportMessageBinder() };
         private readonly Func<ICancellationTokenSource> cancellationTokenSourceFactory;
         private readonly Stopwatch initializeTime = new Stopwatch();
         private readonly ILog logger;
@@ -369,7 +370,14 @@ namespace AlneBex.Client.Transport
         {
             using (var stream = new MemoryStream(packet.Bytes.Skip(8).ToArray()))
             {
-                var transportMessage = formatter.Deserialize(stream) as TransportMessage;
+                var transportMessage = default(TransportMessage);
+                try
+                {
+                    transportMessage = formatter.Deserialize(stream) as TransportMessage;
+                }
+                catch (SerializationException)
+                {
+                }
 
                 if (transportMessage == null || conn.Acknowledged == false &&
                     transportMessage.MessageLabel != "Transport.Ack")
@@ -530,6 +538,27 @@ namespace AlneBex.Client.Transport
                         });
                     });
             }
+        }
+
+        /// <summary>
+        /// Admits only the types the transport's messages are made of: those of AlneBex.ServiceModel,
+        /// strings and simple values, and the generic lists and dictionaries of them.
+        /// </summary>
+        private class TransportMessageBinder : SerializationBinder
+        {
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                var type = Type.GetType(typeName + ", " + assemblyName);
+                if (type == null || !IsTransportType(type))
+                    throw new SerializationException("Not a transport message type: " + typeName);
+                return type;
+            }
+
+            private static bool IsTransportType(Type type) =>
+                (type.Assembly == typeof(TransportMessage).Assembly || type.IsPrimitive || type == typeof(string) ||
+                 type == typeof(Guid) || type == typeof(DateTime) || type == typeof(decimal) ||
+                 type.IsGenericType && type.Namespace == "System.Collections.Generic" && type.Assembly == typeof(object).Assembly) &&
+                type.GetGenericArguments().All(IsTransportType);
         }
     }
 }

@@ -82,6 +82,29 @@ namespace AlneBex.Client.Tests
             }
         }
 
+        [Fact]
+        public void AClientSendingATypeOutsideTheTransportMessagesIsDisconnected()
+        {
+            using (var kernel = cloud.CreateKernel())
+            {
+                var listener = kernel.Get<ITransportListener>();
+                listener.Initialize(cloud.Resources(kernel));
+                listener.Listen();
+                try
+                {
+                    using (var client = Client.Connect(cloud, TransportClientType.OutlookTime))
+                    {
+                        client.Send(new TransportMessage<Version> { Message = new Version(1, 0), MessageLabel = "PING", To = TransportClientType.Service });
+                        Assert.Throws<EndOfStreamException>(() => client.Receive<object>("PONG"));
+                    }
+                }
+                finally
+                {
+                    listener.Stop();
+                }
+            }
+        }
+
         /// <summary>Answers "Test.Echo" to whoever asked, through the listener's queue.</summary>
         private class EchoHandler : ITransportMessageHandler
         {
