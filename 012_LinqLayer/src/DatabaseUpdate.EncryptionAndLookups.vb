@@ -67,6 +67,9 @@ Partial Public Class DatabaseUpdate
                                 contact.ContactSpouseIncome = Utility.nz(Utility.DLookup("fldContactSpouseIncome", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactSpouseTaxBracket = Utility.nz(Utility.DLookup("fldContactSpouseTaxBracket", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactTaxBracket = Utility.nz(Utility.DLookup("fldContactTaxBracket", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
+                                ' The encrypted data is saved before each group's plain columns are
+                                ' cleared, so a failure part way loses no cleared value.
+                                ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields from the database
                                 Utility.RunSQL("UPDATE tblContacts SET fldContactIncome = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldContactJointIncome = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
@@ -88,6 +91,7 @@ Partial Public Class DatabaseUpdate
                                 contact.ContactWorkStateID = Utility.nz(Utility.DLookup("fldContactWorkStateID", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactWorkSuite = Utility.nz(Utility.DLookup("fldContactWorkSuite", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
                                 contact.ContactWorkZipCode = Utility.nz(Utility.DLookup("fldContactWorkZipCode", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
+                                ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields
                                 Utility.RunSQL("UPDATE tblContacts SET fldContactEmployer = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldContactExperience = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
@@ -107,6 +111,7 @@ Partial Public Class DatabaseUpdate
                                 contact.ContactBankPhone = Utility.nz(Utility.DLookup("fldContactBankPhone", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
                                 contact.ContactBankStateID = Utility.nz(Utility.DLookup("fldContactBankStateID", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactBankZipCode = Utility.nz(Utility.DLookup("fldContactBankZipCode", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
+                                ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields
                                 Utility.RunSQL("UPDATE tblContacts SET fldContactBankAddress = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldContactBankBranch = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
@@ -126,6 +131,7 @@ Partial Public Class DatabaseUpdate
                                 contact.DriverLicenseExpDate = Utility.DLookup("fldDriverLicenseExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 contact.DriverLicenseIssueDate = Utility.DLookup("fldDriverLicenseIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 contact.DriverLicenseIssuingEntity = Utility.nz(Utility.DLookup("fldDriverLicenseIssuingEntity", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
+                                ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields
                                 Utility.RunSQL("UPDATE tblContacts SET fldDriverLicense = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldDriverLicenseExpDate = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
@@ -136,6 +142,7 @@ Partial Public Class DatabaseUpdate
                                 contact.GreenCardExpDate = Utility.DLookup("fldGreenCardExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 contact.GreenCardIssueDate = Utility.DLookup("fldGreenCardIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 contact.GreenCardIssuingEntity = Utility.nz(Utility.DLookup("fldGreenCardIssuingEntity", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
+                                ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields
                                 Utility.RunSQL("UPDATE tblContacts SET fldGreenCard = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldGreenCardExpDate = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
@@ -146,16 +153,14 @@ Partial Public Class DatabaseUpdate
                                 contact.PassportExpDate = Utility.DLookup("fldPassportExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 contact.PassportIssueDate = Utility.DLookup("fldPassportIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 contact.PassportIssuingEntity = Utility.nz(Utility.DLookup("fldPassportIssuingEntity", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
+                                ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields
                                 Utility.RunSQL("UPDATE tblContacts SET fldPassport = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldPassportExpDate = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldPassportIssueDate = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
                                 Utility.RunSQL("UPDATE tblContacts SET fldPassportIssuingEntity = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
 
-                                ' The contact's encrypted data is saved once, after every group
-                                ' above has been assigned. Dependants are saved separately, each
-                                ' with its own FamilyInfoID.
-                                ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
+                                ' Dependants are saved separately, each with its own FamilyInfoID.
 
                                 ' Dependants
                                 For Each dependant In contact.Dependants

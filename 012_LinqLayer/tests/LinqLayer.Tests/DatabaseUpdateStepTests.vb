@@ -61,4 +61,32 @@ Public Class DatabaseUpdateStepTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub EncryptSensitiveFieldsKeepsTheIncomeOfAContactWithoutLicenceDates()
+        Assert.Equal(5000.0, EncryptedContact("Growth", Function(c) c.ContactIncome))
+    End Sub
+
+    ''' <summary>
+    ''' Reads a new contact with an income, a driver's licence and this objective, after the
+    ''' EncryptSensitiveFields step has run.
+    ''' </summary>
+    Private Function EncryptedContact(Of T)(objective As Object, read As Func(Of Contact, T)) As T
+        StandIn.Use()
+        Dim disabled As Boolean = Utility.DisableUI
+        Try
+            Dim name As String = "Sensitive " & StandIn.NewID()
+            Utility.RunSQL("INSERT INTO tblContacts (fldCompanyName, fldCurrent, fldContactIncome, fldContactObjective, fldDriverLicense) VALUES (@p0, 1, 5000, @p1, 'D123')", New SqlParameter("@p0", name), New SqlParameter("@p1", objective))
+            Dim id As Integer = CInt(Utility.DLookup("fldContactID", "tblContacts", "fldCompanyName = @p0", New SqlParameter("@p0", name)))
+            Utility.RunSQL("INSERT INTO ContactInformation (ContactID) VALUES (@p0)", New SqlParameter("@p0", id))
+            Utility.DisableUI = True
+            Using update As New DatabaseUpdate(True, True)
+                update.RunCustomQueries("{EncryptSensitiveFields}")
+            End Using
+            Return read(New ContactManager(id, ContactManager.ID_Type.ContactID, -1).First)
+        Finally
+            Utility.DisableUI = disabled
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Function
+
 End Class
