@@ -61,9 +61,7 @@ Partial Public Class DatabaseUpdate
                                 contact.ContactLifeInsurance = Utility.nz(Utility.DLookup("fldContactLifeInsurance", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactLiquidAssets = Utility.nz(Utility.DLookup("fldContactLiquidAssets", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactNetWorth = Utility.nz(Utility.DLookup("fldContactNetWorth", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
-                                ' ContactObjective is assigned the lookup result without nz,
-                                ' unlike the other financial fields.
-                                contact.ContactObjective = Utility.DLookup("fldContactObjective", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
+                                contact.ContactObjective = Utility.nz(Utility.DLookup("fldContactObjective", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
                                 contact.ContactSpouseIncome = Utility.nz(Utility.DLookup("fldContactSpouseIncome", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactSpouseTaxBracket = Utility.nz(Utility.DLookup("fldContactSpouseTaxBracket", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
                                 contact.ContactTaxBracket = Utility.nz(Utility.DLookup("fldContactTaxBracket", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), 0)
@@ -125,11 +123,8 @@ Partial Public Class DatabaseUpdate
 
                                 ' Identification Info
                                 contact.DriverLicense = Utility.nz(Utility.DLookup("fldDriverLicense", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
-                                ' The expiry and issue dates are assigned the raw lookup result
-                                ' without nz. The same applies to the green card and passport
-                                ' dates below.
-                                contact.DriverLicenseExpDate = Utility.DLookup("fldDriverLicenseExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
-                                contact.DriverLicenseIssueDate = Utility.DLookup("fldDriverLicenseIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
+                                contact.DriverLicenseExpDate = Utility.nz(Utility.DLookup("fldDriverLicenseExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), Nothing)
+                                contact.DriverLicenseIssueDate = Utility.nz(Utility.DLookup("fldDriverLicenseIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), Nothing)
                                 contact.DriverLicenseIssuingEntity = Utility.nz(Utility.DLookup("fldDriverLicenseIssuingEntity", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
                                 ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields
@@ -139,8 +134,8 @@ Partial Public Class DatabaseUpdate
                                 Utility.RunSQL("UPDATE tblContacts SET fldDriverLicenseIssuingEntity = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
 
                                 contact.GreenCard = Utility.nz(Utility.DLookup("fldGreenCard", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
-                                contact.GreenCardExpDate = Utility.DLookup("fldGreenCardExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
-                                contact.GreenCardIssueDate = Utility.DLookup("fldGreenCardIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
+                                contact.GreenCardExpDate = Utility.nz(Utility.DLookup("fldGreenCardExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), Nothing)
+                                contact.GreenCardIssueDate = Utility.nz(Utility.DLookup("fldGreenCardIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), Nothing)
                                 contact.GreenCardIssuingEntity = Utility.nz(Utility.DLookup("fldGreenCardIssuingEntity", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
                                 ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields
@@ -150,8 +145,8 @@ Partial Public Class DatabaseUpdate
                                 Utility.RunSQL("UPDATE tblContacts SET fldGreenCardIssuingEntity = null WHERE fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
 
                                 contact.Passport = Utility.nz(Utility.DLookup("fldPassport", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
-                                contact.PassportExpDate = Utility.DLookup("fldPassportExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
-                                contact.PassportIssueDate = Utility.DLookup("fldPassportIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity))
+                                contact.PassportExpDate = Utility.nz(Utility.DLookup("fldPassportExpDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), Nothing)
+                                contact.PassportIssueDate = Utility.nz(Utility.DLookup("fldPassportIssueDate", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), Nothing)
                                 contact.PassportIssuingEntity = Utility.nz(Utility.DLookup("fldPassportIssuingEntity", "tblContacts", "fldContactID = @p0", New SqlParameter("@p0", contact.Identity)), String.Empty)
                                 ContactManager.SaveEncryptedData(contact.ContactID, contact.SensitiveData)
                                 ' clear fields

@@ -66,6 +66,11 @@ Public Class DatabaseUpdateStepTests
         Assert.Equal(5000.0, EncryptedContact("Growth", Function(c) c.ContactIncome))
     End Sub
 
+    <Fact>
+    Public Sub EncryptSensitiveFieldsMovesTheLicenceOfAContactWithoutObjectiveOrLicenceDates()
+        Assert.Equal("D123", EncryptedContact(DBNull.Value, Function(c) c.DriverLicense))
+    End Sub
+
     ''' <summary>
     ''' Reads a new contact with an income, a driver's licence and this objective, after the
     ''' EncryptSensitiveFields step has run.
