@@ -70,9 +70,9 @@ Public Class DateTimeDuration
             Return DateTime.Millisecond
         End Get
     End Property
-    Public ReadOnly Property Ticks() As Integer
+    Public ReadOnly Property Ticks() As Long
         Get
-            Return CInt(DateTime.Ticks)
+            Return DateTime.Ticks
         End Get
     End Property
     Public Shared ReadOnly Property Now() As DateTime

@@ -62,4 +62,9 @@ Public Class ScheduleTests
         Assert.Equal(requested.Value.StartDate, requested.Value.EndDate)
     End Sub
 
+    <Fact>
+    Public Sub ADurationGivesTheTicksOfItsStart()
+        Assert.Equal(#3/5/2024 9:00 AM#.Ticks, New DateTimeDuration(#3/5/2024 9:00 AM#, TimeSpan.FromHours(1)).Ticks)
+    End Sub
+
 End Class
