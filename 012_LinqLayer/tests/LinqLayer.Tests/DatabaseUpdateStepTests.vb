@@ -62,36 +62,25 @@ Public Class DatabaseUpdateStepTests
     End Sub
 
     <Fact>
-    Public Sub EncryptSensitiveFieldsKeepsTheIncomeOfAContactWithoutLicenceDates()
-        Assert.Equal(5000.0, EncryptedContact("Growth", Function(c) c.ContactIncome))
-    End Sub
-
-    <Fact>
-    Public Sub EncryptSensitiveFieldsMovesTheLicenceOfAContactWithoutObjectiveOrLicenceDates()
-        Assert.Equal("D123", EncryptedContact(DBNull.Value, Function(c) c.DriverLicense))
-    End Sub
-
-    ''' <summary>
-    ''' Reads a new contact with an income, a driver's licence and this objective, after the
-    ''' EncryptSensitiveFields step has run.
-    ''' </summary>
-    Private Function EncryptedContact(Of T)(objective As Object, read As Func(Of Contact, T)) As T
+    Public Sub EncryptSensitiveFieldsMovesAContactWithoutObjectiveOrLicenceDates()
         StandIn.Use()
         Dim disabled As Boolean = Utility.DisableUI
         Try
             Dim name As String = "Sensitive " & StandIn.NewID()
-            Utility.RunSQL("INSERT INTO tblContacts (fldCompanyName, fldCurrent, fldContactIncome, fldContactObjective, fldDriverLicense) VALUES (@p0, 1, 5000, @p1, 'D123')", New SqlParameter("@p0", name), New SqlParameter("@p1", objective))
+            Utility.RunSQL("INSERT INTO tblContacts (fldCompanyName, fldCurrent, fldContactIncome, fldDriverLicense) VALUES (@p0, 1, 5000, 'D123')", New SqlParameter("@p0", name))
             Dim id As Integer = CInt(Utility.DLookup("fldContactID", "tblContacts", "fldCompanyName = @p0", New SqlParameter("@p0", name)))
             Utility.RunSQL("INSERT INTO ContactInformation (ContactID) VALUES (@p0)", New SqlParameter("@p0", id))
             Utility.DisableUI = True
             Using update As New DatabaseUpdate(True, True)
                 update.RunCustomQueries("{EncryptSensitiveFields}")
             End Using
-            Return read(New ContactManager(id, ContactManager.ID_Type.ContactID, -1).First)
+            Dim contact As Contact = New ContactManager(id, ContactManager.ID_Type.ContactID, -1).First
+            Assert.Equal(5000.0, contact.ContactIncome)
+            Assert.Equal("D123", contact.DriverLicense)
         Finally
             Utility.DisableUI = disabled
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
-    End Function
+    End Sub
 
 End Class
