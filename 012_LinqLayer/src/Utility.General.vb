@@ -229,9 +229,10 @@ Err_ValidateTime:
     Public Function ne(ByVal value As Object, ByVal retval As String) As String
 
         If String.IsNullOrEmpty(nz(value, retval)) Then
+            Return retval
         End If
 
-        Return retval
+        Return nz(value, retval)
 
     End Function
 

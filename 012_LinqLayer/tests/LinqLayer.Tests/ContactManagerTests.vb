@@ -86,6 +86,11 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub ACustomExportColumnTakesItsLabel()
+        Assert.Equal("Region", Utility.ne("Region", "Custom1"))
+    End Sub
+
+    <Fact>
     Public Sub AContactsTotalsSettingSourceLoadsAsStored()
         StandIn.Use()
         Try
