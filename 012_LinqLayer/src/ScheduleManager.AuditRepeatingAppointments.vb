@@ -45,7 +45,7 @@ Partial Public Class ScheduleManager
 				s.ScheduleMultipleID = muID
 			End With
 		End If
-		Dim dt = ScalarConnection.DTable("SELECT * FROM tblScheduleMultipleStaffs WHERE fldScheduleMultipleID = " & muID)
+		Dim dt = ScalarConnection.DTable("SELECT * FROM tblScheduleMultipleStaff WHERE fldScheduleMultipleID = " & muID)
 		' If the employee is already linked to the group, nothing is inserted, so calling this
 		' twice adds no duplicate staff row.
 		For Each dr As DataRow In dt.Rows

@@ -1413,7 +1413,7 @@ Partial Public Class ScheduleManager
 
         End If
 
-        Dim exists = ScalarConnection.DTable("SELECT * FROM tblScheduleMultipleStaffs WHERE fldScheduleMultipleID = " & multiID)
+        Dim exists = ScalarConnection.DTable("SELECT * FROM tblScheduleMultipleStaff WHERE fldScheduleMultipleID = " & multiID)
         ' If the employee already has a staff row for this group, nothing is added.
         For Each row As DataRow In exists.Rows
             If row("fldStaffID") = empID Then Exit Sub
