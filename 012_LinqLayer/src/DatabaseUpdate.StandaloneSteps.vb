@@ -12,8 +12,8 @@ Partial Public Class DatabaseUpdate
 #Region "Methods run separately from the database update process"
    <CustomFunctionAttribute(IsCustomFunction:=True, IsVisible:=True)>
    Public Sub UpdateContactGroupsTable()
-      Dim groups As New List(Of String)()
-      Dim links As New List(Of String)()
+      Dim groups As New Dictionary(Of Integer, String)()
+      Dim links As New List(Of Integer())()
 
       ' ISNULL to '' lets a NULL caption compare equal to "" instead of reaching the comparison as
       ' DBNull.
@@ -76,7 +76,7 @@ Partial Public Class DatabaseUpdate
                   If reader(i) = "" Then
                      'this one has no caption so skip it
                   Else
-                     groups.Add(reader(i)) 'add caption to the list of groups to create at the end
+                     groups(i + 1) = reader(i) 'add caption to the list of groups to create at the end, under the flag position of mySql2
                   End If
                Next
             End While
@@ -96,9 +96,9 @@ Partial Public Class DatabaseUpdate
                For i As Integer = 1 To 16 'only loop through 16 of the 17 fields, ignore first one which is the ID
                   'next see if any have the appropriate field labeled True
                   If reader(i).ToString.ToLower = "true" Then
-                     ' Each link is "column position, contact ID". For example, "3, 42" means
+                     ' Each link is {column position, contact ID}. For example, {3, 42} means
                      ' contact 42 has its third flag, fldSalesTaxReturnLabel, set.
-                     links.Add(i & ", " & reader(0)) 'add to the list of what to link to each contact including the contact ID (reader(0))
+                     links.Add({i, CInt(reader(0))}) 'add to the list of what to link to each contact including the contact ID (reader(0))
                   End If
                Next
             End While
@@ -110,16 +110,18 @@ Partial Public Class DatabaseUpdate
       End Using
 
 
-      'CREATE THE GROUPS WE DREW FROM OUR FIELDS ABOVE
-      For Each group As String In groups
+      'CREATE THE GROUPS WE DREW FROM OUR FIELDS ABOVE, keeping each new group's ID under its flag position
+      Dim groupIDs As New Dictionary(Of Integer, Integer)()
+      For Each group In groups
          ' Single quotes are doubled so captions containing an apostrophe stay inside the string
          ' literal.
-         Utility.RunSQL("insert into ContactGroups values ('" & group.Replace("'", "''") & "', 'true')")
+         Utility.RunSQL("insert into ContactGroups values ('" & group.Value.Replace("'", "''") & "', 'true')")
+         groupIDs(group.Key) = CInt(Utility.DLookup("MAX(ContactGroupID)", "ContactGroups", "Caption = @p0", New SqlClient.SqlParameter("@p0", group.Value)))
       Next
 
-      'NOW LINK CONTACTS TO THESE GROUPS
-      For Each link As String In links
-         Utility.RunSQL("insert into ContactGroupContact values (" & link & ")")
+      'NOW LINK CONTACTS TO THESE GROUPS; a flag whose caption is blank has no group
+      For Each link In links
+         If groupIDs.ContainsKey(link(0)) Then Utility.RunSQL("insert into ContactGroupContact (ContactGroupID, ContactID) values (@p0, @p1)", New SqlClient.SqlParameter("@p0", groupIDs(link(0))), New SqlClient.SqlParameter("@p1", link(1)))
       Next
 
    End Sub
