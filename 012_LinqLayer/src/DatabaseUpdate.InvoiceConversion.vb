@@ -47,8 +47,9 @@ Partial Public Class DatabaseUpdate
             i = i + 1
             ReportProgress("Updating Project Budgets...", Count, i)
             ' The test uses the sum of the three values. A row with 8 hours and zero cost and
-            ' retail is copied, but a row where all three are zero is skipped.
-            If pas.StaffBudgetHours + pas.StaffBudgetDollars + pas.EstimateRetailDollars > 0 Then
+            ' retail is copied, but a row where all three are zero is skipped. A staff member who
+            ' already has a budget row for the project (an earlier run) is skipped too.
+            If pas.StaffBudgetHours + pas.StaffBudgetDollars + pas.EstimateRetailDollars > 0 AndAlso Utility.DCount("ProjectBudgetID", "ProjectBudget", "ProjectID = @p0 AND EmployeeID = @p1", New SqlParameter("@p0", pas.ProjectID), New SqlParameter("@p1", pas.EmployeeID)) = 0 Then
                 Dim bi As BudgetInfo
                 Utility.DebugPrint("Updating Budget for ProjectID " & pas.ProjectID)
                 bi = bim.AddNew()

@@ -83,4 +83,23 @@ Public Class DatabaseUpdateStepTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub UpdateProjectBudgetsRunTwiceCopiesAStaffBudgetOnce()
+        StandIn.Use()
+        Try
+            Dim projectID As Integer = StandIn.NewID()
+            Utility.RunSQL("INSERT INTO tblProjectAssignStaff (fldProjectID, fldEmployeeID, fldStaffBudgetHours) VALUES (@p0, 1, 8)", New SqlParameter("@p0", projectID))
+
+            For run As Integer = 1 To 2
+                Using update As New DatabaseUpdate(True, True)
+                    update.RunCustomQueries("{UpdateProjectBudgets}")
+                End Using
+            Next
+
+            Assert.Equal(1, Utility.DCount("*", "ProjectBudget", "ProjectID = @p0", New SqlParameter("@p0", projectID)))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
