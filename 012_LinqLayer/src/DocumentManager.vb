@@ -142,7 +142,9 @@ Partial Public Class DocumentManager
     ''' </summary>
     ''' <param name="filter">The Linq query to search the tblDocument table with.</param>
     Public Sub Load(ByVal filter As Func(Of tblDocument, Boolean))
-        client = Function() (From d In db.tblDocuments
+        ' The filter is a Func and not an Expression, so it cannot be turned into SQL: the rows
+        ' are read and filtered in memory.
+        client = Function() (From d In db.tblDocuments.AsEnumerable()
                              Where Not d.fldIsDeleted AndAlso
                              filter.Invoke(d)
                              Take MAX_DOC_COUNT

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' A document added for a file already on disk.
+''' A document added for a file already on disk, and documents loaded through a filter.
 ''' </summary>
 Public Class DocumentManagerTests
 
@@ -16,6 +16,23 @@ Public Class DocumentManagerTests
             Assert.Equal({file.Name, ".pdf", file.FullName}, {doc.FileName, doc.FileExtension, doc.PhysicalLocation})
         Finally
             file.Delete()
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFilterLoadsTheDocumentsItMatches()
+        StandIn.Use()
+        Try
+            Dim name As String = "Filtered " & StandIn.NewID() & ".pdf"
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblDocuments.InsertOnSubmit(New tblDocument With {.fldDocumentFileName = name})
+                db.SubmitChanges()
+            End Using
+            Using docs As New DocumentManager(Function(d) d.fldDocumentFileName = name)
+                Assert.Equal(name, Assert.Single(docs).FileName)
+            End Using
+        Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
     End Sub
