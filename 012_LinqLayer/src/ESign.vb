@@ -288,8 +288,8 @@ Public Class ESignTemplateInfoManager
                 SubmitChanges(db)
             Catch ex As Exception
                 ' A failed insert is rethrown. For an existing record, the stored row is
-                ' reread and only Name, DocumentPath and Template are copied onto it. They
-                ' reach the database at the next SubmitChanges.
+                ' reread, the values are copied onto it and submitted again; a second failure
+                ' goes to the caller.
                 If isNew Then
                     Throw ex
                 End If
@@ -298,6 +298,11 @@ Public Class ESignTemplateInfoManager
                 rec.Name = itm.Name
                 rec.DocumentPath = itm.DocumentPath
                 rec.Template = itm.Template
+                rec.DocumentName = itm.DocumentName
+                rec.RequirePIN = itm.RequirePIN
+                rec.FailAfter3Attempts = itm.FailAfter3Attempts
+                rec.SpouseRequired = itm.SpouseRequired
+                SubmitChanges(db)
             End Try
         End If
     End Sub

@@ -6,7 +6,7 @@ Imports Xunit
 ''' through ScalarConnection, a new row's identity handed back to the manager that saved it,
 ''' appointments saved together in one transaction, a value cleared on a loaded row written back, an
 ''' edit of a row deleted meanwhile refused, a table read filtered by a value, and a SQL error handed back
-''' as SqlException.
+''' as SqlException, also from a manager's save of an existing row.
 ''' </summary>
 Public Class DataAccessTests
 
@@ -132,6 +132,23 @@ Public Class DataAccessTests
             ' company 0 is installed with the database
             Assert.False(ScalarConnection.TryRunSql("INSERT INTO tblMyCompanyInfo (fldCompanyID) VALUES (@p0)", sqlError, New SqlParameter("@p0", 0)))
             Assert.Equal(2627, Assert.IsType(Of SqlException)(sqlError).Number)
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ARefusedEditOfASavedESignTemplateIsNotTakenAsSaved()
+        StandIn.Use()
+        Try
+            Using templates As New ESignTemplateInfoManager()
+                Dim template As ESignTemplateInfo = templates.AddNew()
+                template.Name = "Engagement letter"
+                templates.Save(template)
+                ' the name column holds 128 characters: SQL Server refuses the edit
+                template.Name = New String("x"c, 200)
+                Assert.Throws(Of SqlException)(Sub() templates.Save(template))
+            End Using
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
