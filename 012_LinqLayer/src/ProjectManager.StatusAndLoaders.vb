@@ -360,6 +360,8 @@ Partial Public Class ProjectManager
                     If x.Completed And y.Completed Then
                         If x.DueDate.HasValue And y.DueDate.HasValue Then
                             Return x.DueDate.Value.CompareTo(y.DueDate.Value)
+                        ElseIf Not x.DueDate.HasValue And Not y.DueDate.HasValue Then
+                            Return 0
                         ElseIf x.DueDate.HasValue Then
                             Return -1
                         Else
@@ -372,6 +374,8 @@ Partial Public Class ProjectManager
                     Else
                         If x.DueDate.HasValue And y.DueDate.HasValue Then
                             Return x.DueDate.Value.CompareTo(y.DueDate.Value)
+                        ElseIf Not x.DueDate.HasValue And Not y.DueDate.HasValue Then
+                            Return 0
                         ElseIf x.DueDate.HasValue Then
                             Return -1
                         Else

@@ -2,7 +2,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Finding projects: by description (whole or in part) and contact, and the projects a contact's portal
-''' shows (their own and those their appointments name). Both go through stored procedures.
+''' shows (their own and those their appointments name). Both go through stored procedures. Then the
+''' orders the project lists sort in.
 ''' </summary>
 Public Class ProjectSearchTests
 
@@ -91,6 +92,14 @@ Public Class ProjectSearchTests
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ProjectsWithoutADueDateKeepTheirOrderWithinTheirGroup()
+        For Each done In {False, True}
+            Dim pair = {New Project(New tblProject With {.fldProjectCompleted = done}), New Project(New tblProject With {.fldProjectCompleted = done})}
+            Assert.Equal(pair, pair.OrderBy(Function(p) p, New ProjectManager.SortByCompletedDueDate))
+        Next
     End Sub
 
 End Class
