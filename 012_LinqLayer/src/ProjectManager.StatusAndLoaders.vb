@@ -494,6 +494,8 @@ Partial Public Class ProjectManager
                 Else
                     If x.ReceivedDate.HasValue And y.ReceivedDate.HasValue Then
                         Return x.ReceivedDate.Value.CompareTo(y.ReceivedDate.Value)
+                    ElseIf Not x.ReceivedDate.HasValue And Not y.ReceivedDate.HasValue Then
+                        Return 0
                     ElseIf x.ReceivedDate.HasValue Then
                         Return -1
                     Else
@@ -524,6 +526,8 @@ Partial Public Class ProjectManager
                     ' one with a date.
                     If x.ReceivedDate.HasValue And y.ReceivedDate.HasValue Then
                         Return x.ReceivedDate.Value.CompareTo(y.ReceivedDate.Value) * -1
+                    ElseIf Not x.ReceivedDate.HasValue And Not y.ReceivedDate.HasValue Then
+                        Return 0
                     ElseIf x.ReceivedDate.HasValue Then
                         Return 1
                     Else

@@ -102,4 +102,11 @@ Public Class ProjectSearchTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ProjectsWithoutAReceivedDateKeepTheirOrder()
+        Dim undated = Enumerable.Range(1, 17).Select(Function(id) New Project(New tblProject With {.fldProjectID = id})).ToList
+        Assert.Equal(undated, undated.OrderBy(Function(p) p, New ProjectManager.SortByProjectReceivedAsc))
+        Assert.Equal(undated, undated.OrderBy(Function(p) p, New ProjectManager.SortByProjectReceivedDesc))
+    End Sub
+
 End Class
