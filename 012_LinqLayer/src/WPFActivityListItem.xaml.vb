@@ -239,7 +239,7 @@ Implements IDisposable
     Private _DueDate As DateTime
     Private _EventID As Integer
     Private _ContactID As Integer
-    Private _Hours As Integer
+    Private _Hours As Double
     Private _EventType As Integer
     Private _Priority As Integer
     Private _EmployeeID As Integer
@@ -315,7 +315,7 @@ Implements IDisposable
         End Get
     End Property
 
-    ReadOnly Property Hours() As Integer
+    ReadOnly Property Hours() As Double
         Get
             Return _Hours
         End Get
@@ -417,8 +417,6 @@ Implements IDisposable
 
         End If
 
-        ' _Hours is an Integer, so the Double is rounded when stored. For example, 2.5 is kept as
-        ' 2 while the box shows 2.5, and the next call sees 2 <> 2.5 and runs this block again.
         If firstTime OrElse _Hours <> mhours Then
             _Hours = mhours
             lHours.Text = mhours
