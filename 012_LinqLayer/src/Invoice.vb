@@ -385,11 +385,15 @@ Partial Public Class Invoice
 	Private _lateCharges As InvoiceLateChargeManager
 	Public Property LateCharges As InvoiceLateChargeManager
 		Get
-			' An unsaved invoice gets a new manager on every read; it is never cached, so
-			' nothing done to it is kept on this invoice.
-			If InvoiceID = 0 Then Return New InvoiceLateChargeManager(ContactID, ContactCompanyID)
+			' An unsaved invoice keeps one manager for its contact, so what is done to it holds
+			' until the invoice is saved. Its charges are not stored, and the first read after
+			' the save loads the saved invoice's own.
+			If InvoiceID = 0 Then
+				If _lateCharges Is Nothing OrElse _lateCharges.ContactID <> ContactID Then _lateCharges = New InvoiceLateChargeManager(ContactID, ContactCompanyID)
+				Return _lateCharges
+			End If
 
-			If _lateCharges Is Nothing Then
+			If _lateCharges Is Nothing OrElse _lateCharges.InvoiceID <> InvoiceID Then
 				_lateCharges = New InvoiceLateChargeManager(Me)
 
 				' Flat-fee charges are scaled to the stored finance charge so the total

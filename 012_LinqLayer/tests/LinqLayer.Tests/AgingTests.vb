@@ -87,4 +87,26 @@ Public Class AgingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnUnsavedInvoicesLateChargesFollowItsFinanceCharge()
+        StandIn.Use()
+        Try
+            Dim client As New tblContact With {.fldCompanyName = "Late payer", .fldCompanyID = 0, .fldLateChargeTypeSource = 2, .fldLateChargeType = 1, .fldLateChargeInterestRate = 0.18}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(client)
+                db.SubmitChanges()
+                db.tblInvoices.InsertOnSubmit(New tblInvoice With {.fldInvoiceContactID = client.fldContactID, .fldInvoiceDate = Date.Today.AddDays(-90),
+                    .fldInvoiceAmount = 500, .fldInvoiceDiscount = 0, .fldFinanceChargeAmount = 0, .fldInvoiceStatusID = InvoiceManager.InvoiceStatus.Final})
+                db.SubmitChanges()
+            End Using
+
+            Dim invoice As New Invoice(client.fldContactID)
+            invoice.CalculateLateFee()
+            invoice.FinanceChargeAmount = 40
+            Assert.Equal(40.0, invoice.LateCharges.TotalLateFees)
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
