@@ -234,17 +234,17 @@ namespace cytelor.Server
                         processInfo.UseShellExecute = false;
 
                         var childProcess = new CustomizedChildProcess();
-                        ProcessManager.StartChildProcess(processInfo, childProcess);
-                        LogStuff("info", $"Process created for {config.Display} with ID: {childProcess.Process.Id}");
                         lock (stackLock)
                         {
+                            // The child's events wait on stackLock until its entry and status are set.
+                            ProcessManager.StartChildProcess(processInfo, childProcess);
+                            LogStuff("info", $"Process created for {config.Display} with ID: {childProcess.Process.Id}");
                             // Add throws if the name is already present; that exception is caught
                             // below and the company marked Faulted.
                             ServiceStack.Add(config.Display, new ChildProcessConfigGroup() { ChildProcess = childProcess, Config = config });
 
+                            UpdateServiceStatus(config.Display, ConfigStatus.StartingProcess);
                         }
-
-                        UpdateServiceStatus(config.Display, ConfigStatus.StartingProcess);
 
                     }
                     catch (Exception exp)

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
@@ -114,6 +115,35 @@ namespace cytelor.Server.Tests
             {
                 client.Abort();
                 host.Abort();
+            }
+        }
+
+        [Fact]
+        public void ChildThatEndsBeforeItsEntryIsAddedIsSeenToEnd()
+        {
+            RegistryHelper.UpdateOrAddConfig(ServerEnvironment.Company("shortlivedco", ServerEnvironment.SqlStandIn));
+            // The child ends while the parent logs its start, before its entry is added.
+            cytelorStartUp.Log endChild = (message, args) =>
+            {
+                if (!message.StartsWith("Process created for shortlivedco with ID: ")) return;
+                using (var child = Process.GetProcessById(int.Parse(message.Substring(message.LastIndexOf(' ') + 1))))
+                {
+                    child.Kill();
+                    child.WaitForExit();
+                }
+                Thread.Sleep(1000);
+            };
+            cytelorStartUp.PostLog += endChild;
+            try
+            {
+                cytelorStartUp.StartSpecificServer("shortlivedco");
+                environment.WaitUntil(() => cytelorStartUp.GetConfigStatus("shortlivedco") == ConfigStatus.Faulted, "Faulted");
+            }
+            finally
+            {
+                cytelorStartUp.PostLog -= endChild;
+                // A status left at StartingProcess would hold the fixture's StopAllServicesAndWait.
+                cytelorStartUp.RemoveConfigStatus("shortlivedco");
             }
         }
 
