@@ -1112,7 +1112,7 @@ namespace PrireRia
             t.Description = desc.LogDF("description", ref xTrans);
             if (appt.WorkCodeID.GetValueOrDefault(0) > 0)
             {
-                object code = ScalarConnection.DLookup("", "", String.Format("", appt.WorkCodeID));
+                object code = ScalarConnection.DLookup("IsNull(fldWorkCodeNumeric,'')", "valtblWorkCodes", "fldWorkCodeID = @p0", new SqlParameter("@p0", appt.WorkCodeID));
                 if (code != null && !String.IsNullOrEmpty((String)code))
                 {
                     t.Code = ((String)code).LogDF("code", ref xTrans);

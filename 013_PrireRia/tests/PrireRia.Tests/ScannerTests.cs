@@ -79,6 +79,28 @@ namespace PrireRia.Tests
             }
         }
 
+        [Fact]
+        public void CompletedAppointmentWithAWorkCodeIsSentWithTheWorkCodesNumber()
+        {
+            int workCodeID = Convert.ToInt32(fixture.Run(
+                "INSERT INTO valTblWorkCodes (fldWorkCodeDesc, fldWorkCodeNumeric) VALUES ('Cleaning', 'WC-7'); SELECT CONVERT(int, SCOPE_IDENTITY())"));
+            int completed = AddAppointment(1, DateTime.Today.AddDays(-2).AddHours(9), true);
+            fixture.Run("UPDATE tblSchedule SET fldWorkCodeID = @code WHERE fldScheduleID = @id", "@code", workCodeID, "@id", completed);
+            var busLoc = new DFBusinessLocation();
+            busLoc.Init();
+            var customer = new DFCustomer();
+            customer.Create("1");
+            string err = "";
+            Assert.True(busLoc.AddCustomer(customer, ref err));
+            var xCust = new XElement("Customer");
+            using (var schedule = new ScheduleManager(DateTime.Now.Date.AddDays(-14), DateTime.Now.Date))
+            {
+                ServiceFixture.Call(typeof(Scanner), "ExtractAppointmentTransaction", new ScanResults(), new SyncSettings(), busLoc, err,
+                    schedule.First(a => a.ScheduleID == completed), xCust);
+            }
+            Assert.Equal("WC-7", (string)xCust.Element("Transaction").Attribute("code"));
+        }
+
         private const System.Reflection.BindingFlags Static = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static;
         private const System.Reflection.BindingFlags Instance = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
 
