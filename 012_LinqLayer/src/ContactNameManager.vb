@@ -594,9 +594,9 @@ Partial Public Class ContactNameManager
                     Dim rv As New List(Of ContactName)
 
                     If Assigned Then
-                        ' @p2 is 1 only for ClientState.Current. Both Hidden and DontCare become
-                        ' 0, and fldCurrent must equal that value exactly.
-                        Using dt = ScalarConnection.DTable(String.Format("SELECT {0} FROM tblContacts WHERE fldCompanyID = @p1 AND (fldContactTypeID <> 2 OR fldOwnerID = @p0) AND ISNULL(fldCurrent,0) = @p2", ContactName.fields) & " ORDER BY fldCompanyName", New SqlClient.SqlParameter("@p0", OTMy.MyNamespace.EmployeeID), New SqlClient.SqlParameter("@p1", CompanyID), New SqlClient.SqlParameter("@p2", If(Current = ClientState.Current, 1, 0)))
+                        ' @p2 is 1 for ClientState.Current and 0 for Hidden, and fldCurrent must
+                        ' equal that value exactly. DontCare applies no fldCurrent filter at all.
+                        Using dt = ScalarConnection.DTable(String.Format("SELECT {0} FROM tblContacts WHERE fldCompanyID = @p1 AND (fldContactTypeID <> 2 OR fldOwnerID = @p0){1}", ContactName.fields, If(Current = ClientState.DontCare, "", " AND ISNULL(fldCurrent,0) = @p2")) & " ORDER BY fldCompanyName", New SqlClient.SqlParameter("@p0", OTMy.MyNamespace.EmployeeID), New SqlClient.SqlParameter("@p1", CompanyID), New SqlClient.SqlParameter("@p2", If(Current = ClientState.Current, 1, 0)))
                             For Each dr As DataRow In dt.Rows
                                 rv.Add(New ContactName(dr))
                             Next
@@ -604,7 +604,7 @@ Partial Public Class ContactNameManager
                     Else
                         ' With Assigned False the filter inverts to contacts of every company
                         ' except CompanyID.
-                        Using dt = ScalarConnection.DTable(String.Format("SELECT {0} FROM tblContacts WHERE fldCompanyID <> @p1 AND (fldContactTypeID <> 2 OR fldOwnerID = @p0) AND ISNULL(fldCurrent,0) = @p2", ContactName.fields) & " ORDER BY fldCompanyName", New SqlClient.SqlParameter("@p0", OTMy.MyNamespace.EmployeeID), New SqlClient.SqlParameter("@p1", CompanyID), New SqlClient.SqlParameter("@p2", If(Current = ClientState.Current, 1, 0)))
+                        Using dt = ScalarConnection.DTable(String.Format("SELECT {0} FROM tblContacts WHERE fldCompanyID <> @p1 AND (fldContactTypeID <> 2 OR fldOwnerID = @p0){1}", ContactName.fields, If(Current = ClientState.DontCare, "", " AND ISNULL(fldCurrent,0) = @p2")) & " ORDER BY fldCompanyName", New SqlClient.SqlParameter("@p0", OTMy.MyNamespace.EmployeeID), New SqlClient.SqlParameter("@p1", CompanyID), New SqlClient.SqlParameter("@p2", If(Current = ClientState.Current, 1, 0)))
                             For Each dr As DataRow In dt.Rows
                                 rv.Add(New ContactName(dr))
                             Next

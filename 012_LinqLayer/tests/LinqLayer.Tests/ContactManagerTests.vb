@@ -30,6 +30,26 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub ACompanysContactNamesInEveryStateLoad()
+        StandIn.Use()
+        Try
+            Dim companyID As Integer = StandIn.NewID()
+            Dim clients = {New tblContact With {.fldCompanyName = "Client", .fldCurrent = True, .fldCompanyID = companyID, .fldContactTypeID = 1},
+                           New tblContact With {.fldCompanyName = "Former client", .fldCurrent = False, .fldCompanyID = companyID, .fldContactTypeID = 1}}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertAllOnSubmit(clients)
+                db.SubmitChanges()
+            End Using
+
+            Using names As New ContactNameManager(ContactNameManager.ClientState.DontCare, companyID, True)
+                Assert.Equal(clients.Select(Function(c) c.fldContactID).OrderBy(Function(id) id), names.Select(Function(n) n.ContactID).OrderBy(Function(id) id))
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AContactsChangeIsSaved()
         StandIn.Use()
         Try
