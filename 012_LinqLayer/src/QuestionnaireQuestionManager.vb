@@ -113,8 +113,8 @@ Public Class QuestionnaireQuestionManager
                        If Not InitialLoad Then
 
                            RefreshDataContext()
-                           InitialLoad = False
                        End If
+                       InitialLoad = False
 
                        ' The IDs are read from Questions on every run, so a new Questions list
                        ' changes the next reload. An empty list loads no rows.

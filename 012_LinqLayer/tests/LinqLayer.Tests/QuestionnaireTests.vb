@@ -45,4 +45,26 @@ Public Class QuestionnaireTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AQuestionListManagerRereadsAQuestionAnotherManagerSaved()
+        StandIn.Use()
+        Try
+            Dim row As New PortalQuestionnaireQuestion With {.Xml = <QuestionObject><Display>Before</Display></QuestionObject>}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.PortalQuestionnaireQuestions.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Using questions As New QuestionnaireQuestionManager(New List(Of QuestionDetails) From {New QuestionDetails With {.ID = row.ID}})
+                Using other As New QuestionnaireQuestionManager(row.ID)
+                    Assert.Single(other).Xml = "<QuestionObject><Display>After</Display></QuestionObject>"
+                    other.Save()
+                End Using
+                Assert.Contains("After", Assert.Single(questions).Xml)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
