@@ -41,8 +41,8 @@ End Class
 ''' <remarks>NOT READY YET</remarks>
 #Region "This is not ready yet"
 ''' <summary>
-''' Keeps two lists: the inherited one, which SetFlag and Dispose use, and fLDInfoList, which the
-''' constructors and SetContact fill; fLDInfo is the current node.
+''' Keeps its entries in fLDInfoList, which the constructors, SetFlag, SetContact and Dispose use;
+''' fLDInfo is the current node.
 ''' </summary>
 Public Class ContactPropertyManager
     Inherits LinkedList(Of ContactProperty)
@@ -121,16 +121,16 @@ Public Class ContactPropertyManager
     ''' </summary>
     Public Function SetFlag(Propname As String) As ContactProperty
         Dim ppname = GetType(Contact).GetProperty(Propname)
-        Dim flld = (From c In Me Where c.PropertyName Is ppname).FirstOrDefault
-        fLDInfo = Find(flld)
+        Dim flld = (From c In fLDInfoList Where c.PropertyName Is ppname).FirstOrDefault
+        fLDInfo = fLDInfoList.Find(flld)
         If fLDInfo Is Nothing Then
             flld = New ContactProperty
             flld.PropertyName = ppname
             flld.Selected = True
             flld.ContactID = contactID
             flld.Contact = ThisContact
-            MyBase.AddLast(flld)
-            fLDInfo = Me.Last
+            fLDInfoList.AddLast(flld)
+            fLDInfo = fLDInfoList.Last
         ElseIf fLDInfo.Value.Selected Then
             fLDInfo.Value.Selected = False
         Else
@@ -148,10 +148,10 @@ Public Class ContactPropertyManager
             If disposing Then
                 Dim lastitem = Me.LastOrDefault
                 ' Each entry disposes its Contact too, and entries made here share ThisContact.
-                For Each itm In Me
+                For Each itm In fLDInfoList
                     itm.Dispose()
                 Next
-                MyBase.Clear()
+                fLDInfoList.Clear()
             End If
         End If
         Me.disposedValue = True

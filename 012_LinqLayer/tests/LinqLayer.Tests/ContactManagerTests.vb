@@ -111,6 +111,22 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub SetFlagTogglesTheEntryOfAPropertyTheContactHolds()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Flagged"}
+            row.ContactInformations.Add(New ContactInformation)
+            Using properties As New ContactPropertyManager(New Contact(row))
+                Dim entry = properties.fLDInfoList.Single(Function(p) p.PropertyName IsNot Nothing AndAlso p.PropertyName.Name = "CompanyName")
+                Assert.Same(entry, properties.SetFlag("CompanyName"))
+                Assert.True(entry.Selected)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AContactsTotalsSettingSourceLoadsAsStored()
         StandIn.Use()
         Try
