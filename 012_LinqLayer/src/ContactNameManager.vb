@@ -689,9 +689,9 @@ Partial Public Class ContactNameManager
             If Me.Contains(itm) Then
                 Me.Remove(itm)
             End If
+            ' Only a removed item is disposed; one that refreshed stays in the list.
+            itm.Dispose()
         End If
-        ' The item is disposed whether it stays in the list or is removed.
-        itm.Dispose()
         RaiseListRefreshed(Me.GetType)
     End Sub
 

@@ -50,6 +50,25 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub ARefreshedContactNameKeepsItsContact()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Refreshed", .fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+            End Using
+
+            Using names As New ContactNameManager(row.fldContactID)
+                names.RefreshItem(row.fldContactID)
+                Assert.Equal("Refreshed", Assert.Single(names).Name)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AContactsChangeIsSaved()
         StandIn.Use()
         Try
