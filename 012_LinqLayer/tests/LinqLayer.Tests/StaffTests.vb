@@ -2,7 +2,8 @@ Imports Xunit
 
 ''' <summary>
 ''' A staff member's budget copied to another (its dates and its cost at the employee's rate) and a
-''' staff availability schedule deleted with the exceptions added to it since it was saved.
+''' staff availability schedule deleted with the exceptions added to it since it was saved, or cleared of
+''' its saved exceptions.
 ''' </summary>
 Public Class StaffTests
 
@@ -60,6 +61,27 @@ Public Class StaffTests
                 schedules.Delete(schedule)
             End Using
             Assert.Equal(0, Utility.DCount("*", "StaffAvailability", "EmployeeID = " & staff))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExceptionsClearedFromASavedScheduleStayGone()
+        StandIn.Use()
+        Try
+            Dim staff As Integer = StandIn.NewID()
+            Using schedules As New StaffAvailabilityManager(staff)
+                Dim schedule As StaffAvailability = schedules.AddNew()
+                schedule.EmployeeID = staff
+                schedule.Exceptions.Add(New StaffAvailabilityException)
+                schedules.Save()
+
+                schedule.Exceptions.Clear()
+            End Using
+            Using schedules As New StaffAvailabilityManager(staff)
+                Assert.Empty(Assert.Single(schedules).Exceptions)
+            End Using
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
