@@ -4986,17 +4986,16 @@ Partial Public Class Employee
 
         If (Not isOTX AndAlso EmployeeTable IsNot Nothing) Then
             If (EmployeeTable.EmployeeInformations Is Nothing OrElse EmployeeTable.EmployeeInformations.Count = 0) Then
-                Using db As New PelriNorDataContext(GetSQLConnectionString(120))
-                    Dim empInfo As New EmployeeInformation With {
-                          .EmployeeID = Me.EmployeeID,
-                          .AltWorkScheduleType = CInt(Employee.AltWorkSchedulTypes.Five_Eight),
-                          .IsAltWorkSchedule = False,
-                          .ScheduleAppointmentConflictChecking = True
-                      }
+                Dim empInfo As New EmployeeInformation With {
+                      .EmployeeID = Me.EmployeeID,
+                      .AltWorkScheduleType = CInt(Employee.AltWorkSchedulTypes.Five_Eight),
+                      .IsAltWorkSchedule = False,
+                      .ScheduleAppointmentConflictChecking = True
+                  }
 
-                    db.EmployeeInformations.InsertOnSubmit(empInfo)
-                    SubmitChanges(db)
-                End Using
+                ' Added to the employee's own rows, so the context that loaded the employee inserts it
+                ' with the employee's next save.
+                EmployeeTable.EmployeeInformations.Add(empInfo)
             End If
         End If
     End Sub

@@ -3,7 +3,8 @@ Imports Xunit
 ''' <summary>
 ''' A staff member's budget copied to another (its dates and its cost at the employee's rate) and a
 ''' staff availability schedule deleted with the exceptions added to it since it was saved, or cleared of
-''' its saved exceptions.
+''' its saved exceptions, and an employee stored without its information row keeping an alternate work
+''' schedule set on it.
 ''' </summary>
 Public Class StaffTests
 
@@ -81,6 +82,29 @@ Public Class StaffTests
             End Using
             Using schedules As New StaffAvailabilityManager(staff)
                 Assert.Empty(Assert.Single(schedules).Exceptions)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnEmployeeWithoutInformationKeepsAnAltWorkScheduleSetOnIt()
+        StandIn.Use()
+        Try
+            Dim staff As New tblEmployee With {.fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblEmployees.InsertOnSubmit(staff)
+                db.SubmitChanges()
+            End Using
+            Using employees As New EmployeeManager(staff.fldEmployeeID)
+                Dim employee As Employee = Assert.Single(employees)
+                employee.IsAltWorkSchedule = True
+                employees.Save(employee)
+            End Using
+
+            Using employees As New EmployeeManager(staff.fldEmployeeID)
+                Assert.True(Assert.Single(employees).IsAltWorkSchedule)
             End Using
         Finally
             Utility.ForceOverrideSQLConnectionString(Nothing)
