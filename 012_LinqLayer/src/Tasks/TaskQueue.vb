@@ -197,10 +197,10 @@ Namespace Tasks
         End Sub
         ''' <summary>
         ''' Cancels and then sets both events, so the worker wakes from whichever wait it is in and
-        ''' exits. Repeat calls do nothing. This does not wait for the thread.
+        ''' exits. Repeat calls and calls after Dispose do nothing. This does not wait for the thread.
         ''' </summary>
         Public Sub Quit()
-            If Not isQuitting Then
+            If Not isQuitting AndAlso Not disposedValue Then
                 isQuitting = True
                 queueCancellationToken.Cancel()
                 whPause.Set()

@@ -29,4 +29,14 @@ Public Class BackgroundQueueTests
         Assert.False(overlapped)
     End Sub
 
+    ' Quit is what Application.ApplicationExit calls on every queue at shutdown. The event itself
+    ' is not raised here: it would quit the shared queue the other tests use.
+    <Fact>
+    Public Sub DisposedQueueQuitsQuietlyAtExit()
+        Dim queue = Tasks.TaskQueue.Instance("BackgroundQueueTests.Disposed")
+        queue.Dispose()
+
+        Assert.Null(Record.Exception(Sub() queue.Quit()))
+    End Sub
+
 End Class
