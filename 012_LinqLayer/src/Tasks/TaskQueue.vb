@@ -480,6 +480,7 @@ Namespace Tasks
             Public Overloads Sub Start(ByVal wh As ManualResetEvent) Implements IQueueable.Start
                 queued.ContinueWith(Sub(ByVal tsk As Task)
                                         wh.Set()
+                                        If tsk.Status = TaskStatus.RanToCompletion Then Me.Result = queued.Result
                                         If tsk.Exception IsNot Nothing Then
                                             RaiseFaulted(tsk.Exception)
                                         Else

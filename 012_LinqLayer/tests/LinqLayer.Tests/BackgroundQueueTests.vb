@@ -29,6 +29,19 @@ Public Class BackgroundQueueTests
         Assert.False(overlapped)
     End Sub
 
+    <Fact>
+    Public Sub CallbackReadsTheResultOfAValueJob()
+        Dim result As Integer = 0
+        Dim called As New ManualResetEventSlim(False)
+        Utility.Queue.Add(Function() 42, Sub(job)
+                                             result = DirectCast(job, Tasks.TaskQueue.Queueable(Of Integer)).Result
+                                             called.Set()
+                                         End Sub)
+
+        Assert.True(called.Wait(5000))
+        Assert.Equal(42, result)
+    End Sub
+
     ' Quit is what Application.ApplicationExit calls on every queue at shutdown. The event itself
     ' is not raised here: it would quit the shared queue the other tests use.
     <Fact>
