@@ -437,9 +437,9 @@ Partial Public Module Utility
     Public Function GetCategoryFromString(ByVal s As String, Optional createIfNeeded As Boolean = False) As Integer
         Dim dbCategory As Integer = nz(DLookup("fldFileTypeID", "valtblFileType", "fldFileTypeDescription = @p0", New SqlParameter("@p0", s)), 0)
 
-        ' When no category matches, a new current category with this description is saved and its
-        ' new ID is returned.
-        If dbCategory = 0 Then
+        ' When no category matches and createIfNeeded is set, a new current category with this
+        ' description is saved and its new ID is returned; otherwise 0 is returned.
+        If dbCategory = 0 AndAlso createIfNeeded Then
             Using dcm As New DocCategoryManager(0)
                 Dim d = dcm.AddNew
                 d.Current = True

@@ -37,4 +37,16 @@ Public Class DocumentManagerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnUnknownCategoryIsOnlyLookedUpByDefault()
+        StandIn.Use()
+        Try
+            Dim name As String = "Category " & StandIn.NewID()
+            Assert.Equal(0, Utility.GetCategoryFromString(name))
+            Assert.Equal(0, Utility.DCount("*", "valtblFileType", "fldFileTypeDescription = @p0", New SqlClient.SqlParameter("@p0", name)))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
 End Class
