@@ -97,6 +97,8 @@ Partial Public Class FormLetterTemplate
             End If
             LetterheadStream = New MemoryStream
             value.Save(LetterheadStream, System.Drawing.Imaging.ImageFormat.Png)
+            ' The PNG is stored where the getter reads it: the letterhead of ContactID's company.
+            Utility.RunSQL("UPDATE tblMyCompanyInfo SET fldLetterheadGraphic = @p0 WHERE fldCompanyID = @p1", New System.Data.SqlClient.SqlParameter("@p0", DirectCast(LetterheadStream, MemoryStream).ToArray()), New System.Data.SqlClient.SqlParameter("@p1", Utility.GetContactCompanyID(ContactID)))
         End Set
     End Property
 

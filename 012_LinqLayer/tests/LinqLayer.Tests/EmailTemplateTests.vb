@@ -45,4 +45,27 @@ Public Class EmailTemplateTests
             Utility.ForceOverrideSQLConnectionString(Nothing)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AnAssignedLetterheadIsStoredForTheContactsOffice()
+        StandIn.Use()
+        Try
+            Dim companyID As Integer = StandIn.NewID()
+            Dim client As New tblContact With {.fldCompanyName = "Letter client", .fldCompanyID = companyID}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblMyCompanyInfos.InsertOnSubmit(New tblMyCompanyInfo With {.fldCompanyID = companyID})
+                db.tblContacts.InsertOnSubmit(client)
+                db.SubmitChanges()
+            End Using
+            Dim letter As New FormLetterTemplate With {.ContactID = client.fldContactID}
+
+            letter.LetterheadGraphic = New Drawing.Bitmap(3, 2)
+
+            Dim stored As Drawing.Image = letter.LetterheadGraphic
+            Assert.NotNull(stored)
+            Assert.Equal(New Drawing.Size(3, 2), stored.Size)
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
 End Class
