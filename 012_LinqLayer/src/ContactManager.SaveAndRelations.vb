@@ -102,7 +102,7 @@ Partial Public Class ContactManager
       Next
     End If
 
-    ' A failed submit is logged rather than thrown, so the rest of Save still runs.
+    ' A failed submit is logged and passed on to the caller, so the rest of Save does not run.
     Try
       If c.IsOTApiRequest Then
         ' API-supplied dates are reapplied before each submit in this method. A value equal to
@@ -134,6 +134,7 @@ Partial Public Class ContactManager
 
     Catch ex As Exception
       Utility.HandleExceptionXML(ex)
+      Throw
     End Try
 
     Dim m As ContactInformation

@@ -94,6 +94,30 @@ Public Class ContactManagerTests
     End Sub
 
     <Fact>
+    Public Sub ARefusedChangeOfAContactIsNotTakenAsSaved()
+        StandIn.Use()
+        Try
+            Dim row As New tblContact With {.fldCompanyName = "Refused change", .fldCurrent = True}
+            Using db As New PelriNorDataContext(StandIn.ConnectionString)
+                db.tblContacts.InsertOnSubmit(row)
+                db.SubmitChanges()
+                db.ContactInformations.InsertOnSubmit(New ContactInformation With {.ContactID = row.fldContactID})
+                db.SubmitChanges()
+            End Using
+
+            Using contacts As New ContactManager(row.fldContactID, ContactManager.ID_Type.ContactID, -1)
+                Dim c As Contact = Assert.Single(contacts)
+                ' the custom column holds 50 characters: SQL Server refuses the change
+                c.Custom1 = New String("x"c, 60)
+                Assert.Throws(Of SqlClient.SqlException)(Sub() contacts.Save(c))
+                Assert.True(c.HasChanged)
+            End Using
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnAddedAlternateNameIsSavedOnceBesideTheContact()
         StandIn.Use()
         Try
