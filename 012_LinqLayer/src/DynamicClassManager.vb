@@ -196,6 +196,18 @@ Public Class DynamicClassManager
                 _params &= param.ParameterName
             Next
             sql = String.Format(sql, tableName, _fields, _params)
+            'The INSERT hands back its new key, which goes to the item and its row, so the next Save is an UPDATE
+            Dim pkColumn As DataColumn = (From c As DataColumn In dt.Columns Where c.AutoIncrement = True).First
+            Dim index As Integer = IndexOf(itm)
+            Dim newID As Object = ScalarConnection.RunScalar(sql & " SELECT SCOPE_IDENTITY()", parameters.ToArray)
+            If nz(newID, Nothing) Is Nothing Then Throw New Exception("Unable to save record")
+            newID = Convert.ChangeType(newID, pkColumn.DataType)
+            itm.GetType.GetProperty(pkColumn.ColumnName).SetValue(itm, newID, Nothing)
+            Dim isReadOnly As Boolean = pkColumn.ReadOnly 'an identity column is read only for the rows in the table
+            pkColumn.ReadOnly = False
+            If index > -1 Then dt.Rows(index)(pkColumn) = newID
+            pkColumn.ReadOnly = isReadOnly
+            Return
 
         Else 'We're an UPDATE
             Dim _fields As String = String.Empty

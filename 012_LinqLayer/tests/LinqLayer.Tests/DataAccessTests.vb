@@ -125,6 +125,25 @@ Public Class DataAccessTests
     End Sub
 
     <Fact>
+    Public Sub ARowAddedToATableReadIsInsertedOnce()
+        StandIn.Use()
+        Try
+            Dim name As String = "Added " & StandIn.NewID()
+            Dim rows As New DynamicClassManager("tblContacts", New List(Of String) From {"fldContactID", "fldCompanyName"}, New Dictionary(Of String, String) From {{"fldCompanyName", name}})
+            Dim row As Object = Activator.CreateInstance(rows.mType)
+            row.fldCompanyName = name
+            rows.Add(row)
+            rows.Save(row)
+            ' the first save hands the new identity to the item and to its row, so both later saves update it
+            rows.Save()
+            rows.Save(row)
+            Assert.Equal(1, Utility.DCount("*", "tblContacts", "fldCompanyName = @p0", New SqlParameter("@p0", name)))
+        Finally
+            Utility.ForceOverrideSQLConnectionString(Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AFailedStatementHandsBackTheSqlError()
         StandIn.Use()
         Try
