@@ -171,11 +171,10 @@ Public Class StaffAvailabilityManager
                 ' Removing an exception from a saved schedule is written at once, not at Save.
                 If deleted Then db.SubmitChanges()
             ElseIf e.Action = NotifyCollectionChangedAction.Reset Then
-                ' Clear gives no OldItems, so the schedule's stored exceptions no longer in the
-                ' collection are deleted.
-                Dim stored = (From x In db.StaffAvailabilityExceptionsTables
-                              Where x.AvailabilityID = parentitm.AvailabilityID).ToList
-                db.StaffAvailabilityExceptionsTables.DeleteAllOnSubmit(stored.Where(Function(x) Not parentitm.Exceptions.Any(Function(y) y.TableSource Is x)))
+                ' Only Clear raises a Reset, with no OldItems and the collection left empty, so every
+                ' stored exception of the schedule is deleted.
+                db.StaffAvailabilityExceptionsTables.DeleteAllOnSubmit(From x In db.StaffAvailabilityExceptionsTables
+                                                                       Where x.AvailabilityID = parentitm.AvailabilityID)
                 db.SubmitChanges()
             End If
         End If
